@@ -1,0 +1,547 @@
+Option Strict Off
+Option Explicit On
+Partial Public Class frmLessonS
+    Inherits System.Windows.Forms.Form
+
+    Public Sub Picture1_Paint(ByVal eventSender As Object)
+
+        ' pX and pY are the drawn cell size, and pXX and pYY are the spacing between cell origins.
+        ' ClientRectangle and ClientSize give the same dimensions. For example, with width 600 and
+        ' 6 days the column is 100, so a cell is 96 wide, cells sit 98 apart, and the first one
+        ' starts at x = 4.9.
+        pX = (Picture1.ClientRectangle.Width / CDbl(gintDay)) * 0.96
+        pXX = (Picture1.ClientSize.Width / CDbl(gintDay)) * 0.98
+        pY = (Picture1.ClientRectangle.Height / CDbl(gintHour)) * 0.92
+        pYY = (Picture1.ClientSize.Height / CDbl(gintHour)) * 0.98
+        ' Text height is half a cell. With pY = 40, fonSZ is about 15, and fonSZW, the offset of
+        ' the second text line, is 20.
+        fonSZ = pY / 2 / 1.333!
+        fonSZW = pY / 2!
+        ClsP(Picture1)
+        Dim GRAPHICS_1 As System.Drawing.Graphics
+
+        Dim I As Integer, iD As Integer, x As Single, y As Single
+
+
+        Dim iii As Integer
+        Dim iii2 As Integer
+        Dim CN As Integer
+        Dim CNT As Integer
+        Dim iiiK As Integer
+        Dim CH As String
+        Dim iC As Single
+        Dim iR As Single
+        Dim LaneW As Single
+
+        LaneW = 2
+        ' Drawing goes to Picture1.Image, so the image must be set before this runs.
+        GRAPHICS_1 = Drawing.Graphics.FromImage(Picture1.Image)
+        Picture1.Font = CFontSize(Picture1.Font, fonSZ)
+        For I = 1 To gintDay
+            x = (pXX * (I - 1)) + (pXX * 0.05)
+            For iD = 1 To gintHour
+                y = (pYY * (iD - 1)) + (pYY * 0.05)
+                iii = Lesson(lNO).iOPT.iNM(I, iD)
+                iii2 = 0
+                CNT = InLesson2020(lNO).DDHH(I)(iD).intNum(0)
+                Select Case iii
+                    ' Values 90 and 91 share colour 33, and 99 uses colour 49. All other values
+                    ' index ClsO directly.
+                    Case 90, 91
+                        iii = 33
+                    Case 99
+                        iii = 49
+
+                End Select
+
+                ' With JyuFLG on, the slot's intHOPT(1) overrides the colour. Codes without a case
+                ' here, including 0 to 9, keep the colour from iOPT. iii2 becomes 1 for codes 10
+                ' to 23 and 2 for codes 30 to 43.
+                If JyuFLG = 1 Then
+                    Select Case InLesson2020(lNO).DDHH(I)(iD).intHOPT(1)
+                        Case 0, 1, 2, 3
+                        Case 4, 5, 6, 7, 8, 9
+
+                        Case 10
+                            iii = 2
+                            iii2 = 1
+                        Case 11, 12, 13
+                            iii = 58
+                            iii2 = 1
+                        Case 20
+                            iii = 6
+                            iii2 = 1
+                        Case 21, 22, 23
+                            iii = 62
+                            iii2 = 1
+                        Case 30
+                            iii = 3
+                            iii2 = 2
+
+                        Case 31, 32, 33
+                            iii = 59
+                            iii2 = 2
+
+                        Case 40
+                            iii = 4
+                            iii2 = 2
+                        Case 41, 42, 43
+                            iii = 60
+                            iii2 = 2
+                        Case 90, 91
+                            iii = 33
+
+                        Case 99 'ADD 2004/10/07 
+                            iii = 49
+                    End Select
+                End If
+
+                PRcaMaker(ClsO(iii), GRAPHICS_1, x, y, pX, pY)
+                If JyuFLG = 1 Then
+
+                    ' gintMASK.iNM(0, 0) works as the on switch for the per-slot mask.
+                    If gintMASK.iNM(0, 0) <> 0 And gintMASK.iNM(I, iD) > 0 Then
+
+                        ' Each mask type has its own line. This diagonal runs top-left to
+                        ' bottom-right, the teacher mask runs the opposite way, and class and
+                        ' lesson masks run across the middle.
+                        Call POLNMaker(GRAPHICS_1, x, y, x + pX, y + pY, RGB(255, 0, 0), LaneW) 'ADD 2006/04/22
+
+                    End If
+                    If fTeachMASKCheck(InLesson2020(lNO).DDHH(I)(iD).intNum(1), InLesson2020(lNO).DDHH(I)(iD).intHOPT(1), InLesson2020(lNO).DDHH(I)(iD).intKnum(1)) <> 0 Then
+                        Call POLNMaker(GRAPHICS_1, x + pX, y, x, y + pY, RGB(255, 0, 0), LaneW) 'ADD 2006/04/22
+                    End If
+                    If fClassMASKCheck(InLesson2020(lNO).DDHH(I)(iD).intNum(1), InLesson2020(lNO).DDHH(I)(iD).intHOPT(1), InLesson2020(lNO).DDHH(I)(iD).intKnum(1)) <> 0 Then
+                        Call POLNMaker(GRAPHICS_1, x + pX, y + pY / 2, x, y + pY / 2, RGB(255, 0, 0), LaneW) 'ADD 2006/04/22
+                    End If
+                    ' VB And binds tighter than Or, so this reads (gintLessonMASK > 0 And optMASK
+                    ' > 0) Or the lesson check. And and Or do not short-circuit, so
+                    ' fLessonMASKCheck runs for every cell.
+                    If (gintLessonMASK > 0) And (Lesson(lNO).optMASK > 0) Or fLessonMASKCheck(InLesson2020(lNO).DDHH(I)(iD).intNum(1), InLesson2020(lNO).DDHH(I)(iD).intHOPT(1), InLesson2020(lNO).DDHH(I)(iD).intKnum(1)) <> 0 Then
+                        'ライン追加 APPEND ID 2000
+                        Call POLNMaker(GRAPHICS_1, x + pX, y + pY / 2, x, y + pY / 2, RGB(255, 0, 0), LaneW) 'ADD 2006/04/22
+                    End If
+
+                End If
+
+                iiiK = InLesson2020(lNO).DDHH(I)(iD).intNum(1)
+                ' iii is reused here, which is harmless because the cell colour has already been
+                ' drawn. iii2 from the intHOPT(1) switch is passed in, and it stays 0 when JyuFLG
+                ' is not 1.
+                iii = sItteModosiTZN(iii2, iiiK, 0, I, iD, False, 0)
+                If (gintItteView > 0) And (iii > 0) Then
+                    'ライン追加 APPEND ID 2002
+                    Call PRLNMaker(GRAPHICS_1, x, y, x + pX, y + pY, RGB(0, 0, 255), LaneW) 'ADD 2006/04/22
+                End If
+
+                If JyuFLG = 1 Then
+                    ' Names and counts are drawn only with JyuFLG on. Codes above 29 take their
+                    ' name and colour from Sentaku. Lower codes show the class name on the first
+                    ' line and the teacher name on the second, both taken from the first CRLT
+                    ' entry of JUGYO.
+                    If InLesson2020(lNO).DDHH(I)(iD).intHOPT(1) > 29 Then
+                        CN = InLesson2020(lNO).DDHH(I)(iD).intNum(1)
+                        If gintSColorFlg = 0 Then
+                            Picture1.ForeColor = ColorTranslator.FromOle(0)
+                        Else
+                            Picture1.ForeColor = ColorTranslator.FromOle(Sentaku(CN).lngColor)
+                        End If
+
+                        CH = Trim(Sentaku(CN).strName)
+
+                        iC = (pXX * (I - 1)) + (pXX * 0.05)
+                        iR = (pYY * (iD - 1)) + (pYY * 0.05)
+
+                        Call PSTRMaker(iC, iR, Picture1.Font, Picture1.ForeColor, GRAPHICS_1, CH)
+
+                        iC = (pXX * (I - 1)) + (pXX * 0.05)
+                        iR = (pYY * (iD - 1)) + 0 + fonSZW + (pYY * 0.05)
+                        colorSet.picPrnSentakuT(Picture1, CN, InLesson2020(lNO).DDHH(I)(iD).intJnum(1), 3, lNO, InLesson2020(lNO).DDHH(I)(iD).intKnum(1), iC, iR, GRAPHICS_1)
+
+                    Else
+                        CN = InLesson2020(lNO).DDHH(I)(iD).intNum(1)
+                        iC = (pXX * (I - 1)) + (pXX * 0.05)
+                        iR = (pYY * (iD - 1)) + (pYY * 0.05)
+
+                        CH = Trim(Class_Renamed(JUGYO(CN).CRLT(0).intC).strName)
+                        If gintCColorFlg = 0 Then
+                            Picture1.ForeColor = ColorTranslator.FromOle(0)
+                        Else
+                            Picture1.ForeColor = ColorTranslator.FromOle(Class_Renamed(JUGYO(CN).CRLT(0).intC).lngColor)
+                        End If
+                        Call PSTRMaker(iC, iR, Picture1.Font, Picture1.ForeColor, GRAPHICS_1, CH)
+
+                        iC = (pXX * (I - 1)) + (pXX * 0.05)
+                        iR = pYY * (iD - 1) + 0 + fonSZW
+                        CH = Trim(Teach(JUGYO(CN).CRLT(0).intT).strName)
+                        If gintTColorFlg = 0 Then
+                            Picture1.ForeColor = ColorTranslator.FromOle(0)
+                        Else
+                            Picture1.ForeColor = ColorTranslator.FromOle(Teach(JUGYO(CN).CRLT(0).intT).lngColor)
+                        End If
+                        Call PSTRMaker(iC, iR, Picture1.Font, Picture1.ForeColor, GRAPHICS_1, CH)
+                    End If
+
+                    Picture1.ForeColor = ColorTranslator.FromOle(0)
+                    ' CNT is the slot's intNum(0). Mode 0 writes it at 60% size, and the font is
+                    ' restored afterwards because Picture1.Font carries over to the next cell.
+                    If (CNT > 1) And (gintOPTDBLV = 0) Then
+                        Dim fonSZ3
+                        fonSZ3 = fonSZ
+                        iC = (pXX * I) - fonSZW
+                        iR = (pYY * (iD - 1)) + fonSZW
+                        Picture1.Font = CFontSize(Picture1.Font, fonSZ3 * 0.6)
+                        ' This pads the count to two characters, so 5 becomes " 5". From 100
+                        ' upward only the last two digits show.
+                        Call PSTRMaker(iC, iR, Picture1.Font, Picture1.ForeColor, GRAPHICS_1, Strings.Right("  " & CStr(CNT), 2))
+                        Picture1.Font = CFontSize(Picture1.Font, fonSZ3)
+                    End If
+
+                    ' Mode 1 draws the right and bottom edges and writes the count at full size.
+                    ' Above 9 it shows "*" so the mark stays one character.
+                    If (CNT > 1) And (gintOPTDBLV = 1) Then
+                        Call PRFLMaker(GRAPHICS_1, x + pX, y, x + pX, y + pY, RGB(0, 0, 0))
+                        Call PRFLMaker(GRAPHICS_1, x, y + pY, x + pX, y + pY, RGB(0, 0, 0))
+                        CH = CStr(CDbl(Trim(CStr(CNT))))
+                        If CNT > 9 Then
+                            CH = "*"
+                        End If
+                        iC = (pXX * I) - fonSZW
+                        iR = (pYY * (iD - 1)) + fonSZW
+                        Picture1.ForeColor = ColorTranslator.FromOle(0)
+                        Call PSTRMaker(iC, iR, Picture1.Font, Picture1.ForeColor, GRAPHICS_1, CH)
+
+                    End If
+                End If
+
+            Next
+        Next
+    End Sub
+    Private Sub Picture2_Paint(ByVal eventSender As Object)
+        Dim IINDX As Integer
+
+        ' Tag holds the ClsO colour index, and the whole control is filled with that colour.
+        IINDX = eventSender.Tag
+        Call ClsP(eventSender)
+        Dim GRAPHICS_1 As System.Drawing.Graphics
+        GRAPHICS_1 = Drawing.Graphics.FromImage(eventSender.Image)
+        Call PRcaMaker(ClsO(IINDX), GRAPHICS_1, 0, 0, eventSender.ClientRectangle.Width, eventSender.ClientRectangle.Height)
+
+    End Sub
+
+    Private Sub PicY_MouseDown(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PicY.MouseDown
+        ' MouseButtons.Left is &H100000 and Right is &H200000, so this gives 1 and 2. Middle gives
+        ' 4 and falls through both checks.
+        Dim Button As Integer = eventArgs.Button \ &H100000
+        Dim Shift As Integer = System.Math.Abs(CInt((System.Windows.Forms.Control.ModifierKeys And System.Windows.Forms.Keys.Shift) = System.Windows.Forms.Keys.Shift))
+        Dim X As Single = eventArgs.X
+        Dim Y As Single = eventArgs.Y
+        If (X >= 0) And (X <= PicY.ClientRectangle.Width) Then
+            ' The click is armed only when it starts inside the header. The MouseUp handlers act
+            ' only while iMBDown is 1, and they clear it afterwards.
+            iMBDown = 1
+        End If
+
+    End Sub
+
+    Private Sub Text1_KeyPress(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles _Text1_2.KeyPress
+        Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
+        Dim NextCntl As Integer = 2
+        If KeyAscii = 13 Then
+            ' Enter runs the Leave handler at once so the edit is stored before focus moves.
+            ' KeyAscii 0 then marks the key as handled.
+            Call Text1_Leave(_Text1_2, New System.EventArgs())
+            KeyAscii = 0
+
+            Select Case NextCntl
+                Case 0 : Combo2.Focus()
+                Case 1 : _Text1_2.Focus()
+                Case 2 : Command4.Focus()
+            End Select
+
+        ElseIf KeyAscii = 34 Then : KeyAscii = 39 ' " -> '
+        ElseIf KeyAscii = &H8168S Then : KeyAscii = &H8166S ' ” -> ’
+        End If
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
+    Private Sub Text1_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles _Text1_2.Leave
+        ' Index is fixed at 2, so only the strZoku2 branch ever runs.
+        Dim Index As Integer = 2
+        Select Case Index
+            Case 2
+                ' The undo step is recorded only when the text differs, and before strZoku2 is
+                ' overwritten.
+                If Lesson(lNO).strZoku2 <> _Text1_2.Text Then
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    sItteL(lNO)
+                    Lesson(lNO).strZoku2 = _Text1_2.Text
+                End If
+            Case Else
+        End Select
+
+        If MojFLGL = 1 Then
+            Dim iDAT As Integer
+            iDAT = lNO
+
+            If gLessonAFLG = 1 Then   'Text1_LostFocus   'MOD 2004/09/01
+                frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1.Item(lNO))    'add 2004/09/01
+            End If
+        End If
+    End Sub
+
+    Private Sub txtName_KeyPress(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+        Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
+        Dim IndexXX As Integer
+        IndexXX = eventSender.Tag
+        If KeyAscii = 13 Then
+            Call txtName_Leave(eventSender, New System.EventArgs())
+            KeyAscii = 0
+            Select Case IndexXX
+                Case 0 : _txtName_1.Focus()
+                Case 1 : _txtName_2.Focus()
+                Case 2 : Combo1.Focus()
+            End Select
+
+        ElseIf KeyAscii = 34 Then : KeyAscii = 39 ' " -> '
+        ElseIf KeyAscii = &H8168S Then : KeyAscii = &H8166S ' ” -> ’
+        End If
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
+    Private Sub txtName_Leave(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
+        Dim Index As Integer
+        Dim iDAT As String
+        Dim IndexXX As Integer
+        IndexXX = eventSender.Tag
+
+        Select Case IndexXX
+            Case 0
+
+                If Trim(_txtName_0.Text) <> Trim(Lesson(lNO).strName) Then
+
+                    iDAT = Trim(Lesson(lNO).strName)
+
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    sItteL(lNO)
+                    ' The trimmed text is written back to the box so it matches what is stored.
+                    _txtName_0.Text = Trim(_txtName_0.Text)
+                    Lesson(lNO).strName = Trim(_txtName_0.Text)
+
+                    ' The short names follow the full name only while they still look derived from
+                    ' it: empty, "新規", equal to the old full name, or equal to its old short form.
+                    ' strName1 is fsMTrim of the name cut to four characters. A two-character name
+                    ' stays two characters because the padding is trimmed.
+                    If _txtName_1.Text = "" Or _txtName_1.Text = "新規" Or _txtName_1.Text = iDAT OrElse _txtName_1.Text = Trim(Strings.Left(fsMTrim(iDAT) & "    ", 4)) Then
+                        _txtName_1.Text = Trim(Strings.Left(fsMTrim(_txtName_0.Text) & "    ", 4))
+
+                        Lesson(lNO).strName1 = Trim(_txtName_1.Text)
+
+                        ' strName2 is strName1 in narrow form, and it is refreshed only when
+                        ' strName1 was.
+                        If _txtName_2.Text = "" Or _txtName_2.Text = "新規" Or (_txtName_2.Text = StrConv(iDAT, VbStrConv.Narrow)) OrElse ((_txtName_2.Text = StrConv(Trim(Strings.Left(fsMTrim(iDAT) & "    ", 4)), VbStrConv.Narrow))) Then
+                            _txtName_2.Text = StrConv(_txtName_1.Text, VbStrConv.Narrow)
+                            Lesson(lNO).strName2 = Trim(_txtName_2.Text)
+                        End If
+                    End If
+                End If
+
+            Case 1
+                If Trim(_txtName_1.Text) <> Trim(Lesson(lNO).strName1) Then
+
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    sItteL(lNO)
+                    _txtName_1.Text = Trim(_txtName_1.Text)
+                    Lesson(lNO).strName1 = Trim(_txtName_1.Text)
+                End If
+
+            Case 2
+                If Trim(_txtName_2.Text) <> Trim(Lesson(lNO).strName2) Then
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    sItteL(lNO)
+                    _txtName_2.Text = Trim(_txtName_2.Text)
+                    Lesson(lNO).strName2 = Trim(_txtName_2.Text)
+                End If
+        End Select
+
+
+        Index = lNO
+
+        ' Unlike Text1_Leave, this repaint does not depend on MojFLGL.
+        If gLessonAFLG = 1 Then  'COMMENT 2018/11/12
+            frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1.Item(lNO))   'add 2004/09/01 
+        End If
+    End Sub
+
+    Private Sub PicJ_MouseUp(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PicJ.MouseUp
+        Dim Button As Integer = eventArgs.Button \ &H100000
+        Dim Shift As Integer = System.Math.Abs(CInt((System.Windows.Forms.Control.ModifierKeys And System.Windows.Forms.Keys.Shift) = System.Windows.Forms.Keys.Shift))
+        Dim X As Single = eventArgs.X
+        Dim Y As Single = eventArgs.Y
+        Dim H As Integer
+        Dim TEMP As Integer
+        If Button = 2 Then
+            Exit Sub
+        End If
+        If Button = 1 Then
+            TEMP = 0
+            If (Y >= 0) And (Y <= PicJ.Height) Then
+                If iMBDown = 1 Then
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    sItteL(lNO)
+                    ' This maps a pixel row to a 1-based hour. With PicJ 300 high and 6 hours,
+                    ' each band is 50. Y = 50 gives Int(49 / 50) + 1 = 1 and Y = 51 gives 2, so
+                    ' the subtracted 1 keeps each band's last pixel in that band.
+                    H = Int((Y - 1) / (PicJ.Height / gintHour)) + 1
+                    Call sKinseiCHGH(lNO, H)
+                End If
+            End If
+        End If
+        iMBDown = 0
+
+
+        sfrmPaintALL()
+
+    End Sub
+    Private Sub PicY_MouseUp(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PicY.MouseUp
+        Dim Button As Integer = eventArgs.Button \ &H100000
+        Dim Shift As Integer = System.Math.Abs(CInt((System.Windows.Forms.Control.ModifierKeys And System.Windows.Forms.Keys.Shift) = System.Windows.Forms.Keys.Shift))
+        Dim X As Single = eventArgs.X
+        Dim Y As Single = eventArgs.Y
+        Dim F As Integer
+        Dim TEMP As Integer
+        ' A right-button release returns here before iMBDown is cleared and before the repaint.
+        If Button = 2 Then
+            Exit Sub
+        End If
+        If Button = 1 Then
+            TEMP = 0
+            If (X >= 0) And (X <= PicY.ClientRectangle.Width) Then
+                If iMBDown = 1 Then
+                    TesuCNT = TesuCNT + 1
+                    ItteCount = ItteCount + 1
+                    ' sItteL is called before sKinseiCHGY changes the slots, so it runs against
+                    ' the layout from before the toggle.
+                    sItteL(lNO)
+                    ' This uses the same mapping across days. Width 600 over 6 days gives 100 per
+                    ' day, so X = 100 is day 1 and X = 101 is day 2.
+                    F = Int((X - 1) / (PicY.ClientRectangle.Width / gintDay)) + 1
+                    Call sKinseiCHGY(lNO, F)
+                End If
+            End If
+        End If
+        iMBDown = 0
+
+
+        sfrmPaintALL()
+
+    End Sub
+
+    Private Sub sKinseiCHGY(ByRef LL As Integer, ByRef iD As Integer)
+        Dim FLG90 As Integer
+        Dim I As Integer
+        FLG90 = 0
+        For I = 1 To gintHour
+            If (Lesson(LL).iOPT.iNM(iD, I) = 90) Then
+                FLG90 = 1
+                Exit For
+            End If
+        Next
+        ' If any hour of this day is already 90, the whole day is reset from gintKihon, which
+        ' discards every other value in that column. Otherwise, empty slots and slots with the
+        ' listed intHOPT(1) codes become 90, and other occupied slots keep their value.
+        If FLG90 = 0 Then
+            For I = 1 To gintHour
+                If InLesson2020(LL).DDHH(iD)(I).intNum(0) > 0 Then
+
+                    Select Case InLesson2020(LL).DDHH(iD)(I).intHOPT(1)
+                        Case 10, 11, 12, 13, 30, 31, 32, 33
+                            '"L"
+                            Lesson(LL).iOPT.iNM(iD, I) = 90
+                    End Select
+                Else
+                    Lesson(LL).iOPT.iNM(iD, I) = 90
+                End If
+            Next
+        Else
+            For I = 1 To gintHour
+                Lesson(LL).iOPT.iNM(iD, I) = gintKihon.iNM(iD, I)
+            Next
+
+        End If
+    End Sub
+    Private Sub sKinseiCHGH(ByRef LL As Integer, ByRef iH As Integer)
+        Dim FLG90 As Integer
+        Dim I As Integer
+        FLG90 = 0
+        For I = 1 To gintDay
+            If (Lesson(LL).iOPT.iNM(I, iH) = 90) Then
+                FLG90 = 1
+                Exit For
+            End If
+        Next
+        ' This is the same toggle as sKinseiCHGY, applied along one hour across all days.
+        If FLG90 = 0 Then
+            For I = 1 To gintDay
+                If InLesson2020(LL).DDHH(I)(iH).intNum(0) > 0 Then
+                    Select Case InLesson2020(LL).DDHH(I)(iH).intHOPT(1)
+                        Case 10, 11, 12, 13, 30, 31, 32, 33
+                            '"L"
+                            Lesson(LL).iOPT.iNM(I, iH) = 90
+
+                    End Select
+                Else
+                    Lesson(LL).iOPT.iNM(I, iH) = 90
+                End If
+            Next
+        Else
+            For I = 1 To gintDay
+                Lesson(LL).iOPT.iNM(I, iH) = gintKihon.iNM(I, iH)
+            Next
+
+        End If
+    End Sub
+
+    Private Sub frmLessonS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
+        frmLessonS_Paint(Me)
+    End Sub
+    Private Sub CheckCareAFTN_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' Check4 is usable only while CheckCareAFTN is checked.
+        If Me.CheckCareAFTN.CheckState = CheckState.Checked Then
+            Me.Check4.Enabled = True
+        Else
+            Me.Check4.Enabled = False
+        End If
+        ' A change made while the box is disabled still updates Check4, but it records no undo
+        ' step and writes nothing to Lesson.
+        If Me.CheckCareAFTN.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).intCareAFTN = CheckCareAFTN.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
+    Private Sub Check2PDEach_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Me.Check2PDEach.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).int2PDEach = Check2PDEach.CheckState
+            sfrmPaintALL()
+        End If
+
+    End Sub
+
+End Class

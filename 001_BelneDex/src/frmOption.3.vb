@@ -1,0 +1,756 @@
+Option Strict Off
+Option Explicit On
+
+Imports VB = Microsoft.VisualBasic
+Partial Public Class frmOption
+    Inherits System.Windows.Forms.Form
+
+    Private Sub CheckREN_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckREN.CheckStateChanged
+        ' Ignores changes made while the form is still loading; see sFin in frmOption_Load.
+        If sFin = False Then Exit Sub
+        Dim e As Integer
+        e = 0
+
+        'オプションの収集 *
+        If CheckREN.CheckState = 0 Then
+            e = 1
+            ' The sign carries on/off and the magnitude keeps the last count, so re-enabling
+            ' restores it. For example, 4 becomes -4 here and 4 again on recheck.
+            gintOPTREN = -Math.Abs(gintOPTREN)
+            TextRen.Enabled = False
+            CheckRENBRK.Enabled = False
+        Else
+            ' Parsed as (gintOPTREN = Math.Abs(gintOPTREN)) = False, so a repaint is requested
+            ' only when the value was negative, meaning the rule was off. Rechecking an already
+            ' positive value saves without repainting.
+            If gintOPTREN = Math.Abs(gintOPTREN) = False Then e = 1
+            gintOPTREN = Math.Abs(gintOPTREN)
+            ' Zero has no sign to flip, so it falls back to 3. A stored -3, 0 or 3 all end up as 3
+            ' when checked.
+            If gintOPTREN = 0 Then
+                gintOPTREN = 3
+                TextRen.Text = 3.ToString
+            End If
+            TextRen.Enabled = True
+            ' The lunch-break sub-option is offered only when gintHiruyasumi is positive, the same
+            ' rule Redesign applies.
+            If gintHiruyasumi > 0 Then
+                CheckRENBRK.Enabled = True
+            Else
+                CheckRENBRK.Enabled = False
+            End If
+        End If
+
+        SaveSetting("belneDexT", "OPTION", "OPTREN", gintOPTREN)
+        If e = 1 Then sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckRENBRK_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckRENBRK.CheckStateChanged
+        If sFin = False Then Exit Sub
+        Dim e As Integer
+        e = 0
+
+        'オプションの収集 *
+        If CheckRENBRK.CheckState = 0 Then
+            ' Inverted mapping: an unchecked box stores 1 and a checked box stores 0. Redesign
+            ' reads it back the same way through gintOPTRENBRK > 0. A repaint is requested only
+            ' when the value really changes.
+            If gintOPTRENBRK <> 1 Then e = 1
+            gintOPTRENBRK = 1
+        Else
+            If gintOPTRENBRK <> 0 Then e = 1
+            gintOPTRENBRK = 0
+        End If
+
+        SaveSetting("belneDexT", "OPTION", "OPTRENBRK", gintOPTRENBRK)
+        If e = 1 Then sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckSMASK_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckSMASK.CheckStateChanged
+        If sFin = False Then Exit Sub
+        'オプションの収集 *
+        If CheckSMASK.CheckState = 0 Then
+            gintSMASK = 0
+        Else
+            gintSMASK = 1
+        End If
+
+        SaveSetting("belneDexT", "OPTION", "SMASK", gintSMASK)
+        ' Unlike the consecutive-lesson handlers, mask changes always repaint, even when the value
+        ' is unchanged.
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckTEIAN_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTEIAN.CheckStateChanged
+        If sFin = False Then Exit Sub
+        'オプションの収集 *
+        If CheckTEIAN.CheckState = 0 Then
+            gintTEIAN = 0
+        Else
+            gintTEIAN = 1
+        End If
+
+        ' The proposal flag is saved without a repaint.
+        SaveSetting("belneDexT", "OPTION", "TEIAN", gintTEIAN)
+    End Sub
+
+    Private Sub CheckTryLIMIT_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTryLIMIT.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckTryLIMIT.CheckState = 0 Then
+            ' Unchecking stores the negative magnitude, keeping the limit for later.
+            gintTryLIMIT = -Math.Abs(gintTryLIMIT)
+        Else
+            gintTryLIMIT = Math.Abs(gintTryLIMIT)
+            ' Limits of 5 or less are replaced with 30 when enabled. For example, -4 becomes 30,
+            ' while -12 becomes 12.
+            If gintTryLIMIT <= 5 Then
+                gintTryLIMIT = 30
+            End If
+        End If
+        ' The text box always shows the magnitude, whether the limit is on or off.
+        TextTRY.Text = Math.Abs(gintTryLIMIT)
+        SaveSetting("belneDexT", "OPTION", "OPTTRYLIMIT", gintTryLIMIT)
+    End Sub
+
+    Private Sub ComboL_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles ComboL.KeyPress
+        '交換する場所をコンボボックスにする
+        Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
+
+        ' Enter commits the choice through the leave handler. Escape first puts SelectedIndex back
+        ' to L0 and then runs the same leave logic.
+        If KeyAscii = 13 Then
+            KeyAscii = 0
+            ComboL_Leave(ComboL, New System.EventArgs())
+        ElseIf KeyAscii = 27 Then
+            ComboL.SelectedIndex = L0
+            KeyAscii = 0
+            ComboL_Leave(ComboL, New System.EventArgs())
+        End If
+        ' A KeyAscii of 0 marks the key as consumed, so Handled stops the combo from processing
+        ' Enter or Escape any further.
+        eventArgs.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            eventArgs.Handled = True
+        End If
+    End Sub
+
+    Private Sub ComboL_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboL.Leave
+        'すこしきれいにしましょう
+        If jnum > 1 Then
+            ' Grid column jnum maps to array index jnum - 1, and only columns above 1 are edited
+            ' here. The stored value changes only when the selection differs from it and is not
+            ' negative.
+            If ComboL.SelectedIndex <> gintOPTKam(jnum - 1, JNO) = True And ComboL.SelectedIndex >= 0 Then
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                gintUpdateFlg = 1
+                ' Called before gintOPTKam is changed, so the saved state is the one from before
+                ' this edit.
+                sItteO() '退避*
+                ' gintOPTKamMAX keeps the highest row index written so far.
+                If JNO > gintOPTKamMAX Then gintOPTKamMAX = JNO
+                If ComboL.SelectedIndex < 0 Then
+                Else
+                    gintOPTKam(jnum - 1, JNO) = ComboL.SelectedIndex
+                    grdABC.Item(jnum, JNO).Value = Trim(Lesson(gintOPTKam(jnum - 1, JNO)).strName)
+                End If
+            Else
+                ' With no change or no selection, the cell text is rewritten from the stored
+                ' value, discarding what the combo showed.
+                grdABC.Item(jnum, JNO).Value = Trim(Lesson(gintOPTKam(jnum - 1, JNO)).strName)
+            End If
+        ElseIf jnum = 1 Then
+        End If
+        ' The combo is hidden on every path, including Enter and Escape.
+        ComboL.Visible = False
+    End Sub
+
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+        Try
+            Me.Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+        Picture2.Visible = False
+        ' Both preparation steps run before the repaint, so open screens draw from the rebuilt
+        ' data.
+        SentakuPrepareAI()
+        JugyoPrepareAI_ABC()
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
+        TabOptions.SelectedTab = TabSP
+    End Sub
+
+    Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+        Picture5.Visible = False
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click, Button3.Click
+        TabOptions.SelectedTab = TabHyoji
+    End Sub
+
+    Private Sub CommandABC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandABC.Click
+        Picture2.Visible = True
+        Picture2.Enabled = True
+        LessonCHG()
+        ' LessonCHG runs first so the panel paints current lesson data.
+        Picture2_Paint(Picture2)
+    End Sub
+
+    Private Sub CommandMASK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandMASK.Click
+        '■手動設定
+        'プレビュー動作開始*
+        Picture5.Visible = True
+        Picture5.Enabled = True
+        Picture5_Paint()
+    End Sub
+
+    Private Sub CommandMASKT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandMASKT.Click
+        '■手動設定
+        'プレビュー動作開始*
+        frmMASKTeachSEL.Instance.ShowDialog(mdi2020.Instance)
+        ' ShowDialog blocks until the teacher mask dialog closes, so the repaint picks up its
+        ' changes.
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub frmOption_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        Label1 = New Label() {_Label1_0, _Label1_1}
+        Label2 = New Label() {_Label2_0, _Label2_1, _Label2_2, _Label2_3, _Label2_4}
+        ' Sparse on purpose: only indexes 2, 6, 10 and 18 hold buttons, matching the values
+        ' Redesign snaps gintSIKO to.
+        Option1 = New RadioButton() {Nothing, Nothing, _Option1_2, Nothing, Nothing, Nothing, _Option1_6, Nothing, Nothing, Nothing, _Option1_10, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _Option1_18}
+        Option2 = New RadioButton() {_Option2_0, _Option2_1, _Option2_2, _Option2_3, _Option2_4}
+        ' From here on, errors are skipped. A stored gstrOptReg that is not a number from 0 to 4
+        ' leaves no option selected instead of failing the load.
+        On Error Resume Next
+        grdABC.IsReadOnly = True
+        gstrOptReg = GetSetting("belneDexT", "USER", "gstrOptReg", "0")
+        Option2(CShort(gstrOptReg)).Checked = True
+        Option2(1).Text = GetSetting("belneDexT", "OPTION1", "SetteiName", "オプション１")
+        Option2(2).Text = GetSetting("belneDexT", "OPTION2", "SetteiName", "オプション２")
+        Option2(3).Text = GetSetting("belneDexT", "OPTION3", "SetteiName", "オプション３")
+
+        ' With gintUsers = 1, only the piece and display tabs remain, and Redesign is not called
+        ' here.
+        If gintUsers = 1 Then
+            'フレックス対応オプション
+            'TabControl を 駒設定と表示設定とする
+            TabOptions.Controls.Clear()
+            TabOptions.Controls.Add(TabKoma)
+            TabOptions.Controls.Add(TabHyoji)
+        Else
+            'frmOptについて通常バージョンでは、frmOptでコントロールを表示するかしないか
+            Redesign()
+        End If
+        ' Set only after Redesign has pushed stored values into the checkboxes. Those programmatic
+        ' CheckState changes reach the handlers while sFin is still False, so they are neither
+        ' saved nor repainted.
+        sFin = True
+        ' The base size of 355 by 705 is divided by the font ratio. At a ratio of 1.25 the form
+        ' becomes 284 by 564.
+        Me.Size = New System.Drawing.Size(CInt(355 / GSngSysFntHRatio), CInt(705 / GSngSysFntHRatio))
+
+        Call DGVColWidAdjust(grdABC)
+        If TabOptions.SelectedTab Is TabKoma Then
+            ' Each tab's guide message is shown once; the MES flags stop it from appearing on
+            ' later opens.
+            If MESfrmOption = 0 Then
+                gstrGuideMES(1) = "授業を操作する際などのオプション条件を指定します。" & vbCr & vbCr & "オプションはいつでも変更出来、変更後の動作に対して有効になります。既に配置されている授業が残り駒にされることはありません"
+                gintGuideFLG = 1
+                frmAutoReport.Instance.Visible = True
+                gintGuideNum = 0
+                MESfrmOption = 1
+            End If
+        ElseIf TabOptions.SelectedTab Is TabHyoji Then
+            If MESfrmOptionV = 0 Then
+                gstrGuideMES(1) = "表示などの動作についてのオプション条件を指定します。" & vbCr & vbCr & "オプションはいつでも変更でき、変更後の操作に対して有効になります"
+                gintGuideFLG = 1
+                frmAutoReport.Instance.Visible = True
+                gintGuideNum = 0
+                MESfrmOptionV = 1
+            End If
+        ElseIf TabOptions.SelectedTab Is TabSP Then
+            If MESfrmOptionSP = 0 Then
+                gstrGuideMES(1) = "スクールパック製品だけのオプション条件を指定します。"
+                gintGuideFLG = 1
+                frmAutoReport.Instance.Visible = True
+                gintGuideNum = 0
+                MESfrmOptionSP = 1
+            End If
+        End If
+    End Sub
+
+    '以下はメニューとは合わせない
+    'レスポンスはレスポンス　親⇔子
+    Public Sub Redesign()
+        ' Only the currently selected tab is filled from the global values; controls on the other
+        ' tabs keep their previous state.
+        If TabOptions.SelectedTab Is TabKoma Then
+            ' CheckObi still shows whatever state it had before this call. It is synced from
+            ' gintOBIFLG only further down, so the block near the end repeats the obi branch once
+            ' the checkbox is current.
+            If CheckObi.CheckState = 0 OrElse gintOBIFLG <= 0 Then
+                TextObi.Enabled = False
+                CheckNIDOBI.Enabled = False
+                gintONAJI = Math.Abs(gintONAJI)
+                CheckABC.Enabled = True
+                CheckNIDO.Enabled = True
+                CheckNIDO.CheckState = gintONAJI
+                If gintONAJI > 0 Then
+                    CheckNIDOJS.Enabled = True
+                    CheckNIDOSEN.Enabled = True
+                End If
+                CheckNoTndm.CheckState = gintNoTndm
+                CheckJIKAN.Enabled = True
+                TextDAY.Enabled = True
+                CheckREN.Enabled = True
+                TextRen.Enabled = True
+                CheckRENBRK.Enabled = True
+                Check1Jikan.Enabled = True
+                CheckNoTndm.Enabled = True
+                Text1JKN.Enabled = True
+                Check1JKin.Enabled = True
+                CheckGOZEN.Enabled = True
+                CheckCLREN.Enabled = True
+                CheckNARABI.Enabled = True
+                Label2(0).Enabled = True
+                Label2(1).Enabled = True
+            Else
+                TextObi.Enabled = True
+                CheckNIDOBI.Enabled = True
+                ' While obi placement is on, the same-subject rule is forced negative (off,
+                ' magnitude kept), and class-consecutive, no-tandem and ABC are cleared. Only the
+                ' globals change; this method writes none of them to the registry.
+                gintONAJI = -Math.Abs(gintONAJI)
+                gintTCLSRen = 0
+                CheckCLREN.CheckState = 0
+                CheckNoTndm.CheckState = 0
+                gintNoTndm = 0
+                gintABC = 0
+                CheckABC.CheckState = 0
+                CheckABC.Enabled = False
+                CommandABC.Enabled = False
+                CheckNIDO.Enabled = False
+                CheckNIDOJS.Enabled = False
+                CheckNIDOSEN.Enabled = False
+                CheckJIKAN.Enabled = False
+                CheckNoTndm.Enabled = False
+                TextDAY.Enabled = False
+                CheckREN.Enabled = False
+                TextRen.Enabled = False
+                CheckRENBRK.Enabled = False
+                Check1Jikan.Enabled = False
+                Text1JKN.Enabled = False
+                Check1JKin.Enabled = False
+                CheckGOZEN.Enabled = False
+                CheckCLREN.Enabled = False
+                CheckNARABI.Enabled = False
+                Label2(0).Enabled = False
+                Label2(1).Enabled = False
+            End If
+            If gintUsers = 5 Then
+                Command3.Visible = True
+            End If
+            ' Snaps up to the nearest existing button: 1 or 2 become 2, 3 to 6 become 6, 7 to 10
+            ' become 10, and anything larger becomes 18.
+            If gintSIKO <= 2 Then
+                gintSIKO = 2
+            ElseIf gintSIKO <= 6 Then
+                gintSIKO = 6
+            ElseIf gintSIKO <= 10 Then
+                gintSIKO = 10
+            Else
+                gintSIKO = 18
+            End If
+            Option1(gintSIKO).Checked = True
+            CheckABC.CheckState = gintABC
+            If gintABC = 1 Then
+                CommandABC.Enabled = True
+            Else
+                CommandABC.Enabled = False
+            End If
+            CheckNoTndm.CheckState = gintNoTndm
+            ' Math.Abs because CheckState accepts only 0, 1 or 2, and the negative value left by
+            ' the obi branch would throw. Every integer assigned to a CheckState in this method
+            ' must stay in that range.
+            CheckNIDO.CheckState = Math.Abs(gintONAJI)
+            CheckNIDOJS.CheckState = gintONAJIJS
+            CheckNIDOSEN.CheckState = gintONAJIJSEN
+            If gintOBIFLG > 0 Then
+                gintABC = 0
+                CheckABC.CheckState = 0
+                CheckABC.Enabled = False
+                CommandABC.Enabled = False
+                CheckNIDO.Enabled = False
+                CheckNIDOJS.Enabled = False
+                CheckNIDOSEN.Enabled = False
+            Else
+                CheckNIDOBI.Enabled = False
+            End If
+            If gintONAJI = 0 Then
+                CheckNIDOJS.Enabled = False
+                CheckNIDOSEN.Enabled = False
+            End If
+            If gintOPTMAX > 0 Then
+                CheckJIKAN.CheckState = 1
+                TextDAY.Text = gintOPTMAX.ToString
+                TextDAY.Enabled = True
+            Else
+                CheckJIKAN.CheckState = 0
+                TextDAY.Text = Math.Abs(gintOPTMAX).ToString
+                TextDAY.Enabled = False
+            End If
+            ' Zero is turned into -1 so it reads as off with a magnitude of 1.
+            If gintOPT1JKN = 0 Then gintOPT1JKN = -1
+            If gintOPT1JKN > 0 Then
+                Check1Jikan.CheckState = 1
+                Check1JKin.CheckState = IntState(gintOPT1JKI)
+                Text1JKN.Text = gintOPT1JKN
+                Check1JKin.Enabled = True
+                CheckGOZEN.CheckState = gintOPTGOZEN
+                CheckGOZEN.Enabled = True
+            Else
+                Check1Jikan.CheckState = 0
+                Check1JKin.CheckState = IntState(gintOPT1JKI)
+                Text1JKN.Text = Math.Abs(gintOPT1JKN)
+                Check1JKin.Enabled = False
+                CheckGOZEN.CheckState = gintOPTGOZEN
+                CheckGOZEN.Enabled = False
+            End If
+            If gintTCLSRen = 0 Then
+                CheckCLREN.CheckState = 0
+            Else
+                CheckCLREN.CheckState = 1
+            End If
+            '■令和5/7/26 追加
+            CheckNIDOBI.CheckState = gintNIDOBI
+            If gintOBIFLG > 0 Then
+                CheckObi.CheckState = 1
+                TextObi.Text = gintOBIFLG
+                TextObi.Enabled = True
+                CheckNIDOBI.Enabled = True
+            Else
+                CheckObi.CheckState = 0
+                TextObi.Text = Trim(Math.Abs(gintOBIFLG))
+                TextObi.Enabled = False
+                CheckNIDOBI.Enabled = False
+            End If
+
+            ' Inverted, as in CheckRENBRK_CheckStateChanged.
+            If gintOPTRENBRK > 0 Then
+                CheckRENBRK.CheckState = 0
+            Else
+                CheckRENBRK.CheckState = 1
+            End If
+
+            If gintSMASK > 0 Then
+                CheckSMASK.CheckState = 1
+            Else
+                CheckSMASK.CheckState = 0
+            End If
+
+            If gintOPTREN > 0 Then
+
+                CheckREN.CheckState = 1
+                TextRen.Text = Math.Abs(gintOPTREN).ToString
+                TextRen.Enabled = True
+                If gintHiruyasumi > 0 Then
+                    CheckRENBRK.Enabled = True
+                Else
+                    CheckRENBRK.Enabled = False
+                End If
+            Else
+                CheckREN.CheckState = 0
+                CheckRENBRK.Enabled = False
+                TextRen.Text = Math.Abs(gintOPTREN).ToString
+                TextRen.Enabled = False
+                CheckRENBRK.Enabled = False
+            End If
+
+            CheckNARABI.CheckState = gintOPTYOKO
+
+            CheckTEIAN.CheckState = gintTEIAN
+            CheckTEIAN.Enabled = True
+
+            CheckChoukou.CheckState = Math.Abs(gintOPTCHO)
+            ' CShort(True) is -1 in VB, so negating it gives 1 (checked) for a positive limit and
+            ' 0 otherwise.
+            CheckTryLIMIT.CheckState = -CShort(0 < gintTryLIMIT)
+            CheckChoukou.Enabled = True
+            CheckTryLIMIT.Enabled = True
+            TextTRY.Enabled = True
+            TextTRY.Text = Math.Abs(gintTryLIMIT).ToString
+            CheckOSIDASI.CheckState = gintOSIDASI
+            CheckOSIDASIRoom.CheckState = gintOSIDASIRoom
+
+            CheckMASK.CheckState = gintMASK.iNM(0, 0)
+            CheckMASKT.CheckState = gintTeachMASK
+            If gintTeachMASK = 0 Then
+                CommandMASKT.Enabled = False
+            Else
+                CommandMASKT.Enabled = True
+            End If
+            If gintMASK.iNM(0, 0) = 0 Then
+                CommandMASK.Enabled = False
+            Else
+                CommandMASK.Enabled = True
+            End If
+            LessonCHG()
+            Picture5.Enabled = False
+            Picture5.Visible = False
+            ' Both panels are hidden overlays covering the form from the top-left corner; the
+            ' command buttons make them visible.
+            Picture5.Width = Me.Width
+            Picture5.Height = 658
+            Picture5.Top = 0
+            Picture5.Left = 0
+            Picture2.Enabled = False
+            Picture2.Visible = False
+            Picture2.Width = Me.Width
+            Picture2.Height = 658
+            Picture2.Top = 0
+            Picture2.Left = 0
+            grdABC.Enabled = False
+            grdABC.ColumnCount = 5 'マスクも
+            ' Row 0 is filled with the column captions.
+            grdABC.RowCount = 2
+            DGVHead(grdABC)
+            grdABC.Columns(0).Width = 39
+            grdABC.Item(0, 0).Value = "行削除"
+            grdABC.Columns(1).Width = 39
+            grdABC.Item(1, 0).Value = "無効"
+            grdABC.Columns(2).Width = 72
+            grdABC.Item(2, 0).Value = "Ａ科目"
+            grdABC.Columns(3).Width = 72
+            grdABC.Item(3, 0).Value = "Ｂ科目"
+            grdABC.Columns(4).Width = 72
+            grdABC.Item(4, 0).Value = "Ｃ科目"
+            DGVRowH(grdABC, 15)
+            Me.Enabled = True
+            If Check1Jikan.CheckState = 0 Then
+                Text1JKN.Enabled = False
+                CheckGOZEN.Enabled = False
+                Check1JKin.Enabled = False
+            Else
+                Text1JKN.Enabled = True
+                CheckGOZEN.Enabled = True
+                Check1JKin.Enabled = True
+            End If
+            ' Second pass of the obi rule, now that CheckObi reflects gintOBIFLG. Without it, a
+            ' freshly loaded form could leave placement options enabled while obi placement is on.
+            If CheckObi.CheckState = 0 OrElse gintOBIFLG <= 0 Then
+            Else
+                TextObi.Enabled = True
+                CheckNIDOBI.Enabled = True
+                gintONAJI = -Math.Abs(gintONAJI)
+                gintTCLSRen = 0
+                CheckCLREN.CheckState = 0
+                CheckNoTndm.CheckState = 0
+                gintNoTndm = 0
+                gintABC = 0
+                CheckABC.CheckState = 0
+                CheckABC.Enabled = False
+                CommandABC.Enabled = False
+                CheckNIDO.Enabled = False
+                CheckNIDOJS.Enabled = False
+                CheckNIDOSEN.Enabled = False
+                CheckJIKAN.Enabled = False
+                CheckNoTndm.Enabled = False
+                TextDAY.Enabled = False
+                CheckREN.Enabled = False
+                TextRen.Enabled = False
+                CheckRENBRK.Enabled = False
+                Check1Jikan.Enabled = False
+                Text1JKN.Enabled = False
+                Check1JKin.Enabled = False
+                CheckGOZEN.Enabled = False
+                CheckCLREN.Enabled = False
+                CheckNARABI.Enabled = False
+                Label2(0).Enabled = False
+                Label2(1).Enabled = False
+            End If
+        ElseIf TabOptions.SelectedTab Is TabHyoji Then
+            If gintUsers = 5 Then
+                Command03.Visible = True
+            End If
+
+            If gintAutoNUM > 0 Then
+                CheckAutoNum.CheckState = 1
+            Else
+                CheckAutoNum.CheckState = 0
+            End If
+
+            If gintGuideMSG > 0 Then
+                CheckGuide.CheckState = 1
+            Else
+                CheckGuide.CheckState = 0 'ガイドメッセージ表示
+            End If
+            '■1JUN2005
+            If gintGuideMSGB > 0 Then
+                CheckGuideB.CheckState = 1
+
+            Else
+                CheckGuideB.CheckState = 0 'ガイドメッセージ表示
+            End If
+            CheckDBL.CheckState = gintOPTDBLV '循環型
+
+            CheckColor.CheckState = gintTEIANColor '提案元/先
+
+            CheckLCNT.CheckState = gintLCNT
+
+            CheckRENDO.CheckState = gintRENDO
+
+            CheckTenAll.CheckState = gintAIRENDO
+
+            CheckTEIANV.CheckState = gintTEIANV '提案更点を見る
+
+            _Check1_0.CheckState = TenaVFLGT
+            _Check1_1.CheckState = TenaVFLGC
+            _Check1_2.CheckState = TenaVFLGR
+            _Check1_3.CheckState = TenaVFLGL
+            If CheckTEIANV.CheckState = 1 Then
+                _Check1_0.Enabled = True
+                _Check1_1.Enabled = True
+                _Check1_2.Enabled = True
+                _Check1_3.Enabled = True
+
+            Else
+                _Check1_0.Enabled = False
+                _Check1_1.Enabled = False
+                _Check1_2.Enabled = False
+                _Check1_3.Enabled = False
+
+            End If
+            If gintSINTYOK > 0 Then
+                CheckSINTYOK.CheckState = 1
+                _Option02_0.Enabled = True
+                _Option02_1.Enabled = True
+
+                ' A gintSINTYOK of 1 selects _Option02_1; any other positive value selects
+                ' _Option02_0.
+                If gintSINTYOK = 1 Then
+                    _Option02_1.Checked = True
+                Else
+                    _Option02_0.Checked = True
+                End If
+
+            Else
+                CheckSINTYOK.CheckState = 0
+                _Option02_0.Enabled = False
+                _Option02_1.Enabled = False
+            End If
+            CheckRY.CheckState = gintJOHOV
+
+            ' gintItteView values 2 and 1 both tick CheckItteVA and differ only in CheckItteV. Any
+            ' other value turns both off.
+            If gintItteView = 2 Then
+                CheckItteVA.CheckState = 1
+                CheckItteV.Enabled = True
+                CheckItteV.CheckState = 0
+            ElseIf gintItteView = 1 Then
+                CheckItteVA.CheckState = 1
+                CheckItteV.Enabled = True
+                CheckItteV.CheckState = 1
+            Else
+                CheckItteVA.CheckState = 0
+                CheckItteV.Enabled = False
+                CheckItteV.CheckState = 0
+            End If
+
+            ' The sign is on/off and the magnitude 1 to 3 picks the radio button, so the choice
+            ' survives being switched off. A value of 0 selects none.
+            If gintSSName <= 0 Then
+                CheckSSName.CheckState = 0
+                If gintSSName < 0 Then
+                    Select Case Math.Abs(gintSSName)
+                        Case 1
+                            _Option3_1.Checked = True
+                        Case 2
+                            _Option3_2.Checked = True
+                        Case 3
+                            _Option3_3.Checked = True
+                    End Select
+                End If
+
+                _Option3_1.Enabled = False
+                _Option3_2.Enabled = False
+                _Option3_3.Enabled = False
+            Else
+                CheckSSName.CheckState = 1
+                _Option3_1.Enabled = True
+                _Option3_2.Enabled = True
+                _Option3_3.Enabled = True
+                Select Case Math.Abs(gintSSName)
+                    Case 1
+                        _Option3_1.Checked = True
+                    Case 2
+                        _Option3_2.Checked = True
+                    Case 3
+                        _Option3_3.Checked = True
+                End Select
+            End If
+            TextSavePath.Text = gstrSavePath
+
+            Me.Enabled = True
+        ElseIf TabOptions.SelectedTab Is TabSP Then
+            If gSPFlg = 0 Then
+                CheckTNULL.CheckState = 0
+            Else
+                CheckTNULL.CheckState = 1
+            End If
+            If gSPFlg2 = 0 Then
+                CheckRNULL.CheckState = 0
+            Else
+                CheckRNULL.CheckState = 1
+            End If
+            If gSPFlgS = 0 Then
+                CheckBUNKATU.CheckState = 0
+            Else
+                CheckBUNKATU.CheckState = 1
+            End If
+
+            If gSPFlgDG = 0 Then
+                CheckDGuide.CheckState = 0
+            Else
+                CheckDGuide.CheckState = 1
+            End If
+
+            CheckMASKC.CheckState = gintClassMASK
+            If gintClassMASK = 0 Then
+                CommandMASKC.Enabled = False
+            Else
+                CommandMASKC.Enabled = True
+            End If
+            CheckMASKL.CheckState = gintLessonMASK
+            If gintLessonMASK = 0 Then
+                CommandMASKL.Enabled = False
+            Else
+                CommandMASKL.Enabled = True
+            End If
+            If gintIdoSel = 0 Then
+                CheckIdoSel.CheckState = 0
+            Else
+                CheckIdoSel.CheckState = 1
+            End If
+            If gintSPv3 = 0 Then
+                Checkv3.CheckState = 0
+            Else
+                Checkv3.CheckState = 1
+            End If
+
+            If Gint_OPT_DAYS_ONOFF = 0 Then
+                CheckOPTDAYS.CheckState = 0
+                ButtonOPTDAYS.Enabled = False
+            Else
+                CheckOPTDAYS.CheckState = 1
+                ButtonOPTDAYS.Enabled = True
+            End If
+        End If
+    End Sub
+End Class

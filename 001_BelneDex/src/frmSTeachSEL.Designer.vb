@@ -1,0 +1,406 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class frmSTeachSEL
+#Region "Windows フォーム デザイナで生成されたコード "
+	<System.Diagnostics.DebuggerNonUserCode()> Public Sub New()
+		MyBase.New()
+		'この呼び出しは、Windows フォーム デザイナで必要です。
+		InitializeComponent()
+	End Sub
+	'フォームがコンポーネントの一覧をクリーンアップするために dispose をオーバーライドします。
+	<System.Diagnostics.DebuggerNonUserCode()> Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Windows フォーム デザイナで必要です。
+	Private components As System.ComponentModel.IContainer
+	Public ToolTip1 As System.Windows.Forms.ToolTip
+	Public WithEvents Command6 As System.Windows.Forms.Button
+	Public WithEvents _Option4_7 As System.Windows.Forms.RadioButton
+	Public WithEvents _Option4_10 As System.Windows.Forms.RadioButton
+	Public WithEvents _Option4_13 As System.Windows.Forms.RadioButton
+	Public WithEvents Label2 As System.Windows.Forms.Label
+	Public WithEvents Frame4 As System.Windows.Forms.GroupBox
+	Public WithEvents Combo3 As System.Windows.Forms.ComboBox
+	Public WithEvents Combo1 As System.Windows.Forms.ComboBox
+	Public WithEvents _txtSenPrin_0 As BelneDex.REMOVEcrlfTextBox
+	Public WithEvents Combo2 As System.Windows.Forms.ComboBox
+	Public WithEvents _comSenPrn1_5 As System.Windows.Forms.Button
+	Public WithEvents _chkSenPrn1_0 As System.Windows.Forms.CheckBox
+	Public WithEvents _comSenPrn1_0 As System.Windows.Forms.Button
+	Public WithEvents _comSenPrn1_1 As System.Windows.Forms.Button
+	Public WithEvents _comSenPrn1_2 As System.Windows.Forms.Button
+	Public WithEvents _comSenPrn1_3 As System.Windows.Forms.Button
+	Public WithEvents _comSenPrn1_4 As System.Windows.Forms.Button
+	Public WithEvents Command1 As System.Windows.Forms.Button
+	'メモ: 以下のプロシージャは Windows フォーム デザイナで必要です。
+	'Windows フォーム デザイナを使用して変更できます。  
+	'コード エディタを使って変更しないでください。
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Me.components = New System.ComponentModel.Container
+		Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmSTeachSEL))
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+		Me.Command6 = New System.Windows.Forms.Button
+		Me.Combo3 = New System.Windows.Forms.ComboBox
+		Me.Combo1 = New System.Windows.Forms.ComboBox
+		Me.Combo2 = New System.Windows.Forms.ComboBox
+		Me._comSenPrn1_0 = New System.Windows.Forms.Button
+		Me._comSenPrn1_1 = New System.Windows.Forms.Button
+		Me._comSenPrn1_2 = New System.Windows.Forms.Button
+		Me._comSenPrn1_3 = New System.Windows.Forms.Button
+		Me.Frame4 = New System.Windows.Forms.GroupBox
+		Me._Option4_7 = New System.Windows.Forms.RadioButton
+		Me._Option4_10 = New System.Windows.Forms.RadioButton
+		Me._Option4_13 = New System.Windows.Forms.RadioButton
+		Me.Label2 = New System.Windows.Forms.Label
+		Me._txtSenPrin_0 = New BelneDex.REMOVEcrlfTextBox
+		Me._comSenPrn1_5 = New System.Windows.Forms.Button
+		Me._chkSenPrn1_0 = New System.Windows.Forms.CheckBox
+		Me._comSenPrn1_4 = New System.Windows.Forms.Button
+		Me.Command1 = New System.Windows.Forms.Button
+		Me.Frame4.SuspendLayout()
+		Me.SuspendLayout()
+		'
+		'Command6
+		'
+		Me.Command6.BackColor = System.Drawing.SystemColors.Control
+		Me.Command6.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command6.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Command6.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me.Command6.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command6.Location = New System.Drawing.Point(11, 30)
+		Me.Command6.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Command6.Name = "Command6"
+		Me.Command6.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command6.Size = New System.Drawing.Size(79, 25)
+		Me.Command6.TabIndex = 17
+		Me.Command6.Text = "検 索"
+		Me.ToolTip1.SetToolTip(Me.Command6, "先生名称を検索し検索文字列が含まれている先生にチェックをつけます")
+		Me.Command6.UseVisualStyleBackColor = False
+		'
+		'Combo3
+		'
+		Me.Combo3.BackColor = System.Drawing.SystemColors.Window
+		Me.Combo3.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Combo3.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+		Me.Combo3.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Combo3.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Combo3.Location = New System.Drawing.Point(433, 28)
+		Me.Combo3.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Combo3.Name = "Combo3"
+		Me.Combo3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Combo3.Size = New System.Drawing.Size(104, 23)
+		Me.Combo3.TabIndex = 11
+		Me.ToolTip1.SetToolTip(Me.Combo3, "登録されている校務にチェックをつけます")
+		'
+		'Combo1
+		'
+		Me.Combo1.BackColor = System.Drawing.SystemColors.Window
+		Me.Combo1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Combo1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+		Me.Combo1.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Combo1.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Combo1.Location = New System.Drawing.Point(322, 28)
+		Me.Combo1.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Combo1.Name = "Combo1"
+		Me.Combo1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Combo1.Size = New System.Drawing.Size(104, 23)
+		Me.Combo1.TabIndex = 10
+		Me.ToolTip1.SetToolTip(Me.Combo1, "登録されている科・コメントにチェックをつけます")
+		'
+		'Combo2
+		'
+		Me.Combo2.BackColor = System.Drawing.SystemColors.Window
+		Me.Combo2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Combo2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+		Me.Combo2.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Combo2.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.Combo2.Location = New System.Drawing.Point(322, 2)
+		Me.Combo2.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Combo2.Name = "Combo2"
+		Me.Combo2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Combo2.Size = New System.Drawing.Size(104, 23)
+		Me.Combo2.TabIndex = 9
+		Me.ToolTip1.SetToolTip(Me.Combo2, "学年にチェックをつけます")
+		'
+		'_comSenPrn1_0
+		'
+		Me._comSenPrn1_0.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_0.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_0.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_0.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_0.Location = New System.Drawing.Point(11, 2)
+		Me._comSenPrn1_0.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_0.Name = "_comSenPrn1_0"
+		Me._comSenPrn1_0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_0.Size = New System.Drawing.Size(79, 25)
+		Me._comSenPrn1_0.TabIndex = 0
+		Me._comSenPrn1_0.Tag = 0
+		Me._comSenPrn1_0.Text = "次 へ"
+		Me.ToolTip1.SetToolTip(Me._comSenPrn1_0, "選択された先生を出力します")
+		Me._comSenPrn1_0.UseVisualStyleBackColor = False
+		'
+		'_comSenPrn1_1
+		'
+		Me._comSenPrn1_1.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_1.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_1.DialogResult = System.Windows.Forms.DialogResult.Cancel
+		Me._comSenPrn1_1.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_1.Location = New System.Drawing.Point(97, 2)
+		Me._comSenPrn1_1.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_1.Name = "_comSenPrn1_1"
+		Me._comSenPrn1_1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_1.Size = New System.Drawing.Size(77, 25)
+		Me._comSenPrn1_1.TabIndex = 5
+		Me._comSenPrn1_1.Tag = 1
+		Me._comSenPrn1_1.Text = "ｷｬﾝｾﾙ"
+		Me.ToolTip1.SetToolTip(Me._comSenPrn1_1, "取りやめます")
+		Me._comSenPrn1_1.UseVisualStyleBackColor = False
+		'
+		'_comSenPrn1_2
+		'
+		Me._comSenPrn1_2.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_2.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_2.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_2.Location = New System.Drawing.Point(181, 2)
+		Me._comSenPrn1_2.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_2.Name = "_comSenPrn1_2"
+		Me._comSenPrn1_2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_2.Size = New System.Drawing.Size(68, 25)
+		Me._comSenPrn1_2.TabIndex = 4
+		Me._comSenPrn1_2.Tag = 2
+		Me._comSenPrn1_2.Text = "全選択"
+		Me.ToolTip1.SetToolTip(Me._comSenPrn1_2, "すべての先生にチェックをつけます")
+		Me._comSenPrn1_2.UseVisualStyleBackColor = False
+		'
+		'_comSenPrn1_3
+		'
+		Me._comSenPrn1_3.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_3.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_3.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_3.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_3.Location = New System.Drawing.Point(250, 2)
+		Me._comSenPrn1_3.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_3.Name = "_comSenPrn1_3"
+		Me._comSenPrn1_3.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_3.Size = New System.Drawing.Size(68, 25)
+		Me._comSenPrn1_3.TabIndex = 3
+		Me._comSenPrn1_3.Tag = 3
+		Me._comSenPrn1_3.Text = "全解除"
+		Me.ToolTip1.SetToolTip(Me._comSenPrn1_3, "全ての先生のチェックをはずします")
+		Me._comSenPrn1_3.UseVisualStyleBackColor = False
+		'
+		'Frame4
+		'
+		Me.Frame4.BackColor = System.Drawing.SystemColors.Control
+		Me.Frame4.Controls.Add(Me._Option4_7)
+		Me.Frame4.Controls.Add(Me._Option4_10)
+		Me.Frame4.Controls.Add(Me._Option4_13)
+		Me.Frame4.Controls.Add(Me.Label2)
+		Me.Frame4.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 6.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me.Frame4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Frame4.Location = New System.Drawing.Point(100, 27)
+		Me.Frame4.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Frame4.Name = "Frame4"
+		Me.Frame4.Padding = New System.Windows.Forms.Padding(0)
+		Me.Frame4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Frame4.Size = New System.Drawing.Size(202, 28)
+		Me.Frame4.TabIndex = 12
+		Me.Frame4.TabStop = False
+		'
+		'_Option4_7
+		'
+		Me._Option4_7.BackColor = System.Drawing.SystemColors.Control
+		Me._Option4_7.Cursor = System.Windows.Forms.Cursors.Default
+		Me._Option4_7.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._Option4_7.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me._Option4_7.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._Option4_7.Location = New System.Drawing.Point(160, 8)
+		Me._Option4_7.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._Option4_7.Name = "_Option4_7"
+		Me._Option4_7.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._Option4_7.Size = New System.Drawing.Size(37, 17)
+		Me._Option4_7.TabIndex = 15
+		Me._Option4_7.TabStop = True
+		Me._Option4_7.Tag = 7
+		Me._Option4_7.Text = "小"
+		Me._Option4_7.UseVisualStyleBackColor = False
+		'
+		'_Option4_10
+		'
+		Me._Option4_10.BackColor = System.Drawing.SystemColors.Control
+		Me._Option4_10.Cursor = System.Windows.Forms.Cursors.Default
+		Me._Option4_10.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._Option4_10.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me._Option4_10.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._Option4_10.Location = New System.Drawing.Point(122, 8)
+		Me._Option4_10.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._Option4_10.Name = "_Option4_10"
+		Me._Option4_10.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._Option4_10.Size = New System.Drawing.Size(37, 17)
+		Me._Option4_10.TabIndex = 14
+		Me._Option4_10.TabStop = True
+		Me._Option4_10.Tag = 10
+		Me._Option4_10.Text = "中"
+		Me._Option4_10.UseVisualStyleBackColor = False
+		'
+		'_Option4_13
+		'
+		Me._Option4_13.BackColor = System.Drawing.SystemColors.Control
+		Me._Option4_13.Cursor = System.Windows.Forms.Cursors.Default
+		Me._Option4_13.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._Option4_13.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 8.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me._Option4_13.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._Option4_13.Location = New System.Drawing.Point(82, 8)
+		Me._Option4_13.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._Option4_13.Name = "_Option4_13"
+		Me._Option4_13.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._Option4_13.Size = New System.Drawing.Size(37, 17)
+		Me._Option4_13.TabIndex = 13
+		Me._Option4_13.TabStop = True
+		Me._Option4_13.Tag = 13
+		Me._Option4_13.Text = "大"
+		Me._Option4_13.UseVisualStyleBackColor = False
+		'
+		'Label2
+		'
+		Me.Label2.BackColor = System.Drawing.SystemColors.Control
+		Me.Label2.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Label2.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Label2.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me.Label2.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Label2.Location = New System.Drawing.Point(11, 10)
+		Me.Label2.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
+		Me.Label2.Name = "Label2"
+		Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Label2.Size = New System.Drawing.Size(69, 15)
+		Me.Label2.TabIndex = 16
+		Me.Label2.Text = "文字サイズ"
+		'
+		'_txtSenPrin_0
+		'
+		Me._txtSenPrin_0.AcceptsReturn = True
+		Me._txtSenPrin_0.BackColor = System.Drawing.SystemColors.Window
+		Me._txtSenPrin_0.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+		Me._txtSenPrin_0.CausesValidation = False
+		Me._txtSenPrin_0.Cursor = System.Windows.Forms.Cursors.IBeam
+		Me._txtSenPrin_0.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
+		Me._txtSenPrin_0.ForeColor = System.Drawing.SystemColors.WindowText
+		Me._txtSenPrin_0.Location = New System.Drawing.Point(11, 80)
+		Me._txtSenPrin_0.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._txtSenPrin_0.MaxLength = 0
+		Me._txtSenPrin_0.Name = "_txtSenPrin_0"
+		Me._txtSenPrin_0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._txtSenPrin_0.Size = New System.Drawing.Size(29, 20)
+		Me._txtSenPrin_0.TabIndex = 0
+		Me._txtSenPrin_0.TabStop = False
+		Me._txtSenPrin_0.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
+		Me._txtSenPrin_0.Visible = False
+		'
+		'_comSenPrn1_5
+		'
+		Me._comSenPrn1_5.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_5.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_5.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_5.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_5.Location = New System.Drawing.Point(433, 2)
+		Me._comSenPrn1_5.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_5.Name = "_comSenPrn1_5"
+		Me._comSenPrn1_5.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_5.Size = New System.Drawing.Size(79, 25)
+		Me._comSenPrn1_5.TabIndex = 8
+		Me._comSenPrn1_5.Tag = 5
+		Me._comSenPrn1_5.Text = "変更分"
+		Me._comSenPrn1_5.UseVisualStyleBackColor = False
+		Me._comSenPrn1_5.Visible = False
+		'
+		'_chkSenPrn1_0
+		'
+		Me._chkSenPrn1_0.BackColor = System.Drawing.SystemColors.Control
+		Me._chkSenPrn1_0.Cursor = System.Windows.Forms.Cursors.Default
+		Me._chkSenPrn1_0.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._chkSenPrn1_0.Location = New System.Drawing.Point(10, 50)
+		Me._chkSenPrn1_0.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._chkSenPrn1_0.Name = "_chkSenPrn1_0"
+		Me._chkSenPrn1_0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._chkSenPrn1_0.Size = New System.Drawing.Size(119, 18)
+		Me._chkSenPrn1_0.TabIndex = 7
+		Me._chkSenPrn1_0.UseVisualStyleBackColor = False
+		Me._chkSenPrn1_0.Visible = False
+		'
+		'_comSenPrn1_4
+		'
+		Me._comSenPrn1_4.BackColor = System.Drawing.SystemColors.Control
+		Me._comSenPrn1_4.Cursor = System.Windows.Forms.Cursors.Default
+		Me._comSenPrn1_4.Enabled = False
+		Me._comSenPrn1_4.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me._comSenPrn1_4.ForeColor = System.Drawing.SystemColors.ControlText
+		Me._comSenPrn1_4.Location = New System.Drawing.Point(522, 2)
+		Me._comSenPrn1_4.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me._comSenPrn1_4.Name = "_comSenPrn1_4"
+		Me._comSenPrn1_4.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me._comSenPrn1_4.Size = New System.Drawing.Size(112, 25)
+		Me._comSenPrn1_4.TabIndex = 2
+		Me._comSenPrn1_4.Tag = 4
+		Me._comSenPrn1_4.Text = "表示頁切替"
+		Me._comSenPrn1_4.UseVisualStyleBackColor = False
+		Me._comSenPrn1_4.Visible = False
+		'
+		'Command1
+		'
+		Me.Command1.BackColor = System.Drawing.SystemColors.Control
+		Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Command1.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.Command1.Location = New System.Drawing.Point(433, 2)
+		Me.Command1.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Command1.Name = "Command1"
+		Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.Command1.Size = New System.Drawing.Size(90, 25)
+		Me.Command1.TabIndex = 1
+		Me.Command1.Text = "ﾍﾙﾌﾟ"
+		Me.Command1.UseVisualStyleBackColor = False
+		'
+		'frmSTeachSEL
+		'
+		Me.AcceptButton = Me._comSenPrn1_0
+		Me.AutoScaleDimensions = New System.Drawing.SizeF(120.0!, 120.0!)
+		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Dpi
+		Me.AutoSize = True
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.CancelButton = Me._comSenPrn1_1
+		Me.ClientSize = New System.Drawing.Size(737, 277)
+		Me.Controls.Add(Me.Command6)
+		Me.Controls.Add(Me.Frame4)
+		Me.Controls.Add(Me.Combo3)
+		Me.Controls.Add(Me.Combo1)
+		Me.Controls.Add(Me._txtSenPrin_0)
+		Me.Controls.Add(Me.Combo2)
+		Me.Controls.Add(Me._comSenPrn1_5)
+		Me.Controls.Add(Me._chkSenPrn1_0)
+		Me.Controls.Add(Me._comSenPrn1_0)
+		Me.Controls.Add(Me._comSenPrn1_1)
+		Me.Controls.Add(Me._comSenPrn1_2)
+		Me.Controls.Add(Me._comSenPrn1_3)
+		Me.Controls.Add(Me._comSenPrn1_4)
+		Me.Controls.Add(Me.Command1)
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+		Me.Location = New System.Drawing.Point(3, 25)
+		Me.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
+		Me.Name = "frmSTeachSEL"
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+		Me.Text = "選択・合同・展開授業の先生設定"
+		Me.Frame4.ResumeLayout(False)
+		Me.ResumeLayout(False)
+		Me.PerformLayout()
+
+	End Sub
+#End Region 
+End Class
