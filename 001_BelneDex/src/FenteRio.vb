@@ -262,10 +262,11 @@ Module FenteRio
 
         If Clipboard.ContainsText Then
             'クリップボードの内容を取得して、行に分割
-            ClipRows = Split(Clipboard.GetText(), vbCrLf)
-            '"/r"を削除
-            Array.ForEach(ClipRows, Sub(str) Replace(str, vbLf, ""))
-            Array.ForEach(ClipRows, Sub(str) Replace(str, vbCr, ""))
+            ' Lines end in CR LF (Windows programs) or LF alone (Mono's grids); the break after the
+            ' last line, as spreadsheets write it, adds no empty row.
+            Dim strClip As String = Clipboard.GetText().Replace(vbCrLf, vbLf).Replace(vbCr, vbLf)
+            If strClip.EndsWith(vbLf, StringComparison.Ordinal) Then strClip = strClip.Remove(strClip.Length - 1)
+            ClipRows = Split(strClip, vbLf)
 
             Result = True
         Else

@@ -22,6 +22,8 @@ Public Class ScrollPrintPreviewControl
     ''' <summary>Scrolls the preview so that pt (pixels from the top-left of the pages) is at the top-left.</summary>
     Public Sub SetCurrentPosition(ByVal pt As Point)
         pt = New Point(Math.Max(0, pt.X), Math.Max(0, pt.Y))
+        ' With AutoZoom the page fits and there is nothing to scroll (Mono keeps its bars as they were).
+        If AutoZoom Then pt = Point.Empty
         Dim pos As System.Reflection.PropertyInfo = PositionProperty()
         If pos IsNot Nothing Then
             pos.SetValue(Me, pt, Nothing)
