@@ -35,7 +35,7 @@ Partial Module AI2020
         Dim jBtn, jkt, bol As Integer
         Dim INMp() As INMSet = INM(iDD)
         Dim OPTABCDIC As Boolean = False
-        Dim targetLL As List(Of Integer)
+        Dim targetLL As HashSet(Of Integer)
         Dim int_OPTREN_ONOFF As Integer
         ' A per-day switch is -1 when day options are off or the day has no entry. Only -1 leaves
         ' a rule active. The limits below are multiplied by its negation, so 0 turns a limit into
@@ -320,7 +320,7 @@ Partial Module AI2020
             '-----------------------------------------------------------
             If Define.gintONAJI > 0 Then '講義の複数回／日のチェック
                 If Define.Lesson(LL).int2PerDay = 1 Then
-                    Select Case AIgogo.fLLPerDaysJ(JJ, LL, CC, iDD, iHH, jnum) '「授業」複数回／日
+                    Select Case AIgogo.fLLPerDaysJ(JJ, LL, CC, iDD, iHH, jnum, 0) '「授業」複数回／日
                         Case 0
                         ' Results 0 and 23 both let the start stand. Only 30 and 36 reject, and
                         ' both are recorded as 36.

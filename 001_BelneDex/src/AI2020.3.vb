@@ -22,7 +22,7 @@ Partial Module AI2020
         Dim bolRENbrk As Integer
         Dim DDHH1() As Define2.tblINDH2020
         Dim FLa, Y As Integer
-        Dim bolLL As List(Of Integer)
+        Dim bolLL As HashSet(Of Integer)
         Dim x1 As Boolean = True
         Dim inm2() As INMSet
         ONJI = False

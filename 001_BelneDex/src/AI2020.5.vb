@@ -27,7 +27,7 @@ Partial Module AI2020
         Dim exchg As Integer
         Dim exchg2 As Integer
         Dim iLL As Integer
-        Dim tmpKABCList As List(Of Integer)
+        Dim tmpKABCList As HashSet(Of Integer)
         Dim iLL2 As Integer
         Dim n As Integer
         Dim x As Integer, y As Integer
@@ -115,7 +115,7 @@ Partial Module AI2020
                         GoTo DoneLoop
                     End If
                     'クラス
-                    If Not Array.TrueForAll(JLL, AddressOf fR0) Then
+                    If Not Array.TrueForAll(JLL, Function(lx) Define.Lesson(lx).iOPT.iNM(iDD, tHH) <> 0) Then
                         INMDay(sHH).RType = -1
                         INMDay(sHH).BolAR(11) = True
                     End If
@@ -208,7 +208,7 @@ Partial Module AI2020
                             intRoomKK = Define.Sentaku(SS).DiciRR_Renamed(r)(jnum + iHH - 1)
                             With Define2.InRoom2020(r).DDHH(iDD)(tHH)
                                 If .intNum(0) <> 0 Then
-                                    If Array.TrueForAll(JCC, AddressOf HFRUm) Then
+                                    If Array.TrueForAll(JCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(tHH).intNum(1) <> Define2.InRoom2020(r).DDHH(iDD)(tHH).intNum(1)) Then
                                         ' The room is over capacity if adding the block exceeds
                                         ' intLEN, or if it is already at or above intLEN. For
                                         ' example, with intLEN 2, one existing entry and a need of
@@ -264,13 +264,13 @@ Partial Module AI2020
                                 If TENAOSI.TenaLEVEL > 1 OrElse INMDay(sHH - 1).Bol62 = False Then
                                     Select Case Define2.InTeach2020(t).DDHH(iDD)(sHH - 1).intHOPT(1)
                                         Case 10, 11, 12, 13, 20, 21, 22, 23
-                                            If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, AddressOf fTTCLSRen) Then
+                                            If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(sHH - 1).intNum(1) = Define2.InTeach2020(t).DDHH(iDD)(sHH - 1).intNum(1)) Then
                                                 INMDay(sHH).RType = -1
                                                 INMDay(sHH).BolAR(38) = True
 
                                                 GoTo DoneLoop
                                             End If
-                                            If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, AddressOf fTTGakunen) Then
+                                            If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(sHH - 1).intNum(1) = Define2.InTeach2020(t).DDHH(iDD)(sHH - 1).intNum(1)) Then
                                                 INMDay(sHH).RType = -1
                                                 INMDay(sHH).BolAR(43) = True
 
@@ -282,17 +282,17 @@ Partial Module AI2020
 
                                             ' A neighbouring selection only triggers the rule when
                                             ' it is not CannotIn and its teacher list for that
-                                            ' element has an entry matching fGROUPindex.
+                                            ' element lists teacher t.
                                             If Not Define.Sentaku(seir).CannotIn AndAlso Define.Sentaku(seir).JTTdict.ContainsKey(seir2) _
-                                       AndAlso Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), AddressOf fGROUPindex) _
+                                       AndAlso Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), Function(tx) tx = t) _
                                        Then
-                                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, AddressOf fTTCLSRen) Then
+                                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, Function(cx) Define.Sentaku(seir).JCCdict(seir2).Contains(cx)) Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(38) = True
 
                                                     GoTo DoneLoop
                                                 End If
-                                                If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, AddressOf fTTGakunen) Then
+                                                If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, Function(cx) Define.Sentaku(seir).JCCdict(seir2).Contains(cx)) Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(43) = True
 
@@ -313,13 +313,13 @@ Partial Module AI2020
                                 If TENAOSI.TenaLEVEL > 1 OrElse INMDay(sHH + jLen + jnum - knum).Bol62 = False Then
                                     Select Case Define2.InTeach2020(t).DDHH(iDD)(sHH + jLen + jnum - knum).intHOPT(1)
                                         Case 10, 11, 12, 13, 20, 21, 22, 23
-                                            If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, AddressOf fTTCLSRen) Then
+                                            If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1) = Define2.InTeach2020(t).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)) Then
                                                 INMDay(sHH).RType = -1
                                                 INMDay(sHH).BolAR(38) = True
 
                                                 GoTo DoneLoop
                                             End If
-                                            If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, AddressOf fTTGakunen) Then
+                                            If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1) = Define2.InTeach2020(t).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)) Then
                                                 INMDay(sHH).RType = -1
                                                 INMDay(sHH).BolAR(43) = True
 
@@ -328,14 +328,14 @@ Partial Module AI2020
                                         Case 30, 31, 32, 33, 40, 41, 42, 43
                                             seir = Define2.InTeach2020(t).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)
                                             seir2 = Define2.InTeach2020(t).DDHH(iDD)(sHH + jLen + jnum - knum).intJnum(1)
-                                            If (Not Define.Sentaku(seir).CannotIn) AndAlso Define.Sentaku(seir).JTTdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), AddressOf fGROUPindex) Then
-                                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, AddressOf fTTCLSRen) Then
+                                            If (Not Define.Sentaku(seir).CannotIn) AndAlso Define.Sentaku(seir).JTTdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), Function(tx) tx = t) Then
+                                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(t).optTCLSRen > 0) AndAlso Array.Exists(wkJCC, Function(cx) Define.Sentaku(seir).JCCdict(seir2).Contains(cx)) Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(38) = True
 
                                                     GoTo DoneLoop
                                                 End If
-                                                If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, AddressOf fTTGakunen) Then
+                                                If Define.Teach(t).optGakunen > 0 AndAlso Array.Exists(wkJCC, Function(cx) Define.Sentaku(seir).JCCdict(seir2).Contains(cx)) Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(43) = True
 
@@ -358,7 +358,7 @@ Partial Module AI2020
                                 If TENAOSI.TenaLEVEL > 1 OrElse INMDay(sHH - 1).Bol62 = False Then
                                     Select Case Define2.InClass2020(exchg).DDHH(iDD)(sHH - 1).intHOPT(1)
                                         Case 10, 11, 12, 13, 20, 21, 22, 23
-                                            If Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH - 1).intNum(1)).CRLT(0).intL).strZoku2 <> "" AndAlso Array.Exists(wkJLL, AddressOf fLClassLLRen) Then
+                                            If Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH - 1).intNum(1)).CRLT(0).intL).strZoku2 <> "" AndAlso Array.Exists(wkJLL, Function(lx) Define.Lesson(lx).strZoku2 = Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH - 1).intNum(1)).CRLT(0).intL).strZoku2) Then
                                                 If TENAOSI.TenaLEVEL > 1 OrElse Not INMDay(sHH - 1).Bol62 Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(42) = True
@@ -371,11 +371,11 @@ Partial Module AI2020
                                             seir2 = Define2.InClass2020(exchg).DDHH(iDD)(sHH - 1).intJnum(1)
 
                                             If Define.Sentaku(seir).JCCdict.ContainsKey(seir2) AndAlso
-                                            Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), AddressOf fDClassIndex) Then
+                                            Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), Function(cx) cx = exchg) Then
                                                 ' Selection elements past numMAX are ignored for
                                                 ' this rule.
                                                 If seir2 <= Define.Sentaku(seir).numMAX Then
-                                                    If Define.Sentaku(seir).JLLdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JLLdict.Item(seir2), AddressOf fDClassLLRen) Then
+                                                    If Define.Sentaku(seir).JLLdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JLLdict.Item(seir2), Function(lx) wkJLL.Contains(lx)) Then
                                                         INMDay(sHH).RType = -1
                                                         INMDay(sHH).BolAR(42) = True
 
@@ -393,7 +393,7 @@ Partial Module AI2020
                                 If TENAOSI.TenaLEVEL > 1 OrElse INMDay(sHH + jLen + jnum - knum).Bol62 = False Then
                                     Select Case Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intHOPT(1)
                                         Case 10, 11, 12, 13, 20, 21, 22, 23
-                                            If Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)).CRLT(0).intL).strZoku2 <> "" AndAlso Array.Exists(wkJLL, AddressOf fLClassLLRen) Then
+                                            If Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)).CRLT(0).intL).strZoku2 <> "" AndAlso Array.Exists(wkJLL, Function(lx) Define.Lesson(lx).strZoku2 = Define.Lesson(Define.JUGYO(Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)).CRLT(0).intL).strZoku2) Then
                                                 If TENAOSI.TenaLEVEL > 1 OrElse Not INMDay(sHH + jLen + jnum - knum).Bol62 Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(42) = True
@@ -405,9 +405,9 @@ Partial Module AI2020
                                             seir = Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intNum(1)
                                             seir2 = Define2.InClass2020(exchg).DDHH(iDD)(sHH + jLen + jnum - knum).intJnum(1)
 
-                                            If Define.Sentaku(seir).JCCdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), AddressOf fDClassIndex) Then
+                                            If Define.Sentaku(seir).JCCdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), Function(cx) cx = exchg) Then
                                                 If seir2 <= Define.Sentaku(seir).numMAX Then
-                                                    If Define.Sentaku(seir).JLLdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JLLdict.Item(seir2), AddressOf fDClassLLRen) Then
+                                                    If Define.Sentaku(seir).JLLdict.ContainsKey(seir2) AndAlso Array.Exists(Define.Sentaku(seir).JLLdict.Item(seir2), Function(lx) wkJLL.Contains(lx)) Then
                                                         INMDay(sHH).RType = -1
                                                         INMDay(sHH).BolAR(42) = True
 
@@ -495,7 +495,7 @@ Partial Module AI2020
                                                     ' The block's own placement (selection SS, element
                                                     ' jnum) is excluded so it does not count as a repeat
                                                     ' of itself.
-                                                    If Array.Exists(Define.Sentaku(seir).JLLdict.Item(Define2.InClass2020(exchg).DDHH(iDD)(iHH).intJnum(n)), AddressOf fDClassLLMAEjn) _
+                                                    If Array.Exists(Define.Sentaku(seir).JLLdict.Item(Define2.InClass2020(exchg).DDHH(iDD)(iHH).intJnum(n)), Function(lx) lx = iLL) _
                                                             AndAlso (seir <> SS OrElse Define2.InClass2020(exchg).DDHH(iDD)(iHH).intJnum(n) <> jnum) Then
                                                         ' With gintONAJIJSEN = 1, only another element of
                                                         ' this same selection SS closes the day. Otherwise
@@ -557,7 +557,7 @@ Partial Module AI2020
                                                             Exit Sub
                                                         End If
                                                     Case 30, 31, 32, 33, 40, 41, 42, 43
-                                                        If Array.Exists(Define.Sentaku(seir4).JLLdict.Item(Define2.InClass2020(exchg2).DDHH(iDD)(intHH).intJnum(n)), AddressOf fDClassLLMAEjn) Then
+                                                        If Array.Exists(Define.Sentaku(seir4).JLLdict.Item(Define2.InClass2020(exchg2).DDHH(iDD)(intHH).intJnum(n)), Function(lx) tmpKABCList.Contains(lx)) Then
                                                             For tmptHH = 1 To Define.gintHour
                                                                 INMDay(tmptHH).RType = -1
                                                                 INMDay(tmptHH).BolAR(31) = True
@@ -1025,14 +1025,14 @@ Partial Module AI2020
                             End If
 
                             ' With optONAJ = 1, the teacher may not take another counted lesson on
-                            ' this day with a class matching fCYukoOFF (flag 39). Bol62 periods
+                            ' this day with one of the block's classes (flag 39). Bol62 periods
                             ' are ignored unless TenaLEVEL is above 1.
                             If Define.Teach(t).optONAJ = 1 AndAlso Define.Lesson(iLL).intNOCount = 0 Then
                                 For iHH = 1 To Define.gintHour
                                     If iHH <> sHH AndAlso Define2.InTeach2020(t).DDHH(iDD)(iHH).intNum(0) > 0 AndAlso _
                                     (INMDay(iHH).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
                                         If Define2.InTeach2020(t).DDHH(iDD)(iHH).intHOPT(1) < 29 Then
-                                            If Array.Exists(wkJCC, AddressOf fCYukoOFF) Then
+                                            If Array.Exists(wkJCC, Function(cx) Define2.InClass2020(cx).DDHH(iDD)(iHH).intNum(1) = Define2.InTeach2020(t).DDHH(iDD)(iHH).intNum(1)) Then
                                                 If Define.Lesson(Define.JUGYO(Define2.InTeach2020(t).DDHH(iDD)(iHH).intNum(1)).CRLT(0).intL).intNOCount <> 1 Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(39) = True
@@ -1046,11 +1046,11 @@ Partial Module AI2020
                                             seir2 = Define2.InTeach2020(t).DDHH(iDD)(iHH).intJnum(1)
                                             ' A selection entry only counts when its element has
                                             ' class, teacher and count entries and is not marked
-                                            ' non-counted, and it matches both fCYukoOFF and
-                                            ' fLYukoOFF.
+                                            ' non-counted, and it shares a class with the block
+                                            ' and lists teacher t.
                                             If Define.Sentaku(seir).JCCdict.ContainsKey(seir2) AndAlso Define.Sentaku(seir).JTTdict.ContainsKey(seir2) AndAlso Define.Sentaku(seir).JOPT_NoCountOrnot.ContainsKey(seir2) AndAlso Define.Sentaku(seir).JOPT_NoCountOrnot.Item(seir2) <> 1 Then
-                                                If Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), AddressOf fCYukoOFF) AndAlso _
-                                                Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), AddressOf fLYukoOFF) Then
+                                                If Array.Exists(Define.Sentaku(seir).JCCdict.Item(seir2), Function(cx) wkJCC.Contains(cx)) AndAlso _
+                                                Array.Exists(Define.Sentaku(seir).JTTdict.Item(seir2), Function(tx) tx = t) Then
                                                     INMDay(sHH).RType = -1
                                                     INMDay(sHH).BolAR(39) = True
 

@@ -21,7 +21,7 @@ Partial Module AI2020
         '2020ADD-------------------------
         Dim iHour As Integer, k As Integer, jHour As Integer, jHourN As Integer
         Dim iSS As Integer, jjnum As Short
-        Dim ABClist As List(Of Integer) = Nothing
+        Dim ABClist As HashSet(Of Integer) = Nothing
         Dim i As Integer, j As Integer, jj As Integer, x As Integer, y As Integer
         Dim LLid As Integer, cnt As Integer, kk As Integer, iii As Integer
         Dim flag1 As Integer                    '1日の最大授業時間
@@ -107,7 +107,7 @@ Partial Module AI2020
                     '学級チェック
                     '-------------------------------
                     For Each cls As Integer In wkKCC
-                        If Define.[Class](cls).iOPT.iNM(iDD, jHour) = 0 Then
+                        If Define.Class_Renamed(cls).iOPT.iNM(iDD, jHour) = 0 Then
                             INMDD(iHour).RType = -1
                             GoTo NextHour
                         End If
@@ -177,7 +177,7 @@ Partial Module AI2020
                         If rr > 0 Then
                             ' iNum is this block's count for the room at this period. It is added
                             ' to the room's current count below.
-                            iNum = Define.Sentaku(SS).DiciRR(rr)(jnum + k - 1)
+                            iNum = Define.Sentaku(SS).DiciRR_Renamed(rr)(jnum + k - 1)
                             If Define2.InRoom2020(rr).DDHH(iDD)(jHour).intNum(0) <> 0 Then
                                 ' Occupancy counts only when no class of this block holds the
                                 ' room's current entry, so a class's own entry in the room is not

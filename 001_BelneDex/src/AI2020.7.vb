@@ -11,7 +11,7 @@ Partial Module AI2020
     ''' stale marks stay unless the caller resets the grid first. intSJ 1 takes the lesson path and
     ''' any other value takes the elective path.
     ''' </summary>
-    Friend Function fChkObi2020(ByRef TenaTEIAN As TENAOSI.tblTEIAN, ByRef sTenaARI(,)() As AI2020.INMSet) As Integer
+    Friend Function fChkObi2020(ByRef TenaTEIAN As TENAOSI.tblTEIAN, ByRef sTenaARI As AI2020.INMSet()()) As Integer
         ' A runtime error, such as an index outside sTenaARI or the tables, skips only the failing
         ' statement and execution carries on. A partial set of marks is therefore possible. No
         ' return value is ever assigned, so callers always receive 0.

@@ -373,7 +373,7 @@ fTuduki2020End:
             ' A zero rate always triggers a save. A stored 0 means no earlier result, which is why
             ' a zero rate is kept as -1 below.
             If GintLearnedSave = 1 AndAlso (Not (LearnedNKRate <= NKRate AndAlso LearnedNKRate <> 0) OrElse NKRate = 0) Then
-                LearnedNKRate = NKRate
+                LearnedNKRate = CShort(NKRate)
                 If NKRate = 0 Then LearnedNKRate = -1
                 ' The save path is worked out only once. Later saves reuse it even if
                 ' LearnedSaveDirectory changes.

@@ -105,7 +105,7 @@ Partial Module AIgogo
             gintLessonMASK = intLESSONMASKwk
             GoTo fTudukiEXIT
         End If
-        Call sAllFlgSET(21)
+        Call sAllFlgSET(21, "")
         '履歴クリア
         Call StackClear()
         '駒の状態を初期化

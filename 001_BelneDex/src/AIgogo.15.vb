@@ -437,7 +437,7 @@ Partial Module AIgogo
 
     ''' <summary>
     ''' Removes elective SNo rule by rule, for rules 1 to intCRLTMAX + 1, using each rule's single
-    ''' class, room, subject and teacher. Only periods whose rule flag equals 9675 are cleared from
+    ''' class, room, subject and teacher. Only periods whose rule flag is "○" are cleared from
     ''' the grid and tables. WK_Dnum and WK_Hnum are not touched here.
     ''' </summary>
     Public Sub sJOutTujyo20(ByVal SNo As Integer, ByVal jnum As Integer, ByRef jLen As Integer, ByVal iD As Integer, ByVal iH As Integer)
@@ -492,7 +492,7 @@ Partial Module AIgogo
                 Rw = iH + j - 1
                 ' The flag for period j is read at jnum + j - 2, one position before piece jnum +
                 ' j - 1.
-                If Sentaku(SNo).CRLT(jruleNo).jFlg(jnum + j - 2) = 9675 Then
+                If Sentaku(SNo).CRLT(jruleNo).jFlg(jnum + j - 2) = "○"c Then
                     Sentaku(SNo).iOPT(iD, Rw) = gintKihon.iNM(iD, Rw)
                     OutKomaC(SNo, jnum, 2, InClass2020(ToC).DDHH(iD)(Rw))
                     OutKomaR(SNo, jnum, 2, InRoom2020(ToR).DDHH(iD)(Rw))

@@ -18,6 +18,8 @@ Partial Module AIgogo
         Dim intL As Integer
         Dim intT As Integer
         Dim intTesu As Integer
+        Dim Jikanwari As Boolean
+        Dim KobuZan As Integer
         ''' <summary>
         ''' Every field is a value type, so the copy shares nothing with the original.
         ''' </summary>

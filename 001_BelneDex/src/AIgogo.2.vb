@@ -1,5 +1,17 @@
 Partial Module AIgogo
 
+    ' fChkTeacher codes; the values stand beside their uses.
+    Public Const STATE_NOTSET_SONZAI As Integer = 0, STATE_SET_SONOTA As Integer = 10, STATE_SET_JYUGYO As Integer = 22
+    Public Const STATE_TEACH_JIKAMAX As Integer = 25, STATE_TEACH_JIKAMIN1 As Integer = 26, STATE_TEACH_JIKAMIN2 As Integer = 27
+    Public Const STATE_TEACH_JIKAMIN3 As Integer = 28, STATE_TEACH_JIKANMAX As Integer = 29, ERR_JIKANOVER_DAY As Integer = 32
+    Public Const STATE_SET_RENGYO As Integer = 33, STATE_NTEACH_JIKATSUKIN As Integer = 35, STATE_SET_TOKU_KYOLO As Integer = 62
+    ' No value is recorded for these three; any code outside 0, 10 and 22 (the only values errNUM holds where they are tested) behaves the same.
+    Public Const ERR_JIKANOVER As Integer = 31, NOTSET_SENTAKUF As Integer = 60, NOTGAKKYUUSEN As Integer = 61
+    ' intHOPT codes below this are regular lessons (10-13, 20-23), from it on electives (30-33, 40-43).
+    Public Const ST_JYUYG As Integer = 30
+    ' gintKihon codes that close a period: 0, 17 and 57.
+    Public Const sBLK_ As Integer = 0, sKYUJITU_ As Integer = 17, sTOKU_Sys_ As Integer = 57
+
     Public Function fTJcheck(ByVal TT As Integer, ByRef Jcnt As Integer, ByRef SJcnt As Integer, ByRef TTcnt As Integer, ByRef t0 As Integer) As Integer
         Dim e, i, j, jno, cntT, kougi, ko, cnt As Integer
         Dim Ss, ts, jgn, cntA, ZnumS, znummax As Integer
@@ -284,7 +296,7 @@ skip1:
         ReDim LCNT(100), LCNT2(gintDay, gintHour)
         ReDim TTer(100)
         errNUM = 0 : strFLG1 = 0 : cntA = 0 : iRen = 0 : cnt = 0 : ss = 0 : cnt1 = 0 : j = 0
-        aS2 = TRUE_ : strFLG2 = -99 : strFLG3 = 0
+        aS2 = True : strFLG2 = -99 : strFLG3 = 0
 
         '禁止科目
         If gintMASK.iNM(0, 0) > 0 And gintMASK.iNM(iD, iH) > 0 And iD > 0 And iH > 0 Then
@@ -632,7 +644,7 @@ SKIP_KYORI:
 
             End If
 
-            ' aS2 starts at TRUE_ and gains one for each counted morning period. The morning rule
+            ' aS2 starts at True (-1) and gains one for each counted morning period. The morning rule
             ' fires only when aS2 ends at 0, and only when the single-period and optNJKN rules do
             ' not apply.
             If (gintOPTGOZEN > 0 Or Teach(TT).optGOZEN > 0) AndAlso (aS2 = 0 AndAlso (gintOPT1JKN <= 0 OrElse Teach(TT).opt1JKN > 0) AndAlso Teach(TT).optNJKN <= 0) Then

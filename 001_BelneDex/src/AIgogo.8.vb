@@ -49,7 +49,7 @@ Partial Module AIgogo
 
 
         Dim iXLL As Integer = JUGYO(cls1).CRLT(0).intL
-        Dim lst_allOpt_LL As List(Of Integer) = Nothing
+        Dim lst_allOpt_LL As HashSet(Of Integer) = Nothing
         Dim OFF_OPTABC As Boolean = False
 
         ' And/AndAlso binds tighter than OrElse, so this reads (dictionary present AndAlso key
@@ -209,7 +209,7 @@ Partial Module AIgogo
 
                                             ' aCH2 > 0 is tested first, so jFlg is never indexed
                                             ' at -1.
-                                            If aCH2 > 0 AndAlso Sentaku(InClass2020(cls).DDHH(DDD)(o).intNum(m)).CRLT(c).intL = iXLL AndAlso Sentaku(InClass2020(cls).DDHH(DDD)(o).intNum(m)).CRLT(c).jFlg(aCH2 - 1) = 9675 Then
+                                            If aCH2 > 0 AndAlso Sentaku(InClass2020(cls).DDHH(DDD)(o).intNum(m)).CRLT(c).intL = iXLL AndAlso Sentaku(InClass2020(cls).DDHH(DDD)(o).intNum(m)).CRLT(c).jFlg(aCH2 - 1) = "○"c Then
                                                 Hyouka.iOnajiFLG = 1
                                                 If gintONAJI > 0 Then
                                                     Hyouka.StatFLG = fHyoukaADD(Hyouka.StatFLG, 7)

@@ -9,6 +9,7 @@ Module Define
 
     Public Const GConstUpdaterName As String = "belneDexup"
     Public Const GConstGetupDateFile As String = "ai2021pro.ini"
+    Public Const vbBlack As Integer = &H0, vbRed As Integer = &HFF ' the VB6 colour constants (OLE colours)
 
     ''' <summary>
     ''' Each filter is a FileDialog pair of description and pattern separated by '|'. Join several
@@ -410,6 +411,7 @@ Module Define
     Public gintTeach As Integer
     Public gintSJyugyo As Integer
     Public gintJyugyo As Integer
+    Public gintJyugyoLockALL As Integer
     Public gintKOMA As Integer
     Public gintNOKORI As Integer
     Public gintNOKORISJ As Integer

@@ -345,7 +345,7 @@ On_Err_Kakunin:
 
                 If gstrSavePath <> "" Then
                     ' The new path is stored in the user's VB settings so later backups use it.
-                    SaveSetting("belneRo", "OPTION", "SAVEPATH", gstrSavePath)
+                    SaveSetting(gconstRegName, "OPTION", "SAVEPATH", gstrSavePath)
                     srite = New StreamWriter(gstrSavePath, False, Encoding.GetEncoding("shift_jis"))
                     ' Resume Next continues with the statement after the one that failed, now
                     ' writing to the new stream.

@@ -7,6 +7,8 @@ Imports System.Math
 #Disable Warning BC42016
 Partial Module fileinout
 
+    Private EvtLock As Boolean
+
     ''' <summary>
     ''' Every record takes at least one byte, so a count below zero or above the file length can
     ''' only come from a damaged file. Rejecting it as 1099 stops the ReDim that follows from being

@@ -448,16 +448,18 @@ Partial Module MainAndSub
         BasedItem.intT = Abs(-Not TReplace)
         ' 選択科目の禁止割当てを解除
         Sentaku = Array.ConvertAll(Sentaku, Function(TA As TblAllJYUGYO) As TblAllJYUGYO
-                                                Return TA.RemoveCRLT(BasedItem)
+                                                TA.DeadOrAliveCRLT(BasedItem)
+                                                Return TA
                                             End Function)
         ' 授業の禁止割当てを解除
         JUGYO = Array.ConvertAll(JUGYO, Function(TA As TblAllJYUGYO) As TblAllJYUGYO
-                                            Return TA.RemoveCRLT(BasedItem)
+                                            TA.DeadOrAliveCRLT(BasedItem)
+                                            Return TA
                                         End Function)
         ' All open-window records are reset, since the assignments they describe have just been
         ' removed.
         NOKORI = Array.ConvertAll(NOKORI, Function(NK As tblNOKORI) As tblNOKORI
-                                              Return NK.Initialize()
+                                              Return New tblNOKORI
                                           End Function)
         If gintJyugyo > 0 Then
             For JJ As Integer = 1 To gintJyugyo

@@ -191,8 +191,8 @@ Partial Module MainAndSub
         Try
             TENAOSI.TenaAflg = 0
             ' The default 0 applies when the key is absent.
-            gintGuideMSG = GetSetting("belneRo", "OPTION", "GUIDEMSG", 0)
-            gintGuideMSGB = GetSetting("belneRo", "OPTION", "GUIDEMSGB", 0)
+            gintGuideMSG = GetSetting(gconstRegName, "OPTION", "GUIDEMSG", 0)
+            gintGuideMSGB = GetSetting(gconstRegName, "OPTION", "GUIDEMSGB", 0)
 
             Try
                 If IO.Directory.Exists(gstrAplPath) Then '使われているかわからない

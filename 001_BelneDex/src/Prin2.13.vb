@@ -477,7 +477,7 @@ Partial Module prin2
                             ' Rebuilds the font with the base style and drops the per-slot style
                             ' set by FontBI before the next cell. 1 And True(-1) gives 1 (Bold)
                             ' and 2 And True gives 2 (Italic); Or combines the two.
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, Math.Abs(1 And gstrRFontBold) Or Math.Abs(2 And gstrRFontItalic))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(Math.Abs(1 And gstrRFontBold) Or Math.Abs(2 And gstrRFontItalic), FontStyle))
                             '----------------------------------
                             ' 区切り線印刷 枠
                             If gintPrintNaname = 0 Then
@@ -765,7 +765,7 @@ Partial Module prin2
                                     End If
                                 End If
                             Next TC '＊＊＊＊＊＊教師教室数繰り返し
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, Math.Abs(1 And gstrRFontBold) Or Math.Abs(2 And gstrRFontItalic))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(Math.Abs(1 And gstrRFontBold) Or Math.Abs(2 And gstrRFontItalic), FontStyle))
                             '----------------------------------
                             ' 区切り線印刷 枠
                             If gintPrintNaname = 0 Then

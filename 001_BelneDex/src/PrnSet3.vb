@@ -381,9 +381,9 @@ Partial Public Class PrnSet3
 		For i = 1 To 21
 			' Positions 1 to 21 are stored with their index as the key, and unchecked items store
 			' 0.
-			Call SaveSetting("belneRo", "GAKUJI" & MainAndSub.gstrCSVReg, Trim(CStr(i)), Trim(CStr(prin.gintGakujiOpt(i).iJUN)))
+			Call SaveSetting(gconstRegName, "GAKUJI" & MainAndSub.gstrCSVReg, Trim(CStr(i)), Trim(CStr(prin.gintGakujiOpt(i).iJUN)))
 		Next i
-		Call SaveSetting("belneRo", "GAKUJI" & MainAndSub.gstrCSVReg, "RENZOKU", CStr(prin.gintGakujiOpt(0).FLG))
+		Call SaveSetting(gconstRegName, "GAKUJI" & MainAndSub.gstrCSVReg, "RENZOKU", CStr(prin.gintGakujiOpt(0).FLG))
 	End Sub
 	
     Private Sub txtSenPrin_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _txtSenPrin_0.Enter, _txtSenPrin_1.Enter, _txtSenPrin_2.Enter, _txtSenPrin_3.Enter, _txtSenPrin_4.Enter, _txtSenPrin_5.Enter, _txtSenPrin_6.Enter, _txtSenPrin_7.Enter, _txtSenPrin_8.Enter, _txtSenPrin_9.Enter, _txtSenPrin_10.Enter, _txtSenPrin_11.Enter, _txtSenPrin_12.Enter, _txtSenPrin_13.Enter, _txtSenPrin_14.Enter, _txtSenPrin_15.Enter, _txtSenPrin_16.Enter, _txtSenPrin_17.Enter, _txtSenPrin_18.Enter, _txtSenPrin_19.Enter, _txtSenPrin_20.Enter, _txtSenPrin_21.Enter

@@ -24,6 +24,7 @@ Partial Module TENAOSI
         Dim intLeveL As Integer
         Dim intRSel As Integer '選択できる教室の数
         Dim intRR As Integer
+        Dim intCNum, intRNum, intLNum, intTNum As Integer
 
         <MethodImpl(MethodImplOptions.AggressiveInlining)>
         Friend Sub ClearAsInGTT(ByVal SDD As Integer, ByVal SHH As Integer)

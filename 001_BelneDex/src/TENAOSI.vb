@@ -30,6 +30,7 @@ Partial Module TENAOSI
     Friend TeAnnEDA As Integer
     Friend TeNA() As tblTEIAN '定型の提案データ
     Friend TenaLEVEL As Integer
+    Friend Const TENAOSI_1 As Integer = 1
     Friend TenaLV(96) As tblTEIAN
 
     '置き換え元データ

@@ -8,6 +8,7 @@ Partial Public Class frmTenall2
 
     Private uo As Boolean
     Private up As Boolean
+    Private ul As Boolean
 
     ''' <summary>
     ''' Returns the NOKORI index (1..intNum) with the largest intTesu. It returns 0 when the list is

@@ -12,7 +12,7 @@ Partial Module fileinout
         Dim pukolist() As String
         Dim pukostr As String
 
-        pth = fstrGetPathName(FileIO.FileType.Teach, sFilename)
+        pth = fstrGetPathName(-8, sFilename)
         If pth = vbNullString Then Exit Sub
         Dim MotoPath As String = CurDir()
 

@@ -1,5 +1,7 @@
 Partial Module fileinout
 
+    Private fibusy As Boolean
+
     Function funGetIdeFile3(ByRef FileName As String) As Integer
 
         Dim Msg As String

@@ -119,12 +119,12 @@ Partial Module fileinout
         Exit Sub
 
 ERR_LOAD:
-        MsgBox("データファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Caption:="クラスデータファイル読み込みエラー")
+        MsgBox("データファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Title:="クラスデータファイル読み込みエラー")
         Resume Exit_CLASSOPEN
 
 ERR_KIHON_KEISANSHO_OPEN:
 
-        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Caption:="クラスファイルオープンエラー")
+        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Title:="クラスファイルオープンエラー")
         Resume Exit_CLASSOPEN
 
 Exit_CLASSOPEN:
@@ -168,12 +168,12 @@ Exit_CLASSOPEN:
         Exit Sub
 
 ERR_LOAD:
-        MsgBox("データファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Caption:="クラスデータファイル読み込みエラー")
+        MsgBox("データファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Title:="クラスデータファイル読み込みエラー")
         Resume Exit_CLASSOPEN
 
 ERR_KIHON_KEISANSHO_OPEN:
 
-        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Caption:="クラスファイルオープンエラー")
+        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Title:="クラスファイルオープンエラー")
         Resume Exit_CLASSOPEN
 
 Exit_CLASSOPEN:
@@ -234,12 +234,12 @@ Exit_CLASSOPEN:
         On Error GoTo 0
         Exit Sub
 ERR_EOF:
-        MsgBox("クラスデータファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Caption:="クラスデータファイル読み込みエラー")
+        MsgBox("クラスデータファイルが読み込めません。ファイルの内容が壊れています", MsgBoxStyle.Critical, Title:="クラスデータファイル読み込みエラー")
         gintClass = intClass
         Resume ERR_CLOSE
 
 ERR_CLASSOPEN:
-        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Caption:="クラスファイルオープンエラー")
+        MsgBox(strName + "ファイルが開けません。", MsgBoxStyle.Critical, Title:="クラスファイルオープンエラー")
         Resume ERR_CLOSE
 ERR_CLOSE:
         FileClose(fnum1)

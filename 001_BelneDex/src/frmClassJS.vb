@@ -346,7 +346,7 @@ Partial Public Class frmClassJS
                         Old = Define.Sentaku(SNo).intCRLTMAX
                         Define.Sentaku(SNo).intCRLTMAX = JNO
                         For Count = Old + 1 To Define.Sentaku(SNo).numMAX
-                            Mid(CStr(Define.Sentaku(SNo).CRLT(JNO).jFlg), Count, 1) = "○"
+                            Mid(Define.Sentaku(SNo).CRLT(JNO).jFlg, Count, 1) = "○"
                         Next Count
                     End If
                     If comboL.SelectedIndex > 0 Then
@@ -451,9 +451,9 @@ Partial Public Class frmClassJS
                 Define.JUGYO(JNO).intHOPT(OldRen) = -Define.JUGYO(JNO).intHOPT(OldRen) * (OldRen <= U)
             End If
             If OldRen <= U Then
-                Mid(CStr(Define.JUGYO(JNO).CRLT(0).jFlg), OldRen, 1) = "○"
+                Mid(Define.JUGYO(JNO).CRLT(0).jFlg, OldRen, 1) = "○"
             Else
-                Mid(CStr(Define.JUGYO(JNO).CRLT(0).jFlg), OldRen, 1) = "　"
+                Mid(Define.JUGYO(JNO).CRLT(0).jFlg, OldRen, 1) = "　"
             End If
             Define.JUGYO(JNO).intDnum(OldRen) = -Define.JUGYO(JNO).intDnum(OldRen) * (OldRen <= U)
             Define.JUGYO(JNO).intHnum(OldRen) = -Define.JUGYO(JNO).intHnum(OldRen) * (OldRen <= U)
@@ -515,7 +515,7 @@ Partial Public Class frmClassJS
                         Old = Define.Sentaku(SNo).intCRLTMAX
                         Define.Sentaku(SNo).intCRLTMAX = JNO
                         For Count = Old + 1 To Define.Sentaku(SNo).numMAX
-                            Mid(CStr(Define.Sentaku(SNo).CRLT(JNO).jFlg), Count, 1) = "○"
+                            Mid(Define.Sentaku(SNo).CRLT(JNO).jFlg, Count, 1) = "○"
                         Next Count
                     End If
                     If comboR.SelectedIndex > 0 Then
@@ -580,7 +580,7 @@ Partial Public Class frmClassJS
                         Old = Define.Sentaku(SNo).intCRLTMAX
                         Define.Sentaku(SNo).intCRLTMAX = JNO
                         For Count = Old + 1 To Define.Sentaku(SNo).numMAX
-                            Mid(CStr(Define.Sentaku(SNo).CRLT(JNO).jFlg), Count, 1) = "○"
+                            Mid(Define.Sentaku(SNo).CRLT(JNO).jFlg, Count, 1) = "○"
                         Next Count
                     End If
                     If comboT.SelectedIndex > 0 Then
@@ -1160,7 +1160,7 @@ Partial Public Class frmClassJS
             Define.JUGYO(Define.gintJyugyo).strName1 = ""
             Define.JUGYO(Define.gintJyugyo).strName2 = ""
             Define.JUGYO(Define.gintJyugyo).numMAX = 0
-            Mid(CStr(Define.JUGYO(Define.gintJyugyo).CRLT(0).jFlg), 1, 1) = "○"
+            Mid(Define.JUGYO(Define.gintJyugyo).CRLT(0).jFlg, 1, 1) = "○"
             Define.JUGYO(Define.gintJyugyo).CRLT(0).intC = 0
             Define.JUGYO(Define.gintJyugyo).CRLT(0).intR = 0
             Define.JUGYO(Define.gintJyugyo).CRLT(0).intL = 0

@@ -110,8 +110,8 @@ Partial Public Class frmColor
 				' 1, 2.
 				For k = 1 To gintClass
 					If Class_Renamed(k).lngColor = 0 Then
-						If Left(Class_Renamed(k).strName, 1) <> strBuf Then
-							strBuf = Left(Class_Renamed(k).strName, 1)
+						If VB.Left(Class_Renamed(k).strName, 1) <> strBuf Then
+							strBuf = VB.Left(Class_Renamed(k).strName, 1)
 							j = j + 1
 							If j > 32 Then j = 1
 						End If
@@ -165,8 +165,8 @@ Partial Public Class frmColor
 				j = 0
 				For k = 1 To gintRoom
 					If Room(k).lngColor = 0 Then
-						If Left(Room(k).strName, 1) <> strBuf Then
-							strBuf = Left(Room(k).strName, 1)
+						If VB.Left(Room(k).strName, 1) <> strBuf Then
+							strBuf = VB.Left(Room(k).strName, 1)
 							j = j + 1
 							If j > 32 Then j = 1
 						End If
@@ -229,8 +229,8 @@ Partial Public Class frmColor
 				j = J1
 				For k = 1 To gintLesson
 					If Lesson(k).lngColor = 0 Then
-						If Left(Lesson(k).strName, 1) <> strBuf Then
-							strBuf = Left(Lesson(k).strName, 1)
+						If VB.Left(Lesson(k).strName, 1) <> strBuf Then
+							strBuf = VB.Left(Lesson(k).strName, 1)
 							j = j + 1
 							If j > 32 Then j = 1
 						End If
@@ -290,8 +290,8 @@ Partial Public Class frmColor
 				j = J1
 				For k = 1 To gintTeach
 					If Teach(k).lngColor = 0 Then
-						If Left(Teach(k).strName, 1) <> strBuf Then
-							strBuf = Left(Teach(k).strName, 1)
+						If VB.Left(Teach(k).strName, 1) <> strBuf Then
+							strBuf = VB.Left(Teach(k).strName, 1)
 							j = j + 1
 							If j > 32 Then j = 1
 						End If
@@ -353,8 +353,8 @@ Partial Public Class frmColor
 						' Electives are grouped by the first three characters of the name. Padding
 						' with spaces keeps the key at three characters, so it never equals the
 						' empty start value and Sentaku(k - 1) is never read at k = 1.
-						If Left(Sentaku(k).strName & "   ", 3) <> strBuf Then
-							strBuf = Left(Sentaku(k).strName & "   ", 3)
+						If VB.Left(Sentaku(k).strName & "   ", 3) <> strBuf Then
+							strBuf = VB.Left(Sentaku(k).strName & "   ", 3)
 							j = j + 1
 							If j > 32 Then j = 1
 							Sentaku(k).lngColor = glngColorTBL(j)
@@ -363,7 +363,7 @@ Partial Public Class frmColor
 							' 2, 1.
 							If k > 1 Then
 								For K1 = k - 1 To 1 Step -1
-									If Left(Sentaku(K1).strName & "   ", 3) = strBuf Then
+									If VB.Left(Sentaku(K1).strName & "   ", 3) = strBuf Then
 										Sentaku(k).lngColor = Sentaku(K1).lngColor
 										K1 = 0
 										Exit For

@@ -208,10 +208,10 @@ Partial Public Class frmJLessonSEL
                 txtSenPrin(Index).Text = gintSenLesson(Index).iJUN
             End If
             ' The box shows at most the first 6 characters of the name, followed by the hours.
-            chkSenPrn1(Index).text = Trim(Left$(Lesson(Index).strName, 6)) & "(" & gintKTANI(Index) & ")"
+            chkSenPrn1(Index).text = Trim(VB.Left$(Lesson(Index).strName, 6)) & "(" & gintKTANI(Index) & ")"
 
         Else
-            chkSenPrn1(Index).text = Trim(Left$(Lesson(Index).strName, 6))
+            chkSenPrn1(Index).text = Trim(VB.Left$(Lesson(Index).strName, 6))
             Call gintSenlessonD(Index)
         End If
 

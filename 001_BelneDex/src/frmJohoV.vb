@@ -358,10 +358,10 @@ Public Class frmJohoV
         On Error Resume Next
         ViewXFV = 15 * Me.Width
         ViewYFV = 15 * Me.Height
-        Call SaveSetting("belneRo", "SIZE", "ViewXpV", CStr(ViewXpV))
-        Call SaveSetting("belneRo", "SIZE", "ViewYpV", CStr(ViewYpV))
-        Call SaveSetting("belneRo", "SIZE", "ViewXFV", CStr(ViewXFV * GSngSysFntHRatio))
-        Call SaveSetting("belneRo", "SIZE", "ViewYFV", CStr(ViewYFV * GSngSysFntHRatio))
+        Call SaveSetting(gconstRegName, "SIZE", "ViewXpV", CStr(ViewXpV))
+        Call SaveSetting(gconstRegName, "SIZE", "ViewYpV", CStr(ViewYpV))
+        Call SaveSetting(gconstRegName, "SIZE", "ViewXFV", CStr(ViewXFV * GSngSysFntHRatio))
+        Call SaveSetting(gconstRegName, "SIZE", "ViewYFV", CStr(ViewYFV * GSngSysFntHRatio))
         ' Resetting XX stops any later Resize from rebuilding tiles while the form closes.
         XX = 0
     End Sub
@@ -402,7 +402,7 @@ Public Class frmJohoV
         frmTenav3.Instance.BringToFront()
 
         ' The choice of list view is saved so it is used again next time.
-        Call SaveSetting("belneRo", "OPTION", "SPv3", gintSPv3)
+        Call SaveSetting(gconstRegName, "OPTION", "SPv3", gintSPv3)
 
         Me.Close()
     End Sub

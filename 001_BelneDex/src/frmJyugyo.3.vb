@@ -125,6 +125,7 @@ Partial Public Class frmJyugyo
         SuspendLayout()
 
         Dim j As Integer, k As Integer, kk As Integer, limitGR As Integer, iRowIndex As Integer, iColmIndex As Integer
+        Dim nd As Boolean
         ClassCHG(comboC, CCHGFlg0)
         RoomCHG(comboR, RCHGFlg0)
         LessonCHG(comboL, LCHGFlg0)

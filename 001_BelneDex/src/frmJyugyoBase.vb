@@ -85,7 +85,7 @@ Public Class frmJyugyoBase
 
 			For i = 0 To gintJyugyo
 				'CLASS
-				Call ClearArray(grec)
+				Array.Clear(grec, 0, grec.Length)
 				' A class index outside 1..gintClass leaves iCNT at 0, so that lesson keeps iNum
 				' 0.
 				If JUGYO(i).CRLT(0).intC > 0 And JUGYO(i).CRLT(0).intC <= gintClass Then

@@ -63,12 +63,12 @@ Public Class frmLearnGo
 
         Try
 
-            SaveSetting("belneRo", "LearnGo", "SaveDir", LearnedSaveDirectory)
-            SaveSetting("belneRo", "LearnGo", "Learns", GintOptLearns.ToString)
-            SaveSetting("belneRo", "LearnGo", "LStand", GintOptLearnStand.ToString)
-            SaveSetting("belneRo", "LearnGo", "LType", GintOptLearnType.ToString)
-            SaveSetting("belneRo", "LearnGo", "LSave", GintLearnedSave.ToString)
-            SaveSetting("belneRo", "LearnGo", "LAnNokori", GintLearnAnNOKORI.ToString)
+            SaveSetting(gconstRegName, "LearnGo", "SaveDir", LearnedSaveDirectory)
+            SaveSetting(gconstRegName, "LearnGo", "Learns", GintOptLearns.ToString)
+            SaveSetting(gconstRegName, "LearnGo", "LStand", GintOptLearnStand.ToString)
+            SaveSetting(gconstRegName, "LearnGo", "LType", GintOptLearnType.ToString)
+            SaveSetting(gconstRegName, "LearnGo", "LSave", GintLearnedSave.ToString)
+            SaveSetting(gconstRegName, "LearnGo", "LAnNokori", GintLearnAnNOKORI.ToString)
 
         Catch ex As Exception
         End Try
@@ -80,17 +80,17 @@ Public Class frmLearnGo
         Dim strSaveDirPath As String
 
         Try
-            strSaveDirPath = GetSetting("belneRo", "LearnGo", "SaveDir", System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile) + "\AppData\Local\TorriRel\イデアのＡＩ時間割 2021 Pro 体験版　\")
+            strSaveDirPath = GetSetting(gconstRegName, "LearnGo", "SaveDir", System.Environment.GetFolderPath(System.Environment.SpecialFolder.UserProfile) + "\AppData\Local\TorriRel\イデアのＡＩ時間割 2021 Pro 体験版　\")
             LearnedSaveDirectory = strSaveDirPath
             If System.IO.Directory.Exists(LearnedSaveDirectory) Then lblDirectoryPath.Text = LearnedSaveDirectory
 
             ' A value that fails to parse becomes 0, and the range checks below then keep the
             ' designer defaults of 3 and 4.
-            Short.TryParse(GetSetting("belneRo", "LearnGo", "Learns", "3"), GintOptLearns)
-            Short.TryParse(GetSetting("belneRo", "LearnGo", "LStand", "4"), GintOptLearnStand)
-            Short.TryParse(GetSetting("belneRo", "LearnGo", "LType", "1"), GintOptLearnType)
-            Short.TryParse(GetSetting("belneRo", "LearnGo", "LSave", "0"), GintLearnedSave)
-            Integer.TryParse(GetSetting("belneRo", "LearnGo", "LAnNokori", "0"), GintLearnAnNOKORI)
+            Short.TryParse(GetSetting(gconstRegName, "LearnGo", "Learns", "3"), GintOptLearns)
+            Short.TryParse(GetSetting(gconstRegName, "LearnGo", "LStand", "4"), GintOptLearnStand)
+            Short.TryParse(GetSetting(gconstRegName, "LearnGo", "LType", "1"), GintOptLearnType)
+            Short.TryParse(GetSetting(gconstRegName, "LearnGo", "LSave", "0"), GintLearnedSave)
+            Integer.TryParse(GetSetting(gconstRegName, "LearnGo", "LAnNokori", "0"), GintLearnAnNOKORI)
 
             ' Assigning a Value outside Minimum..Maximum throws, so stored values are
             ' range-checked first.

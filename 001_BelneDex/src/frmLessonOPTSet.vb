@@ -16,6 +16,7 @@ Partial Public Class frmLessonOPTSet
     Dim LowPer As Integer
     Dim teaRes As Short
     Dim intTjunMax As Short
+    Private ItteCancel As Boolean
 
     Dim wk_opt_stringsLesson() As String = Define2.OPTstringsLesson.Select(Function(wkstr As String) wkstr.Split("("c)(0)).ToArray()
 

@@ -289,7 +289,7 @@ Partial Public Class frmLessonS
             iDAT = lNO
 
             If gLessonAFLG = 1 Then   'Text1_LostFocus   'MOD 2004/09/01
-                frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1.Item(lNO))    'add 2004/09/01
+                frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1(lNO))    'add 2004/09/01
             End If
         End If
     End Sub
@@ -379,7 +379,7 @@ Partial Public Class frmLessonS
 
         ' Unlike Text1_Leave, this repaint does not depend on MojFLGL.
         If gLessonAFLG = 1 Then  'COMMENT 2018/11/12
-            frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1.Item(lNO))   'add 2004/09/01 
+            frmLessonA.Instance.Picture1_Paint(frmLessonA.Instance.Picture1(lNO))   'add 2004/09/01 
         End If
     End Sub
 

@@ -46,7 +46,7 @@ Public Class frmMeisyoAdd
 					
 					' Extensions "ide" and "idex" are matched case-insensitively; any other
 					' extension goes to subGetiddFILE.
-					If LCase(Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
+					If LCase(VB.Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(VB.Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
 						
 						X = Me.TextJikanFile.Text
 						Call fileinout.funGetIdeFile2(X, " C    ")
@@ -81,7 +81,7 @@ Public Class frmMeisyoAdd
 					
 					' Unlike the other kinds, rooms have no Else, so a non-ide timetable file
 					' imports nothing, yet the undo step and counters are still recorded.
-					If LCase(Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
+					If LCase(VB.Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(VB.Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
 						
 						
 						X = Me.TextJikanFile.Text
@@ -112,7 +112,7 @@ Public Class frmMeisyoAdd
 				Case 1
 					
 					
-					If LCase(Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
+					If LCase(VB.Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(VB.Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
 						
 						
 						X = Me.TextJikanFile.Text
@@ -150,7 +150,7 @@ Public Class frmMeisyoAdd
 				
 				Case 1
 					
-					If LCase(Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
+					If LCase(VB.Right(Me.TextJikanFile.Text, 3)) = "ide" Or LCase(VB.Right(Trim(Me.TextJikanFile.Text), 4)) = "idex" Then
 						
 						X = Me.TextJikanFile.Text
 						Call fileinout.funGetIdeFile2(X, "    T ")
@@ -225,8 +225,8 @@ Public Class frmMeisyoAdd
 		j = intColorCNT
 		For i = 1 To gintLesson
 			If Lesson(i).lngColor = 0 Then
-				If strFirst <> Left(Lesson(i).strName, 1) Then
-					strFirst = Left(Lesson(i).strName, 1)
+				If strFirst <> VB.Left(Lesson(i).strName, 1) Then
+					strFirst = VB.Left(Lesson(i).strName, 1)
 					j = j + 1
 					If j > 32 Then j = 1
 				End If
@@ -273,8 +273,8 @@ Public Class frmMeisyoAdd
 		j = intColorCNT
 		For i = 1 To gintTeach
 			If Teach(i).lngColor = 0 Then
-				If strFirst <> Left(Teach(i).strName, 1) Then
-					strFirst = Left(Teach(i).strName, 1)
+				If strFirst <> VB.Left(Teach(i).strName, 1) Then
+					strFirst = VB.Left(Teach(i).strName, 1)
 					j = j + 1
 					If j > 32 Then j = 1
 				End If

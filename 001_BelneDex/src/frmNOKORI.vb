@@ -352,7 +352,7 @@ Partial Public Class frmNOKORI
         End If
 
         Call DGVHead(grdNokori)
-        Call DGVRowH(grdNokori, 16.0#)
+        Call DGVRowH(grdNokori, 16)
         Call DGVColWidAdjust(grdNokori)
 
         ' The size is scaled by GSngSysFntHRatio. For example, a ratio of 1.25 gives width 396 and

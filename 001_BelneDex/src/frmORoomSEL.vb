@@ -146,10 +146,10 @@ Public Class frmORoomSEL
             Exit Sub
         End If
         If Define.sjEditFlg.iSJFlg = 0 Then
-            Call TENAOSI.sJchange(Define.sjEditFlg.iJJ, 2, Define.JUGYO(Define.sjEditFlg.iJJ).CRLT.Item(0).intR, Define.sjCRLT.intR)
+            Call TENAOSI.sJchange(Define.sjEditFlg.iJJ, 2, Define.JUGYO(Define.sjEditFlg.iJJ).CRLT(0).intR, Define.sjCRLT.intR)
             frmJyugyo.Instance.grdJyu_ALL()
         Else
-            Call TENAOSI.sSchange(Define.sjEditFlg.iSS, 2, Define.Sentaku(Define.sjEditFlg.iSS).CRLT.Item(Define.sjEditFlg.iJJ).intR, Define.sjCRLT.intR, Define.sjEditFlg.iJJ)
+            Call TENAOSI.sSchange(Define.sjEditFlg.iSS, 2, Define.Sentaku(Define.sjEditFlg.iSS).CRLT(Define.sjEditFlg.iJJ).intR, Define.sjCRLT.intR, Define.sjEditFlg.iJJ)
             frmSJyugyo.Instance.grdSJyu_ALL()
         End If
         MainAndSub.sJSSETALL(False)

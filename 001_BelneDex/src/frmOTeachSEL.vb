@@ -89,7 +89,7 @@ Public Class frmOTeachSEL
         ' teacher button is scaled from.
         chkSenPrn1(0) = _chkSenPrn1_0
         'フォントのサイズで分岐
-        Define.gintFontRatioT = CShort(GetSetting("belneRo", "SIZE", "FontRatioT", 10))
+        Define.gintFontRatioT = CShort(GetSetting(gconstRegName, "SIZE", "FontRatioT", 10))
         Select Case Define.gintFontRatioT
             Case 13, 10, 7
                 Me.Option4(Define.gintFontRatioT).Checked = True
@@ -198,7 +198,7 @@ Public Class frmOTeachSEL
         If eventSender.Checked Then
             Dim mLanguage As Integer = eventSender.Tag
             Define.gintFontRatioT = mLanguage
-            SaveSetting("belneRo", "SIZE", "FontRatioT", Define.gintFontRatioT)
+            SaveSetting(gconstRegName, "SIZE", "FontRatioT", Define.gintFontRatioT)
             '依存変数の計算係数
             LowPer = 20 + 2 * (10 - Define.gintFontRatioT)
             ' 50 teachers at LowPer 20: 3 columns, 3*1700+1668 = 6768 twips, against 15*554 = 8310

@@ -355,8 +355,8 @@ Partial Public Class frmOption
                 CheckGOZEN.Enabled = True
                 CheckCLREN.Enabled = True
                 CheckNARABI.Enabled = True
-                Label2.Item(0).Enabled = True
-                Label2.Item(1).Enabled = True
+                Label2(0).Enabled = True
+                Label2(1).Enabled = True
             Else
                 If gintOBIFLG <> Math.Abs(gintOBIFLG) Then j = 1
                 gintOBIFLG = Math.Abs(gintOBIFLG)
@@ -396,8 +396,8 @@ Partial Public Class frmOption
                 CheckGOZEN.Enabled = False
                 CheckCLREN.Enabled = False
                 CheckNARABI.Enabled = False
-                Label2.Item(0).Enabled = False
-                Label2.Item(1).Enabled = False
+                Label2(0).Enabled = False
+                Label2(1).Enabled = False
             End If
             ' Only OBIFLG is written here directly; CLREN, NOTNDM, ABC and ONAJI are saved only by
             ' their own handlers when a state change here fires them.

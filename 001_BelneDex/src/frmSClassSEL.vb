@@ -353,18 +353,16 @@ Partial Public Class frmSClassSEL
 			Frame1.Visible = False
 		End If
 
-        With prin
-            Select Case .gintPrnBANGO
-                Case 1
-                    GoTo 50
-                Case 7
-                Case 41
-                    Command1.Left = 360
-                    _comSenPrn1_5.Visible = True
-                Case 4
+        Select Case prin.gintPrnBANGO
+            Case 1
+                GoTo 50
+            Case 7
+            Case 41
+                Command1.Left = 360
+                _comSenPrn1_5.Visible = True
+            Case 4
 
-            End Select
-        End With
+        End Select
 50:
 		' frmSClassSELchkbox copies width and height from slot 0, so the templates are put in
 		' place before the check boxes are laid out.

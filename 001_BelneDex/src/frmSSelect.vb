@@ -216,7 +216,7 @@ Exit_Renamed:
             ' The same i = 23 is column 1: (1800 + 700) / 15, about 167 pixels. Size 7 divides by
             ' LowPer - 1 because True is -1.
             chkSenPrn3(i).Left = (Int(((i - 1) Mod PagePer) / LowPer) * 1800 / (LowPer + (gintFontRatioS = 7)) * 20 + 700) / 15 / GSngSysFntHRatio
-            chkSenPrn3(i).Text = Trim(Left(Sentaku(i).strName, 12))
+            chkSenPrn3(i).Text = Trim(VB.Left(Sentaku(i).strName, 12))
             ToolTip1.SetToolTip(chkSenPrn3(i), Trim(Sentaku(i).strName))
             chkSenPrn3(i).Visible = Int((i - 1) / PagePer) + 1 = PageNow
             chkSenPrn3(i).TabIndex = i

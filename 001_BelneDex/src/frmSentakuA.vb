@@ -96,14 +96,14 @@ Public Class frmSentakuA
 								' its colour is reused, but jx has still advanced. Example: ABC1,
 								' ABC2, XYZ, ABC3 get colours 1, 1, 2, 1, and the next new prefix
 								' gets 4.
-								If Left(Sentaku(ix).strName & "   ", 3) <> buff Then
-									buff = Left(Sentaku(ix).strName & "   ", 3)
+								If VB.Left(Sentaku(ix).strName & "   ", 3) <> buff Then
+									buff = VB.Left(Sentaku(ix).strName & "   ", 3)
 									jx = jx + 1
 									If jx > 32 Then jx = 1
 									Sentaku(ix).lngColor = glngColorTBL(jx)
 									If ix > 1 Then
 										For kc = ix - 1 To 1 Step -1
-											If Left(Sentaku(kc).strName & "   ", 3) = buff Then
+											If VB.Left(Sentaku(kc).strName & "   ", 3) = buff Then
 												Sentaku(ix).lngColor = Sentaku(kc).lngColor
 												kc = 0
 												Exit For

@@ -88,7 +88,7 @@ Partial Public Class frmSentakuBase
             Me.Enabled = False
             ' Defaults to 10 when nothing is stored. Values other than 7, 10 or 13 leave no radio
             ' checked.
-            gintFontRatioS = CShort(GetSetting("belneRo", "SIZE", "FontRatioS", 10))
+            gintFontRatioS = CShort(GetSetting(gconstRegName, "SIZE", "FontRatioS", 10))
             ' Rows per column: size 7 gives 26, size 10 gives 20, size 13 gives 14.
             LowPer = 20 + 2 * (10 - gintFontRatioS)
             gintPrnTjunMax = gintSJyugyo
@@ -281,7 +281,7 @@ Partial Public Class frmSentakuBase
         If eventSender.Checked Then
             Dim Index As Integer = eventSender.Tag
             gintFontRatioS = Index
-            SaveSetting("belneRo", "SIZE", "FontRatioS", gintFontRatioS)
+            SaveSetting(gconstRegName, "SIZE", "FontRatioS", gintFontRatioS)
             LowPer = 20 + 2 * (10 - gintFontRatioS)
             ' Here the column count comes from the font ratio, not the window width. At ratio 1
             ' and LowPer 20 it gives 15 columns, so 300 per page.

@@ -693,7 +693,7 @@ Public Class frmSetteiWZ3
                     wstart = (Ysizeg * 20) * (iH - 1) + (Ysizeg - Ysizet) * 10
                     If Len(gstrHour(iH)) > 1 And Y0 > 10 Then
                         Y0 = PicJ.Width - (32 * Ysizet)
-                        .DrawString(Left(gstrHour(iH), 1), PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
+                        .DrawString(VB.Left(gstrHour(iH), 1), PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
                         Y0 = PicJ.Width - (19 * Ysizet)
                         If gintOBIFLG > 0 Then
                             .DrawString(iH, PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
@@ -705,7 +705,7 @@ Public Class frmSetteiWZ3
                         If gintOBIFLG > 0 Then
                             .DrawString(iH, PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
                         Else
-                            .DrawString(Left(gstrHour(iH), 1), PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
+                            .DrawString(VB.Left(gstrHour(iH), 1), PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
                         End If
                     End If
                 Next
@@ -773,14 +773,14 @@ Public Class frmSetteiWZ3
                     If gintOBIFLG <= 0 Then
                         ' Names beginning with a weekday character show just that character;
                         ' others show their first three characters.
-                        Select Case Left(gstrDay(iD), 1)
+                        Select Case VB.Left(gstrDay(iD), 1)
                             Case "月", "火", "水", "木", "金", "土", "日"
-                                .DrawString(Left(gstrDay(iD), 1), PicY.Font, System.Drawing.Brushes.Black, xstart, ystart)
+                                .DrawString(VB.Left(gstrDay(iD), 1), PicY.Font, System.Drawing.Brushes.Black, xstart, ystart)
                                 GoTo LENext2
                         End Select
 
                         xstart = Xsizeg * 20 * (iD - 1) + 10
-                        .DrawString(Left(gstrDay(iD), 3), PicY.Font, System.Drawing.Brushes.Black, xstart, ystart)
+                        .DrawString(VB.Left(gstrDay(iD), 3), PicY.Font, System.Drawing.Brushes.Black, xstart, ystart)
                     End If
 LENext2:
                 Next

@@ -75,10 +75,10 @@ Partial Public Class frmTEIAN
                 TEACHTeNA.intSJ = TenaSJ : TEACHTeNA.intNum = tenaNUM : TEACHTeNA.intJnum = tenaJnum
                 TEACHTeNA.intKnum = tenaKnum : TEACHTeNA.intLEN = tenaLen : TEACHTeNA.intSDD = TenaDD
                 TEACHTeNA.intSHH = TenaHH : TEACHTeNA.intDDD = Nothing : TEACHTeNA.intDHH = Nothing
-                sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 If AnnNo < i Then
                     s = gintSIKO : gintSIKO = ax
-                    sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = s
                 End If
                 If gintTryLIMIT < 5 Then
@@ -102,7 +102,7 @@ Partial Public Class frmTEIAN
                 ' Mode 2 runs the search with gintSIKO forced to 1 and restores the caller's value
                 ' afterwards.
                 ii = gintSIKO : gintSIKO = 1
-                sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = ii
             Case 5 '試験中（全通り）　手動
                 If gintTryLIMIT < 5 Then
@@ -123,10 +123,10 @@ Partial Public Class frmTEIAN
                 TEACHTeNA.intSJ = TenaSJ : TEACHTeNA.intNum = tenaNUM : TEACHTeNA.intJnum = tenaJnum
                 TEACHTeNA.intKnum = tenaKnum : TEACHTeNA.intLEN = tenaLen : TEACHTeNA.intSDD = TenaDD
                 TEACHTeNA.intSHH = TenaHH : TEACHTeNA.intDDD = Nothing : TEACHTeNA.intDHH = Nothing
-                sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 If AnnNo < i Then
                     s = gintSIKO : gintSIKO = ax
-                    sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = s
                 End If
                 If gintTryLIMIT < 5 Then

@@ -293,7 +293,7 @@ Partial Public Class frmTTeachSEL
         ' The default is 10, and a value other than 7, 10 or 13 leaves no size option checked.
         ' Checking one raises Option4_CheckedChanged, which does not re-lay out because sFin is
         ' still False.
-        Define.gintFontRatioT = CShort(GetSetting("belneRo", "SIZE", "FontRatioT", 10))
+        Define.gintFontRatioT = CShort(GetSetting(gconstRegName, "SIZE", "FontRatioT", 10))
         Select Case Define.gintFontRatioT
             Case 7 : _Option4_7.Checked = True
             Case 10 : _Option4_10.Checked = True
@@ -494,7 +494,7 @@ Partial Public Class frmTTeachSEL
         If eventSender.Checked Then
             Dim i As Integer = CInt(eventSender.Tag)
             Define.gintFontRatioT = i
-            SaveSetting("belneRo", "SIZE", "FontRatioT", Define.gintFontRatioT)
+            SaveSetting(gconstRegName, "SIZE", "FontRatioT", Define.gintFontRatioT)
             LowPer = 20 + 2 * (10 - Define.gintFontRatioT)
             ' 15 * Width converts pixels to twips. With 50 teachers, LowPer 20 and width 554: (3 *
             ' 1700 + 1668) / 8310 ≈ 0.81, so PageMax = 1.

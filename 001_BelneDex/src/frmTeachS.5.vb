@@ -425,7 +425,7 @@ Partial Public Class frmTeachS
                         ' The font is shrunk to 60% and restored straight after, so later cells
                         ' keep the full size.
                         Picture1.Font = CFontSize(Picture1.Font, fSIZE * 0.6)
-                        PSTRMaker(tx, ty, Picture1.Font, Picture1.ForeColor, G, Right("  " & InTeach2020(tNO).DDHH(DD)(HH).intNum(0), 2))
+                        PSTRMaker(tx, ty, Picture1.Font, Picture1.ForeColor, G, VB.Right("  " & InTeach2020(tNO).DDHH(DD)(HH).intNum(0), 2))
                         Picture1.Font = CFontSize(Picture1.Font, fSIZE)
                     End If
                     If InTeach2020(tNO).DDHH(DD)(HH).intNum(0) > 1 And gintOPTDBLV = 1 Then

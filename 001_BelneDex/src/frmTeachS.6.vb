@@ -181,15 +181,15 @@ ZZ000:
                         ' The short name is regenerated only when it is empty, the placeholder
                         ' "新規", the old full name, or the short form that the old full name would
                         ' have produced. Hand-edited short names are kept.
-                        If _txtName_1.Text = "" Or _txtName_1.Text = "新規" Or _txtName_1.Text = stBefore OrElse _txtName_1.Text = Trim(Left(MainAndSub.fsMTrim(stBefore) & "    ", 4)) Then
+                        If _txtName_1.Text = "" Or _txtName_1.Text = "新規" Or _txtName_1.Text = stBefore OrElse _txtName_1.Text = Trim(VB.Left(MainAndSub.fsMTrim(stBefore) & "    ", 4)) Then
                             ' Padding with four spaces lets Left always take 4 characters, and
                             ' Trim then drops the padding. For example, "AB" gives "AB  " and then
                             ' "AB".
-                            _txtName_1.Text = Trim(Left(MainAndSub.fsMTrim(_txtName_0.Text) & "    ", 4))
+                            _txtName_1.Text = Trim(VB.Left(MainAndSub.fsMTrim(_txtName_0.Text) & "    ", 4))
                             Define.Teach(tNO).strName1 = Trim(_txtName_1.Text)
                             ' The narrow name follows the same rule, nested so it is rederived
                             ' only when the short name was.
-                            If _txtName_2.Text = "" Or _txtName_2.Text = "新規" Or _txtName_2.Text = StrConv(stBefore, VbStrConv.Narrow) OrElse _txtName_2.Text = StrConv(Trim(Left(MainAndSub.fsMTrim(stBefore) & "    ", 4)), VbStrConv.Narrow) Then
+                            If _txtName_2.Text = "" Or _txtName_2.Text = "新規" Or _txtName_2.Text = StrConv(stBefore, VbStrConv.Narrow) OrElse _txtName_2.Text = StrConv(Trim(VB.Left(MainAndSub.fsMTrim(stBefore) & "    ", 4)), VbStrConv.Narrow) Then
                                 _txtName_2.Text = StrConv(_txtName_1.Text, VbStrConv.Narrow)
                                 Define.Teach(tNO).strName2 = Trim(_txtName_2.Text)
                             End If

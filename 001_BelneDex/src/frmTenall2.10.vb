@@ -151,13 +151,13 @@ Partial Public Class frmTenall2
                     '
                     TEACHTeNA.intSDD = CShort(TeDDS.sDD)
                     TEACHTeNA.intSHH = CShort(TeDDS.sHH)
-                    ' The destination day and hour are zero for this call to sTeianGO.
+                    ' The destination day and hour are zero for this call to STeianGONext.
                     TEACHTeNA.intDDD = 0
                     TEACHTeNA.intDHH = 0
-                    ' gintSIKO is forced to 1 only around sTeianGO and is then put back.
+                    ' gintSIKO is forced to 1 only around STeianGONext and is then put back.
                     intGX = gintSIKO
                     gintSIKO = 1
-                    sTeianGO(TEACHTeNA, TenaARI, bet.AnnNo, bet.AnnNo2)
+                    STeianGONext(TEACHTeNA, TenaARI, bet.AnnNo, bet.AnnNo2)
                     gintSIKO = intGX
                     Using g2 As Graphics = Graphics.FromImage(bet.Pic1.Image)
                         ' Every column from 0 to XMAX is redrawn for the source row and, when sSJ

@@ -116,7 +116,7 @@ Partial Public Class frmTenall2
             ' global setting is unchanged once the handler returns.
             GinsIKO_CS = gintSIKO
             gintSIKO = 1
-            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
             gintSIKO = GinsIKO_CS
         End If
         '----基ｸﾗｽ表示TENA生成
@@ -302,7 +302,7 @@ Partial Public Class frmTenall2
 
                 GinsIKO_CS = gintSIKO
                 gintSIKO = 1
-                Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = GinsIKO_CS
                 '----選択教室の表示行をサーチする
                 For GcurOptLesxi = 0 To XMAX

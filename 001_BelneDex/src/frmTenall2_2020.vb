@@ -5,7 +5,7 @@ Partial Public Class frmTenall2
     ''' <summary>
     ''' Handles a drop on the timetable grid. The right button opens the popup menu. The left button
     ''' reads the destination cell into TeDDD and runs the mask checks. It then either moves the
-    ''' block in time through sTeianGO or, after a Yes, gives it another teacher, class or room.
+    ''' block in time through STeianGONext or, after a Yes, gives it another teacher, class or room.
     ''' </summary>
     Private Sub Pic1_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Pic1.MouseUp
         ' MouseButtons.Left is &H100000, Right is &H200000 and Middle is &H400000, so integer
@@ -78,7 +78,7 @@ Partial Public Class frmTenall2
         ' below.
         TeDDD.sDD = NH : TeDDD.sHH = ND
         ' A source with only one of day or hour set is reset to 0/0. Later code treats that as a
-        ' block not yet on the grid and sends it to sTeianGO.
+        ' block not yet on the grid and sends it to STeianGONext.
         If TeDDS.sDD > 0 AndAlso TeDDS.sHH > 0 Then
         Else
             TeDDS.sDD = 0 : TeDDS.sHH = 0
@@ -333,7 +333,7 @@ Partial Public Class frmTenall2
 
         ' Same row as the source means only the time changes. The three branches differ only in
         ' which field must match (teacher, class or room). Each fills TEACHTeNA with destination
-        ' 0/0, sets TeachTeNaMode to 2 and calls sTeianGO.
+        ' 0/0, sets TeachTeNaMode to 2 and calls STeianGONext.
         If (_Option1_0.Checked = True) AndAlso (TeDDS.sTC = TeDDD.sTC AndAlso TeDDS.sTT = TeDDD.sTT) Then
             '教室の中の同じ先生
             TeachTeNaMode = 2
@@ -346,11 +346,11 @@ Partial Public Class frmTenall2
             TEACHTeNA.intSHH = TeDDS.sHH
             TEACHTeNA.intDDD = 0
             TEACHTeNA.intDHH = 0
-            ' gintSIKO is forced to 1 for the sTeianGO call only and restored from SIKOBAK right
+            ' gintSIKO is forced to 1 for the STeianGONext call only and restored from SIKOBAK right
             ' after. Keep that save and restore around any new call.
             SIKOBAK = gintSIKO
             gintSIKO = 1
-            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
             gintSIKO = SIKOBAK
         ElseIf (_Option1_1.Checked = True) AndAlso (TeDDS.sTC = TeDDD.sTC AndAlso TeDDS.sCC = TeDDD.sCC) Then
             'クラスの中の同じクラス
@@ -366,7 +366,7 @@ Partial Public Class frmTenall2
             TEACHTeNA.intDHH = 0
             SIKOBAK = gintSIKO
             gintSIKO = 1
-            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
             gintSIKO = SIKOBAK
         ElseIf (_Option1_2.Checked = True) AndAlso (TeDDS.sTC = TeDDD.sTC AndAlso TeDDS.sRR = TeDDD.sRR) Then
             '教室の中の同じ教室
@@ -382,7 +382,7 @@ Partial Public Class frmTenall2
             TEACHTeNA.intDHH = 0
             SIKOBAK = gintSIKO
             gintSIKO = 1
-            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
             gintSIKO = SIKOBAK
         Else
             ' A drop onto a different row changes who teaches, which class attends or which room
@@ -576,7 +576,7 @@ Partial Public Class frmTenall2
                 '移動する
 
                 If TeDDS.sDD = 0 AndAlso TeDDS.sHH = 0 Then
-                    ' A block not yet on the grid (day and hour 0) is placed by sTeianGO after the
+                    ' A block not yet on the grid (day and hour 0) is placed by STeianGONext after the
                     ' reassignment.
                     TeachTeNaMode = 2
                     TEACHTeNA.intSJ = TeDDS.sSJ
@@ -590,7 +590,7 @@ Partial Public Class frmTenall2
                     TEACHTeNA.intDHH = 0
                     SIKOBAK = gintSIKO
                     gintSIKO = 1
-                    Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = SIKOBAK
                 Else
                     ' A block already on the grid keeps its slot and only the assignment changes.
@@ -766,7 +766,7 @@ Partial Public Class frmTenall2
                     TEACHTeNA.intDHH = 0
                     SIKOBAK = gintSIKO
                     gintSIKO = 1
-                    Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = SIKOBAK
                 Else
                     TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99
@@ -937,7 +937,7 @@ Partial Public Class frmTenall2
                     TEACHTeNA.intDHH = 0
                     SIKOBAK = gintSIKO
                     gintSIKO = 1
-                    Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = SIKOBAK
                 Else
                     TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99

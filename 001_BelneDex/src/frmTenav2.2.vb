@@ -4,6 +4,8 @@ Partial Public Class frmTenav2
 	Private vd As Boolean
 	Private ve As Boolean
 	Private vf As Boolean
+	Private vg As Boolean
+	Private vh As Boolean
 
 	''' <summary>
 	''' A new form is made on first use and again after the old one has been disposed, such as after

@@ -157,10 +157,10 @@ Partial Public Class frmTenav2
                 TEACHTeNA.intSHH = CShort(TeDDS.sHH)
                 TEACHTeNA.intDDD = 0
                 TEACHTeNA.intDHH = 0
-                ' gintSIKO is forced to 1 for the sTeianGO call only, then restored.
+                ' gintSIKO is forced to 1 for the STeianGONext call only, then restored.
                 Dim gintSIKO As Integer = Define.gintSIKO
                 Define.gintSIKO = 1
-                sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 Define.gintSIKO = gintSIKO
 
 

@@ -68,7 +68,7 @@ Partial Class frmTenav2
 			TeDDD.sHH = sHH
 			
 			' A pick with no day or hour is normalised to 0/0. Later, 0/0 marks a lesson not yet
-			' placed and sends it to sTeianGO instead of ending after the reassignment.
+			' placed and sends it to STeianGONext instead of ending after the reassignment.
 			If TeDDS.sDD <= 0 Or TeDDS.sHH <= 0 Then
 				TeDDS.sDD = 0
 				TeDDS.sHH = 0
@@ -362,7 +362,7 @@ Partial Class frmTenav2
 				TEACHTeNA.intDHH = 0
 				gintKAKUmae = gintSIKO
 				gintSIKO = 1
-				sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+				STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
 				gintSIKO = gintKAKUmae
 
 			ElseIf _Option1_1.Checked = True And TeDDS.sTC = TeDDD.sTC And TeDDS.sCC = TeDDD.sCC Then
@@ -378,7 +378,7 @@ Partial Class frmTenav2
 				TEACHTeNA.intDHH = 0
 				gintKAKUmae = gintSIKO
 				gintSIKO = 1
-				sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+				STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
 				gintSIKO = gintKAKUmae
 
 			ElseIf _Option1_2.Checked = True And TeDDS.sTC = TeDDD.sTC And TeDDS.sRR = TeDDD.sRR Then
@@ -395,7 +395,7 @@ Partial Class frmTenav2
 				TEACHTeNA.intDHH = 0
 				gintKAKUmae = gintSIKO
 				gintSIKO = 1
-				sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+				STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
 				gintSIKO = gintKAKUmae
             Else
                 ' A drop on a different row means changing teacher, class or room. Answering No
@@ -562,7 +562,7 @@ Partial Class frmTenav2
 
                         End If
                     End If
-                    ' A lesson that had no placement (0/0) goes to sTeianGO like a plain move and
+                    ' A lesson that had no placement (0/0) goes to STeianGONext like a plain move and
                     ' then on to the verdict below. A placed lesson keeps its day and hour: the
                     ' destination cell is marked 99 and the handler ends here.
                     If TeDDS.sDD = 0 And TeDDS.sHH = 0 Then
@@ -578,7 +578,7 @@ Partial Class frmTenav2
                         TEACHTeNA.intDHH = 0
                         gintKAKUmae = gintSIKO
                         gintSIKO = 1
-                        sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                        STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                         gintSIKO = gintKAKUmae
                     Else
                         TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99
@@ -731,7 +731,7 @@ Partial Class frmTenav2
                         TEACHTeNA.intDHH = 0
                         gintKAKUmae = gintSIKO
                         gintSIKO = 1
-                        sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                        STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                         gintSIKO = gintKAKUmae
                     Else
                         TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99
@@ -878,7 +878,7 @@ Partial Class frmTenav2
                         TEACHTeNA.intDHH = 0
                         gintKAKUmae = gintSIKO
                         gintSIKO = 1
-                        sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                        STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                         gintSIKO = gintKAKUmae
                     Else
                         TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99

@@ -3,6 +3,8 @@ Option Explicit On
 Partial Public Class frmTenav3
     Inherits System.Windows.Forms.Form
 
+    Private vy As Boolean
+
     Private Sub Pic1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pic1.DoubleClick
         Dim Index As Integer = eventSender.Tag
         Dim j As Object

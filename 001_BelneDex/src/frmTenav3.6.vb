@@ -1,6 +1,8 @@
 Partial Public Class frmTenav3
     Inherits System.Windows.Forms.Form
 
+    Private wb As Boolean
+
     ''' <summary>
     ''' Handles the drop at the end of a drag on the timetable grid. TeDDS holds what was picked up
     ''' and TeDDD is filled here from the drop point. A right click only opens the popup menu. A
@@ -407,7 +409,7 @@ Partial Public Class frmTenav3
                 Exit Sub
             End If
             ' Dropping onto the row of the same teacher, in the same sTC, reassigns nothing. It is
-            ' a move to another cell, judged by sTeianGO with the source position and no
+            ' a move to another cell, judged by STeianGONext with the source position and no
             ' destination yet.
             If TenatblVI(atmp).crltV = 4 And TeDDS.sTC = TeDDD.sTC And TeDDS.sTT = TeDDD.sTT Then
                 TeachTeNaMode = 2
@@ -422,11 +424,11 @@ Partial Public Class frmTenav3
                 ' when the placement below goes ahead.
                 TEACHTeNA.intDDD = Nothing
                 TEACHTeNA.intDHH = Nothing
-                ' gintSIKO is forced to 1 only while sTeianGO runs and is then put back. The
+                ' gintSIKO is forced to 1 only while STeianGONext runs and is then put back. The
                 ' caller's setting survives the drop.
                 gintSIKO0 = gintSIKO
                 gintSIKO = 1
-                Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = gintSIKO0
             ElseIf TenatblVI(atmp).crltV = 1 And TeDDS.sTC = TeDDD.sTC And TeDDS.sCC = TeDDD.sCC Then
                 TeachTeNaMode = 2
@@ -441,7 +443,7 @@ Partial Public Class frmTenav3
                 TEACHTeNA.intDHH = Nothing
                 gintSIKO0 = gintSIKO
                 gintSIKO = 1
-                Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = gintSIKO0
             ElseIf TenatblVI(atmp).crltV = 2 And TeDDS.sTC = TeDDD.sTC And TeDDS.sRR = TeDDD.sRR Then
                 TeachTeNaMode = 2
@@ -456,7 +458,7 @@ Partial Public Class frmTenav3
                 TEACHTeNA.intDHH = Nothing
                 gintSIKO0 = gintSIKO
                 gintSIKO = 1
-                Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = gintSIKO0
             ElseIf TenatblVI(atmp).crltV = 3 And TeDDS.sTC = TeDDD.sTC And TeDDS.sLL = TeDDD.sLL Then
                 TeachTeNaMode = 2
@@ -471,7 +473,7 @@ Partial Public Class frmTenav3
                 TEACHTeNA.intDHH = Nothing
                 gintSIKO0 = gintSIKO
                 gintSIKO = 1
-                Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                 gintSIKO = gintSIKO0
             Else
 
@@ -642,7 +644,7 @@ Partial Public Class frmTenav3
                             End If
                         End If
                         ' A source with day and period 0 was not on the grid. It is judged through
-                        ' sTeianGO like a plain move, and the result is read from TenaARI at the
+                        ' STeianGONext like a plain move, and the result is read from TenaARI at the
                         ' destination below.
                         If TeDDS.sDD = 0 And TeDDS.sHH = 0 Then
                             TeachTeNaMode = 2
@@ -657,7 +659,7 @@ Partial Public Class frmTenav3
                             TEACHTeNA.intDHH = Nothing
                             gintSIKO0 = gintSIKO
                             gintSIKO = 1
-                            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                             gintSIKO = gintSIKO0
                         Else
                             ' The source was already on the grid, so the reassignment is the whole
@@ -802,7 +804,7 @@ Partial Public Class frmTenav3
                             TEACHTeNA.intDHH = Nothing
                             gintSIKO0 = gintSIKO
                             gintSIKO = 1
-                            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                             gintSIKO = gintSIKO0
                         Else
                             TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99
@@ -945,7 +947,7 @@ Partial Public Class frmTenav3
                             TEACHTeNA.intDHH = Nothing
                             gintSIKO0 = gintSIKO
                             gintSIKO = 1
-                            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                             gintSIKO = gintSIKO0
                         Else
                             TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99
@@ -1088,7 +1090,7 @@ Partial Public Class frmTenav3
                             TEACHTeNA.intDHH = Nothing
                             gintSIKO0 = gintSIKO
                             gintSIKO = 1
-                            Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                            Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                             gintSIKO = gintSIKO0
                         Else
                             TenaARI.iNM(TeDDD.sDD, TeDDD.sHH) = 99

@@ -66,17 +66,6 @@ Partial Public Class frmTenav3
 #End Region
 #Region "Windows Form Designer generated code "
 	Private Shared _instance As frmTenav3
-	Public Shared ReadOnly Property Instance() As frmTenav3
-		Get
-			' The first access creates the form, which also runs the MDI attachment in the
-			' constructor. Later accesses return the same object.
-			If _instance Is Nothing Then
-				_instance = New frmTenav3()
-			End If
-			Return _instance
-		End Get
-	End Property
-
 	Public Mshift, Xend, Xstart, Xon, Yend, Ystart, Yon As Integer
 	Public iXdiff, jYdiff, Xdiff, Ydiff As Single
 	Public aida As Integer

@@ -122,11 +122,11 @@ Partial Public Class frmTenav3
                     ' Destination day and hour start at 0 for the suggestion pass.
                     TEACHTeNA.intDDD = 0
                     TEACHTeNA.intDHH = 0
-                    ' gintSIKO is forced to 1 only for sTeianGO and then put back. Under On Error
-                    ' Resume Next the restore runs even if sTeianGO fails.
+                    ' gintSIKO is forced to 1 only for STeianGONext and then put back. Under On Error
+                    ' Resume Next the restore runs even if STeianGONext fails.
                     Dim DDSfg0 As Integer = gintSIKO
                     gintSIKO = 1
-                    Call sTeianGO(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
+                    Call STeianGONext(TEACHTeNA, TenaARI, AnnNo, AnnNo2)
                     gintSIKO = DDSfg0
                     Dim myy As Integer
                     ' Redraws row myYstart in every column from 0 to XMAX. For sSJ 2 the same call

@@ -16,8 +16,6 @@ Partial Public Class frmTsuika
     Public WithEvents _ComTUGI_0_2 As System.Windows.Forms.Button
     Public WithEvents _ComTUGI_1_2 As System.Windows.Forms.Button
 
-    Public Property Sinki As Boolean
-    Public Property BComp As Boolean
     ''' <summary>
     ''' Complete and BComp hold the same value. Writing BComp directly skips the update flag.
     ''' </summary>

@@ -18,7 +18,7 @@ Partial Public Class frmTsuika
             If Replace = True Then
                 ' The change proceeds only when gintGuideMSG is 0 and the answer is Yes. Any other
                 ' case returns 0 with nothing changed.
-                If gintGuideMSG = 0 AndAlso MsgBox("置き換えを実行する場合、すでに登録された授業・選択授業の" & vbCrLf & "データは全て破棄されます。続行しますか？", vbYesNoCancel, gconProductName) = MsgBoxResult.Yes Then
+                If gintGuideMSG = 0 AndAlso MsgBox("置き換えを実行する場合、すでに登録された授業・選択授業の" & vbCrLf & "データは全て破棄されます。続行しますか？", vbYesNoCancel, gconstProgramName) = MsgBoxResult.Yes Then
                 Else
                     Return 0
                 End If
@@ -64,7 +64,7 @@ Partial Public Class frmTsuika
             ' is nonzero. ERASE_BY_CRLT receives the four flags, so it is told which tables
             ' changed count.
             If Replace = True AndAlso Sinki = False AndAlso ((gintJyugyo <> 0) OrElse (gintSJyugyo <> 0)) Then
-                MsgBox("元のデータと設定数が一致しないため、全ての授業と選択授業の設定項目の一部が消去されます。", MsgBoxStyle.Exclamation, gconProductName)
+                MsgBox("元のデータと設定数が一致しないため、全ての授業と選択授業の設定項目の一部が消去されます。", MsgBoxStyle.Exclamation, gconstProgramName)
                 Call sItteJ(0)
                 Call sItteS(0)
 
@@ -182,7 +182,7 @@ Partial Public Class frmTsuika
             Me.Close()
         Else
             If retEditStruct = 1 Then
-                MsgBox("正しく適用されました。", MsgBoxStyle.OkOnly, gconProductName)
+                MsgBox("正しく適用されました。", MsgBoxStyle.OkOnly, gconstProgramName)
             End If
         End If
 
@@ -491,7 +491,7 @@ Partial Public Class frmTsuika
 
         ' Only Yes proceeds; No and Cancel keep the grid. The clear always targets the selected
         ' tab, whatever ChkCurrent says.
-        If MsgBox("編集中の内容は破棄され、元に戻せません。続行しますか？", MsgBoxStyle.YesNoCancel, gconProductName) = MsgBoxResult.Yes Then
+        If MsgBox("編集中の内容は破棄され、元に戻せません。続行しますか？", MsgBoxStyle.YesNoCancel, gconstProgramName) = MsgBoxResult.Yes Then
 
             Select Case setTabs.SelectedIndex
                 Case 0
@@ -521,7 +521,7 @@ Partial Public Class frmTsuika
     End Sub
 
     Private Sub BtnReLoad_Click(sender As Object, e As EventArgs) Handles BtnReLoad.Click
-        If MsgBox("編集中の内容は破棄され、元に戻せません。続行しますか？", MsgBoxStyle.YesNoCancel, gconProductName) = MsgBoxResult.Yes Then
+        If MsgBox("編集中の内容は破棄され、元に戻せません。続行しますか？", MsgBoxStyle.YesNoCancel, gconstProgramName) = MsgBoxResult.Yes Then
 
             Me.SuspendLayout()
 

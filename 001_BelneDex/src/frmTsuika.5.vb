@@ -530,12 +530,12 @@ Partial Public Class frmTsuika
             ' The sample name joins the first character of each checked box, with "－" between year
             ' and class. For example, "1" and "A" give "1－A". _Checkh_1 converts it to narrow
             ' (half-width) characters.
-            If _CheckNen_0.CheckState = CheckState.Checked Then cName &= Left(_CheckNen_0.Text, 1)
-            If _CheckNen_1.CheckState = CheckState.Checked Then cName &= Left(_CheckNen_1.Text, 1)
+            If _CheckNen_0.CheckState = CheckState.Checked Then cName &= VB.Left(_CheckNen_0.Text, 1)
+            If _CheckNen_1.CheckState = CheckState.Checked Then cName &= VB.Left(_CheckNen_1.Text, 1)
             If _Checkh_0.CheckState = CheckState.Checked Then cName &= "－"
-            If _CheckCLS_0.CheckState = CheckState.Checked Then cName &= Left(_CheckCLS_0.Text, 1)
-            If _CheckCLS_1.CheckState = CheckState.Checked Then cName &= Left(_CheckCLS_1.Text, 1)
-            If _CheckCLS_2.CheckState = CheckState.Checked Then cName &= Left(_CheckCLS_2.Text, 1)
+            If _CheckCLS_0.CheckState = CheckState.Checked Then cName &= VB.Left(_CheckCLS_0.Text, 1)
+            If _CheckCLS_1.CheckState = CheckState.Checked Then cName &= VB.Left(_CheckCLS_1.Text, 1)
+            If _CheckCLS_2.CheckState = CheckState.Checked Then cName &= VB.Left(_CheckCLS_2.Text, 1)
             If _Checkh_1.CheckState = CheckState.Checked Then cName = StrConv(cName, VbStrConv.Narrow, 0)
 
             LabelClass.Text = "クラスの設定：クラスを自動設定（例：" & cName & ")"

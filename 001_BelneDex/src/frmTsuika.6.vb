@@ -140,7 +140,7 @@ Partial Public Class frmTsuika
             Case 1
                 ' "ide" is tested on the raw text and "idex" on the trimmed text. Any other
                 ' extension goes to the subGetiddFILE path.
-                If LCase(Right(_TextJikanFile_2.Text, 3)) = "ide" OrElse LCase(Right(Trim(_TextJikanFile_2.Text), 4)) = "idex" Then
+                If LCase(VB.Right(_TextJikanFile_2.Text, 3)) = "ide" OrElse LCase(VB.Right(Trim(_TextJikanFile_2.Text), 4)) = "idex" Then
                     Call funGetIdeFile2(_TextJikanFile_2.Text, "    T ")
                 Else
                     Call subGetiddFILE(_TextJikanFile_2.Text, "   T  ")
@@ -163,7 +163,7 @@ Partial Public Class frmTsuika
                 Call sMakeClassRoom()
                 Call subColCset()
             Case 1
-                If LCase(Right(_TextJikanFile_0.Text, 3)) = "ide" OrElse LCase(Right(Trim(_TextJikanFile_0.Text), 4)) = "idex" Then
+                If LCase(VB.Right(_TextJikanFile_0.Text, 3)) = "ide" OrElse LCase(VB.Right(Trim(_TextJikanFile_0.Text), 4)) = "idex" Then
                     Call funGetIdeFile2(_TextJikanFile_0.Text, " C    ")
                 Else
                     nll = subGetiddFILE(_TextJikanFile_0.Text, " C    ")
@@ -179,7 +179,7 @@ Partial Public Class frmTsuika
         Select Case pintRoomSEL
             Case 0
             Case 1
-                If LCase(Right(_TextJikanFile_3.Text, 3)) = "ide" OrElse LCase(Right(Trim(_TextJikanFile_3.Text), 4)) = "idex" Then
+                If LCase(VB.Right(_TextJikanFile_3.Text, 3)) = "ide" OrElse LCase(VB.Right(Trim(_TextJikanFile_3.Text), 4)) = "idex" Then
                     Call funGetIdeFile2(_TextJikanFile_3.Text, "  R   ")
                 Else
                     Call subGetiddFILE(_TextJikanFile_3.Text, "  R   ")
@@ -207,7 +207,7 @@ Partial Public Class frmTsuika
                 Next ii
                 Call subColLset()
             Case 1
-                If LCase(Right(_TextJikanFile_1.Text, 3)) = "ide" OrElse LCase(Right(Trim(_TextJikanFile_1.Text), 4)) = "idex" Then
+                If LCase(VB.Right(_TextJikanFile_1.Text, 3)) = "ide" OrElse LCase(VB.Right(Trim(_TextJikanFile_1.Text), 4)) = "idex" Then
                     Call funGetIdeFile2(_TextJikanFile_1.Text, "   L  ")
 
                 Else

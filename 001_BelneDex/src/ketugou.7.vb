@@ -662,7 +662,7 @@ ReLoadID:
                 ' An exact string match against the stored backup path, which defaults to the
                 ' application folder plus 自動バックアップ.ide. The same file opened through another path
                 ' form gets no warning.
-                If FileName = GetSetting("belneRo", "OPTION", "SAVEPATH", GetSetting("belneRo", "USER", "AplPath", ".\") & "自動バックアップ.ide") Then
+                If FileName = GetSetting(gconstRegName, "OPTION", "SAVEPATH", GetSetting(gconstRegName, "USER", "AplPath", ".\") & "自動バックアップ.ide") Then
 
                     MsgBox("バックアップファイルからデータを読み込みました。この後、すぐに「名前を変えて保存」を行って下さい。", MsgBoxStyle.Exclamation, "注意")
 

@@ -15,11 +15,13 @@ Partial Module ketugou
     Private DicMerRoom As Dictionary(Of Integer, Integer)
     Private DicMerLesson As Dictionary(Of Integer, Integer)
     Private DicMerTeach As Dictionary(Of Integer, Integer)
+    Private jc, jd, je, jg, jh, blnThreadRunning As Boolean
 
     Public gstrReport As String
     Public gstrMDataFileName As String
     Public gstrMDataPathName As String
     Public iMODE As Short
+    Public Const MODE_NOMAL As Short = 0
     Public MClass() As tblClass
     Public MLesson() As tblLesson
     Public MRoom() As tblClass

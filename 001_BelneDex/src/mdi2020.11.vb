@@ -328,7 +328,7 @@ Partial Public Class mdi2020
         If timeisrunning Then Exit Sub
         timeisrunning = True
         Try
-            Timer2.Interval = CInt(GetSetting("belneRo", "USER", "SecondsOfPatch", CStr(10000)))
+            Timer2.Interval = CInt(GetSetting(gconstRegName, "USER", "SecondsOfPatch", CStr(10000)))
             FunCheckTimeContradiction(False)
 
             ' Counting happens only at a 600000 ms interval (10 minutes). The first such tick is
@@ -337,13 +337,13 @@ Partial Public Class mdi2020
                 intervalcount = intervalcount + 1
                 If intervalcount > 1 Then
                     GInt10MinutesCount = GInt10MinutesCount + 1
-                    SaveSetting("belneRo", "USER", "TENMNTS", CStr(GInt10MinutesCount))
+                    SaveSetting(gconstRegName, "USER", "TENMNTS", CStr(GInt10MinutesCount))
                     ' NokoriDate is the number of days since InstalledDate. For example, 32 days
                     ' is over 31 and ends the program, and a negative value also ends it.
                     NokoriDate = DateDiff(DateInterval.Day, InstalledDate, Today)
                     If InstalledDate = CDate("2021/1/1") Or NokoriDate > 31 Or NokoriDate < 0 Then
                         ' Stores the same INDATE value that the check above treats as expired.
-                        SaveSetting("belneRo", "USER", "INDATE", "2021/1/1")
+                        SaveSetting(gconstRegName, "USER", "INDATE", "2021/1/1")
                         MsgBox("体験版の試用期間を超過しました。", vbOKOnly, "ハルモのＡＩ時間割 2021 Pro 体験版　")
                         End
                     End If

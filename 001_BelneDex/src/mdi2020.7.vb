@@ -76,7 +76,7 @@ Partial Public Class mdi2020
         popupDEF1.cutJFLG = 0
         ReNumJyugyo()
         sJSSETALL(True)
-        frmJyugyo.Instance.frmJyugyo_DoubleClick(frmJyugyo.Instance, New System.EventArgs())
+        frmJyugyo.Instance.grdJyu_ALL()
         frmJyugyo.Instance.frmJyugyo_Paint(frmJyugyo.Instance, True)
         sfrmPaintALL()
     End Sub

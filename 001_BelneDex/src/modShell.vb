@@ -5,6 +5,10 @@ Imports System.io
 Imports BelneDex.prin
 
 Module modShell
+    ' Pixels per twip (15 twips to the pixel), so the default width of 1500 twips is 100 pixels.
+    Const twipsY As Single = 1 / 15
+    ' Chosen, no value is recorded: 8 full-width characters fit the default width, and each one more adds 180 twips (12 pixels at 9 points).
+    Const NAME82 As Integer = 8, LNAMESX As Integer = 180
 #Region "数ボックス初期化"
 
     ''' <summary>

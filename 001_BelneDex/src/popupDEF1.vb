@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Module fields are shared program-wide, so every menu reads and writes the same copies.
 ''' </summary>
-Public Module popupDEF1
+Module popupDEF1
     Public popClass As New Define.tblClass(True)
     Public popInClass As New Define2.TblIN2020(True)
     Public pC1416 As New Define.tbl1416(True)

@@ -164,7 +164,7 @@ Partial Module prin
 	''' next character is also half-width, else 1. Example: "abcd" with intLetters 3 and intLines 1
 	''' counts 0.8, 1.6, 2.4, 3.4 and returns all four letters.
 	''' </summary>
-	Function fstrMoji(ByRef strSr As String, ByRef intLetters As Integer, ByRef intLines As Integer) As String
+	Function fstrMoji(ByRef strSr As String, ByRef intLetters As Integer, Optional ByRef intLines As Integer = 1) As String
 		Dim strsr2 As String
 		Dim SRSTR As String
 		Dim strMoji As String

@@ -27,7 +27,7 @@ Partial Module prin
 
         If strPATH = "" Then Exit Sub
 
-        Call SeparatePathAndFileName(strPATH, strDir, nam)
+        Call SeparatePathAndFile(strPATH, strDir, nam)
         ' nam keeps the text before the first dot and ext the text after the last one.
         ' "ClassJikan.html" gives "ClassJikan" and "html", and "a.b.html" gives "a" and "html".
         ' With no dot, ext equals nam.

@@ -25,7 +25,7 @@ Partial Module prin
         ' An empty path stops before any file is written.
         If strPathName = vbNullString Then Exit Sub
 
-        Call SeparatePathAndFileName(strPathName, strPATH, strFILExxx)
+        Call SeparatePathAndFile(strPathName, strPATH, strFILExxx)
 
 
         ' The first dot-separated part becomes the base name and the last part the extension. With

@@ -18,7 +18,7 @@ Partial Module prin
         fName = fstrGetPathName(-16, "TeachJikan.html")
         If fName = "" Then Exit Sub
         Dim pathName, fileName As String
-        SeparatePathAndFileName(fName, pathName, fileName)
+        SeparatePathAndFile(fName, pathName, fileName)
         ' Only the first and last dot-separated parts are kept. "TeachJikan.html" gives
         ' "TeachJikan" and "html". For "a.b.html", the middle part is dropped and pages become
         ' a000.html, a001.html and so on.

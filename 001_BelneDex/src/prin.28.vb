@@ -122,11 +122,11 @@ Partial Module prin
                                 ' Values of intHOPT(1) from 29 up are formatted with mode 4 and
                                 ' the teacher index; lower values use the single-argument
                                 ' formatter. The same split repeats for the other three row kinds.
-                                If InTeach2020(L).DDHH(ii, jj).intHOPT(1) < 29 Then
-                                    strTL = fstrJL(InTeach2020(L).DDHH(ii, jj))        '科目名称
+                                If InTeach2020(L).DDHH(ii)(jj).intHOPT(1) < 29 Then
+                                    strTL = fstrJL(InTeach2020(L).DDHH(ii)(jj))        '科目名称
                                 Else
                                     iNyuryokuHOPT = 4   '先生一覧
-                                    strTL = fstrSL(InTeach2020(L).DDHH(ii, jj), L, iNyuryokuHOPT)        '科目名称
+                                    strTL = fstrSL(InTeach2020(L).DDHH(ii)(jj), L, iNyuryokuHOPT)        '科目名称
                                 End If
                                 ' When gintCSVKome is on, a period whose iNM exceeds 89 is
                                 ' replaced by the ※ mark, whatever the formatter returned.
@@ -163,11 +163,11 @@ Partial Module prin
                         If WKintPrnOptTeach(0).iNum > 0 Then
                             For j = 1 To WKintPrnOptTeach(0).iNum
                                 L = WKintPrnOptTeach(j).iNum
-                                If InTeach2020(L).DDHH(ii, jj).intHOPT(1) < 29 Then
-                                    strTC = fstrJC(InTeach2020(L).DDHH(ii, jj))        '科目名称
+                                If InTeach2020(L).DDHH(ii)(jj).intHOPT(1) < 29 Then
+                                    strTC = fstrJC(InTeach2020(L).DDHH(ii)(jj))        '科目名称
                                 Else
                                     iNyuryokuHOPT = 4   '先生一覧
-                                    strTC = fstrSC(InTeach2020(L).DDHH(ii, jj), L, iNyuryokuHOPT)        '科目名称
+                                    strTC = fstrSC(InTeach2020(L).DDHH(ii)(jj), L, iNyuryokuHOPT)        '科目名称
                                 End If
                                 If gintCSVKome > 0 Then
                                     If Teach(L).iOPT.iNM(ii, jj) > 89 Then
@@ -201,11 +201,11 @@ Partial Module prin
                         If WKintPrnOptTeach(0).iNum > 0 Then
                             For j = 1 To WKintPrnOptTeach(0).iNum
                                 L = WKintPrnOptTeach(j).iNum
-                                If InTeach2020(L).DDHH(ii, jj).intHOPT(1) < 29 Then
-                                    strTR = fstrJR(InTeach2020(L).DDHH(ii, jj))        '科目名称
+                                If InTeach2020(L).DDHH(ii)(jj).intHOPT(1) < 29 Then
+                                    strTR = fstrJR(InTeach2020(L).DDHH(ii)(jj))        '科目名称
                                 Else
                                     iNyuryokuHOPT = 4   '先生一覧
-                                    strTR = fstrSR(InTeach2020(L).DDHH(ii, jj), L, iNyuryokuHOPT)        '科目名称
+                                    strTR = fstrSR(InTeach2020(L).DDHH(ii)(jj), L, iNyuryokuHOPT)        '科目名称
                                 End If
                                 If gintCSVKome > 0 Then
                                     If Teach(L).iOPT.iNM(ii, jj) > 89 Then
@@ -239,11 +239,11 @@ Partial Module prin
                         If WKintPrnOptTeach(0).iNum > 0 Then
                             For j = 1 To WKintPrnOptTeach(0).iNum
                                 L = WKintPrnOptTeach(j).iNum
-                                If InTeach2020(L).DDHH(ii, jj).intHOPT(1) < 29 Then
-                                    strTJ = fstrJJ(InTeach2020(L).DDHH(ii, jj))        '科目名称
+                                If InTeach2020(L).DDHH(ii)(jj).intHOPT(1) < 29 Then
+                                    strTJ = fstrJJ(InTeach2020(L).DDHH(ii)(jj))        '科目名称
                                 Else
                                     iNyuryokuHOPT = 4   '先生一覧
-                                    strTJ = fstrSS(InTeach2020(L).DDHH(ii, jj), L, iNyuryokuHOPT)        '科目名称
+                                    strTJ = fstrSS(InTeach2020(L).DDHH(ii)(jj), L, iNyuryokuHOPT)        '科目名称
                                 End If
                                 If gintCSVKome > 0 Then
                                     If Teach(L).iOPT.iNM(ii, jj) > 89 Then

@@ -256,7 +256,7 @@ L_Exit:
         Dim SenC As Integer
         Dim JyuN As Integer
 
-        pstrPN = fstrGetPathName(Text_Renamed, "選択授業の授業設定.txt")
+        pstrPN = fstrGetPathName(-8, "選択授業の授業設定.txt")
         ' An empty path means no file is written.
         If pstrPN = vbNullString Then
         Else

@@ -101,7 +101,7 @@ Partial Module prin
                             '教室
                             For w As Integer = 1 To gintDay
                                 For H As Integer = 1 To gintHour
-                                    Data = fstrJSL(InRoom2020(kk).DDHH(w, H), kk, 2)
+                                    Data = fstrJSL(InRoom2020(kk).DDHH(w)(H), kk, 2)
                                     Write(FIN, sPH & Trim(Data))
                                 Next
                             Next
@@ -119,7 +119,7 @@ Partial Module prin
                             '教室
                             For w As Integer = 1 To gintDay
                                 For H As Integer = 1 To gintHour
-                                    Data = fstrJST(InRoom2020(kk).DDHH(w, H), kk, 2)
+                                    Data = fstrJST(InRoom2020(kk).DDHH(w)(H), kk, 2)
                                     Write(FIN, sPH & Trim(Data)) '科目
                                 Next
                             Next
@@ -137,7 +137,7 @@ Partial Module prin
                             '教室
                             For w As Integer = 1 To gintDay
                                 For H As Integer = 1 To gintHour
-                                    Data = fstrJSC(InRoom2020(kk).DDHH(w, H), kk, 2)
+                                    Data = fstrJSC(InRoom2020(kk).DDHH(w)(H), kk, 2)
                                     Write(FIN, sPH & Trim(Data)) '科目名
                                 Next
                             Next
@@ -155,7 +155,7 @@ Partial Module prin
                             '教室
                             For w As Integer = 1 To gintDay
                                 For H As Integer = 1 To gintHour
-                                    kamoku = fstrJJSS(InRoom2020(kk).DDHH(w, H), kk, 2) & "            "
+                                    kamoku = fstrJJSS(InRoom2020(kk).DDHH(w)(H), kk, 2) & "            "
                                     Write(FIN, sPH & Trim(kamoku)) '--科目
                                 Next
                             Next

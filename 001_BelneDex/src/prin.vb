@@ -122,13 +122,6 @@ Partial Module prin
     Public gintPrnBANGO As Integer
     Public gintCSVBANGO As Integer
 
-    Public Structure tprnTBL
-    Dim intNum As Integer
-    Dim strName As String
-    Dim intNOcount As Integer
-    Dim bolSENC As Boolean
-    End Structure
-
     '初期項目インデックス
     Public gintPrnOptTeach() As tprnTBL '９教師０生徒
     Public gintPrnOptTeach2() As tprnTBL '選択データ用

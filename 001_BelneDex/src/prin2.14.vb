@@ -241,7 +241,7 @@ Partial Module prin2
                             Next
                             ' The style is reset to the configured bold and italic, because FontBI
                             ' is applied per cell above.
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0), FontStyle))
                             If gintPrintNaname = 0 Then
                                 'itteの場合は、行を表示する
                                 If Class_Renamed(sb).iOPT.iNM(Day, b) = 0 Or Class_Renamed(sb).iOPT.iNM(Day, b) > 89 Then
@@ -407,7 +407,7 @@ Partial Module prin2
                                     G.DrawString(fstrMoji(tcr.sName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                 End If
                             Next
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0), FontStyle))
                             If gintPrintNaname = 0 Then
                                 'itteの場合は、行を表示する
                                 If Teach(sb).iOPT.iNM(Day, b) = 0 Or Teach(sb).iOPT.iNM(Day, b) > 89 Then

@@ -2,6 +2,8 @@ Imports System.Drawing.Printing
 
 Partial Module prin2
 
+    Dim zz As Integer
+
     ''' <summary>
     ''' 印刷処理。
     ''' </summary>
@@ -18,6 +20,7 @@ Partial Module prin2
         Dim y As Integer, z As Integer, BKDDHH As Integer, BKKnum As Integer
         Dim w As Integer, NewF As Boolean, ii As Integer, ZCNT As Integer, ClsEnd As Integer
         Dim intRet As Integer
+        Dim MAXS As Integer
         ClsEnd = 0
         g = PPEV.Graphics
         ' This is the size at entry, which is put back if prnInit fails.
@@ -45,7 +48,7 @@ Partial Module prin2
         pas = wbcnt
         If wbjcnt > pas Then pas = wbjcnt
         ' Entry 0 of each selection list holds the count, and entries 1 up to that count hold
-        ' Class_ and Teach indices.
+        ' Class_Renamed and Teach indices.
         px = WKintPrnOptClass(0).iNum
         py = WKintPrnOptTeach(0).iNum
 
@@ -155,11 +158,11 @@ Partial Module prin2
                     fonts = PFont.Size
                     Select Case gintprnRYAKUM
                         Case 0
-                            st1 = Trim(Class_(j).strName)
+                            st1 = Trim(Class_Renamed(j).strName)
                         Case 1
-                            st1 = Trim(Class_(j).strName1)
+                            st1 = Trim(Class_Renamed(j).strName1)
                         Case 2
-                            st1 = Trim(Class_(j).strName2)
+                            st1 = Trim(Class_Renamed(j).strName2)
                     End Select
                     ' Names longer than gintLetters shrink the font in proportion. For example, 10
                     ' pt with 4 letters and a 5-character name gives 8 pt. The saved size is
@@ -185,10 +188,10 @@ Partial Module prin2
                         ' there are more than two text rows, and on row 3 otherwise.
                         PrintXY.Y = gintzahyoY * (3 - (pas > 2)) + 2 - (PFont.Size - fonts) * 1
                         PrintXY += kaishiSNG
-                        If gintLetters < Len(Trim(Class_(j).strZoku3)) Then
-                            PFont = New Font(PFont.FontFamily, fonts * gintLetters / Len(Trim(Class_(j).strZoku3)), PFont.Style)
+                        If gintLetters < Len(Trim(Class_Renamed(j).strZoku3)) Then
+                            PFont = New Font(PFont.FontFamily, fonts * gintLetters / Len(Trim(Class_Renamed(j).strZoku3)), PFont.Style)
                         End If
-                        g.DrawString(Trim(Class_(j).strZoku3), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                        g.DrawString(Trim(Class_Renamed(j).strZoku3), PFont, PBrush, PrintXY.X, PrintXY.Y)
                     End If
                     PFont = New Font(PFont.FontFamily, fonts, PFont.Style)
 
@@ -350,13 +353,13 @@ Partial Module prin2
                             ' This undoes the per-cell style set by FontBI. The size stays the
                             ' same, and bold and italic return to the report settings in
                             ' gstrRFontBold and gstrRFontItalic.
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, Math.Abs(FontStyle.Bold And CInt(gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(gstrRFontItalic)))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(Math.Abs(FontStyle.Bold And CInt(gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(gstrRFontItalic)), FontStyle))
                             If gintPrintNaname = 0 Then
                                 ' When gintPrintNaname is 0, a cell whose iNM is 0 or 90 and above
                                 ' gets a diagonal line from its top-left corner to the top-left
                                 ' corner of the next column and period, so the line crosses the
                                 ' whole cell.
-                                If Class_(j).iOPT.iNM(z, w) = 0 Or Class_(j).iOPT.iNM(z, w) >= 90 Then
+                                If Class_Renamed(j).iOPT.iNM(z, w) = 0 Or Class_Renamed(j).iOPT.iNM(z, w) >= 90 Then
                                     g.DrawLine(PPen, (gintzahyoX * gintLetters + 2) * px + kaishiSNG.Width, (zzz - 1) * (gintzahyoY * pas + 2) * gintHour + (gintzahyoY * pas + 2) * w + gintzahyoY * 2 + kaishiSNG.Height, (gintzahyoX * gintLetters + 2) * (px + 1) + kaishiSNG.Width, (zzz - 1) * (gintzahyoY * pas + 2) * gintHour + (gintzahyoY * pas + 2) * (w + 1) + gintzahyoY * 2 + kaishiSNG.Height)
                                 End If
                             End If
@@ -528,11 +531,11 @@ Partial Module prin2
                                                 Call prnCColorSet(g, Sentaku(NxClass).CRLT(k).intC)
                                                 Select Case gintprnRYAKU
                                                     Case 0
-                                                        g.DrawString(fstrMoji(Class_(Sentaku(NxClass).CRLT(k).intC).strName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                        g.DrawString(fstrMoji(Class_Renamed(Sentaku(NxClass).CRLT(k).intC).strName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                                     Case 1
-                                                        g.DrawString(fstrMoji(Class_(Sentaku(NxClass).CRLT(k).intC).strName1, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                        g.DrawString(fstrMoji(Class_Renamed(Sentaku(NxClass).CRLT(k).intC).strName1, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                                     Case 2
-                                                        g.DrawString(fstrMoji(Class_(Sentaku(NxClass).CRLT(k).intC).strName2, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                        g.DrawString(fstrMoji(Class_Renamed(Sentaku(NxClass).CRLT(k).intC).strName2, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                                 End Select
                                                 Exit For
                                             End If
@@ -541,11 +544,11 @@ Partial Module prin2
                                         Call prnCColorSet(g, JUGYO(NxClass).CRLT(0).intC)
                                         Select Case gintprnRYAKU
                                             Case 0
-                                                g.DrawString(fstrMoji(Class_(JUGYO(NxClass).CRLT(0).intC).strName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                g.DrawString(fstrMoji(Class_Renamed(JUGYO(NxClass).CRLT(0).intC).strName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                             Case 1
-                                                g.DrawString(fstrMoji(Class_(JUGYO(NxClass).CRLT(0).intC).strName1, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                g.DrawString(fstrMoji(Class_Renamed(JUGYO(NxClass).CRLT(0).intC).strName1, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                             Case 2
-                                                g.DrawString(fstrMoji(Class_(JUGYO(NxClass).CRLT(0).intC).strName2, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                                                g.DrawString(fstrMoji(Class_Renamed(JUGYO(NxClass).CRLT(0).intC).strName2, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                         End Select
                                     End If
                                 End If
@@ -600,7 +603,7 @@ Partial Module prin2
                                     End If
                                 End If
                             Next
-                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, Math.Abs(FontStyle.Bold And CInt(gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(gstrRFontItalic)))
+                            PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(Math.Abs(FontStyle.Bold And CInt(gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(gstrRFontItalic)), FontStyle))
                             If gintPrintNaname = 0 Then
                                 If Teach(x).iOPT.iNM(z, w) = 0 Or Teach(x).iOPT.iNM(z, w) >= 90 Then
                                     g.DrawLine(PPen, (gintzahyoX * gintLetters + 2) * py + kaishiSNG.Width, (zzz - 1) * (gintzahyoY * pas + 2) * gintHour + (gintzahyoY * pas + 2) * w + gintzahyoY * 2 + kaishiSNG.Height, (gintzahyoX * gintLetters + 2) * (py + 1) + kaishiSNG.Width, (zzz - 1) * (gintzahyoY * pas + 2) * gintHour + (gintzahyoY * pas + 2) * (w + 1) + gintzahyoY * 2 + kaishiSNG.Height)

@@ -63,7 +63,7 @@ Module prin2
 		' width; the saved size is restored after the page number is drawn.
 		gBakFontSize = PFont.Size
         Do While PFont.Size * (Len(gstrTitles) + 12) * 1 > PPEV.PageBounds.Width * 0.8
-			PFont = New Font(PFont.FontFamily, PFont.Size * 0.8, PFont.Style)
+			PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
 		Loop
 
 		gHEADFontSize = PFont.Size

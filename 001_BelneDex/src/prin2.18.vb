@@ -97,7 +97,7 @@ Retry1:
                     End If
                     ' The page number is printed at half the body size, at four fifths of the
                     ' usable width.
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5, PFont.Style)
+                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
                     PrintXY.X = (PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2) / 5 * 4 + gintRPriterYokoyo / 0.254 * 2
                     PrintXY.Y = eY
                     If gintPrinter Then

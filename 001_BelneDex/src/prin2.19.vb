@@ -69,7 +69,7 @@ Partial Module prin2
                 ' characters gives 800 against a limit of 680 on an 850 page, so the size drops to
                 ' 16, giving 640.
                 Do While CDbl(PFont.Size * Len(gstrTitles) * 1) > PPEV.PageBounds.Width * 0.8
-                    PFont = New Font(PFont.FontFamily, PFont.Size * 0.8, PFont.Style)
+                    PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
                 Loop
                 ' This title size is reused for the total and the comment under each grid.
                 gHEADFontSize = PFont.Size
@@ -80,7 +80,7 @@ Partial Module prin2
                         g.DrawString(gstrTitles, PFont, PBrush, PrintXY.X, PrintXY.Y)
                     End If
                 End If
-                PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5, PFont.Style)
+                PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
                 PrintXY.X = (PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2) / 5 * 4 + gintRPriterYokoyo / 0.254 * 2
                 PrintXY.Y = dtop
                 If gintPrinter Then

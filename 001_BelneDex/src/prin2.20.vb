@@ -78,7 +78,7 @@ Partial Module prin2
                     ' loop stops. An empty title skips the loop.
                     Do While PFont.Size * Len(gstrTitles) * 1 > PPEV.PageBounds.Width * 0.8
 
-                        PFont = New System.Drawing.Font(PFont.FontFamily, PFont.Size * 0.8, PFont.Style)
+                        PFont = New System.Drawing.Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
 
                     Loop
 
@@ -93,7 +93,7 @@ Partial Module prin2
                     End If
 
                     '日付を書くRECT
-                    PFont = New System.Drawing.Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5, PFont.Style)
+                    PFont = New System.Drawing.Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
                     PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left) / 5 * 4 + PPEV.PageSettings.Margins.Left
                     PrintXY.Y = 0
 

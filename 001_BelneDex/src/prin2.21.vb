@@ -29,6 +29,7 @@ Partial Module prin2
         Dim i As Integer
 
         Dim intPRN As Integer
+        Dim intTEAOPTPRNFLG As Integer
 
         x = Nothing
         intTCount = 0
@@ -36,7 +37,7 @@ Partial Module prin2
 
         '20210509 詳細設定による印刷対象先生を使用する/しないに従う
         intTeaCls = -8
-        strPathFileName = gstrOUTPUTDirectory2 & "\" & "先生一覧" & gstrFileExt4
+        strPathFileName = "先生一覧.txt"
         strTEAKEKARAN = fstrGetPathName(intTeaCls, strPathFileName)
 
         ' An empty path ends the routine before any file is opened.

@@ -365,7 +365,7 @@ Partial Module prin2
                         Next Wno2
                         ' Rebuilds the font with the configured bold and italic flags, undoing the
                         ' per-cell style set by FontBI before the next cell.
-                        prin.PFont = New System.Drawing.Font(prin.PFont.FontFamily, prin.PFont.SizeInPoints, (Math.Abs(FontStyle.Bold And CInt(prin.gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(prin.gstrRFontItalic))))
+                        prin.PFont = New System.Drawing.Font(prin.PFont.FontFamily, prin.PFont.SizeInPoints, CType(Math.Abs(FontStyle.Bold And CInt(prin.gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(prin.gstrRFontItalic)), FontStyle))
                         If prin.gintPrintNaname = 0 Then
                             'スラッシュ
                             If Room(prnRoomNo).iOPT.INM(Wnin, Wno) = 0 Or Room(prnRoomNo).iOPT.INM(Wnin, Wno) > 89 Then

@@ -333,7 +333,7 @@ Partial Module prin2
                         Next intGKn
                         ' After each period, the style goes back to the configured bold and
                         ' italic, so a style chosen from iRet does not carry into the next slot.
-                        PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0))
+                        PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(IIf(gstrRFontBold, FontStyle.Bold, 0) Or IIf(gstrRFontItalic, FontStyle.Italic, 0), FontStyle))
                     Next intH
                 Next iYobi
             Next iLsn

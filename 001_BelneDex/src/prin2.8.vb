@@ -49,7 +49,7 @@ Partial Module prin2
             ' Shrinks the font in 20% steps until the estimated title width fits 80% of the page.
             ' The saved size is put back once the page number is drawn.
             Do While PFont.Size * (Len(gstrTitles) + 12) * 1 > PPEV.PageBounds.Width * 0.8
-                PFont = New Font(PFont.FontFamily, PFont.Size * 0.8, PFont.Style)
+                PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
             Loop
             gHEADFontSize = PFont.Size
 

@@ -367,8 +367,8 @@ Partial Module prin2
                             ' Restores the user's bold and italic settings after the per-cell
                             ' style set by FontBI, keeping the current size.
                             PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, _
-                            IIf(gstrRFontBold = True, FontStyle.Bold, 0) Or _
-                            IIf(gstrRFontItalic = True, FontStyle.Italic, 0))
+                            CType(IIf(gstrRFontBold = True, FontStyle.Bold, 0) Or _
+                            IIf(gstrRFontItalic = True, FontStyle.Italic, 0), FontStyle))
                         Next ' T時間の印刷　3時間分*5列、または2列分
                     Next  'DAY 曜日　登校パターンは、５＊3曜日分
                 Next L        '関連会合科目数分
