@@ -160,13 +160,16 @@ Partial Module AI2020
             End If
             '1日ずつこの授業をしてもよいか検査
 
-            Dim wkTenai As TENAOSI.tblTEIAN = TenaTEIAN
+            Dim wkTEIAN As TENAOSI.tblTEIAN = TenaTEIAN
             Dim po As New ParallelOptions()
             ' With OBIFLG set, the days are checked one at a time instead of side by side.
             If prin.gintOBIFLG > 0 Then po.MaxDegreeOfParallelism = 1  '片割れモード強制
 
             Parallel.For(1, Define.gintDay + 1, po, Sub(w)
 
+                    ' Each day works on its own copy, so the days running side by side do not
+                    ' overwrite each other's day and period.
+                    Dim wkTenai As TENAOSI.tblTEIAN = wkTEIAN
                     Dim ii As Integer
                     Dim kk As Integer
                     Dim mm As Integer
@@ -214,14 +217,17 @@ Partial Module AI2020
 
                     End If
 
-                    ii = 1           '時間
                     ' Starts run from 1 to gintHour - wkLEN + 1 so the block fits in the day; for
                     ' example gintHour = 6 and wkLEN = 2 gives starts 1 to 5, the last covering
-                    ' periods 5 and 6.
+                    ' periods 5 and 6. The later starts would run past the day and are closed.
+                    For ii = Define.gintHour - wkLEN + 2 To Define.gintHour
+                        wkARI(w)(ii).RType = -1
+                    Next
+                    ii = 1           '時間
                     While ii <= Define.gintHour - wkLEN + 1
                         ' When this day holds the lesson's own periods (Bol62) and fChkS2020
-                        ' passes, those wkLEN periods are unmarked and the rest of the day is not
-                        ' examined.
+                        ' passes, those wkLEN periods are unmarked, so the lesson may stay there;
+                        ' the day's starts are still examined below.
                         If wkARI(w)(ii).Bol62 AndAlso
                             fChkS2020(wkTenai) = True Then
 
@@ -230,7 +236,6 @@ Partial Module AI2020
                                 wkARI(w)(ii + mm).Bol62 = False '時間
 
                             Next
-                            Exit Sub
                         End If
 
 
@@ -249,8 +254,8 @@ Partial Module AI2020
 
                             bolFLGChk = True
 
-                            ' The False result of LvlTFTCheck only cuts short the periods of this
-                            ' start; nothing in this loop writes RType or BolAR itself.
+                            ' A period that fails LvlTFTCheck closes this start (RType -1, shown
+                            ' as 99); a start whose periods all pass stays open.
                             If LvlTFTCheck(wkTenai) = False Then '不適合の場合抜ける
                                 kk += 1
 
@@ -263,6 +268,7 @@ Partial Module AI2020
                         ' kk only ever reaches 1 before the Exit For, so both branches move ii on
                         ' by one start; a failing period never skips later starts.
                         If kk > 0 Then
+                            wkARI(w)(ii).RType = -1
                             ii += kk
                             bolFLGChk = False
 
@@ -424,7 +430,7 @@ Continue20:
         End If
         '1日ずつこの授業をしてもよいか検査
 
-        Dim wkTenai As TENAOSI.tblTEIAN = TenaTEIAN
+        Dim wkTEIAN As TENAOSI.tblTEIAN = TenaTEIAN
         Dim po As New ParallelOptions()
         If prin.gintOBIFLG > 0 Then po.MaxDegreeOfParallelism = 1  '片割れモード強制
 
@@ -439,6 +445,8 @@ Continue20:
         Else
             Parallel.For(1, Define.gintDay + 1, po, Sub(w)
 
+                    ' Each day works on its own copy, as in fChkJ2020Next.
+                    Dim wkTenai As TENAOSI.tblTEIAN = wkTEIAN
                     Dim ii As Integer
                     Dim kk As Integer
                     Dim mm As Integer
@@ -456,6 +464,10 @@ Continue20:
                     intT = Define.JUGYO(ri).CRLT(0).intT
 
 
+                    ' Starts that would run past the day are closed.
+                    For ii = Math.Max(1, Define.gintHour - wkLEN + 2) To Define.gintHour
+                        wkARI(w)(ii).RType = -1
+                    Next
                     ii = 1           '時間
                     While ii <= Define.gintHour - wkLEN + 1
                         For mm = 0 To wkLEN - 1
@@ -481,7 +493,9 @@ Continue20:
                             End If
                         Next
 
+                        ' A period that fails LvlTFTCheck closes this start.
                         If kk > 0 Then
+                            wkARI(w)(ii).RType = -1
                             ii += kk
                             bolFLGChk = False
                             kk = 0
@@ -629,7 +643,10 @@ Continue10:
                         Dim mm As Integer
 
                         ' The same start range as the J checks: the last start leaves exactly
-                        ' wkLEN periods to the end of the day.
+                        ' wkLEN periods to the end of the day. The later starts are closed.
+                        For mm = Define.gintHour - wkLEN + 2 To Define.gintHour
+                            wkARI(w)(mm).RType = -1
+                        Next
                         For mm = 1 To Define.gintHour - wkLEN + 1
                             For Time As Integer = 0 To wkLEN - 1
                                 ' wkTenai starts from the caller's proposal each period, so only
@@ -639,17 +656,21 @@ Continue10:
                                 wkTenai.intKnum = wkKNum
                                 wkTenai.intNum = ri
 
-                                wkTenai.intCNum = vJCCD(wkJNum)
-                                wkTenai.intRNum = vJRRD(wkJNum)
-                                wkTenai.intLNum = vJLLD(wkJNum)
-                                wkTenai.intTNum = vJTTD(wkJNum)
+                                ' A block may hold several classes, rooms, lessons and teachers;
+                                ' LvlTFTCheck reads them all from the J dictionaries, so these
+                                ' fields carry the first of each.
+                                wkTenai.intCNum = vJCCD(0)
+                                wkTenai.intRNum = vJRRD(0)
+                                wkTenai.intLNum = vJLLD(0)
+                                wkTenai.intTNum = vJTTD(0)
                                 wkTenai.intSDD = w
                                 wkTenai.intSHH = mm + Time
 
-                                ' Unlike the J checks, the first failing period ends the whole
-                                ' day, so later starts on that day are not examined.
+                                ' The first failing period closes this start; the day's later
+                                ' starts are still examined.
                                 If LvlTFTCheck(wkTenai) = False Then '不適合の場合抜ける
-                                    Exit Sub
+                                    wkARI(w)(mm).RType = -1
+                                    Exit For
 
                                 End If
 
@@ -815,22 +836,27 @@ Continue40:
 
                         Dim mm As Integer
 
+                        For mm = Math.Max(1, Define.gintHour - wkLEN + 2) To Define.gintHour
+                            wkARI(w)(mm).RType = -1
+                        Next
                         For mm = 1 To Define.gintHour - wkLEN + 1
                             Dim wkTenai As TENAOSI.tblTEIAN = wkTEIAN
                             wkTenai.intJnum = wkJNum
                             wkTenai.intKnum = wkKNum
                             wkTenai.intNum = ri
 
-                            wkTenai.intCNum = vJCCD(wkJNum)
-                            wkTenai.intRNum = vJRRD(wkJNum)
-                            wkTenai.intLNum = vJLLD(wkJNum)
-                            wkTenai.intTNum = vJTTD(wkJNum)
+                            ' As in fChkS2020Next, these carry the first of each list.
+                            wkTenai.intCNum = vJCCD(0)
+                            wkTenai.intRNum = vJRRD(0)
+                            wkTenai.intLNum = vJLLD(0)
+                            wkTenai.intTNum = vJTTD(0)
                             wkTenai.intSDD = w
                             wkTenai.intSHH = mm
 
-                            ' As in fChkS2020Next, the first failing start ends that day's check.
+                            ' Only the start period is checked here; a failing start is closed and
+                            ' the day's later starts are still examined.
                             If LvlTFTCheck(wkTenai) = False Then '不適合の場合抜ける
-                                Exit Sub
+                                wkARI(w)(mm).RType = -1
 
                             End If
 
@@ -850,10 +876,10 @@ Continue40:
                             wkTenai.intKnum = wkKNum
                             wkTenai.intNum = ri
 
-                            wkTenai.intCNum = vJCCD(wkJNum)
-                            wkTenai.intRNum = vJRRD(wkJNum)
-                            wkTenai.intLNum = vJLLD(wkJNum)
-                            wkTenai.intTNum = vJTTD(wkJNum)
+                            wkTenai.intCNum = vJCCD(0)
+                            wkTenai.intRNum = vJRRD(0)
+                            wkTenai.intLNum = vJLLD(0)
+                            wkTenai.intTNum = vJTTD(0)
                             wkTenai.intSDD = w
                             wkTenai.intSHH = mm
 
