@@ -265,7 +265,8 @@ Partial Public Class frmTenall2
 			Using g As Drawing.Graphics = System.Drawing.Graphics.FromImage(Pic2.Image)
 				g.InterpolationMode = Drawing2D.InterpolationMode.NearestNeighbor
 				g.SmoothingMode = Drawing2D.SmoothingMode.HighSpeed
-				' yy walks the visible columns. Disp2 receives the column to highlight in j.
+				' yy walks the visible columns. j is the class (teacher view) or teacher whose row
+				' Disp2 shows.
 				For yy = 0 To XMAX
 					Disp2(yy, j, g)
 				Next 
