@@ -150,6 +150,18 @@ Partial Public Class frmMsg
     Private Delegate Sub INV2()
     Private Delegate Sub INVPict1()
 
+    ''' <summary>
+    ''' Timer1 refresh, run on the UI thread (directly or through INV2). The timetable window is
+    ''' redrawn only when Timer1/Timer2 asked for it; the learning panel is refreshed every time.
+    ''' </summary>
+    Private Sub T1sub()
+        If BolNeedft2refresh Then
+            frmTenall2.Instance.Timer1sub()
+            BolNeedft2refresh = False
+        End If
+        If GBolLearning Then LearnedPanelRefresh()
+    End Sub
+
 
     Private Sub LearnedPanelRefresh()
         If LearnedSavePath <> "" Then
@@ -199,6 +211,18 @@ Partial Public Class frmMsg
     Private Sub Timer3_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Timer3.Tick
 
         T3Sub()
+    End Sub
+
+    ''' <summary>
+    ''' Progress animation: the next of the 8 frames of SinG/SinK.
+    ''' </summary>
+    Private Sub T3Sub()
+        sintNum = (sintNum + 1) Mod 8
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New INVPict1(AddressOf Pict1PictC))
+        Else
+            Pict1PictC()
+        End If
     End Sub
 
     Private Sub Pict1PictC()

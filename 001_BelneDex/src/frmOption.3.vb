@@ -210,6 +210,64 @@ Partial Public Class frmOption
         Picture5_Paint()
     End Sub
 
+    ''' <summary>
+    ''' Fills grdABC from gintOPTKam. Grid row i is entry i, and grid column j shows
+    ''' gintOPTKam(j - 1, i), the mapping ComboL_Leave writes back: column 1 (無効) shows whether
+    ''' the entry is switched off (a negative flag), columns 2 to 4 the A/B/C lesson names. One
+    ''' blank row stays under the last entry for a new one.
+    ''' </summary>
+    Private Sub Picture2_Paint(ByVal eventSender As System.Object)
+        Dim i, j As Integer
+
+        grdABC.Enabled = False
+        grdABC.RowCount = Math.Min(gintOPTKamMAX + 1, gintOPTKam.GetUpperBound(1)) + 1
+        DGVRowH(grdABC, 15)
+        For i = 1 To grdABC.RowCount - 1
+            grdABC.Item(0, i).Value = ""
+            If gintOPTKam(0, i) < 0 Then
+                grdABC.Item(1, i).Value = "無効"
+            Else
+                grdABC.Item(1, i).Value = ""
+            End If
+            For j = 2 To 4
+                grdABC.Item(j, i).Value = Trim(Lesson(gintOPTKam(j - 1, i)).strName)
+            Next j
+        Next i
+        grdABC.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Draws the MASK panel: Picture1 shows one cell per day (across) and period (down) in the
+    ''' colour of its gintKihon code, as frmsinki draws the basic grid, and a masked period
+    ''' (gintMASK.iNM > 0) gets the red diagonal the timetable windows use for this mask.
+    ''' </summary>
+    Private Sub Picture5_Paint()
+        Dim i, j As Integer
+        Dim w1, w2, w3, h1, h2, h3 As Single
+
+        If gintDay <= 0 Or gintHour <= 0 Then Exit Sub
+        w1 = Picture1.ClientRectangle.Width / (gintDay + 1)
+        w2 = Picture1.ClientRectangle.Width / gintDay
+        w3 = (w2 - w1) / 2
+
+        h1 = Picture1.ClientRectangle.Height / (gintHour + 1)
+        h2 = Picture1.ClientRectangle.Height / gintHour
+        h3 = (h2 - h1) / 2
+
+        If Not ClsP(Picture1) Then Exit Sub
+        Using g = System.Drawing.Graphics.FromImage(Picture1.Image)
+            For i = 1 To gintDay
+                For j = 1 To gintHour
+                    Call PRcaMaker(ClsO(gintKihon.iNM(i, j)), g, w2 * (i - 1) + w3, h2 * (j - 1) + h3, w1, h1)
+                    If gintMASK.iNM(i, j) > 0 Then
+                        Call POLNMaker(g, w2 * (i - 1) + w3, h2 * (j - 1) + h3, w2 * (i - 1) + w3 + w1, h2 * (j - 1) + h3 + h1, RGB(255, 0, 0), 2)
+                    End If
+                Next j
+            Next i
+        End Using
+        Picture1.Refresh()
+    End Sub
+
     Private Sub CommandMASKT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandMASKT.Click
         '■手動設定
         'プレビュー動作開始*
