@@ -508,6 +508,12 @@ Module FenteRio
             For I = 1 To gintHour
                 Ypoint = Phei * (I - 1) + Phei * 0.07!
                 J = Class_Renamed(cno).iOPT.iNM(K, I) '授業区分取得
+                ' Blocked periods (90, 91) and 99 have no picture of their own; they draw as 41 and
+                ' 49, as in frmTeachS.Picture1_Paint.
+                Select Case J
+                    Case 90, 91 : J = 41
+                    Case 99 : J = 49
+                End Select
                 COS = 0
 
                 Num = InClass2020(cno).DDHH(K)(I).intNum(0)
