@@ -429,4 +429,235 @@ Partial Public Class frmOption
         End If
     End Sub
 
+    Private Sub CheckAutoNum_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckAutoNum.CheckStateChanged
+        If sFin = False Then Exit Sub
+        ' Checked: no number is added to new selection lesson names. The value is kept in the
+        ' timetable file (not the registry), so the file is marked as changed.
+        If CheckAutoNum.CheckState = 0 Then gintAutoNUM = 0 Else gintAutoNUM = 1
+        gintUpdateFlg = 1
+    End Sub
+
+    Private Sub CheckBUNKATU_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckBUNKATU.CheckStateChanged
+        If sFin = False Then Exit Sub
+        ' The school-pack flags are stored as 0 or 5, as in frmOptionSP.
+        If CheckBUNKATU.CheckState = System.Windows.Forms.CheckState.Unchecked Then gSPFlgS = 0 Else gSPFlgS = 5
+        SaveSetting("belneDexT", "OPTION", "GSPFLGS", CStr(gSPFlgS))
+    End Sub
+
+    Private Sub CheckColor_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckColor.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckColor.CheckState = 0 Then gintTEIANColor = 0 Else gintTEIANColor = 1
+        SaveSetting("belneDexT", "OPTION", "OPTTEICOLOR", CStr(gintTEIANColor))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckDBL_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckDBL.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckDBL.CheckState = 0 Then gintOPTDBLV = 0 Else gintOPTDBLV = 1
+        SaveSetting("belneDexT", "OPTION", "OPTDBLV", CStr(gintOPTDBLV))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckDGuide_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckDGuide.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckDGuide.CheckState = System.Windows.Forms.CheckState.Unchecked Then gSPFlgDG = 0 Else gSPFlgDG = 5
+        SaveSetting("belneDexT", "OPTION", "GSPFLGDG", CStr(gSPFlgDG))
+    End Sub
+
+    Private Sub CheckGuide_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckGuide.CheckStateChanged
+        If sFin = False Then Exit Sub
+        ' The box reads "do not show guide messages", so checked stores 1.
+        If CheckGuide.CheckState = 0 Then gintGuideMSG = 0 Else gintGuideMSG = 1
+        SaveSetting("belneDexT", "OPTION", "GUIDEMSG", CStr(gintGuideMSG))
+    End Sub
+
+    Private Sub CheckGuideB_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckGuideB.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckGuideB.CheckState = 0 Then gintGuideMSGB = 0 Else gintGuideMSGB = 1
+        SaveSetting("belneDexT", "OPTION", "GUIDEMSGB", CStr(gintGuideMSGB))
+    End Sub
+
+    Private Sub CheckIdoSel_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckIdoSel.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckIdoSel.CheckState = System.Windows.Forms.CheckState.Unchecked Then gintIdoSel = 0 Else gintIdoSel = 1
+        SaveSetting("belneDexT", "OPTION", "IDOSEL", CStr(gintIdoSel))
+    End Sub
+
+    ''' <summary>
+    ''' Both boxes give gintItteView, as the Itte menu does: 0 no blue frames, 2 every remembered
+    ''' change (CheckItteVA), 1 only the last move (CheckItteV as well).
+    ''' </summary>
+    Private Sub CheckItteV_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckItteV.CheckStateChanged, CheckItteVA.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckItteVA.CheckState = 0 Then
+            gintItteView = 0
+        ElseIf CheckItteV.CheckState = 0 Then
+            gintItteView = 2
+        Else
+            gintItteView = 1
+        End If
+        CheckItteV.Enabled = (gintItteView > 0)
+        SaveSetting("belneDexT", "OPTION", "ITTEVIEW", CStr(gintItteView))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckLCNT_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckLCNT.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckLCNT.CheckState = 0 Then gintLCNT = 0 Else gintLCNT = 1
+        SaveSetting("belneDexT", "OPTION", "OPTLCNT", CStr(gintLCNT))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckMASKC_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckMASKC.CheckStateChanged
+        Dim j As Integer
+        If sFin = False Then Exit Sub
+        If CheckMASKC.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            If gintClassMASK <> 0 Then j = 1
+            gintClassMASK = 0
+            CommandMASKC.Enabled = False
+        Else
+            If gintClassMASK <> 1 Then j = 1
+            gintClassMASK = 1
+            CommandMASKC.Enabled = True
+        End If
+        SaveSetting("belneDexT", "OPTION", "OPTMASKC", CStr(gintClassMASK))
+        If j = 1 Then sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckMASKL_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckMASKL.CheckStateChanged
+        Dim j As Integer
+        If sFin = False Then Exit Sub
+        If CheckMASKL.CheckState = System.Windows.Forms.CheckState.Unchecked Then
+            If gintLessonMASK <> 0 Then j = 1
+            gintLessonMASK = 0
+            CommandMASKL.Enabled = False
+        Else
+            If gintLessonMASK <> 1 Then j = 1
+            gintLessonMASK = 1
+            CommandMASKL.Enabled = True
+        End If
+        SaveSetting("belneDexT", "OPTION", "OPTMASKL", CStr(gintLessonMASK))
+        If j = 1 Then sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckOPTDAYS_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckOPTDAYS.CheckStateChanged
+        If sFin = False Then Exit Sub
+        ' The per-day switch is kept in the timetable file, so the file is marked as changed.
+        If CheckOPTDAYS.CheckState = 0 Then Gint_OPT_DAYS_ONOFF = 0 Else Gint_OPT_DAYS_ONOFF = 1
+        ButtonOPTDAYS.Enabled = (Gint_OPT_DAYS_ONOFF <> 0)
+        gintUpdateFlg = 1
+    End Sub
+
+    Private Sub CheckRENDO_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckRENDO.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckRENDO.CheckState = 0 Then gintRENDO = 0 Else gintRENDO = 1
+        SaveSetting("belneDexT", "OPTION", "RENDO", CStr(gintRENDO))
+    End Sub
+
+    Private Sub CheckRNULL_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckRNULL.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckRNULL.CheckState = System.Windows.Forms.CheckState.Unchecked Then gSPFlg2 = 0 Else gSPFlg2 = 5
+        SaveSetting("belneDexT", "OPTION", "GSPFLG2", CStr(gSPFlg2))
+    End Sub
+
+    Private Sub CheckRY_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckRY.CheckStateChanged
+        If sFin = False Then Exit Sub
+        ' The box reads "do not show the red and yellow frames"; the views draw them only at 0.
+        If CheckRY.CheckState = 0 Then gintJOHOV = 0 Else gintJOHOV = 1
+        SaveSetting("belneDexT", "OPTION", "JOHOV", CStr(gintJOHOV))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    ''' <summary>
+    ''' CheckSINTYOK and its two option buttons give gintSINTYOK: 0 no list while making, 1 the
+    ''' class list (_Option02_1), 2 the teacher list (_Option02_0), as Redesign reads it.
+    ''' </summary>
+    Private Sub CheckSINTYOK_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckSINTYOK.CheckStateChanged, _Option02_0.CheckedChanged, _Option02_1.CheckedChanged
+        If sFin = False Then Exit Sub
+        If CheckSINTYOK.CheckState = 0 Then
+            gintSINTYOK = 0
+        ElseIf _Option02_1.Checked Then
+            gintSINTYOK = 1
+        Else
+            gintSINTYOK = 2
+        End If
+        _Option02_0.Enabled = (gintSINTYOK > 0)
+        _Option02_1.Enabled = (gintSINTYOK > 0)
+        SaveSetting("belneDexT", "OPTION", "SINTYOK", CStr(gintSINTYOK))
+    End Sub
+
+    ''' <summary>
+    ''' The sign of gintSSName is on/off (CheckSSName) and its size the Tag of the chosen option
+    ''' button, so the choice survives being switched off, as Redesign reads it.
+    ''' </summary>
+    Private Sub CheckSSName_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckSSName.CheckStateChanged, _Option3_1.CheckedChanged, _Option3_2.CheckedChanged, _Option3_3.CheckedChanged
+        If sFin = False Then Exit Sub
+        If eventSender IsNot CheckSSName Then
+            ' An option button acts only when it becomes the checked one.
+            If eventSender.Checked = False Then Exit Sub
+            gintSSName = CInt(eventSender.Tag)
+        End If
+        If CheckSSName.CheckState = 0 Then gintSSName = -Math.Abs(gintSSName) Else gintSSName = Math.Abs(gintSSName)
+        _Option3_1.Enabled = (CheckSSName.CheckState <> 0)
+        _Option3_2.Enabled = (CheckSSName.CheckState <> 0)
+        _Option3_3.Enabled = (CheckSSName.CheckState <> 0)
+        SaveSetting("belneDexT", "OPTION", "SSName", CStr(gintSSName))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckTEIANV_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTEIANV.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckTEIANV.CheckState = 0 Then gintTEIANV = 0 Else gintTEIANV = 1
+        ' The four "what to show" boxes matter only while the graphic display is on.
+        _Check1_0.Enabled = (gintTEIANV = 1)
+        _Check1_1.Enabled = (gintTEIANV = 1)
+        _Check1_2.Enabled = (gintTEIANV = 1)
+        _Check1_3.Enabled = (gintTEIANV = 1)
+        SaveSetting("belneDexT", "OPTION", "TEIANV", CStr(gintTEIANV))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CheckTenAll_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTenAll.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckTenAll.CheckState = 0 Then gintAIRENDO = 0 Else gintAIRENDO = 1
+        SaveSetting("belneDexT", "OPTION", "AIRENDO", CStr(gintAIRENDO))
+    End Sub
+
+    Private Sub CheckTNULL_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckTNULL.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If CheckTNULL.CheckState = System.Windows.Forms.CheckState.Unchecked Then gSPFlg = 0 Else gSPFlg = 5
+        SaveSetting("belneDexT", "OPTION", "GSPFLG", CStr(gSPFlg))
+    End Sub
+
+    Private Sub Checkv3_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Checkv3.CheckStateChanged
+        If sFin = False Then Exit Sub
+        If Checkv3.CheckState = System.Windows.Forms.CheckState.Unchecked Then gintSPv3 = 0 Else gintSPv3 = 1
+        SaveSetting("belneDexT", "OPTION", "SPv3", CStr(gintSPv3))
+    End Sub
+
+    ''' <summary>
+    ''' The Check1 array picks what the proposal graphics show; the Tag selects the flag:
+    ''' 0 teacher (TenaVFLGT), 1 class (TenaVFLGC), 2 room (TenaVFLGR), 3 subject (TenaVFLGL).
+    ''' </summary>
+    Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Check1_0.CheckStateChanged, _Check1_1.CheckStateChanged, _Check1_2.CheckStateChanged, _Check1_3.CheckStateChanged
+        Dim i As Integer
+        If sFin = False Then Exit Sub
+        If eventSender.CheckState = 0 Then i = 0 Else i = 1
+        Select Case CInt(eventSender.Tag)
+            Case 0
+                TenaVFLGT = i
+                SaveSetting("belneDexT", "OPTION", "TenaVFLGT", CStr(i))
+            Case 1
+                TenaVFLGC = i
+                SaveSetting("belneDexT", "OPTION", "TenaVFLGC", CStr(i))
+            Case 2
+                TenaVFLGR = i
+                SaveSetting("belneDexT", "OPTION", "TenaVFLGR", CStr(i))
+            Case 3
+                TenaVFLGL = i
+                SaveSetting("belneDexT", "OPTION", "TenaVFLGL", CStr(i))
+        End Select
+        sfrmPaintALLnMe(Me)
+    End Sub
+
 End Class

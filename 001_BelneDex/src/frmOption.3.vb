@@ -165,7 +165,7 @@ Partial Public Class frmOption
         ComboL.Visible = False
     End Sub
 
-    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+    Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click, Command01.Click, Button1.Click
         Try
             Me.Close()
         Catch ex As Exception
@@ -181,7 +181,7 @@ Partial Public Class frmOption
         sfrmPaintALLnMe(Me)
     End Sub
 
-    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click
+    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command3.Click, Command03.Click
         TabOptions.SelectedTab = TabSP
     End Sub
 
@@ -257,6 +257,13 @@ Partial Public Class frmOption
         Me.Size = New System.Drawing.Size(CInt(355 / GSngSysFntHRatio), CInt(705 / GSngSysFntHRatio))
 
         Call DGVColWidAdjust(grdABC)
+        TabGuide()
+    End Sub
+
+    ''' <summary>
+    ''' Shows the guide message of the selected tab, once per tab.
+    ''' </summary>
+    Private Sub TabGuide()
         If TabOptions.SelectedTab Is TabKoma Then
             ' Each tab's guide message is shown once; the MES flags stop it from appearing on
             ' later opens.
@@ -750,6 +757,253 @@ Partial Public Class frmOption
             Else
                 CheckOPTDAYS.CheckState = 1
                 ButtonOPTDAYS.Enabled = True
+            End If
+        End If
+    End Sub
+
+    Private Sub Command05_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command05.Click, Button2.Click
+        TabOptions.SelectedTab = TabKoma
+    End Sub
+
+    Private Sub Command02_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command02.Click
+        '参照: the chosen file goes through TextSavePath_TextChanged into gstrSavePath.
+        Dim strPath As String = fstrGetPathName(-20, gstrSavePath)
+        If strPath <> "" Then TextSavePath.Text = strPath
+    End Sub
+
+    Private Sub TextSavePath_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextSavePath.TextChanged, TextSavePath.Leave
+        If sFin = False Then Exit Sub
+        gstrSavePath = TextSavePath.Text
+        SaveSetting("belneDexT", "OPTION", "SAVEPATH", gstrSavePath)
+    End Sub
+
+    Private Sub CommandMASKC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandMASKC.Click
+        ' ShowDialog blocks until the mask dialog closes, so the repaint shows the edited mask.
+        frmMASKClassSEL.Instance.ShowDialog(mdi2020.Instance)
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub CommandMASKL_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CommandMASKL.Click
+        frmMASKLessonSEL.Instance.ShowDialog(mdi2020.Instance)
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub ButtonOPTDAYS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ButtonOPTDAYS.Click
+        Dim wOPTDAYS As CL_OPT_DAYS_ONOFF = CLOPT_DAYS_ONOFF
+        Using frm As New FrmOPTDAYS
+            frm.ShowDialog(mdi2020.Instance, True)
+        End Using
+        ' Only the dialog's accept puts a new set into CLOPT_DAYS_ONOFF; the set is kept in the
+        ' timetable file, so the file is marked as changed.
+        If CLOPT_DAYS_ONOFF IsNot wOPTDAYS Then gintUpdateFlg = 1
+    End Sub
+
+    Private Sub Text1JKN_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Text1JKN.KeyPress, TextDAY.KeyPress, TextObi.KeyPress, TextRen.KeyPress, TextTRY.KeyPress
+        ' Enter commits the number through the box's own Leave handler.
+        If eventArgs.KeyChar = Chr(13) Then
+            eventArgs.Handled = True
+            eventSender.ForceLeave()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The number boxes keep the size of their option; the sign stays with the box's check box
+    ''' (negative means off), as the check box handlers and Redesign use it. A number left as it
+    ''' was is not checked again.
+    ''' </summary>
+    Private Sub Text1JKN_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Text1JKN.Leave
+        If sFin = False Or Text1JKN.Enabled = False Then Exit Sub
+        Text1JKN.Text = StrConv(Text1JKN.Text, VbStrConv.Narrow)
+        If IsNumeric(Text1JKN.Text) AndAlso Math.Abs(gintOPT1JKN) = Val(Text1JKN.Text) Then Exit Sub
+        If IsNumeric(Text1JKN.Text) = False OrElse Val(Text1JKN.Text) < 1 OrElse Val(Text1JKN.Text) >= gintHour Then
+            MsgBox("時限数は１日の時限数より少ない範囲で、半角数字で指定してください", 0, "入力エラー")
+            Text_Sel(Text1JKN)
+            Exit Sub
+        End If
+        gintOPT1JKN = CInt(Val(Text1JKN.Text))
+        If Check1Jikan.CheckState = 0 Then gintOPT1JKN = -gintOPT1JKN
+        SaveSetting("belneDexT", "OPTION", "OPT1JKN", CStr(gintOPT1JKN))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub TextDAY_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextDAY.Leave
+        If sFin = False Or TextDAY.Enabled = False Then Exit Sub
+        TextDAY.Text = StrConv(TextDAY.Text, VbStrConv.Narrow)
+        If IsNumeric(TextDAY.Text) AndAlso Math.Abs(gintOPTMAX) = Val(TextDAY.Text) Then Exit Sub
+        If IsNumeric(TextDAY.Text) = False OrElse Val(TextDAY.Text) < 1 OrElse Val(TextDAY.Text) > gintHour Then
+            MsgBox("時限数は１～一日の時限数までの範囲で、数字で指定してください", 0, "入力エラー")
+            Text_Sel(TextDAY)
+            Exit Sub
+        End If
+        gintOPTMAX = CInt(Val(TextDAY.Text))
+        If CheckJIKAN.CheckState = 0 Then gintOPTMAX = -gintOPTMAX
+        SaveSetting("belneDexT", "OPTION", "OPTMAX", CStr(gintOPTMAX))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub TextObi_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextObi.Leave
+        If sFin = False Or TextObi.Enabled = False Then Exit Sub
+        TextObi.Text = StrConv(TextObi.Text, VbStrConv.Narrow)
+        If IsNumeric(TextObi.Text) AndAlso Math.Abs(gintOBIFLG) = Val(TextObi.Text) Then Exit Sub
+        If IsNumeric(TextObi.Text) = False OrElse Val(TextObi.Text) < 1 OrElse Val(TextObi.Text) > gintHour Then
+            MsgBox("時限数は１～一日の時限数までの範囲で、数字で指定してください", 0, "入力エラー")
+            Text_Sel(TextObi)
+            Exit Sub
+        End If
+        gintOBIFLG = CInt(Val(TextObi.Text))
+        If CheckObi.CheckState = 0 Then gintOBIFLG = -gintOBIFLG
+        SaveSetting("belneDexT", "OPTION", "OBIFLG", CStr(gintOBIFLG))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub TextRen_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextRen.Leave
+        If sFin = False Or TextRen.Enabled = False Then Exit Sub
+        TextRen.Text = StrConv(TextRen.Text, VbStrConv.Narrow)
+        If IsNumeric(TextRen.Text) AndAlso Math.Abs(gintOPTREN) = Val(TextRen.Text) Then Exit Sub
+        If IsNumeric(TextRen.Text) = False OrElse Val(TextRen.Text) < 1 OrElse Val(TextRen.Text) > gintHour Then
+            MsgBox("時限数は１～一日の時限数までの範囲で、数字で指定してください", 0, "入力エラー")
+            Text_Sel(TextRen)
+            Exit Sub
+        End If
+        gintOPTREN = CInt(Val(TextRen.Text))
+        If CheckREN.CheckState = 0 Then gintOPTREN = -gintOPTREN
+        SaveSetting("belneDexT", "OPTION", "OPTREN", CStr(gintOPTREN))
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    Private Sub TextTRY_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextTRY.Leave
+        If sFin = False Or TextTRY.Enabled = False Then Exit Sub
+        TextTRY.Text = StrConv(TextTRY.Text, VbStrConv.Narrow)
+        If IsNumeric(TextTRY.Text) AndAlso Math.Abs(gintTryLIMIT) = Val(TextTRY.Text) Then Exit Sub
+        ' The range is the one the box's label gives (5～600秒).
+        If IsNumeric(TextTRY.Text) = False OrElse Val(TextTRY.Text) < 5 OrElse Val(TextTRY.Text) > 600 Then
+            MsgBox("考慮時間は５～６００秒の範囲で、数字で指定してください", 0, "入力エラー")
+            Text_Sel(TextTRY)
+            Exit Sub
+        End If
+        gintTryLIMIT = CInt(Val(TextTRY.Text))
+        If CheckTryLIMIT.CheckState = 0 Then gintTryLIMIT = -gintTryLIMIT
+        ' Saved without a repaint, as CheckTryLIMIT does.
+        SaveSetting("belneDexT", "OPTION", "OPTTRYLIMIT", CStr(gintTryLIMIT))
+    End Sub
+
+    Private Sub Option1_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Option1_2.CheckedChanged, _Option1_6.CheckedChanged, _Option1_10.CheckedChanged, _Option1_18.CheckedChanged
+        ' Only the button that becomes checked acts; its Tag (2, 6, 10, 18) is the search depth.
+        If sFin = False OrElse eventSender.Checked = False Then Exit Sub
+        gintSIKO = CInt(eventSender.Tag)
+        SaveSetting("belneDexT", "OPTION", "SIKO", CStr(gintSIKO))
+    End Sub
+
+    ''' <summary>
+    ''' Switches the option set: Tag 0 is the set read with the timetable, 1 to 3 the user's sets
+    ''' (section OPTION &amp; Tag), 4 switches the options off until the next start.
+    ''' </summary>
+    Private Sub Option2_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Option2_0.CheckedChanged, _Option2_1.CheckedChanged, _Option2_2.CheckedChanged, _Option2_3.CheckedChanged, _Option2_4.CheckedChanged
+        If sFin = False OrElse eventSender.Checked = False Then Exit Sub
+        ' The set being left keeps its values.
+        subSetOptReg()
+        ' fiRegCheck turns a stored "4" back into gstrPRVOptReg at the next start.
+        If CStr(eventSender.Tag) = "4" Then SaveSetting("belneDexT", "USER", "gstrPRVOptReg", gstrOptReg)
+        gstrOptReg = CStr(eventSender.Tag)
+        SaveSetting("belneDexT", "USER", "gstrOptReg", gstrOptReg)
+        If gstrOptReg = "4" Then subGetOptOFF() Else subGetOptReg()
+        ' Redesign's CheckState changes only show the new set; sFin keeps the handlers out.
+        sFin = False
+        Redesign()
+        sFin = True
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    ''' <summary>
+    ''' A double-click renames option set 1 to 3; Load reads the names back. A radio button raises
+    ''' no DoubleClick on Windows, so the press that comes with Clicks = 2 is taken, whichever of
+    ''' these events brings it; DBSW keeps the other events of the same double-click from asking
+    ''' again.
+    ''' </summary>
+    Private Sub Option2_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles _Option2_1.MouseDown, _Option2_2.MouseDown, _Option2_3.MouseDown,
+        _Option2_1.MouseUp, _Option2_2.MouseUp, _Option2_3.MouseUp, _Option2_1.MouseClick, _Option2_2.MouseClick, _Option2_3.MouseClick,
+        _Option2_1.MouseDoubleClick, _Option2_2.MouseDoubleClick, _Option2_3.MouseDoubleClick
+        Static DBSW As Boolean
+        If eventArgs.Clicks < 2 OrElse DBSW Then Exit Sub
+        DBSW = True
+        Dim Index As Integer = CInt(eventSender.Tag)
+        Dim strName As String = InhInputBox("分かり易いオプション設定名を入力してください", "オプション設定名変更", Option2(Index).Text, -1, -1)
+        If Trim(strName) <> "" Then
+            Option2(Index).Text = Trim(strName)
+            SaveSetting("belneDexT", "OPTION" & Index, "SetteiName", Option2(Index).Text)
+        End If
+        DBSW = False
+    End Sub
+
+    Private Sub TabOptions_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TabOptions.SelectedIndexChanged
+        If sFin = False Then Exit Sub
+        ' Redesign fills only the selected tab; its CheckState changes are not the user's.
+        sFin = False
+        Redesign()
+        sFin = True
+        TabGuide()
+    End Sub
+
+    Private Sub frmOption_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' The options go into the current option set (section OPTION & gstrOptReg).
+        subSetOptReg()
+    End Sub
+
+    Private Sub Picture1_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseUp
+        Dim iD, iH As Integer
+        If gintDay <= 0 Or gintHour <= 0 Then Exit Sub
+        ' Picture5_Paint gives each day a column and each period a row of Picture1.
+        XOsize = Picture1.ClientRectangle.Width / gintDay
+        YOsize = Picture1.ClientRectangle.Height / gintHour
+        iD = Int(eventArgs.X / XOsize) + 1
+        iH = Int(eventArgs.Y / YOsize) + 1
+        If iD < 1 Or iD > gintDay Or iH < 1 Or iH > gintHour Then Exit Sub
+        ' A click masks the period or clears its mask; the whole mask is saved as CheckMASK does.
+        If gintMASK.iNM(iD, iH) > 0 Then gintMASK.iNM(iD, iH) = 0 Else gintMASK.iNM(iD, iH) = 1
+        SaveSetting("belneDexT", "OPTION", "OPTMASK", fstriNMComp(gintMASK))
+        Picture5_Paint()
+        sfrmPaintALLnMe(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Row 0 of grdABC holds the captions, rows 1 to gintOPTKamMAX the subject combinations and
+    ''' the row after them a new one. A double-click on an A/B/C cell puts ComboL over it (its
+    ''' KeyPress/Leave commit the choice); on 行削除 it deletes the row, on 無効 it switches the
+    ''' row off or on. A row is off while its A subject is negative: the AI skips such rows and
+    ''' sLessonSQSet keeps the sign (MainAndSub.8.vb).
+    ''' </summary>
+    Private Sub grdABC_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdABC.CellMouseDoubleClick
+        Dim i, k As Integer
+        If e.RowIndex < 1 OrElse e.ColumnIndex < 0 Then Exit Sub
+        JNO = e.RowIndex
+        jnum = e.ColumnIndex
+        If jnum >= 2 Then
+            L0 = Math.Abs(gintOPTKam(jnum - 1, JNO))
+            ComboL.SelectedIndex = L0
+            ComboL.Top = grdABC.Top + grdABC.GetCellDisplayRectangle(jnum, JNO, False).Top
+            ComboL.Left = grdABC.Left + grdABC.GetCellDisplayRectangle(jnum, JNO, False).Left
+            ComboL.Visible = True
+            ComboL.BringToFront()
+            ComboL.Focus()
+        ElseIf JNO <= gintOPTKamMAX Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            gintUpdateFlg = 1
+            sItteO() '退避*
+            If jnum = 1 Then
+                gintOPTKam(1, JNO) = -gintOPTKam(1, JNO)
+                If gintOPTKam(1, JNO) < 0 Then grdABC.Item(1, JNO).Value = "無効" Else grdABC.Item(1, JNO).Value = ""
+            Else
+                For i = JNO To gintOPTKamMAX - 1
+                    For k = 0 To 3
+                        gintOPTKam(k, i) = gintOPTKam(k, i + 1)
+                    Next k
+                Next i
+                For k = 0 To 3
+                    gintOPTKam(k, gintOPTKamMAX) = 0
+                Next k
+                gintOPTKamMAX = gintOPTKamMAX - 1
+                Picture2_Paint(Picture2)
             End If
         End If
     End Sub
