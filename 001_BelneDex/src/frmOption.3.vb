@@ -213,7 +213,7 @@ Partial Public Class frmOption
     ''' <summary>
     ''' Fills grdABC from gintOPTKam. Grid row i is entry i, and grid column j shows
     ''' gintOPTKam(j - 1, i), the mapping ComboL_Leave writes back: column 1 (無効) shows whether
-    ''' the entry is switched off (a negative flag), columns 2 to 4 the A/B/C lesson names. One
+    ''' the entry is switched off (a negative A lesson), columns 2 to 4 the A/B/C lesson names. One
     ''' blank row stays under the last entry for a new one.
     ''' </summary>
     Private Sub Picture2_Paint(ByVal eventSender As System.Object)
@@ -224,13 +224,13 @@ Partial Public Class frmOption
         DGVRowH(grdABC, 15)
         For i = 1 To grdABC.RowCount - 1
             grdABC.Item(0, i).Value = ""
-            If gintOPTKam(0, i) < 0 Then
+            If gintOPTKam(1, i) < 0 Then
                 grdABC.Item(1, i).Value = "無効"
             Else
                 grdABC.Item(1, i).Value = ""
             End If
             For j = 2 To 4
-                grdABC.Item(j, i).Value = Trim(Lesson(gintOPTKam(j - 1, i)).strName)
+                grdABC.Item(j, i).Value = Trim(Lesson(Math.Abs(gintOPTKam(j - 1, i))).strName)
             Next j
         Next i
         grdABC.Enabled = True
