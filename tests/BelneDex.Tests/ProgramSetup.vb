@@ -1,0 +1,135 @@
+Option Strict Off
+Option Explicit On
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs test code on one STA thread with a message loop, as the program's own UI thread: every form
+''' and the program's globals live there, and a modal dialog pumps it while a test answers it.
+''' </summary>
+Public Module UI
+    Private uiThread As Thread
+    Private invoker As Control
+
+    Public Sub Run(ByVal body As Action)
+        If invoker Is Nothing Then
+            Dim ready As New ManualResetEvent(False)
+            uiThread = New Thread(Sub()
+                                      invoker = New Control()
+                                      invoker.CreateControl()
+                                      ready.Set()
+                                      Application.Run()
+                                  End Sub)
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.IsBackground = True
+            uiThread.Start()
+            ready.WaitOne()
+        End If
+        Dim failure As Exception = Nothing
+        invoker.Invoke(Sub()
+                           Try
+                               body()
+                           Catch ex As Exception
+                               failure = ex
+                           End Try
+                       End Sub)
+        If failure IsNot Nothing Then Throw New Exception("on the UI thread: " & failure.Message, failure)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the modal windows (MsgBox, dialogs) that open while body runs: each one's caption and
+    ''' text go to the returned list, and answer decides which button closes it.
+    ''' </summary>
+    Public Function Answering(ByVal body As Action, ByVal answer As Func(Of Form, DialogResult)) As List(Of String)
+        Dim seen As New List(Of String)
+        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If f.Modal AndAlso Not known.Contains(f) Then
+                                           known.Add(f)
+                                           seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                           Dim r = answer(f)
+                                           If r <> DialogResult.None Then
+                                               f.DialogResult = r
+                                               f.Close()
+                                           End If
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+        Try
+            body()
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+        Return seen
+    End Function
+
+    ''' <summary>Answers every modal window with OK (or Yes).</summary>
+    Public Function AnsweringOK(ByVal body As Action) As List(Of String)
+        Return Answering(body, Function(f) If(f.AcceptButton IsNot Nothing, CType(f.AcceptButton, IButtonControl).DialogResult, DialogResult.OK))
+    End Function
+End Module
+
+''' <summary>
+''' Sets the program up as mdi2020_Load and MainAndSub.Main do after the trial check: the check itself
+''' (fiRegCheck -> LicRegCheck) stays in force and ends an unregistered start, so the tests begin behind it.
+''' </summary>
+Public Module ProgramSetup
+    Private started As Boolean
+
+    Public ReadOnly Property AppDir As String
+        Get
+            Return IO.Path.GetDirectoryName(GetType(mdi2020).Assembly.Location) & IO.Path.DirectorySeparatorChar
+        End Get
+    End Property
+
+    Public Sub Start()
+        If started Then Exit Sub
+        started = True
+        Dim main As mdi2020 = mdi2020.Instance
+        ' mdi2020_Load begins with MainAndSub.Main, whose trial check ends the process: the tests run
+        ' the rest of Load and Main themselves.
+        Dim load = GetType(mdi2020).GetMethod("mdi2020_Load", BindingFlags.NonPublic Or BindingFlags.Instance)
+        RemoveHandler main.Load, CType([Delegate].CreateDelegate(GetType(EventHandler), main, load), EventHandler)
+        CallPrivate(main, "HandlerofMenu")
+        prin.EncodeofSJis = System.Text.Encoding.GetEncoding("shift-jis")
+
+        ' MainAndSub.Main after fiRegCheck, which also reads the program folder from the registry
+        ' (written by the installer) and sets gintUsers = 1 in this edition.
+        gintCores = Environment.ProcessorCount
+        GSngSysFntHRatio = 12.0 / System.Drawing.SystemFonts.DefaultFont.Height
+        gintResolution = Screen.PrimaryScreen.Bounds.Width
+        gstrAplPath = AppDir
+        gintUsers = 1
+        gintSIKO = 4
+        gintSEIGEN = 300
+        subInitTBL()
+        For i = 0 To 63
+            ClsO(i) = My.Resources.ResourceManager.GetObject("New_Mark_" & i.ToString)
+        Next
+        For i = 0 To 7
+            SinG(i) = My.Resources.ResourceManager.GetObject("i2000m" & (i + 1).ToString)
+            SinK(i) = My.Resources.ResourceManager.GetObject("i2000n" & (i + 1).ToString)
+        Next
+        PictIcnDrg = New Cursor(My.Resources._2003point2.Handle)
+        PictIcnMou = Cursors.Default
+        TENAOSI.TenaAflg = 0
+        gintPrinter = True
+        subGetReg(0)
+        main.menuOptionSP.Visible = False
+        main.Visible = True
+
+        ' The rest of mdi2020_Load.
+        main.menuClassJM = Enumerable.Range(0, 11).Select(Function(n) New ToolStripMenuItem()).ToArray()
+        CallPrivate(main, "HNDmake")
+        subGetRecentFiles()
+        subMenuSET()
+    End Sub
+
+    Public Function CallPrivate(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+End Module
