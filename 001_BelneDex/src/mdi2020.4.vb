@@ -342,7 +342,9 @@ Partial Public Class mdi2020
         BGWork()
     End Sub
 
-    Private Sub BGWork()
+    ' BGRun is the run to make: fTuduki unless the caller passes fSakusei or fTudukiAK. Each is
+    ' given BGIndex.
+    Private Sub BGWork(Optional ByVal BGRun As Func(Of Integer, Integer) = Nothing)
 
         Dim gintMOTO As Boolean
 
@@ -382,10 +384,11 @@ Partial Public Class mdi2020
 
         GBolLearning = False
 
-        ' fTuduki's result picks the report. 0 means the run ended and gintCHUDAN tells finished
+        ' The run's result picks the report. 0 means the run ended and gintCHUDAN tells finished
         ' from interrupted, -5 to -1 means interrupted, -10 means no pieces were left, and any
         ' other value is reported as the time limit being reached.
-        Select Case fTuduki(BGIndex)
+        If BGRun Is Nothing Then BGRun = AddressOf fTuduki
+        Select Case BGRun(BGIndex)
 
             Case 0
                 If gintGuideMSG = 0 Then
