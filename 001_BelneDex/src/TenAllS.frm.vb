@@ -117,6 +117,96 @@ Partial Public Class frmTenall2
         Next i
 
     End Sub
+    ''' <summary>
+    ''' Opens the detail windows of the lesson in the double-clicked cell, which Pic1_MouseDown has
+    ''' just put in TeMigi (sSJ stays 0 for a cell without a lesson). With gintRENDO = 1 the class,
+    ''' room and teacher windows all follow; otherwise only the window of the row's own kind does
+    ''' (sTC 0 teacher, 1 class, 2 room), as in frmTenav3.Pic1_DoubleClick. The first open window
+    ''' of a kind is reused, and later ones that already show the same number are closed.
+    ''' </summary>
+    Private Sub Pic1_MouseDoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Pic1.MouseDoubleClick
+        Static busy As Boolean
+        If eventArgs.Button <> System.Windows.Forms.MouseButtons.Left Then Exit Sub
+        If gintDAME > 0 Or TeMigi.sSJ = 0 Or busy Then Exit Sub
+        busy = True
+
+        Dim CC As Integer = TeMigi.sCC
+        Dim RR As Integer = TeMigi.sRR
+        Dim TT As Integer = TeMigi.sTT
+        If gintRENDO <> 1 Then
+            If TeMigi.sTC <> 1 Then CC = 0
+            If TeMigi.sTC <> 2 Then RR = 0
+            If TeMigi.sTC <> 0 Then TT = 0
+        End If
+
+        Dim ch As Object
+        Dim i, j, k As Integer
+        For Each ch In mdi2020.Instance.MdiChildren
+            If ch.Name = "frmClassS" And CC > 0 Then
+                If i = 0 Then
+                    Class_Renamed(CC).iLock = 1
+                    ch.Show()
+                    ch.WindowState = 0
+                    ch.BringToFront()
+                    ch.lblClass.Text = CStr(CC)
+                    ch.frmClassS_Paint(ch)
+                    i = 1
+                ElseIf Val(ch.lblClass.Text) = CC Then
+                    ch.Close()
+                End If
+            ElseIf ch.Name = "frmRoomS" And RR > 0 Then
+                If j = 0 Then
+                    Room(RR).iLock = 1
+                    ch.Show()
+                    ch.WindowState = 0
+                    ch.BringToFront()
+                    ch.lblRoom.Text = CStr(RR)
+                    ch.frmRoomS_Paint(ch)
+                    j = 1
+                ElseIf Val(ch.lblRoom.Text) = RR Then
+                    ch.Close()
+                End If
+            ElseIf ch.Name = "frmTeachS" And TT > 0 Then
+                If k = 0 Then
+                    Teach(TT).iLock = 1
+                    ch.Show()
+                    ch.WindowState = 0
+                    ch.BringToFront()
+                    ch.LblTeach.Text = CStr(TT)
+                    ch.frmTeachS_Paint(ch)
+                    k = 1
+                ElseIf Val(ch.LblTeach.Text) = TT Then
+                    ch.Close()
+                End If
+            End If
+        Next ch
+
+        ' A new window reads its number from the global when it loads.
+        If i = 0 And CC > 0 Then
+            gintCNO = CC
+            Class_Renamed(CC).iLock = 1
+            Dim fC As New frmClassS
+            fC.Show()
+            fC.BringToFront()
+        End If
+        If j = 0 And RR > 0 Then
+            gintRNO = RR
+            Room(RR).iLock = 1
+            Dim fR As New frmRoomS
+            fR.Show()
+            fR.BringToFront()
+        End If
+        If k = 0 And TT > 0 Then
+            gintTNO = TT
+            Teach(TT).iLock = 1
+            Dim fT As New frmTeachS
+            fT.Show()
+            fT.BringToFront()
+        End If
+        busy = False
+        System.Windows.Forms.Application.DoEvents()
+    End Sub
+
     Private Sub Pic2_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pic2.DoubleClick
         ' ch is late bound under Option Strict Off. A child named frmClassS must expose lblClass
         ' and frmClassS_Paint, and one named frmTeachS must expose LblTeach and frmTeachS_Paint.

@@ -513,6 +513,69 @@ Partial Public Class frmLessonS
         End If
     End Sub
 
+    ''' <summary>
+    ''' Callers set gintLNO just before Show, as for frmTeachS and gintTNO. The number goes into
+    ''' lblLesson, which frmLessonS_Paint reads (a 0 there closes the window) and other windows use
+    ''' to find this one. Shown then paints.
+    ''' </summary>
+    Private Sub frmLessonS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        lNO = gintLNO
+        lblLesson.Text = CStr(lNO)
+
+        ' The array handlers take their index from the control's Tag.
+        AddHandler _OptGaku_0.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _OptGaku_1.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _OptGaku_2.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _OptGaku_3.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _OptGaku_4.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _OptGaku_5.CheckedChanged, AddressOf OptGaku_CheckedChanged
+        AddHandler _txtName_0.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_1.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_2.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_0.Leave, AddressOf txtName_Leave
+        AddHandler _txtName_1.Leave, AddressOf txtName_Leave
+        AddHandler _txtName_2.Leave, AddressOf txtName_Leave
+        AddHandler CheckCareAFTN.CheckStateChanged, AddressOf CheckCareAFTN_CheckStateChanged
+        AddHandler Check2PDEach.CheckStateChanged, AddressOf Check2PDEach_CheckStateChanged
+
+        ' Item i is room i, and item 0 is no room, so frmLessonS_Paint selects Lesson().intRoom
+        ' directly.
+        Combo1.Items.Clear()
+        Combo1.Items.Insert(0, "未設定")
+        Dim i As Integer
+        For i = 1 To gintRoom
+            Combo1.Items.Insert(i, Trim(Room(i).strName))
+        Next i
+
+        ' Sizes are stored at 15 units per pixel (frmLessonS_Resize saves them); 0.0666… is 1/15.
+        If ViewSYPic < 2720 Then ViewSYPic = 2720
+        Me.Height = 0.06666666666666667 * ViewSYPic
+        If ViewSXPic < 3980 Then ViewSXPic = 3980
+        Me.Width = 0.06666666666666667 * ViewSXPic
+
+        ' The swatches take their colour from their Tag: 1 means a lesson may be placed, 33 blocked.
+        Call Picture2_Paint(_Picture2_1)
+        Call Picture2_Paint(_Picture2_41)
+
+        ' The guide text is shown once. MESfrmLessonS is set to 1 afterwards.
+        If MESfrmLessonS = 0 Then
+            gstrGuideMES(1) = "科目の名称や略称、使用特別教室、禁制時間と科目個別のオプションを設定します。" & vbCr & vbCr & "時間割の升目をクリックすると禁制時間を設定したり解除したりできます。" & vbCr & vbCr & "「手直しへ」で手直しモードにすると、配置された授業をクリックしてその先生のウインドウを開けます"
+            gintGuideFLG = 1
+            frmAutoReport.Instance.Visible = True
+            gintGuideNum = 0
+            MESfrmLessonS = 1
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Public because other code calls it by name through Object after changing lblLesson
+    ''' (MainAndSub.8.vb). frmLessonS_Paint re-reads the number and closes the window when it is out
+    ''' of range.
+    ''' </summary>
+    Public Sub frmLessonS_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
+        frmLessonS_Paint(Me)
+    End Sub
+
     Private Sub frmLessonS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         frmLessonS_Paint(Me)
     End Sub
@@ -542,6 +605,200 @@ Partial Public Class frmLessonS
             sfrmPaintALL()
         End If
 
+    End Sub
+
+    ' The four option boxes below follow CheckCareAFTN_CheckStateChanged: frmLessonS_Paint disables
+    ' each box while it loads it, so only a change by the user is recorded.
+    Private Sub Check1_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check1.CheckStateChanged
+        If Me.Check1.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).intNOCount = Check1.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
+    Private Sub Check2PerDay_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check2PerDay.CheckStateChanged
+        ' Check2PDEach is usable only while Check2PerDay is checked.
+        If Me.Check2PerDay.CheckState = CheckState.Checked Then
+            Me.Check2PDEach.Enabled = True
+        Else
+            Me.Check2PDEach.Enabled = False
+        End If
+        If Me.Check2PerDay.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).int2PerDay = Check2PerDay.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
+    Private Sub Check3_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check3.CheckStateChanged
+        ' Check2DayWKEND is usable only while Check3 is checked.
+        If Me.Check3.CheckState = CheckState.Checked Then
+            Me.Check2DayWKEND.Enabled = True
+        Else
+            Me.Check2DayWKEND.Enabled = False
+        End If
+        If Me.Check3.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).int2DayRun = Check3.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
+    Private Sub Check4_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check4.CheckStateChanged
+        If Me.Check4.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).int2NoAFTN = Check4.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
+
+    Private Sub Combo1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo1.SelectedIndexChanged
+        ' frmLessonS_Paint disables Combo1 while it selects the stored room.
+        If sFin = False Or Combo1.Enabled = False Then Exit Sub
+        If Lesson(lNO).intRoom <> Combo1.SelectedIndex Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).intRoom = Combo1.SelectedIndex
+        End If
+    End Sub
+    Private Sub Combo1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Combo1.KeyPress
+        ' Enter moves on to the next box, in the order txtName_KeyPress starts.
+        Dim KeyAscii As Integer = Asc(e.KeyChar)
+        If KeyAscii = 13 Then
+            KeyAscii = 0
+            Combo2.Focus()
+        End If
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            e.Handled = True
+        End If
+    End Sub
+    Private Sub Combo2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo2.SelectedIndexChanged
+        If sFin = False Then Exit Sub
+        If Lesson(lNO).strZoku1 <> Combo2.Text Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).strZoku1 = Combo2.Text
+        End If
+    End Sub
+    Private Sub Combo2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Combo2.KeyPress
+        Dim KeyAscii As Integer = Asc(e.KeyChar)
+        If KeyAscii = 13 Then
+            KeyAscii = 0
+            _Text1_2.Focus()
+        End If
+        e.KeyChar = Chr(KeyAscii)
+        If KeyAscii = 0 Then
+            e.Handled = True
+        End If
+    End Sub
+
+    Private Sub Command1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command1.Click
+        Me.Close()
+    End Sub
+    Private Sub Command2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command2.Click
+        ' JyuFLG is the units digit of iLock: 1 is the 手直し mode, 0 the 設定 mode.
+        If JyuFLG = 0 Then
+            Command2.Text = "設定へ"
+            JyuFLG = 1
+            Lesson(lNO).iLock = Lockflg * 10 + JyuFLG
+            Frame2.Visible = False
+            Frame3.Visible = True
+        Else
+            Command2.Text = "手直しへ"
+            JyuFLG = 0
+            Lesson(lNO).iLock = Lockflg * 10 + JyuFLG
+            Frame2.Visible = True
+            Frame3.Visible = False
+        End If
+        Picture1_Paint(Picture1)
+    End Sub
+    Private Sub Command4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command4.Click
+        lNO = lNO + 1
+        Me.WindowState = FormWindowState.Normal
+        ' Stepping past the last subject wraps to 1.
+        If lNO > gintLesson Then lNO = 1
+        Dim w As Object
+        ' Only one window per subject is kept. If another window already shows the target subject,
+        ' it is brought forward and this window closes.
+        For Each w In mdi2020.Instance.MdiChildren
+            If "frmLessonS" = w.Name AndAlso w IsNot Me Then
+                If Val(w.lblLesson.Text) = lNO Then
+                    w.Show()
+                    w.WindowState = FormWindowState.Normal
+                    w.BringToFront()
+                    Me.Close()
+                    Exit Sub
+                End If
+            End If
+        Next
+        lblLesson.Text = CStr(lNO)
+        frmLessonS_Paint(Me)
+    End Sub
+    Private Sub Command5_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command5.Click
+        lNO = lNO - 1
+        Me.WindowState = FormWindowState.Normal
+        ' Stepping below 1 wraps to the last subject.
+        If lNO <= 0 Then lNO = gintLesson
+        Dim w As Object
+        For Each w In mdi2020.Instance.MdiChildren
+            If "frmLessonS" = w.Name AndAlso w IsNot Me Then
+                If Val(w.lblLesson.Text) = lNO Then
+                    w.Show()
+                    w.WindowState = FormWindowState.Normal
+                    w.BringToFront()
+                    Me.Close()
+                    Exit Sub
+                End If
+            End If
+        Next
+        lblLesson.Text = CStr(lNO)
+        frmLessonS_Paint(Me)
+    End Sub
+    Private Sub Command6_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command6.Click
+        TesuCNT = TesuCNT + 1
+        ItteCount = ItteCount + 1
+        sItteL(lNO)
+        ' A cancelled dialog leaves lngColor as it was.
+        comColorSetl(Lesson(lNO).lngColor)
+        sfrmPaintALL()
+    End Sub
+    Private Sub Command9_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command9.Click
+        ' The static flag blocks a second click while one undo step runs. Nothing runs while
+        ' gintDAME > 0. sItteModosi repaints every window itself.
+        Static cmb As Boolean
+        If cmb = True Then Exit Sub
+        If gintDAME > 0 Then Exit Sub
+        cmb = True
+        Call sItteModosi()
+        cmb = False
+    End Sub
+    Private Sub Command10_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Command10.Click
+        Static cmb As Boolean
+        If cmb = True Then Exit Sub
+        If gintDAME > 0 Then Exit Sub
+        cmb = True
+        Call sItteModosiUndo()
+        cmb = False
+    End Sub
+    Private Sub comMODE_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles comMODE.Click
+        ' Lockflg is the tens digit of iLock, so JyuFLG is kept. frmLessonS_Paint sets the button
+        ' text and shows or hides TabControl1 from it.
+        If Lockflg = 0 Then
+            Lockflg = 1
+        Else
+            Lockflg = 0
+        End If
+        Lesson(lNO).iLock = Lockflg * 10 + JyuFLG
+        frmLessonS_Paint(Me)
     End Sub
 
 End Class

@@ -581,6 +581,92 @@ Partial Public Class frmTeachS
 			TabControl1.SelectedTab = TabKihon
 		End If
 	End Sub
+
+	Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command4.Click
+		tNO = tNO + 1
+		WindowState = System.Windows.Forms.FormWindowState.Normal
+		' Stepping past the last teacher wraps to 1.
+		If tNO > gintTeach Then tNO = 1
+		Dim frm As Object
+		' Only one window per teacher is kept. If another window already shows the target teacher,
+		' it is brought forward and this window closes.
+		For Each frm In mdi2020.Instance.MdiChildren
+			If "frmTeachS" = frm.Name AndAlso frm IsNot Me Then
+				If Val(frm.lblTeach.Text) = tNO Then
+					frm.Show()
+					frm.WindowState = 0
+					frm.BringToFront()
+					Close()
+					Exit Sub
+				End If
+			End If
+		Next frm
+		lblTeach.Text = CStr(tNO)
+		frmTeachS_Paint(Me)
+	End Sub
+
+	Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
+		tNO = tNO - 1
+		WindowState = System.Windows.Forms.FormWindowState.Normal
+		' Stepping below 1 wraps to the last teacher.
+		If tNO <= 0 Then tNO = gintTeach
+		Dim frm As Object
+		For Each frm In mdi2020.Instance.MdiChildren
+			If "frmTeachS" = frm.Name AndAlso frm IsNot Me Then
+				If Val(frm.lblTeach.Text) = tNO Then
+					frm.Show()
+					frm.WindowState = 0
+					frm.BringToFront()
+					Close()
+					Exit Sub
+				End If
+			End If
+		Next frm
+		lblTeach.Text = CStr(tNO)
+		frmTeachS_Paint(Me)
+	End Sub
+
+	Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
+		' The static flag blocks a second click while one undo step runs. Nothing runs while
+		' gintDAME > 0. sItteModosi repaints every window itself.
+		Static geOnFlg As Boolean
+		If geOnFlg = True Then Exit Sub
+		If gintDAME > 0 Then Exit Sub
+		geOnFlg = True
+		sItteModosi()
+		geOnFlg = False
+	End Sub
+
+	Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
+		TesuCNT = TesuCNT + 1
+		ItteCount = ItteCount + 1
+		sItteT(tNO)
+		' A cancelled dialog leaves lngColor as it was.
+		comColorSetl(Teach(tNO).lngColor)
+		sfrmPaintALL()
+	End Sub
+
+	Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
+		' The same guard applies as on Command6.
+		Static geOnFlg As Boolean
+		If geOnFlg = True Then Exit Sub
+		If gintDAME > 0 Then Exit Sub
+		geOnFlg = True
+		sItteModosiUndo()
+		geOnFlg = False
+	End Sub
+
+	Private Sub comMODE_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comMODE.Click
+		' Lockflg is the tens digit of iLock, so JyuFLG is kept. frmTeachS_Paint sets the button
+		' text and shows or hides TabControl1 from it.
+		If Lockflg = 0 Then
+			Lockflg = 1
+		Else
+			Lockflg = 0
+		End If
+		Teach(tNO).iLock = Lockflg * 10 + JyuFLG
+		frmTeachS_Paint(Me)
+	End Sub
 	
 	'UPGRADE_WARNING: イベント Command3.Click には新しい動作があります。 ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="88B12AE1-6DE0-48A0-86F1-60C0686C026A"' をクリックしてください。
 	Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

@@ -225,6 +225,80 @@ ZZ000:
     End Sub
 
 
+    ''' <summary>
+    ''' Callers set gintTNO just before Show; the number goes into lblTeach, which frmTeachS_Paint
+    ''' reads and other windows use to find this one. Shown then paints.
+    ''' </summary>
+    Private Sub frmTeachS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        tNO = gintTNO
+        lblTeach.Text = CStr(tNO)
+
+        ' Option2(i) is the button whose Tag is i, so the current 手直し mode TenaFLG is shown checked.
+        Option2 = New RadioButton() {Nothing, _Option2_1, _Option2_2, _Option2_3, _Option2_4, _Option2_5, _Option2_6}
+        Option2(TenaFLG).Checked = True
+
+        ' The array handlers take their index from the control's Tag.
+        AddHandler _Check1_0.CheckStateChanged, AddressOf Check1_CheckStateChanged
+        AddHandler _Check1_1.CheckStateChanged, AddressOf Check1_CheckStateChanged
+        AddHandler _Check1_2.CheckStateChanged, AddressOf Check1_CheckStateChanged
+        AddHandler _Command3_0.Click, AddressOf Command3_Click
+        AddHandler _Command3_1.Click, AddressOf Command3_Click
+        AddHandler _Command3_2.Click, AddressOf Command3_Click
+        AddHandler _Command3_3.Click, AddressOf Command3_Click
+        AddHandler _Command9_0.Click, AddressOf Command9_Click
+        AddHandler _Command9_1.Click, AddressOf Command9_Click
+        AddHandler _Option2_1.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Option2_2.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Option2_3.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Option2_4.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Option2_5.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Option2_6.CheckedChanged, AddressOf Option2_CheckedChanged
+        AddHandler _Text1_0.KeyPress, AddressOf Text1_KeyPress
+        AddHandler _Text1_2.KeyPress, AddressOf Text1_KeyPress
+        AddHandler _Text1_3.KeyPress, AddressOf Text1_KeyPress
+        AddHandler _Text1_0.Leave, AddressOf Text1_Leave
+        AddHandler _Text1_2.Leave, AddressOf Text1_Leave
+        AddHandler _Text1_3.Leave, AddressOf Text1_Leave
+        AddHandler _txtName_0.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_1.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_2.KeyPress, AddressOf txtName_KeyPress
+        AddHandler _txtName_0.Leave, AddressOf txtName_Leave
+        AddHandler _txtName_1.Leave, AddressOf txtName_Leave
+        AddHandler _txtName_2.Leave, AddressOf txtName_Leave
+        AddHandler grdNokori.Leave, AddressOf grdNokori_Leave
+        AddHandler grdNokori.Scroll, AddressOf grdNokori_Scroll
+
+        ' Sizes are stored at 15 units per pixel (frmTeachS_Resize saves them); 0.0666… is 1/15.
+        If ViewSYPic < 2720 Then ViewSYPic = 2720
+        Me.Height = 0.06666666666666667 * ViewSYPic
+        If ViewSXPic < 3980 Then ViewSXPic = 3980
+        Me.Width = 0.06666666666666667 * ViewSXPic
+        ' The remaining-lessons grid keeps the font size that Command9 and Command10 save.
+        grdNokori.Font = NFontSize(grdNokori.Font, ViewNFont)
+
+        ' The swatches take their colour from their Tag: 1 means a lesson may be placed, 33 blocked.
+        Call Picture2_Paint(_Picture2_1)
+        Call Picture2_Paint(_Picture2_41)
+
+        ' The guide text is shown once. MESfrmTeachS is set to 1 afterwards.
+        If MESfrmTeachS = 0 Then
+            gstrGuideMES(1) = "先生の名称や略称、担任クラス、禁制時間と先生個別のオプションを設定します。" & vbCr & vbCr & "時間割の升目をクリックすると禁制時間を設定したり解除したりできます。" & vbCr & vbCr & "「手直しへ」で手直しモードにすると、配置された授業を振替提案や駒はずしなどで調整したり、残り駒を確認したりできます"
+            gintGuideFLG = 1
+            frmAutoReport.Instance.Visible = True
+            gintGuideNum = 0
+            MESfrmTeachS = 1
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Public because other code calls it by name through Object after changing lblTeach
+    ''' (MainAndSub.7.vb). frmTeachS_Paint re-reads the number and closes the window when it is out
+    ''' of range.
+    ''' </summary>
+    Public Sub frmTeachS_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick
+        frmTeachS_Paint(Me)
+    End Sub
+
     Private Sub frmTeachS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Call OnResize(New EventArgs)
         frmTeachS_Paint(Me)

@@ -656,6 +656,21 @@ Partial Public Class frmTenav3
 		End If
 	End Sub
 	
+	''' <summary>
+	''' タイル表示へ: the mirror of frmJohoV.Command2_Click, which switches from the tiles to this list.
+	''' </summary>
+	Private Sub Button1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button1.Click
+		gintSPv3 = 0
+		frmJohoV.Instance.Show()
+		frmJohoV.Instance.frmJohoV_Paint(frmJohoV.Instance)
+		frmJohoV.Instance.BringToFront()
+	
+		' The choice of tile view is saved so it is used again next time.
+		Call SaveSetting(gconstRegName, "OPTION", "SPv3", gintSPv3)
+	
+		Me.Close()
+	End Sub
+	
 	Private Sub frmTenav3_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
 		Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)
 		If KeyAscii = 27 And gintDAME = 1 Then
