@@ -331,5 +331,180 @@ Partial Public Class frmJyugyo
 
         End If
     End Sub
+
+    Private Sub ComboL_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comboL.Leave
+        On Error Resume Next
+        Dim J As Integer
+
+        If comboL.SelectedIndex >= 0 And comboL.SelectedIndex <> Define.JUGYO(JNO).CRLT(0).intL Then
+            If sFin = True Then
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                Define.gintUpdateFlg = 1
+                Call sItteJ(JNO)
+            End If
+            ' sJchange sets the subject, and the room too when it was the old subject's own room.
+            J = Define.JUGYO(JNO).CRLT(0).intL
+            sJchange(JNO, 3, J, comboL.SelectedIndex)
+            Define.JUGYO(JNO).CRLT(0).intL = comboL.SelectedIndex
+            grdJyu(0, JNO).Value = ""
+            grdJyu(3, JNO).Value = Trim(Define.Lesson(Define.JUGYO(JNO).CRLT(0).intL).strName)
+            grdJyu(5, JNO).Value = Trim(Define.Room(Define.JUGYO(JNO).CRLT(0).intR).strName)
+        End If
+        comboL.Visible = False
+        If GrdFlg = 0 Then
+            grdJyu.Enabled = True
+            grdJyu.Focus()
+        End If
+
+        Call sJSSETALL(False)
+        Call sfrmPaintALL()
+    End Sub
+
+    Private Sub comboR_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles comboR.KeyUp
+        Dim KeyCode As Integer = eventArgs.KeyValue ' Win32のキーコード
+        If KeyCode = System.Windows.Forms.Keys.Enter Then
+            KeyCode = 0
+            Call comboR_Leave(comboR, New System.EventArgs())
+        ElseIf KeyCode = System.Windows.Forms.Keys.Escape Then
+            comboR.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intR
+            KeyCode = 0
+            Call comboR_Leave(comboR, New System.EventArgs())
+        End If
+    End Sub
+
+    Private Sub comboR_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comboR.Leave
+        On Error Resume Next
+        Dim J As Integer
+
+        If comboR.SelectedIndex >= 0 And comboR.SelectedIndex <> Define.JUGYO(JNO).CRLT(0).intR Then
+            If sFin = True Then
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                Define.gintUpdateFlg = 1
+                Call sItteJ(JNO)
+            End If
+            J = Define.JUGYO(JNO).CRLT(0).intR
+            sJchange(JNO, 2, J, comboR.SelectedIndex)
+            Define.JUGYO(JNO).CRLT(0).intR = comboR.SelectedIndex
+            grdJyu(0, JNO).Value = ""
+            grdJyu(5, JNO).Value = Trim(Define.Room(Define.JUGYO(JNO).CRLT(0).intR).strName)
+        End If
+        comboR.Visible = False
+        If GrdFlg = 0 Then
+            grdJyu.Enabled = True
+            grdJyu.Focus()
+        End If
+
+        Call sJSSETALL(False)
+        Call sfrmPaintALL()
+    End Sub
+
+    Private Sub comboT_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles comboT.KeyUp
+        Dim KeyCode As Integer = eventArgs.KeyValue ' Win32のキーコード
+        If KeyCode = System.Windows.Forms.Keys.Enter Then
+            KeyCode = 0
+            Call comboT_Leave(comboT, New System.EventArgs())
+        ElseIf KeyCode = System.Windows.Forms.Keys.Escape Then
+            comboT.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intT
+            KeyCode = 0
+            Call comboT_Leave(comboT, New System.EventArgs())
+        End If
+    End Sub
+
+    Private Sub comboT_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comboT.Leave
+        On Error Resume Next
+        Dim J As Integer
+
+        If comboT.SelectedIndex >= 0 And comboT.SelectedIndex <> Define.JUGYO(JNO).CRLT(0).intT Then
+            If sFin = True Then
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                Define.gintUpdateFlg = 1
+                Call sItteJ(JNO)
+            End If
+            J = Define.JUGYO(JNO).CRLT(0).intT
+            sJchange(JNO, 4, J, comboT.SelectedIndex)
+            Define.JUGYO(JNO).CRLT(0).intT = comboT.SelectedIndex
+            grdJyu(0, JNO).Value = ""
+            grdJyu(2, JNO).Value = Trim(Define.Teach(Define.JUGYO(JNO).CRLT(0).intT).strName)
+        End If
+        comboT.Visible = False
+        If GrdFlg = 0 Then
+            grdJyu.Enabled = True
+            grdJyu.Focus()
+        End If
+
+        Call sJSSETALL(False)
+        Call sfrmPaintALL()
+    End Sub
+
+    Private Sub ComboN_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles ComboN.KeyUp
+        Dim KeyCode As Integer = eventArgs.KeyValue ' Win32のキーコード
+        If KeyCode = System.Windows.Forms.Keys.Enter Then
+            KeyCode = 0
+            Call ComboN_Leave(ComboN, New System.EventArgs())
+        ElseIf KeyCode = System.Windows.Forms.Keys.Escape Then
+            ComboN.SelectedIndex = Define.JUGYO(JNO).numMAX
+            KeyCode = 0
+            Call ComboN_Leave(ComboN, New System.EventArgs())
+        End If
+    End Sub
+
+    Private Sub ComboN_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboN.Leave
+        On Error Resume Next
+
+        ' The list index is the slot count: item 0 is "未設定" and items 1 to 32 read "1" to "32".
+        If ComboN.SelectedIndex >= 0 And ComboN.SelectedIndex <> Define.JUGYO(JNO).numMAX Then
+            If sFin = True Then
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                Define.gintUpdateFlg = 1
+                Call sItteJ(JNO)
+            End If
+            sJNumMAX(JNO, ComboN.SelectedIndex)
+            grdJyu(0, JNO).Value = ""
+        End If
+        ComboN.Visible = False
+        If GrdFlg = 0 Then
+            grdJyu.Enabled = True
+            grdJyu.Focus()
+        End If
+
+        Call sJSSETALL(False)
+        Call sfrmPaintALL()
+    End Sub
+
+    ''' <summary>
+    ''' Gives lesson JJ U slots, as the class window's slot combo does. Dropped slots hand their
+    ''' period back to gintKihon. Kept slots are marked ○, each its own block, and new ones get code
+    ''' 10.
+    ''' </summary>
+    Private Sub sJNumMAX(ByVal JJ As Integer, ByVal U As Integer)
+        Dim K, S As Integer
+        ' This must run before the loop below clears intDnum and intHnum.
+        For S = U + 1 To Define.JUGYO(JJ).numMAX
+            K = Define.JUGYO(JJ).intDnum(S)
+            Define.JUGYO(JJ).iOPT(K, Define.JUGYO(JJ).intHnum(S)) = Define.gintKihon.iNM(K, Define.JUGYO(JJ).intHnum(S))
+        Next S
+        Define.JUGYO(JJ).numMAX = U
+        ' True is -1, so "-x * (S <= U)" keeps x for slots 1 to U and gives 0 beyond U.
+        For S = 1 To 32
+            If S <= U And Define.JUGYO(JJ).intHOPT(S) = 0 Then
+                Define.JUGYO(JJ).intHOPT(S) = 10
+            Else
+                Define.JUGYO(JJ).intHOPT(S) = -Define.JUGYO(JJ).intHOPT(S) * (S <= U)
+            End If
+            If S <= U Then
+                Mid(Define.JUGYO(JJ).CRLT(0).jFlg, S, 1) = "○"
+            Else
+                Mid(Define.JUGYO(JJ).CRLT(0).jFlg, S, 1) = "　"
+            End If
+            Define.JUGYO(JJ).intDnum(S) = -Define.JUGYO(JJ).intDnum(S) * (S <= U)
+            Define.JUGYO(JJ).intHnum(S) = -Define.JUGYO(JJ).intHnum(S) * (S <= U)
+            Define.JUGYO(JJ).intJnum(S) = -S * (S <= U)
+            Define.JUGYO(JJ).intKnum(S) = -S * (S <= U)
+        Next S
+    End Sub
 #End Region
 End Class

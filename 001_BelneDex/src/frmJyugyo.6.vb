@@ -45,6 +45,35 @@ Private Sub Picture3_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs
     End If
 
 End Sub
+Private Sub Command4_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Command4_0.Click, _Command4_1.Click, _Command4_2.Click
+    Dim Index As Integer = eventSender.Tag
+    Dim i, k As Integer
+    Select Case Index
+        Case 0 '先生サーチ
+            ' The teacher list takes the grid's place; Picture3_MouseUp sets iSerch and brings the
+            ' grid back.
+            Picture3.Visible = True
+            Call Picture3_GotFocus(Picture3, New System.EventArgs())
+        Case 1, 2 '次へ・前へ
+            ' Steps from the current lesson to the next (1) or previous (2) lesson of teacher
+            ' iSerch, wrapping round the list.
+            For i = 1 To gintJyugyo
+                If Index = 1 Then
+                    k = (Math.Max(JNO, 0) + i - 1) Mod gintJyugyo + 1
+                Else
+                    k = (Math.Max(JNO, 1) - 1 - i + gintJyugyo) Mod gintJyugyo + 1
+                End If
+                If JUGYO(k).CRLT(0).intT = iSerch Then
+                    grdJyu.ClearSelection()
+                    grdJyu.CurrentCell = grdJyu(2, k)
+                    grdJyu(2, k).Selected = True
+                    Exit Sub
+                End If
+            Next i
+            MsgBox("この先生の授業は登録されていません", MsgBoxStyle.Exclamation, "授業のサーチ")
+    End Select
+End Sub
+
 Private Sub Picture3_Paint(ByVal eventSender As System.Object)
     Call ClsP(Picture3)
 	Dim X As Integer
@@ -313,6 +342,179 @@ Private Sub grdJyu_Deleted() Handles grdJyu.Deleted
     Next i
     Call frmJyugyo_Paint(Me, True)
 
+End Sub
+Private Sub grdJyu_Pasted() Handles grdJyu.Pasted
+    Dim ErrComboC, ErrComboR, ErrComboL, ErrComboT, ErrTensuu As Boolean
+    Dim ErrMsg, V As String
+    Dim C1, C2, R1, R2, iR, iC, U As Integer
+    ' The pasted block is what the grid leaves selected.
+    If Not grdJyu.SColRowRange(C1, C2, R1, R2) Then Exit Sub
+    If R1 < 1 Then R1 = 1
+    ' One undo step for the whole paste, taken before any lesson changes.
+    TesuCNT += 1
+    ItteCount += 1
+    gintUpdateFlg = 1
+    sItteJ(0)
+    ' Rows past the last lesson become new lessons, set up as the blank row's double-click does.
+    Do While gintJyugyo < R2
+        sItteJ(gintJyugyo + 1)
+        gintJyugyo = gintJyugyo + 1
+        ReDim Preserve JUGYO(gintJyugyo + 1)
+        JUGYO(gintJyugyo + 1).Initialize()
+        JUGYO(gintJyugyo) = New TblAllJYUGYO(True)
+        JUGYO(gintJyugyo).iOPT = CType(gintKihon.iNM.Clone, Integer(,))
+        JUGYO(gintJyugyo).strName = ""
+        JUGYO(gintJyugyo).strName1 = ""
+        JUGYO(gintJyugyo).strName2 = ""
+        Mid(JUGYO(gintJyugyo).CRLT(0).jFlg, 1, 1) = "○"
+        JUGYO(gintJyugyo).intJnum(1) = 1
+        JUGYO(gintJyugyo).intKnum(1) = 1
+        JUGYO(gintJyugyo).intHOPT(1) = 10
+    Loop
+    For iR = R1 To R2
+        ' A lesson whose teacher, subject, class, room or slot count is pasted loses its placed
+        ' pieces first, as a pasted elective group does (sOutS). A name alone keeps them.
+        If C1 <= 6 And C2 >= 2 Then sOutJ(iR)
+        For iC = C1 To C2
+            V = Trim(CStr(grdJyu(iC, iR).Value))
+            ' A name must match a list entry exactly; its position in the list is the stored
+            ' number. Unmatched values are left out and reported.
+            Select Case iC
+                Case 1
+                    JUGYO(iR).strName = V
+                    JUGYO(iR).strName1 = V
+                    JUGYO(iR).strName2 = V
+                Case 2
+                    If comboT.Items.Contains(V) Then JUGYO(iR).CRLT(0).intT = comboT.Items.IndexOf(V) Else ErrComboT = True
+                Case 3
+                    If comboL.Items.Contains(V) Then JUGYO(iR).CRLT(0).intL = comboL.Items.IndexOf(V) Else ErrComboL = True
+                Case 4
+                    If comboC.Items.Contains(V) Then JUGYO(iR).CRLT(0).intC = comboC.Items.IndexOf(V) Else ErrComboC = True
+                Case 5
+                    If comboR.Items.Contains(V) Then JUGYO(iR).CRLT(0).intR = comboR.Items.IndexOf(V) Else ErrComboR = True
+                Case 6
+                    If Integer.TryParse(StrConv(V, VbStrConv.Narrow), U) AndAlso U >= 0 AndAlso U <= 32 Then sJNumMAX(iR, U) Else ErrTensuu = True
+                Case Is >= 7
+                    ' The slot marks come from the lesson, so pasted text there is dropped.
+                    grdJyu(iC, iR).Value = ""
+            End Select
+        Next iC
+    Next iR
+    If ErrComboC Or ErrComboR Or ErrComboL Or ErrComboT Or ErrTensuu Then
+        ErrMsg = "クリップボードの中に、現在の設定にはない　"
+        If ErrComboC Then ErrMsg &= "クラス・"
+        If ErrComboR Then ErrMsg &= "教室・"
+        If ErrComboL Then ErrMsg &= "科目・"
+        If ErrComboT Then ErrMsg &= "先生・"
+        If ErrTensuu Then ErrMsg &= "単位数・"
+        ErrMsg = ErrMsg.Remove(ErrMsg.Length - 1, 1) & "　がありました。" & vbNewLine &
+            "一部の貼り付けが反映されませんでした。"
+        MsgBox(ErrMsg, MsgBoxStyle.OkOnly, "コピー＆ペーストの失敗")
+    End If
+    Call sJSSETALL(False)
+    grdJyu_ALL()
+    Call frmJyugyo_Paint(Me, True)
+    Call sfrmPaintALLnMe(Me)
+End Sub
+Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+    Me.Close()
+End Sub
+Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command2.Click
+    ' The guide is one PDF, so no page is named.
+    subHELPOpen("")
+End Sub
+Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Command3_1.Click, _Command3_3.Click, _Command3_4.Click
+    Dim Index As Integer = eventSender.Tag
+    TesuCNT = TesuCNT + 1
+    ItteCount = ItteCount + 1
+    gintUpdateFlg = 1
+    Call sItteJ(0)
+    ' 1 クラス順, 3 科目順, 4 先生順. OrderBy is stable, so lessons with the same key keep their
+    ' order.
+    Dim srt() As TblAllJYUGYO = JUGYO.Skip(1).Take(gintJyugyo).OrderBy(Function(jy) If(Index = 1, jy.CRLT(0).intC, If(Index = 3, jy.CRLT(0).intL, jy.CRLT(0).intT))).ToArray()
+    Array.Copy(srt, 0, JUGYO, 1, gintJyugyo)
+    ' intNum still holds the old numbers, which ReNumJyugyo maps onto the new rows in the placed
+    ' pieces.
+    Call ReNumJyugyo()
+    Call sJSSETALL(True)
+    Call sfrmPaintALL()
+End Sub
+Private Sub Command5_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command5.Click
+    frmMark.Instance.Show()
+    frmMark.Instance.BringToFront()
+End Sub
+Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
+    ' The static flag blocks a second click while one undo step runs. Nothing runs while
+    ' gintDAME > 0.
+    Static geOnFlg As Boolean
+    If geOnFlg = True Then Exit Sub
+    If gintDAME > 0 Then Exit Sub
+    geOnFlg = True
+    ItteModosi.sItteModosi()
+    geOnFlg = False
+End Sub
+Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
+    ' The dialogs that follow (subject, class, room) add the lessons, refresh this grid and enable
+    ' the main window again.
+    mdi2020.Instance.Enabled = False
+    frmJTeachSEL.Instance.ShowDialog(mdi2020.Instance)
+End Sub
+Private Sub Command8_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command8.Click
+    mdi2020.Instance.Enabled = False
+    frmJTeachDSEL.Instance.ShowDialog(mdi2020.Instance)
+End Sub
+Private Sub Command9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command9.Click
+    ' The same guard applies as on Command6.
+    Static geOnFlg As Boolean
+    If geOnFlg = True Then Exit Sub
+    If gintDAME > 0 Then Exit Sub
+    geOnFlg = True
+    ItteModosi.sItteModosiUndo()
+    geOnFlg = False
+End Sub
+Private Sub Command10_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command10.Click
+    Dim i, k As Integer
+    ' From the lesson after the current one, wrapping round, the first lesson with no class, room,
+    ' subject or teacher (the test of sJSoutALL) is selected.
+    For i = 1 To gintJyugyo
+        k = (Math.Max(JNO, 0) + i - 1) Mod gintJyugyo + 1
+        If JUGYO(k).CRLT(0).intC = 0 Or JUGYO(k).CRLT(0).intR = 0 Or JUGYO(k).CRLT(0).intL = 0 Or JUGYO(k).CRLT(0).intT = 0 Then
+            grdJyu.ClearSelection()
+            grdJyu.CurrentCell = grdJyu(1, k)
+            grdJyu(1, k).Selected = True
+            Exit Sub
+        End If
+    Next i
+    MsgBox("未設定の項目がある授業はありません", MsgBoxStyle.Information, "未設定チェック")
+End Sub
+Private Sub Command11_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command11.Click
+    ' 0 sets the IDs of the lessons (1 is the elective groups).
+    giJIDJS = 0
+    frmJID.Instance.ShowDialog(mdi2020.Instance)
+End Sub
+Private Sub Command12_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command12.Click
+    ' The sizes sGetRegJ starts from, in its 15-per-pixel units, saved at once.
+    Dim ColW() As Integer = {0, 980, 1080, 1080, 900, 900, 560}
+    Dim iI As Integer
+    Me.Width = CInt(603 / GSngSysFntHRatio)
+    Me.Height = CInt(445 / GSngSysFntHRatio)
+    For iI = 1 To 38
+        If iI <= 6 Then grdJyu.Columns(iI).Width = ColW(iI) / 15 / GSngSysFntHRatio Else grdJyu.Columns(iI).Width = CInt(22 / GSngSysFntHRatio)
+    Next iI
+    sSaveRegJ()
+End Sub
+''' <summary>
+''' Brings the form back in step after lessons were added, removed or reordered elsewhere: the
+''' grid is rebuilt, the lists are refilled and JNO stays within the lessons.
+''' </summary>
+Public Sub frmJyugyo_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.DoubleClick
+    If JNO > gintJyugyo Then JNO = gintJyugyo
+    CCHGFlg0 = -1
+    RCHGFlg0 = -1
+    LCHGFlg0 = -1
+    TCHGFlg0 = -1
+    grdJyu_ALL()
+    Call frmJyugyo_Paint(Me, True)
 End Sub
 #Region " ninnzuu load "
     Dim ni As Integer

@@ -602,4 +602,124 @@ Partial Public Class frmSJyugyo
 		
 		Call CMBSLeave(0)
 	End Sub
+	
+	Private Sub comboT_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles comboT.KeyUp
+		Dim KeyCode As Integer = eventArgs.KeyValue
+		Select Case KeyCode
+			Case System.Windows.Forms.Keys.Return
+				KeyCode = 0
+				comboT_Leave(comboT, New System.EventArgs())
+			Case System.Windows.Forms.Keys.Escape
+				comboT.SelectedIndex = Sentaku(SNo).CRLT(JNO).intT
+				KeyCode = 0
+				comboT_Leave(comboT, New System.EventArgs())
+		End Select
+		If KeyCode = 0 Then
+			eventArgs.Handled = True
+		End If
+	End Sub
+	
+	Private Sub comboT_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comboT.Leave
+		'◎先生_LostFocus
+		
+		'チェンジ時のみ、後続の処理実行
+		If sFin = False Then Exit Sub
+		
+		Try
+			Dim Yobimax4 As Integer
+			If Not comboT.SelectedIndex = Sentaku(SNo).CRLT(JNO).intT Then
+				'------------
+				'手直し処理
+				'------------
+				TesuCNT = TesuCNT + 1
+				ItteCount = ItteCount + 1
+				gintUpdateFlg = 1
+				Call sItteS(SNo)
+				
+				Call sSchange(SNo, 4, Sentaku(SNo).CRLT(JNO).intT, comboT.SelectedIndex, JNO)
+				
+				If JNO > Sentaku(SNo).intCRLTMAX Then
+					Yobimax4 = Sentaku(SNo).intCRLTMAX
+					Sentaku(SNo).intCRLTMAX = JNO
+					For jnow As Integer = Yobimax4 To Sentaku(SNo).intCRLTMAX
+						For j As Integer = 1 To Sentaku(SNo).numMAX
+							Mid(Sentaku(SNo).CRLT(jnow).jFlg, j, 1) = "○"
+						Next j
+					Next jnow
+				End If
+				
+				If Not comboT.SelectedIndex < 0 Then
+					Sentaku(SNo).CRLT(JNO).intT = comboT.SelectedIndex
+					grdSJyu(2, JNO).Value = Trim(CMBGetItemString(comboT, comboT.SelectedIndex))
+				End If
+			End If
+			comboT.Visible = False
+
+			grdSJyu.Focus()
+
+			For YSS As Integer = 1 To grdSJyu.RowCount - 1
+				grdSJyu(0, YSS).Value = "" '行ヘッダー
+			Next
+
+			If PreventDoublePainted = False Then
+				PreventDoublePainted = True
+				sfrmPaintALLnMe(Me)
+				frmSJyugyo_Paint(Me) '20190111
+
+				PreventDoublePainted = False
+			End If
+
+
+		Catch ex As Exception
+		End Try
+	End Sub
+	
+	Private Sub ComboZ_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles ComboZ.KeyUp
+		Dim KeyCode As Integer = eventArgs.KeyValue
+		' The list commits each choice as it is made, so Return and Escape only commit.
+		Select Case KeyCode
+			Case System.Windows.Forms.Keys.Return, System.Windows.Forms.Keys.Escape
+				KeyCode = 0
+				ComboZ_Leave(ComboZ, New System.EventArgs())
+		End Select
+		If KeyCode = 0 Then
+			eventArgs.Handled = True
+		End If
+	End Sub
+	
+	''' <summary>
+	''' Every choice is written to JName(0) at once, not only on Leave.
+	''' </summary>
+	Private Sub ComboZ_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboZ.TextChanged
+		ComboZ_Leave(ComboZ, New System.EventArgs())
+	End Sub
+	
+	Private Sub ComboZ_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboZ.Leave
+		'◎授業タイプ_LostFocus
+		' SentakuCHG refills the list with the box disabled, and the paint selects the stored type
+		' while sFin is False; neither is an edit.
+		If sFin = False Or ComboZ.Enabled = False Or SNo < 1 Then Exit Sub
+		If ComboZ.Text <> Trim(Sentaku(SNo).JName(0)) Then
+			TesuCNT = TesuCNT + 1
+			ItteCount = ItteCount + 1
+			gintUpdateFlg = 1
+			Call sItteS(SNo)
+			Sentaku(SNo).JName(0) = ComboZ.Text
+		End If
+	End Sub
+	
+	''' <summary>
+	''' Shows the elective group chosen in ComboS (item n is group n). Index is the control-array
+	''' index the callers still pass; there is only one ComboS.
+	''' </summary>
+	Private Sub CMBSLeave(ByVal Index As Integer)
+		If ComboS.SelectedIndex < 0 Or ComboS.SelectedIndex = SNo Then Exit Sub
+		SNo = ComboS.SelectedIndex
+		grdSJyu_ALL()
+		If PreventDoublePainted = False Then
+			PreventDoublePainted = True
+			frmSJyugyo_Paint(Me)
+			PreventDoublePainted = False
+		End If
+	End Sub
 End Class

@@ -126,6 +126,16 @@ Partial Public Class frmSJyugyo
         MouseFlg = 0
     End Sub
 
+    ''' <summary>
+    ''' Brings the form back in step after groups were added, removed or reordered elsewhere, as the
+    ''' repaint of every window does (FrmTHREAD); SentakuCHG2 keeps SNo within the groups.
+    ''' </summary>
+    Private Sub frmSJyugyo_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.DoubleClick
+        SentakuCHG2()
+        grdSJyu_ALL()
+        frmSJyugyo_Paint(Me)
+    End Sub
+
     Public Sub frmSJyugyo_Paint(ByVal eventSender As System.Object)
         Dim RowI, I, ST, ED, KAKU As Integer
         Dim CK, TK As Integer

@@ -462,4 +462,108 @@ Partial Public Class frmSJyugyo
         DwnFlg = 1
     End Sub
 
+    ''' <summary>
+    ''' Places the clicked day and period as a fixed elective, or releases it, as the lesson window's
+    ''' Picture1_MouseUp does for a lesson. The piece is the one already there, or else the selected
+    ''' period column (8 is piece 1); pieces sharing its intJnum go as one block.
+    ''' </summary>
+    Private Sub Picture1_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseUp
+        Dim XX, yy, k, TmpS, TmpJ, NumS, Res As Integer
+
+        If DwnFlg = 0 Then Exit Sub
+        ' Cleared here so that each press places or releases at most once.
+        DwnFlg = 0
+        If SNo < 1 OrElse pXX = 0 OrElse pYY = 0 Then Exit Sub
+        If Sentaku(SNo).numMAX <= 0 Then Exit Sub
+        ' The pitch Picture1_Paint stored turns the point into a 1-based day and period.
+        XX = Int(eventArgs.X / pXX) + 1
+        yy = Int(eventArgs.Y / pYY) + 1
+        If XX < 1 OrElse XX > gintDay OrElse yy < 1 OrElse yy > gintHour Then Exit Sub
+
+        TmpS = 0
+        For k = 1 To Sentaku(SNo).numMAX
+            If Sentaku(SNo).intDnum(k) = XX And Sentaku(SNo).intHnum(k) = yy Then
+                TmpS = k
+                Exit For
+            End If
+        Next k
+        If TmpS = 0 Then
+            TmpS = JCNO - 7
+            If TmpS < 1 Or TmpS > Sentaku(SNo).numMAX Then TmpS = 1
+        End If
+        NumS = 0
+        TmpJ = Sentaku(SNo).intJnum(TmpS)
+        For k = 1 To Sentaku(SNo).numMAX
+            If Sentaku(SNo).intJnum(k) = TmpJ Then
+                If NumS = 0 Then TmpS = k
+                NumS += 1
+            End If
+        Next k
+        ' Every row taking part needs its class and subject, its room (unless gSPFlg2 >= 5) and its
+        ' teacher (unless gSPFlg >= 5).
+        For k = 1 To Sentaku(SNo).intCRLTMAX
+            With Sentaku(SNo).CRLT(k)
+                If Mid(.jFlg, TmpS, 1) = "○" And (.intC = 0 Or (.intR = 0 And gSPFlg2 < 5) Or .intL = 0 Or (.intT = 0 And gSPFlg < 5)) Then
+                    MsgBox("授業を駒入れするために必要な設定項目が不足しています。設定を確認してください。", MsgBoxStyle.OkOnly, "確定授業")
+                    Exit Sub
+                End If
+            End With
+        Next k
+
+        ' 1, 9 and 57 (the homeroom period) are free; 30s are placed and 40s fixed.
+        Select Case Sentaku(SNo).iOPT(XX, yy)
+            Case 1, 9, 57
+                If Sentaku(SNo).iOPT(XX, yy) = 57 Then
+                    For k = 1 To Sentaku(SNo).intCRLTMAX
+                        If Mid(Sentaku(SNo).CRLT(k).jFlg, TmpS, 1) = "○" AndAlso Array.IndexOf({"LHR", "ＬＨＲ", "学活", "がっかつ", GSTRLHRname}, Trim(Lesson(Sentaku(SNo).CRLT(k).intL).strName)) < 0 Then
+                            MsgBox("ＬＨＲの時間に他の授業を配置することはできません", MsgBoxStyle.OkOnly, "確定授業の配置エラー")
+                            Exit Sub
+                        End If
+                    Next k
+                End If
+                Res = fschkCRLT2(SNo, TmpS, NumS, XX, yy)
+                Select Case Res
+                    Case 0 To 9, 55 To 59
+                        ' 55 and up: a class or room already has a fixed lesson at this time.
+                        If Res >= 55 Then
+                            If MsgBox("確定授業がすでに配置されています。同じ時間に重複して授業を配置してよろしいですか？", MsgBoxStyle.OkCancel, "確定授業の重複配置") = MsgBoxResult.Cancel Then Exit Sub
+                        End If
+                        TesuCNT += 1
+                        ItteCount += 1
+                        sItteS(SNo)
+                        sSetKakutei2(2, SNo, TmpS, NumS, XX, yy)
+                        ' The next click places the piece after this block, back to piece 1 after the
+                        ' last.
+                        If TmpS + NumS <= Sentaku(SNo).numMAX Then JCNO = TmpS + NumS + 7 Else JCNO = 8
+                    Case 10
+                        MsgBox("先生の禁制時間があるので確定授業を配置できません", MsgBoxStyle.Exclamation, "確定授業")
+                    Case 20
+                        MsgBox("科目の禁制時間から始まる確定授業を配置できません", MsgBoxStyle.Exclamation, "確定授業")
+                    Case 30
+                        MsgBox("クラスや教室の授業時間からはみ出します", MsgBoxStyle.Exclamation, "確定授業")
+                    Case 40
+                        MsgBox("他の確定授業が配置されています", MsgBoxStyle.Exclamation, "確定授業")
+                End Select
+            Case 30, 31, 32, 33
+                ' A placed block goes back to the remaining pieces.
+                TesuCNT += 1
+                ItteCount += 1
+                sItteS(SNo)
+                sOutKakutei2(2, SNo, TmpS, NumS, XX, yy)
+            Case 40, 41, 42, 43
+                ' A fixed block stays where it is but is no longer fixed: 40s become 30s.
+                TesuCNT += 1
+                ItteCount += 1
+                sItteS(SNo)
+                For k = TmpS To TmpS + NumS - 1
+                    Sentaku(SNo).iOPT(Sentaku(SNo).intDnum(k), Sentaku(SNo).intHnum(k)) -= 10
+                    Sentaku(SNo).intHOPT(k) -= 10
+                Next k
+            Case 17
+                MsgBox("振替先に授業を配置することはできません", MsgBoxStyle.OkOnly, "確定授業の配置エラー")
+        End Select
+        sJSSETALL(True)
+        sfrmPaintALL()
+    End Sub
+
 End Class

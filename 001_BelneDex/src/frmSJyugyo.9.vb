@@ -249,6 +249,168 @@ Partial Public Class frmSJyugyo
         frmSJyugyo_Paint(Me)
     End Sub
 
+    Private Sub Command1_Click(sender As Object, e As EventArgs) Handles Command1.Click
+        Me.Close()
+    End Sub
+
+    Private Sub Command3_Click(sender As Object, e As EventArgs) Handles _Command3_0.Click, _Command3_1.Click, _Command3_2.Click, _Command3_3.Click, _Command3_4.Click, _Command3_5.Click
+        Dim Index As Integer = sender.Tag
+        Dim tmpNum, wno As Integer
+        Select Case Index
+            Case 0 '変更
+                If SNo < 1 Then Exit Sub
+                ' frmSName takes back this step when it is cancelled.
+                TesuCNT += 1
+                ItteCount += 1
+                gintUpdateFlg = 1
+                sItteS(SNo)
+                gstrSNAME = Trim(Sentaku(SNo).strName)
+                gstrSNAME1 = Trim(Sentaku(SNo).strName1)
+                gstrSNAME2 = Trim(Sentaku(SNo).strName2)
+                gintSTANI = Sentaku(SNo).numMAX
+                gintSNameSS = SNo
+                ' 1: 登録済の選択･合同授業の変更
+                gintSNameSFlg = 1
+                frmSName.Instance.ShowDialog(mdi2020.Instance)
+                sfrmPaintALL()
+            Case 1 '追加登録
+                ' The elective list window's 追加 registers a new group and opens it here.
+                frmSentakuA.Instance.Command2_Click(sender, e)
+            Case 2 '選択授業削除
+                ' The group shown here starts ticked. ReNumSJyugyo gets the count from before the
+                ' dialog.
+                SelSentaku = SNo
+                wno = gintSJyugyo
+                FrmSDelNew.Instance.ShowDialog(mdi2020.Instance)
+                ReNumSJyugyo(wno)
+                sfrmPaintALL()
+            Case 3 '全複写
+                If SNo < 1 Then Exit Sub
+                wkSENTAKU = Sentaku(SNo).Clones
+                ' 全貼付 starts disabled and has something to paste from here on.
+                _Command3_4.Enabled = True
+            Case 4 '全貼付
+                If SNo < 1 Then Exit Sub
+                TesuCNT += 1
+                ItteCount += 1
+                gintUpdateFlg = 1
+                sItteS(SNo)
+                ' The group keeps its own number, as a pasted copy does in the elective list.
+                tmpNum = Sentaku(SNo).intNum
+                Sentaku(SNo) = wkSENTAKU.Clones
+                Sentaku(SNo).intNum = tmpNum
+                sJSSETALL(True)
+                sfrmPaintALL()
+            Case 5 '選択授業Jump
+                ' frmSSelect sets ComboS to the group chosen there.
+                frmSSelect.Instance.ShowDialog(mdi2020.Instance)
+        End Select
+    End Sub
+
+    Private Sub Command4_Click(sender As Object, e As EventArgs) Handles _Command4_0.Click, _Command4_1.Click
+        Dim Index As Integer = sender.Tag
+        Dim k As Integer
+        If gintSJyugyo < 1 Then Exit Sub
+        ' 0 次へ, 1 前へ, wrapping round the groups. ComboS_SelectedIndexChanged shows the group.
+        If Index = 0 Then k = SNo + 1 Else k = SNo - 1
+        If k > gintSJyugyo Then k = 1
+        If k < 1 Then k = gintSJyugyo
+        ComboS.SelectedIndex = k
+    End Sub
+
+    Private Sub Command5_Click(sender As Object, e As EventArgs) Handles Command5.Click
+        frmMark.Instance.Show()
+        frmMark.Instance.BringToFront()
+    End Sub
+
+    Private Sub Command6_Click(sender As Object, e As EventArgs) Handles Command6.Click
+        ' The static flag blocks a second click while one undo step runs. Nothing runs while
+        ' gintDAME > 0.
+        Static geOnFlg As Boolean
+        If geOnFlg Then Exit Sub
+        If gintDAME > 0 Then Exit Sub
+        geOnFlg = True
+        ItteModosi.sItteModosi()
+        geOnFlg = False
+    End Sub
+
+    Private Sub Command7_Click(sender As Object, e As EventArgs) Handles Command7.Click
+        ' The same guard applies as on Command6.
+        Static geOnFlg As Boolean
+        If geOnFlg Then Exit Sub
+        If gintDAME > 0 Then Exit Sub
+        geOnFlg = True
+        ItteModosi.sItteModosiUndo()
+        geOnFlg = False
+    End Sub
+
+    Private Sub Command8_Click(sender As Object, e As EventArgs) Handles Command8.Click
+        frmSSort.Instance.ShowDialog(mdi2020.Instance)
+        ' SNo follows its group to the new place. intNum still holds the numbers from before the
+        ' sort until ReNumSJyugyo runs.
+        For kw As Integer = 1 To gintSJyugyo
+            If Sentaku(kw).intNum = SNo Then
+                SNo = kw
+                Exit For
+            End If
+        Next
+        ReNumSJyugyo(gintSJyugyo)
+        sJSSETALL(False)
+        sfrmPaintALL()
+    End Sub
+
+    Private Sub Command9_Click(sender As Object, e As EventArgs) Handles Command9.Click
+        If SNo < 1 Then Exit Sub
+        Dim lngC As Integer = Sentaku(SNo).lngColor
+        ' lngC stays as it was when the colour dialog is cancelled.
+        comColorSetl(lngC)
+        If lngC <> Sentaku(SNo).lngColor Then
+            TesuCNT += 1
+            ItteCount += 1
+            gintUpdateFlg = 1
+            sItteS(SNo)
+            Sentaku(SNo).lngColor = lngC
+            sfrmPaintALL()
+        End If
+    End Sub
+
+    Private Sub Command10_Click(sender As Object, e As EventArgs) Handles Command10.Click
+        Dim i, k, r As Integer
+        ' From the group after the current one, wrapping round, the first group with a row that has
+        ' no class, room, subject or teacher (the test of sJSoutALL) is shown.
+        For i = 1 To gintSJyugyo
+            k = (Math.Max(SNo, 0) + i - 1) Mod gintSJyugyo + 1
+            For r = 1 To Sentaku(k).intCRLTMAX
+                If Sentaku(k).CRLT(r).intC = 0 Or Sentaku(k).CRLT(r).intR = 0 Or Sentaku(k).CRLT(r).intL = 0 Or Sentaku(k).CRLT(r).intT = 0 Then
+                    ComboS.SelectedIndex = k
+                    Exit Sub
+                End If
+            Next r
+        Next i
+        MsgBox("未設定の項目がある選択授業はありません", MsgBoxStyle.Information, "未設定チェック")
+    End Sub
+
+    Private Sub Command11_Click(sender As Object, e As EventArgs) Handles Command11.Click
+        ' 1 sets the IDs of the elective groups; giJIDSS offers the shown group on its own.
+        giJIDJS = 1
+        giJIDSS = Math.Max(SNo, 0)
+        frmJID.Instance.ShowDialog(mdi2020.Instance)
+    End Sub
+
+    Private Sub Command12_Click(sender As Object, e As EventArgs) Handles Command12.Click
+        ' The sizes sGetRegS starts from, in its 15-per-pixel units, saved at once.
+        Dim ColW() As Integer = {0, 980, 1080, 1080, 900, 900, 460}
+        Me.Width = 527
+        Me.Height = 380 / GSngSysFntHRatio
+        For i As Integer = 1 To 6
+            grdSJyu.Columns(i).Width = ColW(i) / 15 / GSngSysFntHRatio
+        Next i
+        For i As Integer = 8 To 39
+            grdSJyu.Columns(i).Width = 23 / GSngSysFntHRatio
+        Next i
+        sSaveRegS()
+    End Sub
+
 
     Private Sub grdSJyu_Scroll(sender As Object, e As ScrollEventArgs) Handles grdSJyu.Scroll
         If Not Me.Visible Then Exit Sub
