@@ -910,7 +910,7 @@ Partial Public Class frmsinki
                     ' The next screen depends on the mode: the setup wizard for a new timetable,
                     ' the report for a change, and the exam view after sJSswapp.
                     If sinkiMODE = 0 Then
-                        frmSetteiWZS.Instance.Show()
+                        frmSetteiWZ.Instance.Show()
                         Application.DoEvents()
                     ElseIf sinkiMODE = 1 Then
                         gintDAME = 0
