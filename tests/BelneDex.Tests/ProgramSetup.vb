@@ -82,7 +82,7 @@ Public Module ProgramSetup
 
     Public ReadOnly Property AppDir As String
         Get
-            Return IO.Path.GetDirectoryName(GetType(mdi2020).Assembly.Location) & IO.Path.DirectorySeparatorChar
+            Return IO.Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory).TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         End Get
     End Property
 
@@ -108,13 +108,13 @@ Public Module ProgramSetup
         gintSEIGEN = 300
         subInitTBL()
         For i = 0 To 63
-            ClsO(i) = My.Resources.ResourceManager.GetObject("New_Mark_" & i.ToString)
+            ClsO(i) = Global.BelneDex.My.Resources.Resources.ResourceManager.GetObject("New_Mark_" & i.ToString)
         Next
         For i = 0 To 7
-            SinG(i) = My.Resources.ResourceManager.GetObject("i2000m" & (i + 1).ToString)
-            SinK(i) = My.Resources.ResourceManager.GetObject("i2000n" & (i + 1).ToString)
+            SinG(i) = Global.BelneDex.My.Resources.Resources.ResourceManager.GetObject("i2000m" & (i + 1).ToString)
+            SinK(i) = Global.BelneDex.My.Resources.Resources.ResourceManager.GetObject("i2000n" & (i + 1).ToString)
         Next
-        PictIcnDrg = New Cursor(My.Resources._2003point2.Handle)
+        PictIcnDrg = New Cursor(Global.BelneDex.My.Resources.Resources._2003point2.Handle)
         PictIcnMou = Cursors.Default
         TENAOSI.TenaAflg = 0
         gintPrinter = True

@@ -1,0 +1,57 @@
+Option Strict Off
+Option Explicit On
+
+Public Class StartTests
+
+    ''' <summary>
+    ''' The trial check stays in force: an unregistered start shows the trial's message box over the
+    ''' main window, and answering it ends the program.
+    ''' </summary>
+    <Fact>
+    Public Sub UnregisteredStartShowsTheTrialMessageAndEnds()
+        Dim home = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-home-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(home)
+        Dim start As New ProcessStartInfo("mono", """" & AppDir & "BelneDex.exe""") With {.UseShellExecute = False}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using program = Process.Start(start)
+            Dim box As String = Nothing
+            For i = 1 To 120
+                box = Windows().FirstOrDefault(Function(w) w.Contains("""" & DefinitionOfL.gconstProgramName & """"))
+                If box IsNot Nothing Then Exit For
+                Thread.Sleep(500)
+            Next
+            Assert.NotNull(box)
+            Assert.False(program.HasExited)
+            Process.Start("xdotool", "key --window " & box.Trim().Split(" "c)(0) & " Return").WaitForExit()
+            Assert.True(program.WaitForExit(30000), "the program goes on after the trial message")
+        End Using
+    End Sub
+
+    Private Function Windows() As String()
+        Dim info As New ProcessStartInfo("xwininfo", "-root -tree") With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+        info.EnvironmentVariables("LANG") = "C.UTF-8"
+        Using p = Process.Start(info)
+            Dim text = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Behind the check, the program's own set-up brings up the main window with its menus in the
+    ''' start mode (only new, open and exit usable), and the start window offers its choices.
+    ''' </summary>
+    <Fact>
+    Public Sub SetUpBehindTheCheckShowsTheMainWindowInStartMode()
+        UI.Run(Sub()
+                   ProgramSetup.Start()
+                   Dim main = mdi2020.Instance
+                   Assert.True(main.Visible)
+                   Assert.True(main.IsMdiContainer)
+                   Assert.Equal(0, gintModeFLG)
+                   Assert.True(main.menuShinki.Enabled)
+                   Assert.False(main.menuSave.Enabled)
+               End Sub)
+    End Sub
+End Class
