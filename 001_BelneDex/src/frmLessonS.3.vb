@@ -576,6 +576,11 @@ Partial Public Class frmLessonS
         frmLessonS_Paint(Me)
     End Sub
 
+    ' The list window's cut refreshes the open detail windows by this name (late-bound).
+    Public Sub Form_DblClick()
+        frmLessonS_Paint(Me)
+    End Sub
+
     Private Sub frmLessonS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         frmLessonS_Paint(Me)
     End Sub

@@ -299,6 +299,11 @@ ZZ000:
         frmTeachS_Paint(Me)
     End Sub
 
+    ' The list window's cut refreshes the open detail windows by this name (late-bound).
+    Public Sub Form_DblClick()
+        frmTeachS_Paint(Me)
+    End Sub
+
     Private Sub frmTeachS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Call OnResize(New EventArgs)
         frmTeachS_Paint(Me)
