@@ -35,6 +35,8 @@ Partial Module MainAndSub
 
             PRCHelp = New Process()
             PINFHelp = New ProcessStartInfo(gstrAplPath & "\詳細ガイド.pdf")
+            ' Mono opens no document through the shell on Linux: there the system's viewer is xdg-open.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then PINFHelp = New ProcessStartInfo("xdg-open", """" & PINFHelp.FileName.Replace("\", "/") & """")
 
             PINFHelp.WindowStyle = ProcessWindowStyle.Normal
 
