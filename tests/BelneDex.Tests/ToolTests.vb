@@ -60,4 +60,41 @@ Public Class ToolTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' ウィンドウ>重ねて表示 cascades the open child windows, 並べて表示 tiles them one above the
+    ''' other across the main window; アイコンの整列 lines up the minimised ones.
+    ''' </summary>
+    <Fact>
+    Public Sub WindowMenuLaysOutTheChildWindows()
+        UI.Run(Sub()
+                   ProgramSetup.Start()
+                   Dim main = mdi2020.Instance
+                   main.menuketugoOP_Click(main.menuketugoOP, EventArgs.Empty)
+                   frmAutoReport.Instance.Show()
+                   Dim children = main.MdiChildren
+                   Assert.Equal(2, children.Length)
+                   Try
+                       For Each c In children : c.Location = New Drawing.Point(40, 40) : Next
+                       main._windowitem_0.PerformClick()
+                       Application.DoEvents()
+                       Assert.NotEqual(children(0).Location, children(1).Location)
+                       Assert.Equal(children(0).Left - children(1).Left, children(0).Top - children(1).Top)
+
+                       main._windowitem_1.PerformClick()
+                       Application.DoEvents()
+                       Dim byTop = children.OrderBy(Function(c) c.Top).ToArray()
+                       Assert.Equal(0, byTop(0).Top)
+                       Assert.Equal(byTop(0).Bottom, byTop(1).Top)
+                       Assert.All(children, Sub(c) Assert.Equal(0, c.Left))
+
+                       ' Mono lines minimised children up as they are minimised: アイコンの整列 only
+                       ' has to run.
+                       For Each c In children : c.WindowState = FormWindowState.Minimized : Next
+                       main._windowitem_2.PerformClick()
+                   Finally
+                       For Each c In children : c.Close() : Next
+                   End Try
+               End Sub)
+    End Sub
+
 End Class
