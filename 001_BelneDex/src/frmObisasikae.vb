@@ -77,14 +77,14 @@ Partial Public Class frmObisasikae
 
         'まず授業データの種類の置き換え
         For TT = 1 To Define.gintJyugyo
-            ' Each lesson is cloned and emptied. Every placement is cleared, and numMAX ends at 0
-            ' because K is never raised, so the placements are rebuilt below only from the new
-            ' layout.
+            ' Each lesson is cloned and emptied, as frmMersasikae does: the first K entries, K
+            ' being the number of unplaced ones, stay as unplaced entries, and the placements are
+            ' rebuilt below from the new layout.
             MJUGYO(TT) = JUGYO(TT).Clones '授業データの３次元部分をOPTに移し元を空にして登録する。
             K = 0
             For D = 1 To MJUGYO(TT).numMAX
                 If MJUGYO(TT).intDnum(D) = 0 And MJUGYO(TT).intHnum(D) = 0 Then
-                    Continue For
+                    K = K + 1
                 End If
                 MJUGYO(TT).intDnum(D) = 0
                 MJUGYO(TT).intHnum(D) = 0
@@ -99,7 +99,7 @@ Partial Public Class frmObisasikae
             K = 0
             For D = 1 To MSentaku(TT).numMAX
                 If MSentaku(TT).intDnum(D) = 0 And MSentaku(TT).intHnum(D) = 0 Then
-                    Continue For
+                    K = K + 1
                 End If
                 MSentaku(TT).intDnum(D) = 0
                 MSentaku(TT).intHnum(D) = 0
@@ -177,6 +177,8 @@ Partial Public Class frmObisasikae
                 Else
                     ketugou.MJUGYO(TT).intHOPT(K) = 20
                 End If
+                ' An unplaced entry emptied above becomes a piece of its own.
+                If ketugou.MJUGYO(TT).intJnum(K) = 0 Then ketugou.MJUGYO(TT).intJnum(K) = K : ketugou.MJUGYO(TT).intKnum(K) = K
                 If K < ketugou.MJUGYO(TT).numMAX Then
                     If ketugou.MJUGYO(TT).intDnum(K) = ketugou.MJUGYO(TT).intDnum(K + 1) And ketugou.MJUGYO(TT).intHnum(K) = ketugou.MJUGYO(TT).intHnum(K + 1) - 1 Then
                         If K > 1 And ketugou.MJUGYO(TT).intDnum(K) = ketugou.MJUGYO(TT).intDnum(K - 1) And ketugou.MJUGYO(TT).intHnum(K) = ketugou.MJUGYO(TT).intHnum(K - 1) + 1 Then
@@ -230,6 +232,7 @@ Partial Public Class frmObisasikae
                 Else
                     ketugou.MSentaku(TT).intHOPT(K) = 40
                 End If
+                If ketugou.MSentaku(TT).intJnum(K) = 0 Then ketugou.MSentaku(TT).intJnum(K) = K : ketugou.MSentaku(TT).intKnum(K) = K
                 If K < ketugou.MSentaku(TT).numMAX Then
                     If ketugou.MSentaku(TT).intDnum(K) = ketugou.MSentaku(TT).intDnum(K + 1) And ketugou.MSentaku(TT).intHnum(K) = ketugou.MSentaku(TT).intHnum(K + 1) - 1 Then
                         If K > 1 And ketugou.MSentaku(TT).intDnum(K) = ketugou.MSentaku(TT).intDnum(K - 1) And ketugou.MSentaku(TT).intHnum(K) = ketugou.MSentaku(TT).intHnum(K - 1) + 1 Then

@@ -49,6 +49,8 @@ Partial Module ketugou
         ' Append is False, so an existing file is replaced. A reader must decode the file as
         ' Shift-JIS too.
         streamSAVE = New StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+        ' Lines end in CR LF whatever the system's own line end: the readers split on it.
+        streamSAVE.NewLine = vbCrLf
         '====================================================== ヘッダー部分
 
         streamSAVE.WriteLine("2021," & gintFileState)
@@ -368,6 +370,7 @@ PROC_ERR:
                     ' above was the denied call, writing goes on from the header into the new
                     ' file.
                     streamSAVE = New StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+                    streamSAVE.NewLine = vbCrLf
                     Resume Next
                 End If
             End If

@@ -40,6 +40,8 @@ Partial Module ketugou
         ' Opening with append False empties an existing file at once. An error later leaves only
         ' the lines written so far.
         Dim stw As New System.IO.StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+        ' Lines end in CR LF whatever the system's own line end: the readers split on it.
+        stw.NewLine = vbCrLf
         '出力モード、カンマ、ダブルコーテーションで上書き
         funBunIdeFile = 0
         ' "hh" is the 12-hour clock, so 13:05:09 is written as "01:05:09".
@@ -354,6 +356,7 @@ ErrHandler:
                 ' An error raised here, while the handler is still active, is not caught by
                 ' ErrHandler and passes to the caller.
                 stw = New IO.StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+                stw.NewLine = vbCrLf
                 Resume Next
             End If
             ' If the open at the start failed, the return value here is still 1, the abort code.

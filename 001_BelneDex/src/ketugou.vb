@@ -97,6 +97,17 @@ Partial Module ketugou
         For i = 0 To 16
             MstrHour(i) = gstrHour(i)
         Next
+        ' The school, timetable name, lunch break and subject kinds go unchanged to the split file.
+        For i = 1 To 6
+            MintGakko(i) = gintGakko(i)
+        Next
+        MstrGName = gstrGName : MstrJName = gstrJName : MintHiruyasumi = gintHiruyasumi
+        MintOPTKamMAX = gintOPTKamMAX
+        For i = 0 To 3
+            For j = 0 To 100
+                MintOPTKam(i, j) = gintOPTKam(i, j)
+            Next
+        Next
         '基本設定と配列値更新
         For i = 1 To 12
             For j = 0 To 16
