@@ -41,6 +41,8 @@ Partial Public Module FileInOut2
         ' False overwrites any existing file. The reader must decode with the same Shift-JIS
         ' encoding.
         Dim srite As New StreamWriter(FileName, False, Encoding.GetEncoding("shift_jis")) '上書き
+        ' Lines end in CR LF whatever the system's own line end: funGetIdexFile splits on CR LF.
+        srite.NewLine = vbCrLf
 
         srite.WriteLine("2021," & GintFileState)
         srite.WriteLine("")

@@ -84,6 +84,9 @@ LaboUNLoadAll:
         For Each AAform As Form In Application.OpenForms
             If Not (mdi2020.Instance Is AAform) Then
                 If AAform.Visible Then
+                    ' Each form is enabled again just before its Close: a disabled form ignores
+                    ' Close under Mono, and the scan would then never end.
+                    AAform.Enabled = True
                     AAform.Close()
                     Application.DoEvents()
                     GoTo LaboUNLoadAll

@@ -406,7 +406,8 @@ Partial Public Class frmSJyugyo
         ' A height below 4000 / 15 / GSngSysFntHRatio falls back to 380 / GSngSysFntHRatio. When
         ' nothing is stored, the default is the current height.
         If 15 * Me.Height < 4000 / GSngSysFntHRatio Then Me.Height = 380.0 / GSngSysFntHRatio
-        grdSJyu.Columns(0).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW00", 0)) / GSngSysFntHRatio
+        ' The hidden column's stored width is 0; a width below MinimumWidth throws under Mono.
+        grdSJyu.Columns(0).Width = Math.Max(grdSJyu.Columns(0).MinimumWidth, 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW00", 0)) / GSngSysFntHRatio)
         grdSJyu.Columns(0).Visible = False
         grdSJyu.Columns(1).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW01", 980)) / GSngSysFntHRatio    ''振り分け順序
         grdSJyu.Columns(2).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW02", 1080)) / GSngSysFntHRatio   ''授業名称

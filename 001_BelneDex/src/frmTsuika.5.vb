@@ -394,8 +394,9 @@ Partial Public Class frmTsuika
     Private Sub DGVclass_RowsRemoved(sender As Object, e As DataGridViewRowsRemovedEventArgs) Handles DGVclass.RowsRemoved, DGVroom.RowsRemoved, DGVLesson.RowsRemoved, DGVteach.RowsRemoved
 
 #Enable Warning IDE1006 ' 命名スタイル
-        ' Rows removed down to 0 or 1 are topped back up to 2 rows.
-        If sender.RowCount = 1 OrElse sender.RowCount = 0 Then
+        ' Rows removed down to 0 or 1 are topped back up to 2 rows, but not while the grid is
+        ' disposed (under Mono its columns go first, and rows without columns throw).
+        If (sender.RowCount = 1 OrElse sender.RowCount = 0) AndAlso sender.ColumnCount > 0 Then
             sender.RowCount = 2
         End If
     End Sub

@@ -46,9 +46,15 @@ Public Module UI
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f.Modal AndAlso Not known.Contains(f) Then
+                                       ' A dialog is answered once it is up: its Load may pump messages
+                                       ' (DoEvents) before it joins its handlers. Mono marks that moment
+                                       ' in shown_raised.
+                                       Dim shown = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                       If f.Modal AndAlso Not known.Contains(f) AndAlso (shown Is Nothing OrElse CBool(shown.GetValue(f))) Then
                                            known.Add(f)
-                                           seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                           ' Mono's message box draws its text itself, from msgbox_text.
+                                           Dim boxText = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                           seen.Add(f.Text & ": " & If(boxText IsNot Nothing, boxText.GetValue(f) & " ", "") & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                                            Dim r = answer(f)
                                            If r <> DialogResult.None Then
                                                f.DialogResult = r
@@ -67,9 +73,17 @@ Public Module UI
         Return seen
     End Function
 
-    ''' <summary>Answers every modal window with OK (or Yes).</summary>
+    ''' <summary>
+    ''' Answers every modal window with its accept button (OK or Yes), or OK where it has none. Mono's
+    ''' message boxes give their buttons no DialogResult: the button's own click sets the answer.
+    ''' </summary>
     Public Function AnsweringOK(ByVal body As Action) As List(Of String)
-        Return Answering(body, Function(f) If(f.AcceptButton IsNot Nothing, CType(f.AcceptButton, IButtonControl).DialogResult, DialogResult.OK))
+        Return Answering(body, Function(f)
+                                   If f.AcceptButton Is Nothing Then Return DialogResult.OK
+                                   If f.AcceptButton.DialogResult <> DialogResult.None Then Return f.AcceptButton.DialogResult
+                                   f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                                   Return DialogResult.None
+                               End Function)
     End Function
 End Module
 
@@ -99,6 +113,9 @@ Public Module ProgramSetup
 
         ' MainAndSub.Main after fiRegCheck, which also reads the program folder from the registry
         ' (written by the installer) and sets gintUsers = 1 in this edition.
+        ' The program is made for Japanese Windows: Chr of Shift_JIS double-byte codes (the name
+        ' readers' Chr(&H8168S)) needs the Japanese code page 932 of the ja-JP culture.
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
         gintCores = Environment.ProcessorCount
         GSngSysFntHRatio = 12.0 / System.Drawing.SystemFonts.DefaultFont.Height
         gintResolution = Screen.PrimaryScreen.Bounds.Width
