@@ -43,14 +43,11 @@ Public Module UI
     Public Function Answering(ByVal body As Action, ByVal answer As Func(Of Form, DialogResult)) As List(Of String)
         Dim seen As New List(Of String)
         Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        ' A dialog closed earlier may stay among the open forms, hidden, and be shown again.
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible))
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       ' A dialog is answered once it is up: its Load may pump messages
-                                       ' (DoEvents) before it joins its handlers. Mono marks that moment
-                                       ' in shown_raised.
-                                       Dim shown = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
-                                       If f.Modal AndAlso Not known.Contains(f) AndAlso (shown Is Nothing OrElse CBool(shown.GetValue(f))) Then
+                                       If f.Modal AndAlso Not known.Contains(f) AndAlso IsUp(f) Then
                                            known.Add(f)
                                            ' Mono's message box draws its text itself, from msgbox_text.
                                            Dim boxText = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -71,6 +68,18 @@ Public Module UI
             timer.Dispose()
         End Try
         Return seen
+    End Function
+
+    ''' <summary>
+    ''' Whether a dialog is up: its Load may pump messages (DoEvents) before it joins its handlers.
+    ''' Mono raises Load while it shows the form (is_changing_visible_state) and marks the first
+    ''' showing in shown_raised.
+    ''' </summary>
+    Private Function IsUp(ByVal f As Form) As Boolean
+        Dim shown = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim showing = GetType(Form).GetField("is_changing_visible_state", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If shown Is Nothing OrElse showing Is Nothing Then Return True
+        Return CBool(shown.GetValue(f)) AndAlso CInt(showing.GetValue(f)) = 0
     End Function
 
     ''' <summary>
@@ -114,8 +123,10 @@ Public Module ProgramSetup
         ' MainAndSub.Main after fiRegCheck, which also reads the program folder from the registry
         ' (written by the installer) and sets gintUsers = 1 in this edition.
         ' The program is made for Japanese Windows: Chr of Shift_JIS double-byte codes (the name
-        ' readers' Chr(&H8168S)) needs the Japanese code page 932 of the ja-JP culture.
-        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+        ' readers' Chr(&H8168S)) needs the Japanese code page 932 of the ja-JP culture, on every
+        ' thread (the culture flows from a test's thread into UI.Run).
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         gintCores = Environment.ProcessorCount
         GSngSysFntHRatio = 12.0 / System.Drawing.SystemFonts.DefaultFont.Height
         gintResolution = Screen.PrimaryScreen.Bounds.Width

@@ -31,12 +31,13 @@ Public Module Timetable
         ' The set-up wizard that follows: キャンセル (the names are entered directly instead).
         frmSetteiWZ.Instance._ComMae_0.PerformClick()
 
-        ' frmTsuika's Shown says what the window does (a message box).
+        ' frmTsuika's Shown fills its grids from the tables, says what the window does (a message
+        ' box) and ends with Complete = True.
+        Dim direct = frmTsuika.Instance
         UI.AnsweringOK(Sub()
                            mdi2020.Instance.menuKantanDE.PerformClick()
-                           Settle()
+                           Settle(Function() direct.Complete)
                        End Sub)
-        Dim direct = frmTsuika.Instance
         Type(direct, direct.DGVclass, ClassNames.Select(Function(n) {"", n}))
         Type(direct, direct.DGVroom, RoomNames.Select(Function(n) {"", n}))
         Type(direct, direct.DGVLesson, SubjectNames.Select(Function(n) {"", n, "", "", "", If(n = "理科", "理科室", Nothing)}))
@@ -165,12 +166,13 @@ Public Module Timetable
         Throw New ArgumentException(name & " is not in the timetable")
     End Function
 
-    ''' <summary>Lets the windows just opened run their Load and Shown (and what these show).</summary>
-    Public Sub Settle()
-        For i = 1 To 20
+    ''' <summary>Lets the windows just opened run their Load and Shown (and what these show), until done.</summary>
+    Public Sub Settle(Optional ByVal done As Func(Of Boolean) = Nothing)
+        Dim wait = Stopwatch.StartNew()
+        Do
             Application.DoEvents()
             Thread.Sleep(10)
-        Next
+        Loop Until If(done Is Nothing, wait.ElapsedMilliseconds > 200, done() OrElse wait.ElapsedMilliseconds > 10000)
     End Sub
 
     ''' <summary>Closes the program's windows, as a test leaves them (mdi2020 stays).</summary>
