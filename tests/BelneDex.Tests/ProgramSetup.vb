@@ -43,12 +43,15 @@ Public Module UI
     Public Function Answering(ByVal body As Action, ByVal answer As Func(Of Form, DialogResult)) As List(Of String)
         Dim seen As New List(Of String)
         Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        ' A dialog closed earlier may stay among the open forms, hidden, and be shown again.
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible))
         AddHandler timer.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       If f.Modal AndAlso Not known.Contains(f) Then
+                                       If f.Modal AndAlso Not known.Contains(f) AndAlso IsUp(f) Then
                                            known.Add(f)
-                                           seen.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                                           ' Mono's message box draws its text itself, from msgbox_text.
+                                           Dim boxText = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                                           seen.Add(f.Text & ": " & If(boxText IsNot Nothing, boxText.GetValue(f) & " ", "") & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                                            Dim r = answer(f)
                                            If r <> DialogResult.None Then
                                                f.DialogResult = r
@@ -67,9 +70,29 @@ Public Module UI
         Return seen
     End Function
 
-    ''' <summary>Answers every modal window with OK (or Yes).</summary>
+    ''' <summary>
+    ''' Whether a dialog is up: its Load may pump messages (DoEvents) before it joins its handlers.
+    ''' Mono raises Load while it shows the form (is_changing_visible_state) and marks the first
+    ''' showing in shown_raised.
+    ''' </summary>
+    Private Function IsUp(ByVal f As Form) As Boolean
+        Dim shown = GetType(Form).GetField("shown_raised", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim showing = GetType(Form).GetField("is_changing_visible_state", BindingFlags.NonPublic Or BindingFlags.Instance)
+        If shown Is Nothing OrElse showing Is Nothing Then Return True
+        Return CBool(shown.GetValue(f)) AndAlso CInt(showing.GetValue(f)) = 0
+    End Function
+
+    ''' <summary>
+    ''' Answers every modal window with its accept button (OK or Yes), or OK where it has none. Mono's
+    ''' message boxes give their buttons no DialogResult: the button's own click sets the answer.
+    ''' </summary>
     Public Function AnsweringOK(ByVal body As Action) As List(Of String)
-        Return Answering(body, Function(f) If(f.AcceptButton IsNot Nothing, CType(f.AcceptButton, IButtonControl).DialogResult, DialogResult.OK))
+        Return Answering(body, Function(f)
+                                   If f.AcceptButton Is Nothing Then Return DialogResult.OK
+                                   If f.AcceptButton.DialogResult <> DialogResult.None Then Return f.AcceptButton.DialogResult
+                                   f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                                   Return DialogResult.None
+                               End Function)
     End Function
 End Module
 
@@ -99,6 +122,11 @@ Public Module ProgramSetup
 
         ' MainAndSub.Main after fiRegCheck, which also reads the program folder from the registry
         ' (written by the installer) and sets gintUsers = 1 in this edition.
+        ' The program is made for Japanese Windows: Chr of Shift_JIS double-byte codes (the name
+        ' readers' Chr(&H8168S)) needs the Japanese code page 932 of the ja-JP culture, on every
+        ' thread (the culture flows from a test's thread into UI.Run).
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("ja-JP")
+        Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         gintCores = Environment.ProcessorCount
         GSngSysFntHRatio = 12.0 / System.Drawing.SystemFonts.DefaultFont.Height
         gintResolution = Screen.PrimaryScreen.Bounds.Width
