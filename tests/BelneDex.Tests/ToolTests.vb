@@ -97,4 +97,396 @@ Public Class ToolTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' 結合オプション keeps its boxes in the settings and in the merge's switches. With the name
+    ''' boxes on, 結合 finds the other timetable's classes, teachers and lessons by name and adds only
+    ''' the new lesson, whose piece on a period its class already uses is left unplaced (the two
+    ''' clash boxes on) with a message; with them off, every class comes in again. A file that isn't
+    ''' a timetable is refused with the loader's message and changes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub MergeBringsInTheOtherTimetableAsItsOptionsSay()
+        UI.Run(Sub()
+                   Dim folder = NewFolder()
+                   Dim a = IO.Path.Combine(folder, "a.idex")
+                   Dim b = IO.Path.Combine(folder, "b.idex")
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 1)
+                   Assert.Equal(0, Timetable.Save(a))
+                   ' b: a and two lessons more, 江藤's 国語 for 1-1 on 月1 (where a has 青木's 国語
+                   ' for 1-1) and for 1-2 on 火1.
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Timetable.AddLessons("江藤", "国語", 1, {"1-1", "1-2"})
+                   frmJyugyo.Instance.Close()
+                   Timetable.Place(8, 1, 1)
+                   Timetable.Place(9, 2, 1)
+                   Assert.Equal(0, Timetable.Save(b))
+
+                   Timetable.Open(a)
+                   MergeOptions(True)
+                   Assert.Equal("1", GetSetting("belneDexT", "OPTION", "OPTMC"))
+                   Assert.Equal("1", GetSetting("belneDexT", "OPTION", "OPTMdbl"))
+                   Dim seen = ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
+                   Assert.Contains(seen, Function(s) s.Contains("ほかの授業と重複するコマが残りゴマとなりました"))
+                   Assert.Equal(3, gintClass)
+                   Assert.Equal(4, gintTeach)
+                   Assert.Equal(9, gintJyugyo)
+                   Assert.Equal({"江藤", "江藤"}, {8, 9}.Select(Function(j) Trim(Teach(JUGYO(j).CRLT(0).intT).strName)))
+                   Assert.Equal({"1-1", "1-2"}, {8, 9}.Select(Function(j) Trim(Class_Renamed(JUGYO(j).CRLT(0).intC).strName)))
+                   Assert.Empty(Pieces(8))
+                   Assert.Equal(1, JUGYO(8).numMAX)
+                   Assert.Equal({"2-1"}, Pieces(9))
+                   Assert.Equal({"1-1"}, Pieces(1))
+                   Assert.EndsWith(" + b.idex", mdi2020.Instance.Text)
+
+                   Timetable.Open(a)
+                   MergeOptions(False)
+                   ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
+                   Assert.Equal(6, gintClass)
+                   Assert.Equal(8, gintTeach)
+                   Assert.Equal({"1-1", "1-2", "1-3", "1-1", "1-2", "1-3"}, Enumerable.Range(1, 6).Select(Function(c) Trim(Class_Renamed(c).strName)))
+
+                   Dim junk = IO.Path.Combine(folder, "junk.idex")
+                   IO.File.WriteAllText(junk, "時間割ではありません" & vbCrLf & "1,2,3" & vbCrLf)
+                   Timetable.Open(a)
+                   ' The loader's prompt on a failed read, システムのエンコード, answered いいえ.
+                   seen = ChoosingFile(junk, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty), DialogResult.No)
+                   Assert.Contains(seen, Function(s) s.Contains("データを正しく読み込めませんでした"))
+                   Assert.Equal(3, gintClass)
+                   Assert.Equal(7, gintJyugyo)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 連結 puts the other timetable's days after this one's: their names, and the pieces of the
+    ''' lessons found by name on the new days (units added to the lesson). Days over 12 in all are
+    ''' refused with a message.
+    ''' </summary>
+    <Fact>
+    Public Sub JoinAppendsTheOtherTimetablesDays()
+        UI.Run(Sub()
+                   Dim a = IO.Path.Combine(NewFolder(), "a.idex")
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 1)
+                   Timetable.Place(6, 5, 2)
+                   Assert.Equal(0, Timetable.Save(a))
+                   Timetable.Open(a)
+                   MergeOptions(True)
+
+                   ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
+                   Assert.Equal(10, gintDay)
+                   Assert.Equal({"月曜日", "火曜日", "水曜日", "木曜日", "金曜日"}, gstrDay.Skip(6).Take(5))
+                   Assert.Equal(3, gintClass)
+                   Assert.Equal(7, gintJyugyo)
+                   Assert.Equal({"1-1", "6-1"}, Pieces(1))
+                   Assert.Equal(8, JUGYO(1).numMAX)
+                   Assert.Equal({"10-2", "10-3", "5-2", "5-3"}, Pieces(6))
+                   Assert.EndsWith(" ＋ a.idex", mdi2020.Instance.Text)
+
+                   Dim seen = ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
+                   Assert.Contains(seen, Function(s) s.Contains("日数の合計が１２日をこえるため連結処理できません"))
+                   Assert.Equal(10, gintDay)
+                   Assert.Equal(8, JUGYO(1).numMAX)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 分割 writes the days ticked in frmMerBName, with their pieces, the school's names and all
+    ''' lessons, to another timetable file the loader reads; the other days stay here. Splitting
+    ''' with no day ticked is refused with a message, and キャンセル changes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub SplitWritesTheTickedDaysToAnotherTimetable()
+        UI.Run(Sub()
+                   Dim folder = NewFolder()
+                   Dim a = IO.Path.Combine(folder, "a.idex")
+                   Dim b = IO.Path.Combine(folder, "b.idex")
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 1)
+                   Timetable.Place(2, 4, 3)
+                   Timetable.Place(6, 5, 2)
+                   Assert.Equal(0, Timetable.Save(a))
+                   Timetable.Open(a)
+
+                   ' frmMerBName: tick the days, name the file b, then press the buttons in order.
+                   Dim ticking = Function(days As Integer(), buttons As String()) As Func(Of Form, DialogResult)
+                                     Return Function(f)
+                                                If TypeOf f IsNot frmMerBName Then Return Timetable.NotSaving(f)
+                                                f.BeginInvoke(Sub()
+                                                                  Dim d = CType(f, frmMerBName)
+                                                                  For Each day In days
+                                                                      d.ListDay.SetItemChecked(day - 1, True)
+                                                                  Next
+                                                                  d.Text1.Text = b
+                                                                  For Each button In buttons
+                                                                      If button = "分割" Then d._Command1_1.PerformClick() Else d._Command1_0.PerformClick()
+                                                                  Next
+                                                              End Sub)
+                                                Return DialogResult.None
+                                            End Function
+                                 End Function
+                   UI.Answering(Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({}, {"キャンセル"}))
+                   Assert.Equal(5, gintDay)
+                   Assert.False(IO.File.Exists(b))
+                   Dim seen = UI.Answering(Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({}, {"分割", "キャンセル"}))
+                   Assert.Contains(seen, Function(s) s.Contains("別のファイルに出力する曜日にチェックをつけてください"))
+                   Assert.Equal(5, gintDay)
+                   Assert.False(IO.File.Exists(b))
+
+                   UI.Answering(Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({4, 5}, {"分割"}))
+                   Assert.Equal(3, gintDay)
+                   Assert.Equal({"1-1"}, Pieces(1))
+                   Assert.Empty(Pieces(2))
+                   Assert.Equal(3, JUGYO(2).numMAX)
+                   Assert.Equal(0, JUGYO(6).numMAX)
+
+                   Timetable.Open(b)
+                   Assert.Equal(2, gintDay)
+                   Assert.Equal({"木曜日", "金曜日"}, gstrDay.Skip(1).Take(2))
+                   Assert.Equal("テスト学校", gstrGName)
+                   Assert.Equal(7, gintJyugyo)
+                   Assert.Equal({"1-3"}, Pieces(2))
+                   Assert.Equal(1, JUGYO(2).numMAX)
+                   Assert.Equal({"2-2", "2-3"}, Pieces(6))
+                   Assert.Empty(Pieces(1))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 一括入替え (frmMersasikae) moves the placed pieces with what is dragged: a day header onto
+    ''' another swaps the two days, a period header the two periods, a cell another cell; a cell
+    ''' double-clicked takes the day and period chosen in frmMerDayHourSet. OK applies it all (and
+    ''' a block split apart becomes single pieces); キャンセル changes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub BulkSwapMovesThePlacedPieces()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 1)
+                   Timetable.Place(2, 4, 3)
+                   Timetable.Place(6, 5, 2)
+
+                   SwapWindow(Sub(f, w, h)
+                                  Drag(f.PicY, New Drawing.Point(CInt(0.5 * w), 5), New Drawing.Point(CInt(3.5 * w), 5))
+                                  f._Command1_2.PerformClick()
+                              End Sub)
+                   Assert.Equal({"1-1"}, Pieces(1))
+
+                   SwapWindow(Sub(f, w, h)
+                                  ' 月 and 木; periods 1 and 2; cell 金2 and 水6.
+                                  Drag(f.PicY, New Drawing.Point(CInt(0.5 * w), 5), New Drawing.Point(CInt(3.5 * w), 5))
+                                  Drag(f.PicJ, New Drawing.Point(5, CInt(0.5 * h)), New Drawing.Point(5, CInt(1.5 * h)))
+                                  Drag(f.Picture1, New Drawing.Point(CInt(4.5 * w), CInt(0.5 * h)), New Drawing.Point(CInt(2.5 * w), CInt(5.5 * h)))
+                                  f._Command1_0.PerformClick()
+                              End Sub)
+                   Assert.Equal({"4-2"}, Pieces(1))
+                   Assert.Equal({"1-3"}, Pieces(2))
+                   Assert.Equal({"3-6", "5-3"}, Pieces(6))
+                   Assert.Equal({20, 20}, JUGYO(6).intHOPT.Skip(1).Take(2).Select(Function(o) CInt(o)))
+                   Assert.Equal(4, JUGYO(1).numMAX)
+
+                   ' 水1 takes what is on 木2.
+                   Dim seen = SwapWindow(Sub(f, w, h)
+                                             Dim cell As New Drawing.Point(CInt(2.5 * w), CInt(0.5 * h))
+                                             Drag(f.Picture1, cell, cell)
+                                             CallPrivate(f.Picture1, "OnDoubleClick", EventArgs.Empty)
+                                             f.Close()
+                                         End Sub)
+                   Assert.Contains(seen, Function(s) s.Contains("一括入替えを行いますか"))
+                   Assert.Equal({"3-1", "4-2"}, Pieces(1))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 帯の設定 (frmObiOption) keeps the band frame, start number and fixed periods; 帯スライドの実行
+    ''' (frmObisasikae) numbers the band periods from the start number on and moves every piece to
+    ''' the period that now carries its band, past a fixed period, which becomes a lesson of its own
+    ''' for every class and teacher; a cell double-clicked takes the band chosen in frmObiDayHourSet.
+    ''' Unplaced pieces stay. A start number outside the bands, and a double click on a fixed period,
+    ''' are refused with messages.
+    ''' </summary>
+    <Fact>
+    Public Sub BandSlideMovesThePiecesWithTheirBands()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 1)
+                   Timetable.Place(2, 2, 1)
+                   Timetable.Place(6, 5, 2)
+                   mdi2020.Instance.menuObiO_Click(mdi2020.Instance.menuObiO, EventArgs.Empty)
+                   Dim o = Application.OpenForms.OfType(Of frmObiOption)().Single()
+                   Dim seen = UI.AnsweringOK(Sub()
+                                                 Type(o, o._Text2_0, "5", "Text2_Leave")
+                                                 Type(o, o._Text2_1, "6", "Text2_Leave")
+                                                 Type(o, o.Text1, "31", "Text1_Leave")
+                                                 Type(o, o.Text1, "7", "Text1_Leave")
+                                                 For Each box In {o._Text3_2, o._Text3_3, o._Text3_4, o._Text3_5, o._Text3_6}
+                                                     Type(o, box, "", "Text3_Leave")
+                                                 Next
+                                                 Type(o, o._Text6_1, "", "Text6_Leave")
+                                                 Type(o, o._Text6_2, "", "Text6_Leave")
+                                                 ' A fixed period, 学活 on 水6.
+                                                 Type(o, o._Text3_1, "水", "Text3_Leave")
+                                                 Type(o, o._Text4_1, "6", "Text4_Leave")
+                                                 Type(o, o._Text5_1, "学活", "Text5_Leave")
+                                             End Sub)
+                   Assert.Contains(seen, Function(s) s.Contains("開始の番号は、帯の範囲内で指定してください"))
+                   Assert.Equal(7, ketugou.gintObiStart)
+                   Assert.Equal("3", GetSetting("belneDexT", "OBI", "FD1"))
+
+                   seen = UI.Answering(Sub() o.com2.PerformClick(),
+                                       Function(f)
+                                           If TypeOf f Is frmObisasikae Then
+                                               f.BeginInvoke(Sub()
+                                                                 Dim slide = CType(f, frmObisasikae)
+                                                                 Dim w = slide.Picture1.ClientRectangle.Width / 5
+                                                                 Dim h = slide.Picture1.ClientRectangle.Height / 6
+                                                                 For Each cell In {New Drawing.Point(CInt(2.5 * w), CInt(5.5 * h)), New Drawing.Point(CInt(3.5 * w), CInt(5.5 * h))}
+                                                                     CallPrivate(slide.Picture1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X, cell.Y, 0))
+                                                                     CallPrivate(slide.Picture1, "OnDoubleClick", EventArgs.Empty)
+                                                                 Next
+                                                                 slide._Command1_0.PerformClick()
+                                                             End Sub)
+                                               Return DialogResult.None
+                                           End If
+                                           If TypeOf f Is frmObiDayHourSet Then
+                                               f.BeginInvoke(Sub()
+                                                                 Dim pick = CType(f, frmObiDayHourSet)
+                                                                 pick.ComboObi.SelectedIndex = 1
+                                                                 pick._Command1_1.PerformClick()
+                                                             End Sub)
+                                               Return DialogResult.None
+                                           End If
+                                           ' 番号を振りなおしますか: いいえ.
+                                           If f.Text = "確認" AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = "No") Then Return DialogResult.No
+                                           Return Timetable.NotSaving(f)
+                                       End Function)
+                   Assert.Contains(seen, Function(s) s.Contains("固定の時間の設定済みです"))
+                   Assert.Contains(seen, Function(s) s.Contains("帯スライドを実行しますか"))
+                   ' From 月1 on the periods carry bands 7, 8, ... (水6, fixed, left out; 30 wraps
+                   ' to 1): 火1's piece (band 7) is on 月1, 月1's (1) on 金2, 金2-3's (26, 27) on
+                   ' 木3-4; 木6 took band 1 by the double click.
+                   Assert.Equal({"1-1"}, Pieces(2))
+                   Assert.Equal({"4-6", "5-2"}, Pieces(1))
+                   Assert.Equal({"4-3", "4-4"}, Pieces(6))
+                   Assert.Equal(5, JUGYO(1).numMAX)
+                   Assert.Equal(4, JUGYO(3).numMAX)
+                   Assert.Equal(2, Sentaku(1).numMAX)
+                   Assert.Equal(4, gintClass)
+                   Assert.Equal("学活", Trim(Class_Renamed(4).strName))
+                   Assert.Equal(7 + 3 + 4, gintJyugyo)
+                   Assert.All(Enumerable.Range(8, 7), Sub(j) Assert.Equal({"3-6"}, Pieces(j)))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ' --- helpers ---
+
+    Private Shared Function NewFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-tools-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>The day-period ("d-p") of each placed piece of JUGYO(lesson), sorted.</summary>
+    Private Shared Function Pieces(ByVal lesson As Integer) As String()
+        Return Enumerable.Range(1, JUGYO(lesson).numMAX).Where(Function(k) JUGYO(lesson).intDnum(k) > 0).
+            Select(Function(k) JUGYO(lesson).intDnum(k) & "-" & JUGYO(lesson).intHnum(k)).OrderBy(Function(p) p).ToArray()
+    End Function
+
+    ''' <summary>結合オプション: every box on or off, then 閉じる.</summary>
+    Private Shared Sub MergeOptions(ByVal onoff As Boolean)
+        mdi2020.Instance.menuketugoOP_Click(mdi2020.Instance.menuketugoOP, EventArgs.Empty)
+        Dim o = Application.OpenForms.OfType(Of frmMerOption)().Single()
+        For Each box In {o.CheckC, o.CheckR, o.CheckL, o.CheckT, o.CheckAdd, o.CheckSAdd, o.CheckDB, o.Checkdbl}
+            box.CheckState = If(onoff, CheckState.Checked, CheckState.Unchecked)
+        Next
+        o.Command1.PerformClick()
+        Assert.Equal(If(onoff, 1, 0), ketugou.gintOPTMC)
+        Assert.Equal(If(onoff, 1, 0), ketugou.gintOPTDbl)
+    End Sub
+
+    ''' <summary>
+    ''' Runs body, choosing path in the file dialog it shows: Mono's dialog is typed into and its
+    ''' Open/Save pressed (it stays among the open forms, hidden, and is shown again next time). Other
+    ''' windows are answered by Timetable.NotSaving, or いいえ where they ask and yesNo says so. Returns
+    ''' what was shown.
+    ''' </summary>
+    Private Shared Function ChoosingFile(ByVal path As String, ByVal body As Action, Optional ByVal yesNo As DialogResult = DialogResult.Yes) As List(Of String)
+        Dim isFileDialog = Function(f As Form) f.GetType().Name = "DialogForm"
+        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
+        Dim typing = False
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) isFileDialog(f) AndAlso f.Visible)
+                                   If dialog Is Nothing OrElse typing Then Exit Sub
+                                   typing = True
+                                   dialog.BeginInvoke(Sub()
+                                                          Dim all = Descendants(dialog)
+                                                          all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                                          all.OfType(Of Button)().First(Function(c) c.Text = "Open" OrElse c.Text = "Save").PerformClick()
+                                                          typing = False
+                                                      End Sub)
+                               End Sub
+        timer.Start()
+        Try
+            Return UI.Answering(body, Function(f)
+                                          If isFileDialog(f) Then Return DialogResult.None
+                                          If yesNo = DialogResult.No AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = "No") Then Return DialogResult.No
+                                          Return Timetable.NotSaving(f)
+                                      End Function)
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+    End Function
+
+    Private Shared Function Descendants(ByVal c As Control) As List(Of Control)
+        Dim all As New List(Of Control)
+        For Each child As Control In c.Controls
+            all.Add(child)
+            all.AddRange(Descendants(child))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>
+    ''' Opens 一括入替え (modeless) and lets act drag, click and close it (given the form and its
+    ''' cell width and height); the messages are answered OK/Yes, frmMerDayHourSet with 木曜日 2.
+    ''' </summary>
+    Private Shared Function SwapWindow(ByVal act As Action(Of frmMersasikae, Double, Double)) As List(Of String)
+        Return UI.Answering(Sub()
+                                mdi2020.Instance.menuketuSASIKAE.PerformClick()
+                                Dim f = Application.OpenForms.OfType(Of frmMersasikae)().Single()
+                                act(f, f.Picture1.ClientRectangle.Width / gintDay, f.Picture1.ClientRectangle.Height / gintHour)
+                                Timetable.Settle(Function() Not f.Visible)
+                            End Sub,
+                            Function(f)
+                                If TypeOf f Is frmMerDayHourSet Then
+                                    f.BeginInvoke(Sub()
+                                                      Dim pick = CType(f, frmMerDayHourSet)
+                                                      pick.ComboDD.SelectedIndex = 4
+                                                      pick.ComboHH.SelectedIndex = 2
+                                                      pick._Command1_1.PerformClick()
+                                                  End Sub)
+                                    Return DialogResult.None
+                                End If
+                                Return Timetable.NotSaving(f)
+                            End Function)
+    End Function
+
+    ''' <summary>A mouse drag on control c, pressed at one point and let go at another.</summary>
+    Private Shared Sub Drag(ByVal c As Control, ByVal from As Drawing.Point, ByVal upto As Drawing.Point)
+        CallPrivate(c, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, from.X, from.Y, 0))
+        CallPrivate(c, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, upto.X, upto.Y, 0))
+    End Sub
+
+    ''' <summary>Types text into one of frmObiOption's boxes and leaves it (its check runs).</summary>
+    Private Shared Sub Type(ByVal form As Form, ByVal box As Control, ByVal text As String, ByVal leave As String)
+        box.Text = text
+        CallPrivate(form, leave, box, EventArgs.Empty)
+    End Sub
+
 End Class
