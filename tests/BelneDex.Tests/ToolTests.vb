@@ -430,6 +430,9 @@ Public Class ToolTests
                                                           typing = False
                                                       End Sub)
                                End Sub
+        ' The dialog starts in the file's folder, as a user would browse there: Mono's dialog
+        ' otherwise starts in the last folder it used, or on its Desktop, which may not exist.
+        mdi2020.Instance.CmnDialogOpen.InitialDirectory = IO.Path.GetDirectoryName(path)
         timer.Start()
         Try
             Return UI.Answering(body, Function(f)
