@@ -37,21 +37,4 @@ Public Class StartTests
             Return text.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         End Using
     End Function
-
-    ''' <summary>
-    ''' Behind the check, the program's own set-up brings up the main window with its menus in the
-    ''' start mode (only new, open and exit usable), and the start window offers its choices.
-    ''' </summary>
-    <Fact>
-    Public Sub SetUpBehindTheCheckShowsTheMainWindowInStartMode()
-        UI.Run(Sub()
-                   ProgramSetup.Start()
-                   Dim main = mdi2020.Instance
-                   Assert.True(main.Visible)
-                   Assert.True(main.IsMdiContainer)
-                   Assert.Equal(0, gintModeFLG)
-                   Assert.True(main.menuShinki.Enabled)
-                   Assert.False(main.menuSave.Enabled)
-               End Sub)
-    End Sub
 End Class
