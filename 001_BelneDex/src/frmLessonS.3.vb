@@ -537,6 +537,10 @@ Partial Public Class frmLessonS
         AddHandler _txtName_2.Leave, AddressOf txtName_Leave
         AddHandler CheckCareAFTN.CheckStateChanged, AddressOf CheckCareAFTN_CheckStateChanged
         AddHandler Check2PDEach.CheckStateChanged, AddressOf Check2PDEach_CheckStateChanged
+        AddHandler _Command3_0.Click, AddressOf Command3_Click
+        AddHandler _Command3_1.Click, AddressOf Command3_Click
+        AddHandler _Command3_2.Click, AddressOf Command3_Click
+        AddHandler _Command3_3.Click, AddressOf Command3_Click
 
         ' Item i is room i, and item 0 is no room, so frmLessonS_Paint selects Lesson().intRoom
         ' directly.
@@ -653,6 +657,15 @@ Partial Public Class frmLessonS
             sfrmPaintALL()
         End If
     End Sub
+    Private Sub Check2DayWKEND_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check2DayWKEND.CheckStateChanged
+        If Me.Check2DayWKEND.Enabled Then
+            TesuCNT = TesuCNT + 1
+            ItteCount = ItteCount + 1
+            sItteL(lNO)
+            Lesson(lNO).int2DayWKEND = Check2DayWKEND.CheckState
+            sfrmPaintALL()
+        End If
+    End Sub
     Private Sub Check4_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Check4.CheckStateChanged
         If Me.Check4.Enabled Then
             TesuCNT = TesuCNT + 1
@@ -661,6 +674,60 @@ Partial Public Class frmLessonS
             Lesson(lNO).int2NoAFTN = Check4.CheckState
             sfrmPaintALL()
         End If
+    End Sub
+
+    ' 複写/貼付/全禁制/全解除 of the period grid, as frmTeachS.Command3_Click does for a teacher.
+    Private Sub Command3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim KK As Integer = eventSender.Tag
+        Dim i As Integer
+        Dim o As Integer
+        Select Case KK
+            Case 0
+                popupDEF1.pL1416FLG = 1
+                popupDEF1.pL1416.iNM = CType(Lesson(lNO).iOPT.iNM.Clone(), Integer(,))
+            Case 1
+                If popupDEF1.pL1416FLG <> 1 Then
+                    MsgBox("複写元の科目で［複写］ボタンをクリックしてから貼付を行ってください", MsgBoxStyle.Information, "複写が行われていません")
+                    Exit Select
+                End If
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                sItteL(lNO)
+                Lesson(lNO).iOPT.iNM = CType(popupDEF1.pL1416.iNM.Clone(), Integer(,))
+                Picture1_Paint(Picture1)
+                If gLessonAFLG = 1 Then frmLessonA.Instance.frmLessonA_Paint(frmLessonA.Instance)
+            Case 2
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                sItteL(lNO)
+                ' Every period becomes 90, except a placed fixed lesson, as sKinseiCHGY blocks a day.
+                For i = 1 To gintDay
+                    For o = 1 To gintHour
+                        If InLesson2020(lNO).DDHH(i)(o).intNum(0) > 0 Then
+                            Select Case InLesson2020(lNO).DDHH(i)(o).intHOPT(1)
+                                Case 10, 11, 12, 13, 30, 31, 32, 33
+                                    Lesson(lNO).iOPT.iNM(i, o) = 90
+                            End Select
+                        Else
+                            Lesson(lNO).iOPT.iNM(i, o) = 90
+                        End If
+                    Next
+                Next
+                Picture1_Paint(Picture1)
+                If gLessonAFLG = 1 Then frmLessonA.Instance.frmLessonA_Paint(frmLessonA.Instance)
+            Case 3
+                TesuCNT = TesuCNT + 1
+                ItteCount = ItteCount + 1
+                sItteL(lNO)
+                For i = 1 To gintDay
+                    For o = 1 To gintHour
+                        Lesson(lNO).iOPT.iNM(i, o) = gintKihon.iNM(i, o)
+                    Next
+                Next
+                Picture1_Paint(Picture1)
+                If gLessonAFLG = 1 Then frmLessonA.Instance.frmLessonA_Paint(frmLessonA.Instance)
+        End Select
+        Me.BringToFront()
     End Sub
 
     Private Sub Combo1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Combo1.SelectedIndexChanged
