@@ -177,6 +177,8 @@ Public Class frmCSort
 
 
     Private Sub frmCSort_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The dialog is shown again from the same instance: each opening starts as cancel.
+        closetype = 2
 
 
         ' Resizing to gintClass + 1 keeps indexes 0 to gintClass valid for the loops below.

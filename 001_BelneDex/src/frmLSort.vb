@@ -193,6 +193,8 @@ Public Class frmLSort
     End Sub
 
     Private Sub frmLSort_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The dialog is shown again from the same instance: each opening starts as cancel.
+        closetype = 2
         Me.SuspendLayout()
         ReDim Preserve prin.gintPrnOptSen(Define.gintLesson + 1) 'ログファイルと合わせるため１ずつ多く
         ReDim Preserve Define.wkLesson(Define.gintLesson + 1)

@@ -15,7 +15,7 @@ Partial Public Class frmLessonS
     Public Sub frmLessonS_Paint(ByVal eventSender As Object)
 
         ' sFin stays False until every control is loaded. Resize and the level buttons ignore
-        ' events until then. If any step throws, it stays False and they stay inert.
+        ' events until then.
         sFin = False
 
         Try
@@ -202,11 +202,11 @@ Partial Public Class frmLessonS
             End If
 
 
-
-            sFin = True
         Catch ex As Exception
 
         End Try
+        ' Set even when a step throws (as frmTeachS_Paint), so the window still takes edits.
+        sFin = True
 
     End Sub
 

@@ -17,7 +17,8 @@ Partial Public Class frmLessonS
         ' the second text line, is 20.
         fonSZ = pY / 2 / 1.333!
         fonSZW = pY / 2!
-        ClsP(Picture1)
+        ' A window too small to show the grid (Picture1 of no height) draws nothing, as frmMark does.
+        If Not ClsP(Picture1) Then Exit Sub
         Dim GRAPHICS_1 As System.Drawing.Graphics
 
         Dim I As Integer, iD As Integer, x As Single, y As Single

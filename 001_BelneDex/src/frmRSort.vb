@@ -180,6 +180,8 @@ Public Class frmRSort
 
 
     Private Sub frmRSort_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The dialog is shown again from the same instance: each opening starts as cancel.
+        closetype = 2
 
 
         ' Resizing to gintRoom + 1 keeps indexes 0 to gintRoom valid for the loops below.

@@ -180,6 +180,8 @@ Public Class frmTSort
 
 
     Private Sub frmTSort_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
+        ' The dialog is shown again from the same instance: each opening starts as cancel.
+        closetype = 2
 
 
         ' Resizing to gintTeach + 1 keeps indexes 0 to gintTeach valid for the loops below.

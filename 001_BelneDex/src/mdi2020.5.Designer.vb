@@ -1371,6 +1371,7 @@ Partial Class mdi2020
         '
         'popRPASTE
         '
+        Me.popRPASTE.Enabled = False
         Me.popRPASTE.Name = "popRPASTE"
         Me.popRPASTE.Size = New System.Drawing.Size(241, 38)
         Me.popRPASTE.Text = "貼り付け　(&P)"
@@ -1420,6 +1421,7 @@ Partial Class mdi2020
         '
         'popLPASTE
         '
+        Me.popLPASTE.Enabled = False
         Me.popLPASTE.Name = "popLPASTE"
         Me.popLPASTE.Size = New System.Drawing.Size(241, 38)
         Me.popLPASTE.Text = "貼り付け　(&P)"
@@ -1469,6 +1471,7 @@ Partial Class mdi2020
         '
         'popTPASTE
         '
+        Me.popTPASTE.Enabled = False
         Me.popTPASTE.Name = "popTPASTE"
         Me.popTPASTE.Size = New System.Drawing.Size(241, 38)
         Me.popTPASTE.Text = "貼り付け　(&P)"
