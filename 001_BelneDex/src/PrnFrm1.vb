@@ -633,7 +633,7 @@ Public Class PrnFrm1
         ReDim Preserve gintPrnOptTeach(gintTeach + 1)
 
         '印刷時に授業順をセットIDITから授業順取得
-        ReDim Preserve WKintPrnOptTeach(gintTeach + 1)
+        ReDim WKintPrnOptTeach(gintTeach + 1)
 
         ' Slot 0 of both arrays is then set to the hidden designer control, and
         ' txtSenPrin(0).Width sizes every number box.

@@ -234,7 +234,7 @@ err_rtn:
 		
 		'// インスタンス変数
 		ReDim Preserve gintPrnOptClass(gintClass + 1)
-		ReDim Preserve WKintPrnOptClass(gintClass + 1)
+		ReDim WKintPrnOptClass(gintClass + 1)
 		
 		Dim i As Short
         Dim j As Integer
