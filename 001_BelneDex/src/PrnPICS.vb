@@ -550,18 +550,19 @@ Public Class PrnPICS
 
         GC.Collect()
 
-        ' This counter reports available physical memory in kilobytes.
+        ' This counter reports available physical memory in kilobytes. Where it is not provided (Mono
+        ' reads 0) the fixed limits stay.
         Dim pmem As New Diagnostics.PerformanceCounter("Memory", "Available KBytes")
         If Environment.Is64BitProcess Then
             maxsizeofXYCurrent = maxsizeofXY64
-            If pmem.RawValue < 2200000 Then
+            If pmem.RawValue > 0 AndAlso pmem.RawValue < 2200000 Then
                 ' RawValue is in kilobytes. With 1,000,000 KB free, the limit becomes 242688 *
                 ' 1000 = 242,688,000 pixels, which replaces the fixed 64-bit limit.
                 maxsizeofXYCurrent = 242688 * pmem.RawValue / 1000
             End If
         Else
             maxsizeofXYCurrent = maxsizeofXYx86
-            If pmem.RawValue < 1200000 Then
+            If pmem.RawValue > 0 AndAlso pmem.RawValue < 1200000 Then
                 ' Same scaling as the 64-bit case, used when a 32-bit process sees less than
                 ' 1,200,000 KB free.
                 maxsizeofXYCurrent = 222208 * pmem.RawValue / 1000

@@ -58,8 +58,19 @@ Partial Module fileinout
             gintPrinter = True
             CDLinsatu()
             GBolTextFile = True
-            ' Read as Shift_JIS with byte-order-mark detection off.
-            GObjTextReader = New StreamReader(TempFileN, System.Text.Encoding.GetEncoding("shift-jis"), False)
+            ' Read as Shift_JIS (FileOpen's ANSI code page on Japanese Windows, and the writers that
+            ' name it) with byte-order-mark detection off. Mono's FileOpen writes UTF-8: there, bytes
+            ' that are valid UTF-8 are read as UTF-8.
+            Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("shift-jis")
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then
+                Try
+                    enc = New System.Text.UTF8Encoding(False, True)
+                    enc.GetCharCount(File.ReadAllBytes(TempFileN))
+                Catch ex As System.Text.DecoderFallbackException
+                    enc = System.Text.Encoding.GetEncoding("shift-jis")
+                End Try
+            End If
+            GObjTextReader = New StreamReader(TempFileN, enc, False)
             Dim strTemp As String = GObjTextReader.ReadToEnd
             GObjTextReader.Close()
             bolTempWriting = False

@@ -415,7 +415,9 @@ IOErrRtn:
                 ' ByRef, so the caller continues drawing on the new page's Graphics.
                 mdi2020.Instance.pdPrinter.PrintController.OnEndPage(mdi2020.Instance.pdPrinter, PPEV)
                 prnOBJ = mdi2020.Instance.pdPrinter.PrintController.OnStartPage(mdi2020.Instance.pdPrinter, PPEV)
-                PPEV = New PrintPageEventArgs(prnOBJ, PPEV.MarginBounds, PPEV.PageBounds, PPEV.PageSettings.Clone)
+                ' Mono's printer controller draws the next page on the same Graphics and keeps the
+                ' print job in PPEV itself, so PPEV is renewed only for a new Graphics.
+                If prnOBJ IsNot PPEV.Graphics Then PPEV = New PrintPageEventArgs(prnOBJ, PPEV.MarginBounds, PPEV.PageBounds, PPEV.PageSettings.Clone)
                 PPen = New System.Drawing.Pen(Drawing.Color.Black)
                 Call prnInit(PPEV)
                 Return True
