@@ -121,6 +121,9 @@ Public Module ProgramSetup
         gintResolution = Screen.PrimaryScreen.Bounds.Width
         gstrAplPath = AppDir
         gintUsers = 1
+        ' After the check, LicRegCheck reads the chosen print and text-output setting sets.
+        gstrPrtReg = GetSetting(gconstRegName, "USER", "gstrPrtReg", "0")
+        gstrCSVReg = GetSetting(gconstRegName, "USER", "gstrCSVReg", "0")
         gintSIKO = 4
         gintSEIGEN = 300
         subInitTBL()

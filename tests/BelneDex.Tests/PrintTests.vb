@@ -1,0 +1,385 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Printing and output (issue 13): print settings, preview and print through the printer (CUPS with
+''' cups-pdf, whose PDF files are read back), text (CSV) output, image output and HTML output, each
+''' through the File menu item's own handler and the windows it opens.
+''' </summary>
+Public Class PrintTests
+
+    ''' <summary>
+    ''' 印刷設定＆プレビュー＆印刷: PrnSet (先生時間割, its own preview's pages, a memo through
+    ''' PrnSetT), プレビュー → PrnFrm1 (OK with nothing ticked is refused; three teachers ticked
+    ''' in a chosen order) → frmPreView (pages, zoom) → 印刷 → the printer's PDF holds those three
+    ''' timetables in that order, their lessons and the memo, and not the fourth teacher.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintingPutsTheTickedTeachersTimetablesOnThePrinterInTheTickedOrder()
+        Dim since = Date.Now
+        Dim settingsPages As New List(Of String), previewPages As New List(Of String)
+        Dim refused As List(Of String) = Nothing, printed As List(Of String) = Nothing
+        Dim zoom As Double, zoomed As Double, arrows As Boolean
+        UI.Run(Sub()
+                   NewPlaced()
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   Dim settings = PrnSet.Instance
+                   settings.optSenakuPrn1(4).Checked = True
+                   ' The settings window's own preview shows every teacher, a page each.
+                   settingsPages.Add(settings.Label9.Text)
+                   settings._Command2_1.PerformClick()
+                   settingsPages.Add(settings.Label9.Text)
+                   ' 日付や頁、メモなどの印刷設定: a memo under the timetables.
+                   settings._comPrnSetOK_5.PerformClick()
+                   PrnSetT.Instance.CheckCMT.CheckState = CheckState.Checked
+                   PrnSetT.Instance.TextCMT.Text = "職員室に掲示"
+                   PrnSetT.Instance.CommandOK.PerformClick()
+
+                   settings._comPrnSetOK_1.PerformClick()
+                   Dim choose = PrnFrm1.Instance
+                   refused = UI.AnsweringOK(Sub() choose._comSenPrn1_0.PerformClick())
+                   For Each name In {"江藤", "青木", "井上"}
+                       choose.chkSenPrn1(Timetable.Index(Teach, gintTeach, name)).CheckState = CheckState.Checked
+                   Next
+                   choose._comSenPrn1_0.PerformClick()
+
+                   Dim preview = frmPreView.Instance
+                   previewPages.Add(preview.Label9.Text & If(preview._Command2_1.Enabled, " 次頁", ""))
+                   preview._Command2_1.PerformClick()
+                   preview._Command2_1.PerformClick()
+                   previewPages.Add(preview.Label9.Text & If(preview._Command2_1.Enabled, " 次頁", ""))
+                   preview._Command2_2.PerformClick()
+                   previewPages.Add(preview.Label9.Text & If(preview._Command2_2.Enabled, " 前頁", ""))
+                   preview.CheckZoom.CheckState = CheckState.Checked
+                   arrows = preview._Command1_0.Enabled AndAlso preview._Command1_3.Enabled
+                   zoom = preview.PicPreview.Zoom
+                   preview._Command1_4.PerformClick()
+                   zoomed = preview.PicPreview.Zoom
+
+                   printed = UI.AnsweringOK(Sub() preview._Command2_0.PerformClick())
+                   preview.Command11.PerformClick()
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Equal({" 1 頁", " 2 頁"}, settingsPages)
+        Assert.Contains(refused, Function(m) m.Contains("何も選択されていません"))
+        Assert.Equal({" 1 頁 次頁", " 3 頁", " 2 頁 前頁"}, previewPages)
+        Assert.True(arrows)
+        Assert.Equal(zoom + 0.1, zoomed, 3)
+        Assert.Contains(printed, Function(m) m.StartsWith("Print:"))
+        Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
+
+        Dim pdf = PrintedText(since)
+        Assert.Equal({"江藤", "青木", "井上"}, Text.RegularExpressions.Regex.Matches(pdf, "先生名\s+(\S+)").Cast(Of Text.RegularExpressions.Match)().Select(Function(m) m.Groups(1).Value))
+        Assert.Equal(3, pdf.Split(ChrW(12)).Count(Function(p) p.Trim() <> ""))
+        Assert.DoesNotContain("上田", pdf)
+        For Each word In {"国語", "数学", "体育", "1-1", "1-3", "職員室に掲示"}
+            Assert.Contains(word, pdf)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' テキストファイル(CSV)出力: PrnSet1 shows the text of the chosen output (the remaining pieces,
+    ''' then the class timetables) → テキスト出力 → PrnFrm2 (1-3 then 1-1 ticked) → a cancelled save
+    ''' dialog writes nothing; again (the order kept) → the file named holds those two timetables
+    ''' in that order and not 1-2.
+    ''' </summary>
+    <Fact>
+    Public Sub TextOutputWritesTheTickedClassTimetablesToTheFileNamed()
+        Dim file = IO.Path.Combine(NewFolder(), "時間割.csv")
+        Dim remaining = "", shown = ""
+        Dim cancelled As List(Of String) = Nothing, written As List(Of String) = Nothing
+        Dim writtenAfterCancel As Boolean, kept As CheckState() = Nothing
+        UI.Run(Sub()
+                   NewPlaced()
+                   mdi2020.Instance.menuTEXTS_Click(mdi2020.Instance.menuTEXTS, EventArgs.Empty)
+                   Dim settings = PrnSet1.Instance
+                   settings.Option3(6).Checked = True
+                   remaining = settings.TextBox1.Text
+                   settings.Option3(5).Checked = True
+                   shown = settings.TextBox1.Text
+
+                   settings._comPrnSetOK_2.PerformClick()
+                   Dim choose = PrnFrm2.Instance
+                   For Each name In {"1-3", "1-1"}
+                       choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, name)).CheckState = CheckState.Checked
+                   Next
+                   cancelled = UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(Nothing))
+                   writtenAfterCancel = IO.File.Exists(file)
+
+                   settings._comPrnSetOK_2.PerformClick()
+                   choose = PrnFrm2.Instance
+                   kept = ClassNames.Select(Function(n) choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, n)).CheckState).ToArray()
+                   written = UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(file))
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Contains("＜残り駒＞", remaining)
+        Assert.Contains("""数学""", remaining)
+        Assert.Contains("＜クラスの授業時間割＞", shown)
+        Assert.Contains("""国語""", shown)
+        Assert.Contains(cancelled, Function(m) m.StartsWith("出力先のテキストファイル名を指定"))
+        Assert.DoesNotContain(cancelled, Function(m) m.Contains("ファイルへの出力が終了しました"))
+        Assert.False(writtenAfterCancel)
+        Assert.Equal({CheckState.Checked, CheckState.Unchecked, CheckState.Checked}, kept)
+        Assert.Contains(written, Function(m) m.Contains("ファイルへの出力が終了しました"))
+
+        Dim csv = ReadOutput(file)
+        Dim first = csv.IndexOf("""クラス名 "",""1-3""")
+        Assert.True(first > 0 AndAlso csv.IndexOf("""クラス名 "",""1-1""") > first, csv)
+        Assert.DoesNotContain("""クラス名 "",""1-2""", csv)
+        Assert.Contains("""１"",""国語""", csv)
+        Assert.Contains("""青木""", csv)
+        Assert.Contains("""体育""", csv)
+    End Sub
+
+    ''' <summary>
+    ''' Text output through its own settings windows: 学事システム用出力 (PrnSet3, 設定例１, 出力へ →
+    ''' PrnFrm2) writes a line per placed lesson of the ticked class; 残り駒 (PrnFrm4, クラス順)
+    ''' writes the pieces not yet placed, by class.
+    ''' </summary>
+    <Fact>
+    Public Sub TextOutputForTheSchoolSystemAndOfTheRemainingPiecesWritesTheirFiles()
+        Dim folder = NewFolder()
+        Dim school = IO.Path.Combine(folder, "学事.txt"), remaining = IO.Path.Combine(folder, "残り駒.txt")
+        UI.Run(Sub()
+                   NewPlaced()
+                   mdi2020.Instance.menuTEXTS_Click(mdi2020.Instance.menuTEXTS, EventArgs.Empty)
+                   Dim settings = PrnSet1.Instance
+                   settings.Option3(37).Checked = True
+                   settings._comPrnSetOK_4.PerformClick()
+                   PrnSet3.Instance._comSenPrn2_10.PerformClick()
+                   PrnSet3.Instance._comPrnSetOK_2.PerformClick()
+                   Dim choose = PrnFrm2.Instance
+                   choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, "1-1")).CheckState = CheckState.Checked
+                   UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(school))
+
+                   settings = PrnSet1.Instance
+                   settings.Option3(6).Checked = True
+                   settings._comPrnSetOK_2.PerformClick()
+                   PrnFrm4.Instance._OptJun_1.Checked = True
+                   UI.Answering(Sub() PrnFrm4.Instance._comSenPrn4_0.PerformClick(), SavingAs(remaining))
+                   Timetable.CloseAll()
+               End Sub)
+
+        Dim lines = ReadOutput(school).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Assert.Equal(2, lines.Length)
+        Assert.StartsWith("月,１,国語,1-1,1-1,国語,青木,", lines(0))
+        Assert.StartsWith("火,２,数学,1-1,1-1,数学,井上,", lines(1))
+
+        ' The pieces not placed, a line each (a block of periods once, an elective's per class),
+        ' class 1-1's first, then 1-2's and 1-3's.
+        Dim pieces = ReadOutput(remaining).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) ClassNames.Any(Function(c) l.Contains("""" & c & """,")))
+        Dim classOf = Function(l As String) ClassNames.First(Function(c) l.Contains("""" & c & ""","))
+        Assert.Equal({7, 10, 5}, ClassNames.Select(Function(c) pieces.Count(Function(l) classOf(l) = c)))
+        Assert.Equal(pieces.Select(classOf).OrderBy(Function(c) c), pieces.Select(classOf))
+        Assert.Equal(3, pieces.Count(Function(l) l.StartsWith("""国語""") AndAlso classOf(l) = "1-1"))
+        Assert.Equal(1, pieces.Count(Function(l) l.StartsWith("""体育""") AndAlso classOf(l) = "1-3"))
+        Assert.Equal(2, pieces.Count(Function(l) l.StartsWith("""選択A""")))
+    End Sub
+
+    ''' <summary>
+    ''' HTMLファイル出力: PrnSet2 → クラス時間割 → PrnFrm2; キャンセル goes back to PrnSet2 and writes
+    ''' nothing; two classes ticked → one page with a table each. With frames: 先生時間割 → PrnFrm1
+    ''' (two teachers) → the frame page, its list and a page per teacher.
+    ''' </summary>
+    <Fact>
+    Public Sub HtmlOutputWritesTheTickedTimetablesOnOnePageOrInFrames()
+        Dim folder = NewFolder()
+        Dim classes = IO.Path.Combine(folder, "class.html"), teachers = IO.Path.Combine(folder, "teach.html")
+        Dim backAfterCancel As Boolean
+        UI.Run(Sub()
+                   NewPlaced()
+                   mdi2020.Instance.menuhtmlS_Click(mdi2020.Instance.menuhtmlS, EventArgs.Empty)
+                   PrnSet2.Instance.CheckFRAME.CheckState = CheckState.Unchecked
+                   PrnSet2.Instance._comHTML_15.PerformClick()
+                   PrnFrm2.Instance._comSenPrn2_1.PerformClick()
+                   backAfterCancel = PrnSet2.Instance.Visible
+
+                   PrnSet2.Instance._comHTML_15.PerformClick()
+                   Dim choose = PrnFrm2.Instance
+                   For Each name In {"1-1", "1-3"}
+                       choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, name)).CheckState = CheckState.Checked
+                   Next
+                   UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(classes))
+
+                   PrnSet2.Instance.CheckFRAME.CheckState = CheckState.Checked
+                   PrnSet2.Instance._comHTML_14.PerformClick()
+                   For Each name In {"青木", "江藤"}
+                       PrnFrm1.Instance.chkSenPrn1(Timetable.Index(Teach, gintTeach, name)).CheckState = CheckState.Checked
+                   Next
+                   UI.Answering(Sub() PrnFrm1.Instance._comSenPrn1_0.PerformClick(), SavingAs(teachers))
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.True(backAfterCancel)
+        Assert.Equal({"class.html", "teach.html", "teach000.html", "teach001.html", "teach002.html"}, IO.Directory.GetFiles(folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+        Dim page = ReadOutput(classes)
+        Assert.Contains("<A NAME=""1-1"">クラス：　1-1</A>", page)
+        Assert.Contains("<A NAME=""1-3"">クラス：　1-3</A>", page)
+        Assert.DoesNotContain("クラス：　1-2", page)
+        Assert.Contains("国語<br>青木<br>1-1", page)
+        Assert.Contains("体育<br>江藤<br>1-3", page)
+
+        Assert.Contains("src=""teach000.html""", ReadOutput(teachers))
+        Dim list = ReadOutput(IO.Path.Combine(folder, "teach000.html"))
+        Assert.Contains("<A href=""teach001.html"" target=""mainA"">青木</A>", list)
+        Assert.Contains("<A href=""teach002.html"" target=""mainA"">江藤</A>", list)
+        Assert.Contains("先生：　江藤", ReadOutput(IO.Path.Combine(folder, "teach002.html")))
+    End Sub
+
+    ''' <summary>
+    ''' 画像出力: PrnPICS opens without size warnings; 画像出力＆保存 saves the teacher list as a
+    ''' bitmap of the size set, with a lesson's text in its teacher's cell only; then the class
+    ''' list. Unticking every item shown is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub ImageOutputSavesTheTeacherAndClassListsAsBitmaps()
+        Dim folder = NewFolder()
+        Dim teachers = IO.Path.Combine(folder, "teach.bmp"), classes = IO.Path.Combine(folder, "class.bmp")
+        Dim opening As List(Of String) = Nothing, refused As List(Of String) = Nothing
+        Dim itemsLeft As Boolean, slots As Integer
+        UI.Run(Sub()
+                   NewPlaced()
+                   opening = UI.AnsweringOK(Sub()
+                                                mdi2020.Instance.menuPICS.PerformClick()
+                                                Timetable.Settle()
+                                            End Sub)
+                   Dim pics = PrnPICS.Instance
+                   slots = gintDay * gintHour
+                   pics.txtPicHoriz.Text = CStr(80 * (slots + 1))
+                   pics.txtPicVert.Text = "250"
+                   pics._Option1_0.Checked = True
+                   UI.Answering(Sub() pics.btnFileFind.PerformClick(), SavingAs(teachers))
+                   pics._Option1_1.Checked = True
+                   pics.txtPicVert.Text = "200"
+                   UI.Answering(Sub() pics.btnFileFind.PerformClick(), SavingAs(classes))
+
+                   refused = UI.AnsweringOK(Sub()
+                                                For Each item In {pics._Check1_0, pics._Check1_1, pics._Check1_2, pics._Check1_3}
+                                                    item.CheckState = CheckState.Unchecked
+                                                Next
+                                            End Sub)
+                   itemsLeft = {pics._Check1_0, pics._Check1_1, pics._Check1_2, pics._Check1_3}.Any(Function(c) c.CheckState = CheckState.Checked)
+                   pics.BtnClose.PerformClick()
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Empty(opening)
+        ' Rows: the heading, then 青木, 井上, 上田, 江藤; columns: the names, then 月1 ... 金6.
+        Dim picture = New Picture(teachers)
+        Assert.Equal(New Drawing.Size(80 * (slots + 1), 250), picture.Size)
+        Assert.True(picture.Drawn(1, 1, slots + 1, 5) > 0)
+        Assert.Equal(0, picture.Drawn(1, 2, slots + 1, 5))
+        Assert.True(picture.Drawn(8, 2, slots + 1, 5) > 0)
+        Assert.Equal(0, picture.Drawn(8, 1, slots + 1, 5))
+        Assert.True(picture.Drawn(15, 4, slots + 1, 5) > 0)
+        ' Rows: the heading, then 1-1, 1-2, 1-3.
+        picture = New Picture(classes)
+        Assert.Equal(New Drawing.Size(80 * (slots + 1), 200), picture.Size)
+        Assert.True(picture.Drawn(1, 1, slots + 1, 4) > 0)
+        Assert.Equal(0, picture.Drawn(1, 2, slots + 1, 4))
+        Assert.True(picture.Drawn(15, 3, slots + 1, 4) > 0)
+        Assert.Contains(refused, Function(m) m.Contains("どれかひとつにチェックをつける必要があります"))
+        Assert.True(itemsLeft)
+    End Sub
+
+    ''' <summary>
+    ''' The fixture's timetable with three lessons placed: 国語 1-1 (青木) on 月1, 数学 1-1 (井上) on
+    ''' 火2, 体育 1-3 (江藤) on 水3.
+    ''' </summary>
+    Private Sub NewPlaced()
+        Timetable.NewSmall()
+        Timetable.Place(1, 1, 1)
+        Timetable.Place(3, 2, 2)
+        Timetable.Place(7, 3, 3)
+    End Sub
+
+    ''' <summary>
+    ''' Answers a save dialog with the file name (Mono's: its file-name box, then Save), or cancels it
+    ''' when name is Nothing; message boxes with OK.
+    ''' </summary>
+    Private Function SavingAs(ByVal name As String) As Func(Of Form, DialogResult)
+        Return Function(f)
+                   Dim fileName = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
+                   If fileName IsNot Nothing AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.GetType().Name = "MWFFileView") Then
+                       If name Is Nothing Then Return DialogResult.Cancel
+                       fileName.Text = name
+                   End If
+                   If f.AcceptButton Is Nothing Then Return DialogResult.OK
+                   f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                   Return DialogResult.None
+               End Function
+    End Function
+
+    Private Function NewFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-out-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' A file the program wrote: its text output goes through VB's FileOpen, which writes the ANSI
+    ''' code page (Shift_JIS) on Japanese Windows and UTF-8 under Mono.
+    ''' </summary>
+    Private Function ReadOutput(ByVal path As String) As String
+        Dim bytes = IO.File.ReadAllBytes(path)
+        Try
+            Return New Text.UTF8Encoding(False, True).GetString(bytes)
+        Catch ex As Text.DecoderFallbackException
+            Return Text.Encoding.GetEncoding("shift_jis").GetString(bytes)
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The text (pdftotext) of the PDF the printer (cups-pdf, into ~/PDF) writes after since; a page
+    ''' ends with a form feed.
+    ''' </summary>
+    Private Function PrintedText(ByVal since As Date) As String
+        Dim folder = IO.Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        For i = 1 To 120
+            Dim pdf = If(IO.Directory.Exists(folder), IO.Directory.GetFiles(folder, "*.pdf").FirstOrDefault(Function(f) IO.File.GetLastWriteTime(f) >= since), Nothing)
+            If pdf IsNot Nothing Then
+                Thread.Sleep(500)
+                Dim info As New ProcessStartInfo("pdftotext", "-layout """ & pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8}
+                Using p = Process.Start(info)
+                    Dim text = p.StandardOutput.ReadToEnd()
+                    p.WaitForExit()
+                    Return text
+                End Using
+            End If
+            Thread.Sleep(250)
+        Next
+        Throw New Exception("no PDF from the printer in " & folder)
+    End Function
+
+    ''' <summary>
+    ''' A 32-bit bitmap file as the program saves it: what is drawn is opaque, the rest stays
+    ''' transparent (alpha 0), which the bitmap readers at hand drop, so the pixels are read here.
+    ''' </summary>
+    Private Class Picture
+        Private ReadOnly bytes As Byte()
+        Public ReadOnly Size As Drawing.Size
+
+        Public Sub New(ByVal path As String)
+            bytes = IO.File.ReadAllBytes(path)
+            Assert.Equal("BM", Text.Encoding.ASCII.GetString(bytes, 0, 2))
+            Assert.Equal(32, BitConverter.ToInt16(bytes, 28))
+            Size = New Drawing.Size(BitConverter.ToInt32(bytes, 18), BitConverter.ToInt32(bytes, 22))
+        End Sub
+
+        ''' <summary>Drawn pixels inside cell (column, row) of columns by rows equal cells, the cell's border left out.</summary>
+        Public Function Drawn(ByVal column As Integer, ByVal row As Integer, ByVal columns As Integer, ByVal rows As Integer) As Integer
+            Dim w = Size.Width / columns, h = Size.Height / rows
+            Dim offset = BitConverter.ToInt32(bytes, 10)
+            Dim count = 0
+            For x = CInt(column * w) + 4 To CInt((column + 1) * w) - 5
+                For y = CInt(row * h) + 4 To CInt((row + 1) * h) - 5
+                    ' Rows are stored bottom up, 4 bytes a pixel (blue, green, red, alpha).
+                    If bytes(offset + ((Size.Height - 1 - y) * Size.Width + x) * 4 + 3) > 0 Then count += 1
+                Next
+            Next
+            Return count
+        End Function
+    End Class
+End Class
