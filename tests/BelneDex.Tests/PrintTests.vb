@@ -18,7 +18,7 @@ Public Class PrintTests
     Public Sub PrintingPutsTheTickedTeachersTimetablesOnThePrinterInTheTickedOrder()
         Dim since = Date.Now
         Dim settingsPages As New List(Of String), previewPages As New List(Of String)
-        Dim refused As List(Of String) = Nothing, printed As List(Of String) = Nothing
+        Dim refused As List(Of String) = Nothing, ticking As List(Of String) = Nothing, printed As List(Of String) = Nothing
         Dim zoom As Double, zoomed As Double, arrows As Boolean
         UI.Run(Sub()
                    NewPlaced()
@@ -29,8 +29,9 @@ Public Class PrintTests
                    settingsPages.Add(settings.Label9.Text)
                    settings._Command2_1.PerformClick()
                    settingsPages.Add(settings.Label9.Text)
-                   ' 日付や頁、メモなどの印刷設定: a memo under the timetables.
+                   ' 日付や頁、メモなどの印刷設定: every heading, and a memo under the timetables.
                    settings._comPrnSetOK_5.PerformClick()
+                   PrnSetT.Instance.CheckNoPage.CheckState = CheckState.Unchecked
                    PrnSetT.Instance.CheckCMT.CheckState = CheckState.Checked
                    PrnSetT.Instance.TextCMT.Text = "職員室に掲示"
                    PrnSetT.Instance.CommandOK.PerformClick()
@@ -38,9 +39,7 @@ Public Class PrintTests
                    settings._comPrnSetOK_1.PerformClick()
                    Dim choose = PrnFrm1.Instance
                    refused = UI.AnsweringOK(Sub() choose._comSenPrn1_0.PerformClick())
-                   For Each name In {"江藤", "青木", "井上"}
-                       choose.chkSenPrn1(Timetable.Index(Teach, gintTeach, name)).CheckState = CheckState.Checked
-                   Next
+                   ticking = Tick(choose.chkSenPrn1, Teach, gintTeach, "江藤", "青木", "井上")
                    choose._comSenPrn1_0.PerformClick()
 
                    Dim preview = frmPreView.Instance
@@ -63,6 +62,7 @@ Public Class PrintTests
 
         Assert.Equal({" 1 頁", " 2 頁"}, settingsPages)
         Assert.Contains(refused, Function(m) m.Contains("何も選択されていません"))
+        Assert.Empty(ticking)
         Assert.Equal({" 1 頁 次頁", " 3 頁", " 2 頁 前頁"}, previewPages)
         Assert.True(arrows)
         Assert.Equal(zoom + 0.1, zoomed, 3)
@@ -88,7 +88,7 @@ Public Class PrintTests
     Public Sub TextOutputWritesTheTickedClassTimetablesToTheFileNamed()
         Dim file = IO.Path.Combine(NewFolder(), "時間割.csv")
         Dim remaining = "", shown = ""
-        Dim cancelled As List(Of String) = Nothing, written As List(Of String) = Nothing
+        Dim ticking As List(Of String) = Nothing, cancelled As List(Of String) = Nothing, written As List(Of String) = Nothing
         Dim writtenAfterCancel As Boolean, kept As CheckState() = Nothing
         UI.Run(Sub()
                    NewPlaced()
@@ -101,9 +101,7 @@ Public Class PrintTests
 
                    settings._comPrnSetOK_2.PerformClick()
                    Dim choose = PrnFrm2.Instance
-                   For Each name In {"1-3", "1-1"}
-                       choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, name)).CheckState = CheckState.Checked
-                   Next
+                   ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-3", "1-1")
                    cancelled = UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(Nothing))
                    writtenAfterCancel = IO.File.Exists(file)
 
@@ -114,6 +112,7 @@ Public Class PrintTests
                    Timetable.CloseAll()
                End Sub)
 
+        Assert.Empty(ticking)
         Assert.Contains("＜残り駒＞", remaining)
         Assert.Contains("""数学""", remaining)
         Assert.Contains("＜クラスの授業時間割＞", shown)
@@ -142,6 +141,7 @@ Public Class PrintTests
     Public Sub TextOutputForTheSchoolSystemAndOfTheRemainingPiecesWritesTheirFiles()
         Dim folder = NewFolder()
         Dim school = IO.Path.Combine(folder, "学事.txt"), remaining = IO.Path.Combine(folder, "残り駒.txt")
+        Dim ticking As List(Of String) = Nothing
         UI.Run(Sub()
                    NewPlaced()
                    mdi2020.Instance.menuTEXTS_Click(mdi2020.Instance.menuTEXTS, EventArgs.Empty)
@@ -151,7 +151,7 @@ Public Class PrintTests
                    PrnSet3.Instance._comSenPrn2_10.PerformClick()
                    PrnSet3.Instance._comPrnSetOK_2.PerformClick()
                    Dim choose = PrnFrm2.Instance
-                   choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, "1-1")).CheckState = CheckState.Checked
+                   ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1")
                    UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(school))
 
                    settings = PrnSet1.Instance
@@ -162,6 +162,7 @@ Public Class PrintTests
                    Timetable.CloseAll()
                End Sub)
 
+        Assert.Empty(ticking)
         Dim lines = ReadOutput(school).Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Assert.Equal(2, lines.Length)
         Assert.StartsWith("月,１,国語,1-1,1-1,国語,青木,", lines(0))
@@ -187,7 +188,7 @@ Public Class PrintTests
     Public Sub HtmlOutputWritesTheTickedTimetablesOnOnePageOrInFrames()
         Dim folder = NewFolder()
         Dim classes = IO.Path.Combine(folder, "class.html"), teachers = IO.Path.Combine(folder, "teach.html")
-        Dim backAfterCancel As Boolean
+        Dim backAfterCancel As Boolean, ticking As New List(Of String)
         UI.Run(Sub()
                    NewPlaced()
                    mdi2020.Instance.menuhtmlS_Click(mdi2020.Instance.menuhtmlS, EventArgs.Empty)
@@ -198,21 +199,18 @@ Public Class PrintTests
 
                    PrnSet2.Instance._comHTML_15.PerformClick()
                    Dim choose = PrnFrm2.Instance
-                   For Each name In {"1-1", "1-3"}
-                       choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, name)).CheckState = CheckState.Checked
-                   Next
+                   ticking.AddRange(Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1", "1-3"))
                    UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(classes))
 
                    PrnSet2.Instance.CheckFRAME.CheckState = CheckState.Checked
                    PrnSet2.Instance._comHTML_14.PerformClick()
-                   For Each name In {"青木", "江藤"}
-                       PrnFrm1.Instance.chkSenPrn1(Timetable.Index(Teach, gintTeach, name)).CheckState = CheckState.Checked
-                   Next
+                   ticking.AddRange(Tick(PrnFrm1.Instance.chkSenPrn1, Teach, gintTeach, "青木", "江藤"))
                    UI.Answering(Sub() PrnFrm1.Instance._comSenPrn1_0.PerformClick(), SavingAs(teachers))
                    Timetable.CloseAll()
                End Sub)
 
         Assert.True(backAfterCancel)
+        Assert.Empty(ticking)
         Assert.Equal({"class.html", "teach.html", "teach000.html", "teach001.html", "teach002.html"}, IO.Directory.GetFiles(folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
         Dim page = ReadOutput(classes)
         Assert.Contains("<A NAME=""1-1"">クラス：　1-1</A>", page)
@@ -246,6 +244,7 @@ Public Class PrintTests
                                                 Timetable.Settle()
                                             End Sub)
                    Dim pics = PrnPICS.Instance
+                   pics.Option5_0.Checked = True
                    slots = gintDay * gintHour
                    pics.txtPicHoriz.Text = CStr(80 * (slots + 1))
                    pics.txtPicVert.Text = "250"
@@ -299,6 +298,18 @@ Public Class PrintTests
     ''' Answers a save dialog with the file name (Mono's: its file-name box, then Save), or cancels it
     ''' when name is Nothing; message boxes with OK.
     ''' </summary>
+    ''' <summary>
+    ''' Ticks the named entries (Class_Renamed, Teach, ...) in a choice window's check boxes, in that
+    ''' order, as a user clicks them; returns the messages shown meanwhile.
+    ''' </summary>
+    Private Function Tick(Of T)(ByVal boxes As CheckBox(), ByVal table As T(), ByVal count As Integer, ByVal ParamArray names As String()) As List(Of String)
+        Return UI.AnsweringOK(Sub()
+                                  For Each name In names
+                                      boxes(Timetable.Index(table, count, name)).CheckState = CheckState.Checked
+                                  Next
+                              End Sub)
+    End Function
+
     Private Function SavingAs(ByVal name As String) As Func(Of Form, DialogResult)
         Return Function(f)
                    Dim fileName = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
