@@ -152,7 +152,6 @@ Partial Public Class PrnFrm6
         ' Slots run 1 to gintLesson; slot 0's FLG carries the lesson-name output flag set in
         ' FormClosing.
         ReDim Preserve prin.gintPrnOptLesson(Define.gintLesson + 1)
-        ReDim prin.WKintPrnOptLesson(Define.gintLesson + 1)
         ReDim chkSenPrn2(-1)
         ReDim comSenPrn2(6)
         comSenPrn2(0) = _comSenPrn2_0

@@ -133,14 +133,14 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Text output through its own settings windows: 学事システム用出力 (PrnSet3, 設定例１, 出力へ →
-    ''' PrnFrm2) writes a line per placed lesson of the ticked class; 残り駒 (PrnFrm4, クラス順)
-    ''' writes the pieces not yet placed, by class.
+    ''' Text output through its other windows: 学事システム用出力 (PrnSet3, 設定例１, 出力へ → PrnFrm2)
+    ''' writes a line per placed lesson of the ticked class; 残り駒 (PrnFrm4, クラス順) writes the
+    ''' pieces not yet placed, by class; 科目一覧 (PrnFrm6) the ticked subjects.
     ''' </summary>
     <Fact>
-    Public Sub TextOutputForTheSchoolSystemAndOfTheRemainingPiecesWritesTheirFiles()
+    Public Sub TextOutputForTheSchoolSystemRemainingPiecesAndSubjectsWritesTheirFiles()
         Dim folder = NewFolder()
-        Dim school = IO.Path.Combine(folder, "学事.txt"), remaining = IO.Path.Combine(folder, "残り駒.txt")
+        Dim school = IO.Path.Combine(folder, "学事.txt"), remaining = IO.Path.Combine(folder, "残り駒.txt"), subjects = IO.Path.Combine(folder, "科目.txt")
         Dim ticking As List(Of String) = Nothing
         UI.Run(Sub()
                    NewPlaced()
@@ -159,6 +159,12 @@ Public Class PrintTests
                    settings._comPrnSetOK_2.PerformClick()
                    PrnFrm4.Instance._OptJun_1.Checked = True
                    UI.Answering(Sub() PrnFrm4.Instance._comSenPrn4_0.PerformClick(), SavingAs(remaining))
+
+                   settings = PrnSet1.Instance
+                   settings.Option3(12).Checked = True
+                   settings._comPrnSetOK_2.PerformClick()
+                   ticking.AddRange(Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "体育", "国語"))
+                   UI.Answering(Sub() PrnFrm6.Instance._comSenPrn2_0.PerformClick(), SavingAs(subjects))
                    Timetable.CloseAll()
                End Sub)
 
@@ -177,6 +183,12 @@ Public Class PrintTests
         Assert.Equal(3, pieces.Count(Function(l) l.StartsWith("""国語""") AndAlso classOf(l) = "1-1"))
         Assert.Equal(1, pieces.Count(Function(l) l.StartsWith("""体育""") AndAlso classOf(l) = "1-3"))
         Assert.Equal(2, pieces.Count(Function(l) l.StartsWith("""選択A""")))
+
+        ' The subjects ticked (in the subjects' own order), each with its lessons' rows.
+        Dim list = ReadOutput(subjects)
+        Assert.StartsWith("""＜科目の授業時間割一覧＞""", list)
+        Assert.Equal({"国語", "体育"}, list.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Split(","c)(0).Trim(""""c)).Where(Function(c) SubjectNames.Contains(c)))
+        Assert.Contains("""国語"",""青木"",""""", list)
     End Sub
 
     ''' <summary>
