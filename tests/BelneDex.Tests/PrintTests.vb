@@ -24,6 +24,7 @@ Public Class PrintTests
                    NewPlaced()
                    UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
                    Dim settings = PrnSet.Instance
+                   settings.optSenakuPrn1(5).Checked = True
                    settings.optSenakuPrn1(4).Checked = True
                    ' The settings window's own preview shows every teacher, a page each.
                    settingsPages.Add(settings.Label9.Text)
