@@ -196,7 +196,12 @@ Partial Module MainAndSub
             Next
         End If
 
-        Array.ForEach(pJyugyo, Sub(v) JUGYO(popIndexj) = v)    'Copy to JUGYO(popIndexj)～
+        For k As Integer = 0 To pJyugyo.Length - 1
+            JUGYO(popIndexj + k) = pJyugyo(k)    'Copy to JUGYO(popIndexj)～
+        Next
+        ' Rows written past the last lesson become lessons: the elective-to-lesson conversion
+        ' appends at gintJyugyo + 1 and leaves the count to this.
+        If popIndexj + pJyugyo.Length - 1 > gintJyugyo Then gintJyugyo = popIndexj + pJyugyo.Length - 1
     End Sub
     ''' <summary>
     ''' For homeroom-type lessons, teacher TT is removed from class CC and given to class NewCC.

@@ -406,7 +406,7 @@ Partial Public Class frmSJyugyo
         ' A height below 4000 / 15 / GSngSysFntHRatio falls back to 380 / GSngSysFntHRatio. When
         ' nothing is stored, the default is the current height.
         If 15 * Me.Height < 4000 / GSngSysFntHRatio Then Me.Height = 380.0 / GSngSysFntHRatio
-        grdSJyu.Columns(0).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW00", 0)) / GSngSysFntHRatio
+        ' Column 0 keeps its designer width: the stored 0 is below any column's MinimumWidth.
         grdSJyu.Columns(0).Visible = False
         grdSJyu.Columns(1).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW01", 980)) / GSngSysFntHRatio    ''振り分け順序
         grdSJyu.Columns(2).Width = 1 / 15 * CSng(GetSetting("belneDexT", "SSIZE", "COLW02", 1080)) / GSngSysFntHRatio   ''授業名称

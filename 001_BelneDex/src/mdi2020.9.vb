@@ -614,21 +614,32 @@ Partial Public Class mdi2020
     End Sub
 
     Private Sub CopyToClipB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyToClipB.Click
-        ' sender must be a menu item whose Owner is a context menu with SourceControl. The POPJCel
-        ' handlers pass their own sender, so their items must meet the same rule.
-        If TypeOf sender.Owner.SourceControl Is DBDataGridView Then
-            Dim DGV As DBDataGridView = sender.Owner.SourceControl
+        ' sender must be a menu item of a context menu (PopGrid finds its grid). The POPJCel
+        ' handlers pass their own sender.
+        If TypeOf PopGrid(sender) Is DBDataGridView Then
+            Dim DGV As DBDataGridView = PopGrid(sender)
             If DGV.SelectedCells Is Nothing OrElse DGV.SelectedCells.Count <= 0 Then Exit Sub
             Clipboard.SetDataObject(DGV.GetClipboardContent())
         End If
     End Sub
 
     Private Sub PasteFromClipB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PasteFromClipB.Click
-        If TypeOf sender.Owner.SourceControl Is DBDataGridView Then
-            Dim DGV As DBDataGridView = sender.Owner.SourceControl
+        If TypeOf PopGrid(sender) Is DBDataGridView Then
+            Dim DGV As DBDataGridView = PopGrid(sender)
             DGV.PasteData(1)
         End If
     End Sub
+
+    ''' <summary>
+    ''' The grid a cell item's menu was opened on. The lesson grids open their menus with
+    ''' Show(grid, x, y), which leaves SourceControl unset on Mono (only a control's own
+    ''' ContextMenuStrip sets it there), so those two menus name their grid.
+    ''' </summary>
+    Private Function PopGrid(ByVal item As ToolStripItem) As Control
+        If item.Owner Is popupJyugyo Then Return frmJyugyo.Instance.grdJyu
+        If item.Owner Is popupSJyugyo Then Return frmSJyugyo.Instance.grdSJyu
+        Return CType(item.Owner, ContextMenuStrip).SourceControl
+    End Function
 
     Private Sub POPJCelCOPY_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles POPJCelCOPY.Click
         '★１４日の変更
