@@ -430,6 +430,9 @@ Partial Public Class frmJTeachSEL
                 Me.txtSenPrin(i).Text = ""
             End If
             Me.chkSenPrn1(i).CheckState = gintSenTeach(i).FLG
+            ' A teacher ticked on an earlier visit keeps its order, so the next tick goes after it
+            ' and 次へ passes it on.
+            If gintSenTeach(i).FLG = 1 AndAlso gintSenTeach(i).iJUN > intTjunMax Then intTjunMax = gintSenTeach(i).iJUN
         Next
     End Sub
 

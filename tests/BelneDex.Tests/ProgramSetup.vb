@@ -121,6 +121,8 @@ Public Module ProgramSetup
         gintResolution = Screen.PrimaryScreen.Bounds.Width
         gstrAplPath = AppDir
         gintUsers = 1
+        ' LicRegCheck's success also reads the undo setting (一手戻し: 2 = on by default).
+        gintItteFLG = GetSetting(gconstRegName, "USER", "ITTE", 2)
         gintSIKO = 4
         gintSEIGEN = 300
         subInitTBL()

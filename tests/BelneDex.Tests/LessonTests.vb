@@ -1,0 +1,286 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Lessons (授業の設定, frmJyugyo) and elective/joint/split/TT lessons (選択授業一覧 frmSentakuA,
+''' 選択授業の設定 frmSJyugyo) with their grid popups; the lesson check views; deleting lessons;
+''' changing unit counts; clearing teachers; converting between lessons and electives. Each test
+''' builds the small timetable (Timetable.NewSmall) and works through the program's own handlers.
+''' </summary>
+Public Class LessonTests
+
+    ' ---- small helpers: answering the program's dialogs as a user does ----
+
+    ''' <summary>
+    ''' Runs body; each modal window it opens goes to handle (on the UI thread, once shown). A window
+    ''' handle leaves alone (returns False) is answered with its accept button (OK/Yes/次へ).
+    ''' Returns the windows' captions and texts.
+    ''' </summary>
+    Private Shared Function Through(ByVal body As Action, Optional ByVal handle As Func(Of Form, Boolean) = Nothing) As List(Of String)
+        Return UI.Answering(body, Function(f)
+                                      f.BeginInvoke(Sub()
+                                                        If handle Is Nothing OrElse Not handle(f) Then Accept(f)
+                                                    End Sub)
+                                      Return DialogResult.None
+                                  End Function)
+    End Function
+
+    Private Shared Sub Accept(ByVal f As Form)
+        If f.AcceptButton IsNot Nothing Then
+            f.AcceptButton.PerformClick()
+        Else
+            f.DialogResult = DialogResult.OK
+            f.Close()
+        End If
+    End Sub
+
+    ''' <summary>Ticks the boxes of a choice dialog as a click does (Mono raises no CheckStateChanged for Checked).</summary>
+    Private Shared Sub Tick(ByVal boxes As CheckBox(), ParamArray ByVal indexes() As Integer)
+        For Each i In indexes
+            boxes(i).CheckState = CheckState.Checked
+        Next
+    End Sub
+
+    ''' <summary>Types into an input box (InhInputBox) and presses OK.</summary>
+    Private Shared Function Type(ByVal f As Form, ByVal text As String) As Boolean
+        Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+        If box Is Nothing Then Return False
+        box.Text = text
+        f.AcceptButton.PerformClick()
+        Return True
+    End Function
+
+    Private Shared Function C(ByVal name As String) As Integer
+        Return Timetable.Index(Class_Renamed, gintClass, name)
+    End Function
+    Private Shared Function R(ByVal name As String) As Integer
+        Return Timetable.Index(Room, gintRoom, name)
+    End Function
+    Private Shared Function L(ByVal name As String) As Integer
+        Return Timetable.Index(Lesson, gintLesson, name)
+    End Function
+    Private Shared Function T(ByVal name As String) As Integer
+        Return Timetable.Index(Teach, gintTeach, name)
+    End Function
+
+    ''' <summary>Each lesson as "teacher/subject/class/room/units", in order.</summary>
+    Private Shared Function Lessons() As String()
+        Return Enumerable.Range(1, gintJyugyo).Select(Function(j) Describe(JUGYO(j).CRLT(0), JUGYO(j).numMAX)).ToArray()
+    End Function
+
+    Private Shared Function Describe(ByVal row As Define2.tblCRLT, ByVal units As Integer) As String
+        Return Trim(Teach(row.intT).strName) & "/" & Trim(Lesson(row.intL).strName) & "/" & Trim(Class_Renamed(row.intC).strName) & "/" & Trim(Room(row.intR).strName) & "/" & units
+    End Function
+
+    ''' <summary>An elective's rows as "teacher/subject/class/room" joined by ";".</summary>
+    Private Shared Function Rows(ByVal s As Integer) As String
+        Return String.Join(";", Enumerable.Range(1, Sentaku(s).intCRLTMAX).Select(Function(m) Describe(Sentaku(s).CRLT(m), 0).Replace("/0", "")))
+    End Function
+
+    ' ---- 授業の設定 (frmJyugyo) ----
+
+    ''' <summary>
+    ''' Issue 4: a block pasted into the lesson grid through the grid's own paste (DBDataGridView.
+    ''' PasteData → grdJyu_Pasted) changes the lessons: names pick the teacher, subject, class and
+    ''' room by name, full-width units are read, a name the timetable lacks is left out and reported,
+    ''' and rows pasted onto the blank last row become new lessons.
+    ''' </summary>
+    <Fact>
+    Public Sub PastingABlockIntoTheLessonGridChangesTheLessons()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim grid = frmJyugyo.Instance.grdJyu
+                   Dim before = Lessons()
+
+                   Clipboard.SetText("井上" & vbTab & "数学" & vbTab & "1-3" & vbTab & "理科室" & vbTab & "３" & vbCrLf &
+                                     "上田" & vbTab & "理科" & vbTab & "9-9" & vbCrLf)
+                   grid.ClearSelection()
+                   grid(2, 1).Selected = True
+                   Dim seen = Through(Sub() grid.PasteData(False))
+
+                   Dim now = Lessons()
+                   Assert.Equal("井上/数学/1-3/理科室/3", now(0))
+                   ' The unknown class 9-9 is left out: lesson 2 keeps its class and room.
+                   Assert.Equal("上田/理科/1-2/1-2/4", now(1))
+                   Assert.Equal(before.Skip(2), now.Skip(2))
+                   Assert.Single(seen)
+                   Assert.Contains("コピー＆ペーストの失敗", seen(0))
+                   Assert.Contains("クラス", seen(0))
+                   Assert.Equal("数学", grid(3, 1).Value)
+                   ' The pasted block stays selected.
+                   Assert.True(grid(6, 1).Selected AndAlso grid(2, 2).Selected)
+
+                   ' Onto the blank row below the last lesson: a new lesson.
+                   Dim count = gintJyugyo
+                   Clipboard.SetText("江藤" & vbTab & "体育" & vbTab & "1-1" & vbTab & "1-1" & vbTab & "2")
+                   grid.ClearSelection()
+                   grid(2, count + 1).Selected = True
+                   seen = Through(Sub() grid.PasteData(False))
+                   Assert.Empty(seen)
+                   Assert.Equal(count + 1, gintJyugyo)
+                   Assert.Equal("江藤/体育/1-1/1-1/2", Lessons().Last())
+                   Assert.Equal(count + 3, grid.RowCount)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 授業の設定's own tools: a cell edited through its list (Enter on the room cell, choose, leave),
+    ''' 未設定チェック finding that lesson (and saying when none is left), 一手戻し / 一手戻しUndo,
+    ''' the sorts by teacher and by class, 先生サーチ with 次へ/前へ (and a click beside the names),
+    ''' and 授業ＩＤ設定 naming the lessons from class and subject.
+    ''' </summary>
+    <Fact>
+    Public Sub LessonWindowEditsChecksUndoesSortsSearchesAndNames()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim form = frmJyugyo.Instance
+                   Dim grid = form.grdJyu
+                   Dim before = Lessons()
+
+                   ' Lesson 3's room emptied through the room list.
+                   grid.CurrentCell = grid(5, 3)
+                   CallPrivate(grid, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                   Assert.True(form.comboR.Visible)
+                   form.comboR.SelectedIndex = 0
+                   CallPrivate(form.comboR, "OnLeave", EventArgs.Empty)
+                   Assert.Equal(0, JUGYO(3).CRLT(0).intR)
+                   Assert.False(form.comboR.Visible)
+
+                   grid.CurrentCell = grid(1, 1)
+                   Assert.Empty(Through(Sub() form.Command10.PerformClick()))
+                   Assert.Equal(3, grid.CurrentCell.RowIndex)
+
+                   form.Command6.PerformClick()
+                   Assert.Equal(before, Lessons())
+                   Assert.Contains("未設定の項目がある授業はありません", Through(Sub() form.Command10.PerformClick()).Single())
+                   form.Command9.PerformClick()
+                   Assert.Equal(0, JUGYO(3).CRLT(0).intR)
+                   form.Command6.PerformClick()
+
+                   form._Command3_4.PerformClick()
+                   Dim teachers = Enumerable.Range(1, gintJyugyo).Select(Function(j) JUGYO(j).CRLT(0).intT).ToArray()
+                   Assert.Equal(teachers.OrderBy(Function(x) x), teachers)
+                   Assert.Equal(before.OrderBy(Function(x) x), Lessons().OrderBy(Function(x) x))
+                   form._Command3_1.PerformClick()
+                   Dim classes = Enumerable.Range(1, gintJyugyo).Select(Function(j) JUGYO(j).CRLT(0).intC).ToArray()
+                   Assert.Equal(classes.OrderBy(Function(x) x), classes)
+                   Assert.NotEqual(teachers, Enumerable.Range(1, gintJyugyo).Select(Function(j) JUGYO(j).CRLT(0).intT).ToArray())
+
+                   ' 先生サーチ: the teacher list takes the grid's place; a click on 井上 finds his lessons.
+                   form._Command4_0.PerformClick()
+                   Assert.True(form.Picture3.Visible)
+                   Dim w As Single = Field(form, "TxSize")
+                   Dim h As Single = Field(form, "TySize")
+                   Dim inoue = Enumerable.Range(1, gintJyugyo).Where(Function(j) JUGYO(j).CRLT(0).intT = T("井上")).ToArray()
+                   Assert.Equal(3, inoue.Length)
+                   CallPrivate(form.Picture3, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(6.6 + w * 1.5), CInt(h / 2), 0))
+                   Assert.False(form.Picture3.Visible)
+                   Dim found = grid.CurrentCell.RowIndex
+                   Assert.Contains(found, inoue)
+                   form._Command4_1.PerformClick()
+                   Assert.Equal(inoue((Array.IndexOf(inoue, found) + 1) Mod 3), grid.CurrentCell.RowIndex)
+                   form._Command4_2.PerformClick()
+                   Assert.Equal(found, grid.CurrentCell.RowIndex)
+                   form._Command4_0.PerformClick()
+                   Dim seen = Through(Sub() CallPrivate(form.Picture3, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(6.6 + w * 4.5), CInt(h * 5.5), 0)))
+                   Assert.Contains("先生の名前をクリックして下さい", seen.Single())
+                   Assert.False(form._Command4_1.Enabled)
+
+                   ' 授業ＩＤ設定: every lesson named class then subject.
+                   Through(Sub() form.Command11.PerformClick(),
+                           Function(f)
+                               Dim id = CType(f, frmJID)
+                               For Each box In {id._chkJ_0, id._chkJ_1, id._chkJ_2, id._chkJ_3, id._chkJ_4}
+                                   box.CheckState = CheckState.Unchecked
+                               Next
+                               id._Option1_0.Checked = True
+                               id._Optjc_0.Checked = True
+                               id._Optjl_0.Checked = True
+                               id._chkJ_0.CheckState = CheckState.Checked
+                               id._chkJ_2.CheckState = CheckState.Checked
+                               id._comSenPrn3_0.PerformClick()
+                               Return True
+                           End Function)
+                   For j = 1 To gintJyugyo
+                       Assert.Equal(Trim(Class_Renamed(JUGYO(j).CRLT(0).intC).strName) & Trim(Lesson(JUGYO(j).CRLT(0).intL).strName), Trim(JUGYO(j).strName))
+                   Next
+               End Sub)
+    End Sub
+
+    Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    ''' <summary>
+    ''' 追加登録 and 授業削除 through their dialog chains (teacher → subject with its units → classes):
+    ''' two lessons of 江藤's 国語 (3 a week, each class in its own room) come and go; 次へ with no
+    ''' teacher ticked is refused, and キャンセル then ends the chain with nothing added.
+    ''' </summary>
+    <Fact>
+    Public Sub AddingAndDeletingLessonsThroughTheirDialogs()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim form = frmJyugyo.Instance
+                   Dim before = Lessons()
+                   Dim choose = Function(f As Form) As Boolean
+                                    If Not (TypeOf f Is frmJTeachSEL OrElse TypeOf f Is frmJTeachDSEL OrElse TypeOf f Is frmJLessonSEL OrElse TypeOf f Is frmJLessonDSEL OrElse TypeOf f Is frmJClassSEL OrElse TypeOf f Is frmJClassDSEL) Then Return Type(f, "3")
+                                    ' 全解除 first: earlier choices stay ticked.
+                                    CObj(f)._comSenPrn1_3.PerformClick()
+                                    If TypeOf f Is frmJTeachSEL OrElse TypeOf f Is frmJTeachDSEL Then
+                                        Tick(CObj(f).chkSenPrn1, T("江藤"))
+                                    ElseIf TypeOf f Is frmJLessonSEL OrElse TypeOf f Is frmJLessonDSEL Then
+                                        Tick(CObj(f).chkSenPrn1, L("国語"))
+                                    ElseIf TypeOf f Is frmJClassSEL OrElse TypeOf f Is frmJClassDSEL Then
+                                        Tick(CObj(f).chkSenPrn1, C("1-1"), C("1-2"))
+                                    End If
+                                    CObj(f)._comSenPrn1_0.PerformClick()
+                                    Return True
+                                End Function
+                   Through(Sub() form.Command7.PerformClick(), choose)
+                   Assert.Equal(before.Concat({"江藤/国語/1-1/1-1/3", "江藤/国語/1-2/1-2/3"}), Lessons())
+                   Assert.Equal(gintJyugyo + 2, form.grdJyu.RowCount)
+                   Assert.True(mdi2020.Instance.Enabled)
+
+                   ' The teacher dialog remembers 江藤: 次へ alone passes him on.
+                   Through(Sub() form.Command7.PerformClick(),
+                           Function(f)
+                               If TypeOf f Is frmJTeachSEL Then
+                                   Assert.Equal(CheckState.Checked, CObj(f).chkSenPrn1(T("江藤")).CheckState)
+                               ElseIf TypeOf f Is frmJLessonSEL Then
+                                   Tick(CObj(f).chkSenPrn1, L("数学"))
+                               ElseIf TypeOf f Is frmJClassSEL Then
+                                   Tick(CObj(f).chkSenPrn1, C("1-3"))
+                               Else
+                                   Return Type(f, "1")
+                               End If
+                               CObj(f)._comSenPrn1_0.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal("江藤/数学/1-3/1-3/1", Lessons().Last())
+
+                   Dim seen = Through(Sub() form.Command8.PerformClick(), choose)
+                   Assert.Equal(before.Concat({"江藤/数学/1-3/1-3/1"}), Lessons())
+                   Assert.Contains(seen, Function(s) s.Contains("授業の削除"))
+                   Assert.True(mdi2020.Instance.Enabled)
+
+                   ' 次へ with nothing ticked, then キャンセル.
+                   seen = Through(Sub() form.Command7.PerformClick(),
+                                  Function(f)
+                                      If TypeOf f Is frmJTeachSEL Then
+                                          CObj(f)._comSenPrn1_3.PerformClick()
+                                          CObj(f)._comSenPrn1_0.PerformClick()
+                                          CObj(f)._comSenPrn1_1.PerformClick()
+                                          Return True
+                                      End If
+                                      Return False
+                                  End Function)
+                   Assert.Contains(seen, Function(s) s.Contains("何も選択されていません"))
+                   Assert.Contains(seen, Function(s) s.Contains("授業の登録をキャンセルしますか"))
+                   Assert.Equal(before.Concat({"江藤/数学/1-3/1-3/1"}), Lessons())
+                   Assert.True(mdi2020.Instance.Enabled)
+               End Sub)
+    End Sub
+End Class
