@@ -283,4 +283,74 @@ Public Class LessonTests
                    Assert.True(mdi2020.Instance.Enabled)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The lesson grid's popup (right click): paste and insert are off until rows are copied; rows copied and
+    ''' pasted onto the blank row below the lessons become new lessons; copied rows inserted, blank
+    ''' rows inserted, rows cut and deleted; 行編集 changes a lesson's teacher (行編集 終了 after the
+    ''' teacher); the selected cells copied and pasted onto another lesson.
+    ''' </summary>
+    <Fact>
+    Public Sub LessonGridPopupCopiesPastesInsertsCutsDeletesAndEdits()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   popupDEF1.PopJUGYOS = Nothing
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim main = mdi2020.Instance
+                   Dim grid = frmJyugyo.Instance.grdJyu
+                   Dim popup = Sub(c1 As Integer, r1 As Integer, c2 As Integer, r2 As Integer)
+                                   grid.ClearSelection()
+                                   For rr = r1 To r2
+                                       For cc = c1 To c2
+                                           grid(cc, rr).Selected = True
+                                       Next
+                                   Next
+                                   CallPrivate(grid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(c2, r2, 3, 3, New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0)))
+                                   Assert.True(main.popupJyugyo.Visible)
+                               End Sub
+                   Dim before = Lessons()
+
+                   ' Nothing copied yet: 貼り付け and 挿入 are off.
+                   popup(2, 1, 2, 1)
+                   Assert.False(main.popJPASTE.Enabled)
+                   Assert.False(main.popJCINS.Enabled)
+
+                   popup(2, 1, 2, 2)
+                   main.popJCOPY.PerformClick()
+                   popup(2, gintJyugyo + 1, 2, gintJyugyo + 1)
+                   main.popJPASTE.PerformClick()
+                   Assert.Equal(before.Concat(before.Take(2)), Lessons())
+                   Assert.Equal(gintJyugyo + 2, grid.RowCount)
+
+                   popup(2, 1, 2, 1)
+                   main.popJCINS.PerformClick()
+                   Assert.Equal(before.Take(2).Concat(before).Concat(before.Take(2)), Lessons())
+                   popup(2, 1, 2, 1)
+                   main.popJNINS.PerformClick()
+                   Assert.Equal("////0", Lessons()(0))
+                   popup(2, 1, 2, 3)
+                   main.popJCUT.PerformClick()
+                   popup(2, gintJyugyo - 1, 2, gintJyugyo)
+                   main.popJDEL.PerformClick()
+                   Assert.Equal(before, Lessons())
+
+                   popup(2, 1, 2, 1)
+                   Through(Sub() main.popJEDIT.PerformClick(),
+                           Function(f)
+                               CType(CObj(f).chkSenPrn1(T("江藤")), RadioButton).Checked = True
+                               CObj(f)._comSenPrn1_2.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal("江藤" & before(0).Substring(2), Lessons()(0))
+
+                   ' The cells 科目・クラス of lesson 1 onto lesson 3.
+                   popup(3, 1, 4, 1)
+                   main.POPJCelCOPY.PerformClick()
+                   Assert.Equal(Trim(Lesson(JUGYO(1).CRLT(0).intL).strName) & vbTab & Trim(Class_Renamed(JUGYO(1).CRLT(0).intC).strName), Clipboard.GetText().TrimEnd())
+                   popup(3, 3, 3, 3)
+                   Through(Sub() main.POPJCelPASTE.PerformClick())
+                   Assert.Equal(JUGYO(1).CRLT(0).intL, JUGYO(3).CRLT(0).intL)
+                   Assert.Equal(JUGYO(1).CRLT(0).intC, JUGYO(3).CRLT(0).intC)
+               End Sub)
+    End Sub
 End Class
