@@ -209,6 +209,8 @@ Partial Public Class frmSJyugyo
 
         ' Resets rows only. Unlike the other grid routines, it passes no slots to sOutKakutei2.
         grdSJyu.ClearSelection()
+        ' Mono's grid throws when the rows under its current cell are removed.
+        grdSJyu.CurrentCell = Nothing
 
         grdSJyu.RowCount = 1
 

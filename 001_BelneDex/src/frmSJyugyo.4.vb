@@ -558,7 +558,9 @@ Partial Public Class frmSJyugyo
 	
 	Private Sub ComboS_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboS.SelectedIndexChanged
 		If sFin = False Then Exit Sub
-		If ComboS.Enabled = False Then Exit Sub
+		' Only the combo's own Enabled = False (while SentakuCHG fills it) is skipped: Mono disables
+		' this window while a dialog such as 選択授業Jump is open, and that dialog sets the choice.
+		If ComboS.Enabled = False AndAlso ComboS.Parent.Enabled Then Exit Sub
 
 		For YSS As Integer = 1 To grdSJyu.RowCount - 1
 			grdSJyu(0, YSS).Value = "" '行ヘッダー

@@ -353,4 +353,93 @@ Public Class LessonTests
                    Assert.Equal(JUGYO(1).CRLT(0).intC, JUGYO(3).CRLT(0).intC)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' 選択授業の設定's own tools: 次へ/前へ round the electives; Enter on the blank row adds an
+    ''' empty row, which 未設定チェック then finds (and says when none is left after 一手戻し); 全複写 /
+    ''' 全貼付 copy one elective onto another; 選択授業Jump; 変更 renames through the name dialog and
+    ''' its teacher/subject/class chain; 選択授業削除 with nothing ticked asks, and deletes the shown one.
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveWindowStepsChecksCopiesJumpsRenamesAndDeletes()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Through(Sub() mdi2020.Instance.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
+                   Assert.Equal(2, gintSJyugyo)
+                   Dim a = Rows(1)
+                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+                   Dim form = frmSJyugyo.Instance
+                   Dim grid = form.grdSJyu
+                   Assert.Equal(1, form.SNo)
+                   form._Command4_0.PerformClick()
+                   Assert.Equal(2, form.SNo)
+                   form._Command4_0.PerformClick()
+                   Assert.Equal(1, form.SNo)
+                   form._Command4_1.PerformClick()
+                   Assert.Equal(2, form.SNo)
+
+                   form.ComboS.SelectedIndex = 1
+                   grid.CurrentCell = grid(2, 3)
+                   CallPrivate(grid, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
+                   Assert.Equal(3, Sentaku(1).intCRLTMAX)
+                   Assert.Equal(0, Sentaku(1).CRLT(3).intT)
+                   form.ComboS.SelectedIndex = 2
+                   Assert.Empty(Through(Sub() form.Command10.PerformClick()))
+                   Assert.Equal(1, form.SNo)
+                   Through(Sub() form.Command6.PerformClick())
+                   Assert.Equal(a, Rows(1))
+                   Assert.Contains("未設定の項目がある選択授業はありません", Through(Sub() form.Command10.PerformClick()).Single())
+
+                   form._Command3_3.PerformClick()
+                   form._Command4_0.PerformClick()
+                   form._Command3_4.PerformClick()
+                   Assert.Equal(a, Rows(2))
+                   Assert.Equal("選択A", Trim(Sentaku(2).strName))
+                   Assert.Equal(2, Sentaku(2).intNum)
+
+                   Through(Sub() form._Command3_5.PerformClick(),
+                           Function(f)
+                               CallPrivate(CObj(f).chkSenPrn3(1), "OnClick", EventArgs.Empty)
+                               CObj(f)._comSenPrn3_0.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal(1, form.SNo)
+
+                   ' 変更: the name and units, then the same teachers, subjects and classes.
+                   Through(Sub() form._Command3_0.PerformClick(),
+                           Function(f)
+                               If TypeOf f Is frmSName Then
+                                   Dim d = CType(f, frmSName)
+                                   d._TextName_0.Text = "選択B"
+                                   d.ComboN.SelectedIndex = 3
+                                   d._Command1_1.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal("選択B", Trim(Sentaku(1).strName))
+                   Assert.Equal(3, Sentaku(1).numMAX)
+                   Assert.Equal(a, Rows(1))
+
+                   ' 選択授業削除: the shown one comes ticked; with it unticked the dialog asks.
+                   Dim seen = Through(Sub() form._Command3_2.PerformClick(),
+                                      Function(f)
+                                          If TypeOf f Is FrmSDelNew Then
+                                              Assert.Equal(CheckState.Checked, CObj(f).chkSenPrn3(1).CheckState)
+                                              CObj(f).chkSenPrn3(1).CheckState = CheckState.Unchecked
+                                              CObj(f)._comSenPrn3_0.PerformClick()
+                                              Return True
+                                          End If
+                                          f.DialogResult = DialogResult.No
+                                          f.Close()
+                                          Return True
+                                      End Function)
+                   Assert.Contains("選択授業が指定されていません", seen.Last())
+                   Assert.Equal(2, gintSJyugyo)
+                   Through(Sub() form._Command3_2.PerformClick())
+                   Assert.Equal(1, gintSJyugyo)
+                   Assert.Equal(2, form.ComboS.Items.Count)
+                   Assert.Equal("選択A", Trim(Sentaku(1).strName))
+               End Sub)
+    End Sub
 End Class
