@@ -184,7 +184,9 @@ Partial Public Class frmSJyugyo
                 Next D
             End If
 
-            ' Dropping to one row first means that with SNo 0 only row 0 remains.
+            ' Dropping to one row first means that with SNo 0 only row 0 remains. Mono's grid
+            ' throws when the rows under its current cell are removed.
+            grdSJyu.CurrentCell = Nothing
             grdSJyu.RowCount = 1
             If SNo > 0 Then
                 grdSJyu.RowCount = Sentaku(SNo).intCRLTMAX + 2

@@ -330,6 +330,8 @@ Public Class LessonTests
                    Assert.Equal("////0", Lessons()(0))
                    popup(2, 1, 2, 3)
                    main.popJCUT.PerformClick()
+                   ' The last two rows go, with the current cell on one of them.
+                   grid.CurrentCell = grid(2, gintJyugyo)
                    popup(2, gintJyugyo - 1, 2, gintJyugyo)
                    main.popJDEL.PerformClick()
                    Assert.Equal(before, Lessons())
@@ -440,6 +442,71 @@ Public Class LessonTests
                    Assert.Equal(1, gintSJyugyo)
                    Assert.Equal(2, form.ComboS.Items.Count)
                    Assert.Equal("選択A", Trim(Sentaku(1).strName))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The elective grid's popup (right click on its rows): a row copied and pasted over another,
+    ''' inserted, a blank row inserted, rows cut and deleted, 行編集 of a row's teacher; the selected
+    ''' cells copied and pasted onto another row; delete and edit are off on the blank row.
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveGridPopupCopiesPastesInsertsCutsDeletesAndEdits()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+                   Dim main = mdi2020.Instance
+                   Dim grid = frmSJyugyo.Instance.grdSJyu
+                   Dim popup = Sub(c1 As Integer, r1 As Integer, c2 As Integer, r2 As Integer)
+                                   grid.ClearSelection()
+                                   For rr = r1 To r2
+                                       For cc = c1 To c2
+                                           grid(cc, rr).Selected = True
+                                       Next
+                                   Next
+                                   CallPrivate(grid, "OnCellMouseUp", New DataGridViewCellMouseEventArgs(c2, r2, 3, 3, New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0)))
+                                   Assert.True(main.popupSJyugyo.Visible)
+                               End Sub
+                   Dim ueda = "上田/理科/1-2/理科室", eto = "江藤/体育/1-3/1-3"
+                   Assert.Equal(ueda & ";" & eto, Rows(1))
+
+                   popup(2, 3, 2, 3)
+                   Assert.False(main.popSJDEL.Enabled)
+                   Assert.False(main.popSJEDIT.Enabled)
+
+                   popup(2, 1, 2, 1)
+                   main.popSJCOPY.PerformClick()
+                   popup(2, 2, 2, 2)
+                   main.popSJPASTE.PerformClick()
+                   Assert.Equal(ueda & ";" & ueda, Rows(1))
+                   popup(2, 1, 2, 1)
+                   main.popSJCINS.PerformClick()
+                   Assert.Equal(ueda & ";" & ueda & ";" & ueda, Rows(1))
+                   popup(2, 2, 2, 3)
+                   main.popSJNINS.PerformClick()
+                   Assert.Equal(ueda & ";///;///;" & ueda & ";" & ueda, Rows(1))
+                   popup(2, 2, 2, 3)
+                   main.popSJCUT.PerformClick()
+                   popup(2, 3, 2, 3)
+                   main.popSJDEL.PerformClick()
+                   Assert.Equal(ueda & ";" & ueda, Rows(1))
+
+                   popup(2, 2, 2, 2)
+                   Through(Sub() main.popSJEDIT.PerformClick(),
+                           Function(f)
+                               CType(CObj(f).chkSenPrn1(T("江藤")), RadioButton).Checked = True
+                               CObj(f)._comSenPrn1_2.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal(ueda & ";江藤/理科/1-2/理科室", Rows(1))
+
+                   ' The cells 先生・科目 of row 1 onto row 2.
+                   popup(2, 1, 3, 1)
+                   main.POPSJCelCOPY.PerformClick()
+                   Assert.Equal("上田" & vbTab & "理科", Clipboard.GetText().TrimEnd())
+                   popup(2, 2, 2, 2)
+                   Through(Sub() main.POPSJCelPASTE.PerformClick())
+                   Assert.Equal(ueda & ";" & ueda, Rows(1))
                End Sub)
     End Sub
 End Class
