@@ -210,7 +210,7 @@ Public Class LessonTests
     End Sub
 
     Private Shared Function Field(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(target)
     End Function
 
     ''' <summary>
@@ -507,6 +507,81 @@ Public Class LessonTests
                    popup(2, 2, 2, 2)
                    Through(Sub() main.POPSJCelPASTE.PerformClick())
                    Assert.Equal(ueda & ";" & ueda, Rows(1))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 選択授業一覧 (frmSentakuA): 並べ替え (one moved to the top); 検索 opens the elective found (and says when
+    ''' none is); the tiles' popup: 新規挿入, 複写 and 貼付, 切取 and 挿入 of the cut elective, 削除,
+    ''' 開く; 削除 through its dialog.
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveListSortsSearchesAndItsPopupInsertsCopiesCutsDeletesAndOpens()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   main.menuSjyugyoA_Click(main.menuSjyugyoA, EventArgs.Empty)
+                   Timetable.AddElective("選択B", 1, {"青木"}, {"国語"}, {"1-1"})
+                   Dim list = frmSentakuA.Instance
+                   list.Show()
+                   Dim names = Function() String.Join(",", Enumerable.Range(1, gintSJyugyo).Select(Function(s) Trim(Sentaku(s).strName)))
+                   Assert.Equal("選択A,選択B", names())
+                   Dim b = Rows(2)
+
+                   Through(Sub() list.Command4.PerformClick(),
+                           Function(f)
+                               ' 先頭に, then a click on 選択B.
+                               CObj(f)._Option1_0.Checked = True
+                               Tick(CObj(f).chkSenPrn3, 2)
+                               CObj(f)._comSenPrn3_0.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal("選択B,選択A", names())
+                   Assert.Equal(b, Rows(1))
+
+                   Through(Sub() list.Command6.PerformClick(), Function(f) Type(f, "A"))
+                   Assert.True(frmSJyugyo.Instance.Visible)
+                   Assert.Equal(2, frmSJyugyo.Instance.SNo)
+                   Dim seen = Through(Sub() list.Command6.PerformClick(), Function(f) Type(f, "XYZ"))
+                   Assert.Contains("[XYZ]を含む選択合同展開TT授業が見つかりませんでした", seen.Last())
+
+                   Dim popup = Sub(tile As Integer)
+                                   Dim tiles = CType(Field(list, "Picture1"), PictureBox())
+                                   CallPrivate(tiles(tile), "OnMouseUp", New MouseEventArgs(MouseButtons.Right, 1, 3, 3, 0))
+                                   Assert.True(main.popupSentakuA.Visible)
+                               End Sub
+                   popup(1)
+                   main.popSAINS.PerformClick()
+                   Assert.Equal("新規,選択B,選択A", names())
+                   popup(2)
+                   main.popSACOPY.PerformClick()
+                   popup(3)
+                   main.popSAPASTE.PerformClick()
+                   Assert.Equal("新規,選択B,選択B", names())
+                   Assert.Equal(b, Rows(3))
+                   popup(1)
+                   main.popSACUT.PerformClick()
+                   Assert.Equal("選択B,選択B", names())
+                   popup(2)
+                   main.popSAINS.PerformClick()
+                   Assert.Equal("選択B,新規,選択B", names())
+                   popup(2)
+                   main.popSADEL.PerformClick()
+                   Assert.Equal("選択B,選択B", names())
+                   popup(2)
+                   main.popSAOPEN.PerformClick()
+                   Assert.Equal(2, frmSJyugyo.Instance.SNo)
+
+                   Through(Sub() list.Command5.PerformClick(),
+                           Function(f)
+                               If TypeOf f Is FrmSDelNew Then
+                                   Tick(CObj(f).chkSenPrn3, 1)
+                                   CObj(f)._comSenPrn3_0.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal("選択B", names())
                End Sub)
     End Sub
 End Class
