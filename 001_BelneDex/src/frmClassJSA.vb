@@ -132,11 +132,11 @@ Public Class frmClassJSA
                     grdJyu.Columns(1 + JUGYO(kk).CRLT(0).intL).Width = 45 / GSngSysFntHRatio
                     j = 0 : SS = ""
 
-                    ' The count already in the cell is read from its first three characters only.
-                    ' If those don't parse, j is 0 and the old text is replaced by the regular
-                    ' count alone.
+                    ' The count already in the cell is the text before " (" ("2 ( A)" gives 2). If
+                    ' that doesn't parse, j is 0 and the old text is replaced by the regular count
+                    ' alone.
                     If grdJyu.Item(1 + JUGYO(kk).CRLT(0).intL, RIn).Value <> "" Then
-                        If Integer.TryParse(Microsoft.VisualBasic.Left(grdJyu.Item(1 + JUGYO(kk).CRLT(0).intL, RIn).Value, 3), j) Then
+                        If Integer.TryParse(Split(grdJyu.Item(1 + JUGYO(kk).CRLT(0).intL, RIn).Value, " (")(0), j) Then
                             p = Split(grdJyu.Item(1 + JUGYO(kk).CRLT(0).intL, RIn).Value, " (")
                             If UBound(p) > 0 Then
                                 ' "12 (A)" with numMAX 5 reads 12 and gives "17 (5 + A)". Split on
