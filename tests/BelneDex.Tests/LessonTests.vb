@@ -625,4 +625,80 @@ Public Class LessonTests
                    Assert.True(frmLessonJA.Instance.Picture1(gintLesson).Visible)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' 登録済み授業の削除, all six: by grade (the lessons and elective rows of ２年's 1-3), by day and
+    ''' period (the piece placed at Monday 1 goes, so its lesson has a unit less), the remaining
+    ''' (unplaced) pieces (only the lesson with a placed piece is left, with that piece), the
+    ''' electives, the lessons, and everything; いいえ keeps the lessons, and with nothing left the
+    ''' menu says so.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingLessonsByGradeTimeRemainderElectivesLessonsAndAll()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Grades("１年", "１年", "２年")
+                   Dim main = mdi2020.Instance
+                   Dim before = Lessons()
+
+                   Through(Sub() main.menuJugyoDel2_Click(main.menuJugyoDel2, EventArgs.Empty),
+                           Function(f)
+                               If TypeOf f Is frmJSNenDSEL Then
+                                   Dim boxes As CheckBox() = CObj(f).chkSenPrn1
+                                   Assert.True(boxes(2).Enabled AndAlso Not boxes(3).Enabled)
+                                   Tick(boxes, 2)
+                                   CObj(f)._comSenPrn1_0.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal(before.Where(Function(x) Not x.Contains("/1-3/")), Lessons())
+                   Assert.Equal("上田/理科/1-2/理科室", Rows(1))
+                   Assert.True(main.Enabled)
+
+                   ' 国語 1-1 placed at Monday 1 and 数学 1-1 at Tuesday 2.
+                   Timetable.Place(1, 1, 1)
+                   Timetable.Place(3, 2, 2)
+                   Assert.Equal(1, JUGYO(1).intDnum(1))
+                   Through(Sub() main.menuJugyoDel3_Click(main.menuJugyoDel3, EventArgs.Empty),
+                           Function(f)
+                               If TypeOf f Is frmJDHDel Then
+                                   Dim w As Single = Field(f, "XOsize"), h As Single = Field(f, "YOsize")
+                                   CallPrivate(CObj(f).Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(w / 2), CInt(h / 2), 0))
+                                   CObj(f).Command4.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal(3, JUGYO(1).numMAX)
+                   Assert.Equal(4, JUGYO(3).numMAX)
+                   Assert.Equal(2, JUGYO(3).intDnum(1))
+
+                   Through(Sub() main.menuJugyoDelNokori_Click(main.menuJugyoDelNokori, EventArgs.Empty))
+                   Assert.Equal(1, gintJyugyo)
+                   Assert.Equal("井上/数学/1-1/1-1/1", Lessons().Single())
+                   Assert.Equal(2, JUGYO(1).intDnum(1))
+
+                   ' いいえ keeps them; then the electives, the lessons, and all.
+                   Dim seen = Through(Sub() main.menuJugyoDelJ_Click(main.menuJugyoDelJ, EventArgs.Empty),
+                                      Function(f)
+                                          f.DialogResult = DialogResult.No
+                                          f.Close()
+                                          Return True
+                                      End Function)
+                   Assert.Contains("選択合同展開ＴＴ授業以外の授業をすべて削除しますか", seen.Single())
+                   Assert.Equal(1, gintJyugyo)
+                   Through(Sub() main.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
+                   Assert.Equal(1, gintSJyugyo)
+                   Through(Sub() main.menuJugyoDelS_Click(main.menuJugyoDelS, EventArgs.Empty))
+                   Assert.Equal(0, gintSJyugyo)
+                   Assert.Equal(1, gintJyugyo)
+                   Through(Sub() main.menuJugyoDelJ_Click(main.menuJugyoDelJ, EventArgs.Empty))
+                   Assert.Equal(0, gintJyugyo)
+                   Through(Sub() main.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
+                   Through(Sub() main.menuJugyoDel_Click(main.menuJugyoDel, EventArgs.Empty))
+                   Assert.Equal(0, gintSJyugyo)
+                   Assert.Contains("登録されている授業や選択合同展開ＴＴ授業がありません", Through(Sub() main.menuJugyoDel_Click(main.menuJugyoDel, EventArgs.Empty)).Single())
+               End Sub)
+    End Sub
 End Class

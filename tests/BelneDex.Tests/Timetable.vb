@@ -109,6 +109,24 @@ Public Module Timetable
     End Sub
 
     ''' <summary>
+    ''' Gives the classes, in order, their grades (学年, e.g. "１年") through 直接入力 (frmTsuika), as a
+    ''' user does: its class tab's 学年 column, then 適用. Lessons keep their classes.
+    ''' </summary>
+    Public Sub Grades(ParamArray ByVal grades() As String)
+        UI.AnsweringOK(Sub()
+                           mdi2020.Instance.menuKantanDE.PerformClick()
+                           Settle()
+                       End Sub)
+        Dim direct = frmTsuika.Instance
+        direct.setTabs.SelectedTab = CType(direct.DGVclass.Parent, TabPage)
+        For r = 0 To grades.Length - 1
+            direct.DGVclass.Rows(r).Cells(4).Value = grades(r)
+        Next
+        UI.AnsweringOK(Sub() direct.BtnReplace.PerformClick())
+        direct.ComClose.PerformClick()
+    End Sub
+
+    ''' <summary>
     ''' Places lesson JUGYO(lesson) as a fixed piece (確定授業) at day/period as a user does in 授業の
     ''' 設定: select the lesson's row, click the day/period in the grid below it (Picture1). A
     ''' 2-period block is placed whole from its first period.
