@@ -368,7 +368,6 @@ Public Class LessonTests
                    Timetable.NewSmall()
                    Through(Sub() mdi2020.Instance.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
                    Assert.Equal(2, gintSJyugyo)
-                   Dim a = Rows(1)
                    mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
                    Dim form = frmSJyugyo.Instance
                    Dim grid = form.grdSJyu
@@ -699,6 +698,123 @@ Public Class LessonTests
                    Through(Sub() main.menuJugyoDel_Click(main.menuJugyoDel, EventArgs.Empty))
                    Assert.Equal(0, gintSJyugyo)
                    Assert.Contains("登録されている授業や選択合同展開ＴＴ授業がありません", Through(Sub() main.menuJugyoDel_Click(main.menuJugyoDel, EventArgs.Empty)).Single())
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 単位数の変更: a subject's units for the chosen classes (only classes having that subject can be
+    ''' chosen; 次へ with no subject ticked is refused); an elective's units; 先生欄を未設定に: キャンセル
+    ''' keeps the teachers, OK clears every teacher of lessons and electives and takes placed pieces
+    ''' back to the remaining ones.
+    ''' </summary>
+    <Fact>
+    Public Sub ChangingUnitCountsAndClearingTeachers()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Dim seen = Through(Sub() main.menuJugyoJisuJ_Click(main.menuJugyoJisuJ, EventArgs.Empty),
+                                      Function(f)
+                                          If TypeOf f Is frmJTLessonSEL Then
+                                              Dim boxes As CheckBox() = CObj(f).chkSenPrn1
+                                              If boxes(L("国語")).CheckState = CheckState.Unchecked Then
+                                                  CObj(f)._comSenPrn1_0.PerformClick()
+                                                  Tick(boxes, L("国語"))
+                                              End If
+                                              CObj(f)._comSenPrn1_0.PerformClick()
+                                          ElseIf TypeOf f Is frmJTClassSEL Then
+                                              Dim boxes As CheckBox() = CObj(f).chkSenPrn1
+                                              Assert.False(boxes(C("1-3")).Enabled)
+                                              Tick(boxes, C("1-1"))
+                                              CObj(f)._comSenPrn1_0.PerformClick()
+                                          ElseIf Not Type(f, "3") Then
+                                              Return False
+                                          End If
+                                          Return True
+                                      End Function)
+                   Assert.Contains(seen, Function(s) s.Contains("何も選択されていません"))
+                   Assert.Equal("青木/国語/1-1/1-1/3", Lessons()(0))
+                   Assert.Equal("青木/国語/1-2/1-2/4", Lessons()(1))
+
+                   Through(Sub() main.menuJugyoJisuS_Click(main.menuJugyoJisuS, EventArgs.Empty),
+                           Function(f)
+                               If TypeOf f Is frmSTChoice Then
+                                   Tick(CObj(f).chkSenPrn3, 1)
+                                   CObj(f)._comSenPrn3_0.PerformClick()
+                                   Return True
+                               End If
+                               Return Type(f, "3")
+                           End Function)
+                   Assert.Equal(3, Sentaku(1).numMAX)
+
+                   Timetable.Place(1, 1, 1)
+                   Dim cancel = Function(f As Form)
+                                    f.DialogResult = DialogResult.Cancel
+                                    f.Close()
+                                    Return True
+                                End Function
+                   Through(Sub() main.menuJugyoTTDel_Click(main.menuJugyoTTDel, EventArgs.Empty), cancel)
+                   Assert.Equal(T("青木"), JUGYO(1).CRLT(0).intT)
+                   Through(Sub() main.menuJugyoTTDel_Click(main.menuJugyoTTDel, EventArgs.Empty))
+                   Assert.True(Enumerable.Range(1, gintJyugyo).All(Function(j) JUGYO(j).CRLT(0).intT = 0))
+                   Assert.StartsWith("/理科/1-2/", Rows(1))
+                   Assert.True(Enumerable.Range(1, Sentaku(1).intCRLTMAX).All(Function(m) Sentaku(1).CRLT(m).intT = 0))
+                   Assert.Equal(0, JUGYO(1).intDnum(1))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 特殊操作: 空白選択追加 adds as many blank electives as asked (a count that is not a number is
+    ''' refused); 通常→選択 makes the ticked lessons the rows of one new elective at the end; 選択→通常
+    ''' makes each row of the ticked elective a lesson at the end (with nothing ticked, nothing changes).
+    ''' </summary>
+    <Fact>
+    Public Sub ConvertingBetweenLessonsAndElectivesAndAddingBlankElectives()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Dim lessons0 = Lessons()
+
+                   Dim seen = Through(Sub() main.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "2"))
+                   Assert.Contains("2個の空白の選択授業が追加されました", seen.Last())
+                   Assert.Equal(3, gintSJyugyo)
+                   Assert.Equal("選択3", Trim(Sentaku(3).strName))
+                   Assert.Equal(0, Sentaku(3).intCRLTMAX)
+                   Assert.Equal(1, Sentaku(3).numMAX)
+                   seen = Through(Sub() main.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "二"))
+                   Assert.Contains("数字以外の文字列が入力された", seen.Last())
+                   Assert.Equal(3, gintSJyugyo)
+
+                   ' 国語 of 1-1 and 1-2 (lessons 1 and 2) become one elective.
+                   seen = Through(Sub() main.MenuJSJconvertJtoS.PerformClick(),
+                                  Function(f)
+                                      If TypeOf f Is frmJyuSen Then
+                                          Tick(CObj(f).chkSenPrn3, 1, 2)
+                                          CObj(f)._comSenPrn3_0.PerformClick()
+                                          Return True
+                                      End If
+                                      Return False
+                                  End Function)
+                   Assert.Contains("選択授業の末尾に変換されました", seen.Last())
+                   Assert.Equal(lessons0.Skip(2), Lessons())
+                   Assert.Equal(4, gintSJyugyo)
+                   Assert.Equal("青木/国語/1-1/1-1;青木/国語/1-2/1-2", Rows(4))
+                   Assert.Equal(4, Sentaku(4).numMAX)
+
+                   ' 選択A's two rows become lessons 6 and 7.
+                   Dim pick = Function(boxes As Integer()) Function(f As Form)
+                                                                If TypeOf f Is frmSenCheck Then
+                                                                    Tick(CObj(f).chkSenPrn3, boxes)
+                                                                    CObj(f)._comSenPrn3_0.PerformClick()
+                                                                    Return True
+                                                                End If
+                                                                Return False
+                                                            End Function
+                   Through(Sub() main.MenuJSJconvertStoJ.PerformClick(), pick({}))
+                   Assert.Equal(4, gintSJyugyo)
+                   Through(Sub() main.MenuJSJconvertStoJ.PerformClick(), pick({1}))
+                   Assert.Equal(3, gintSJyugyo)
+                   Assert.Equal("選択2", Trim(Sentaku(1).strName))
+                   Assert.Equal(lessons0.Skip(2).Concat({"上田/理科/1-2/理科室/2", "江藤/体育/1-3/1-3/2"}), Lessons())
                End Sub)
     End Sub
 End Class
