@@ -368,6 +368,7 @@ Public Class LessonTests
                    Timetable.NewSmall()
                    Through(Sub() mdi2020.Instance.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
                    Assert.Equal(2, gintSJyugyo)
+                   Dim a = Rows(1)
                    mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
                    Dim form = frmSJyugyo.Instance
                    Dim grid = form.grdSJyu
