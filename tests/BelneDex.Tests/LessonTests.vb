@@ -128,7 +128,7 @@ Public Class LessonTests
     ''' 授業の設定's own tools: a cell edited through its list (Enter on the room cell, choose, leave),
     ''' 未設定チェック finding that lesson (and saying when none is left), 一手戻し / 一手戻しUndo,
     ''' the sorts by teacher and by class, 先生サーチ with 次へ/前へ (and a click beside the names),
-    ''' and 授業ＩＤ設定 naming the lessons from class and subject.
+    ''' 授業ＩＤ設定 naming the lessons from class and subject, 表示幅を戻す and 閉じる.
     ''' </summary>
     <Fact>
     Public Sub LessonWindowEditsChecksUndoesSortsSearchesAndNames()
@@ -206,6 +206,13 @@ Public Class LessonTests
                    For j = 1 To gintJyugyo
                        Assert.Equal(Trim(Class_Renamed(JUGYO(j).CRLT(0).intC).strName) & Trim(Lesson(JUGYO(j).CRLT(0).intL).strName), Trim(JUGYO(j).strName))
                    Next
+
+                   ' 表示幅を戻す, then 閉じる.
+                   grid.Columns(2).Width = 150
+                   form.Command12.PerformClick()
+                   Assert.Equal(CInt(1080 / 15 / GSngSysFntHRatio), grid.Columns(2).Width)
+                   form.Command1.PerformClick()
+                   Assert.False(form.Visible)
                End Sub)
     End Sub
 
@@ -360,7 +367,8 @@ Public Class LessonTests
     ''' 選択授業の設定's own tools: 次へ/前へ round the electives; Enter on the blank row adds an
     ''' empty row, which 未設定チェック then finds (and says when none is left after 一手戻し); 全複写 /
     ''' 全貼付 copy one elective onto another; 選択授業Jump; 変更 renames through the name dialog and
-    ''' its teacher/subject/class chain; 選択授業削除 with nothing ticked asks, and deletes the shown one.
+    ''' its teacher/subject/class chain; 並べ替え (the window follows its elective); 表示幅を戻す;
+    ''' 選択授業削除 with nothing ticked asks, and deletes the shown one.
     ''' </summary>
     <Fact>
     Public Sub ElectiveWindowStepsChecksCopiesJumpsRenamesAndDeletes()
@@ -423,12 +431,28 @@ Public Class LessonTests
                    Assert.Equal(3, Sentaku(1).numMAX)
                    Assert.Equal(a, Rows(1))
 
+                   ' 並べ替え: 選択A to the top; the window stays on 選択B.
+                   Through(Sub() form.Command8.PerformClick(),
+                           Function(f)
+                               CObj(f)._Option1_0.Checked = True
+                               Tick(CObj(f).chkSenPrn3, 2)
+                               CObj(f)._comSenPrn3_0.PerformClick()
+                               Return True
+                           End Function)
+                   Assert.Equal("選択A", Trim(Sentaku(1).strName))
+                   Assert.Equal(2, form.SNo)
+
+                   ' 表示幅を戻す.
+                   grid.Columns(2).Width = 150
+                   form.Command12.PerformClick()
+                   Assert.Equal(CInt(1080 / 15 / GSngSysFntHRatio), grid.Columns(2).Width)
+
                    ' 選択授業削除: the shown one comes ticked; with it unticked the dialog asks.
                    Dim seen = Through(Sub() form._Command3_2.PerformClick(),
                                       Function(f)
                                           If TypeOf f Is FrmSDelNew Then
-                                              Assert.Equal(CheckState.Checked, CObj(f).chkSenPrn3(1).CheckState)
-                                              CObj(f).chkSenPrn3(1).CheckState = CheckState.Unchecked
+                                              Assert.Equal(CheckState.Checked, CObj(f).chkSenPrn3(2).CheckState)
+                                              CObj(f).chkSenPrn3(2).CheckState = CheckState.Unchecked
                                               CObj(f)._comSenPrn3_0.PerformClick()
                                               Return True
                                           End If
