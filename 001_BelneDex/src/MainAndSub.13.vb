@@ -197,7 +197,8 @@ Partial Module MainAndSub
         End If
 
         For k As Integer = 0 To pJyugyo.Length - 1
-            JUGYO(popIndexj + k) = pJyugyo(k)    'Copy to JUGYO(popIndexj)～
+            ' A copy each, so rows pasted twice do not share their arrays.
+            JUGYO(popIndexj + k) = pJyugyo(k).Clones    'Copy to JUGYO(popIndexj)～
         Next
         ' Rows written past the last lesson become lessons: the elective-to-lesson conversion
         ' appends at gintJyugyo + 1 and leaves the count to this.

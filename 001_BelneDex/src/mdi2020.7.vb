@@ -65,7 +65,8 @@ Partial Public Class mdi2020
         ' MultiJINDEXf. For example, 3 rows inserted at 5 shift the old rows 5.. to 8...
         Dim hA As New ArrayList(New TblAllJYUGYO() {})
         hA.AddRange(JUGYO)
-        hA.InsertRange(popupDEF1.MultiJINDEXf, popupDEF1.PopJUGYOS)
+        ' Copies, so rows inserted twice do not share their arrays.
+        hA.InsertRange(popupDEF1.MultiJINDEXf, Array.ConvertAll(popupDEF1.PopJUGYOS, Function(row) row.Clones))
         JUGYO = CType(hA.ToArray(GetType(TblAllJYUGYO)), TblAllJYUGYO())
 
         ' The used-row count must grow by exactly the number of inserted rows, or the rows at the
