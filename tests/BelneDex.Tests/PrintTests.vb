@@ -103,13 +103,13 @@ Public Class PrintTests
                    settings._comPrnSetOK_2.PerformClick()
                    Dim choose = PrnFrm2.Instance
                    ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-3", "1-1")
-                   cancelled = UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(Nothing))
+                   cancelled = UI.ChoosingFile(Nothing, Sub() choose._comSenPrn2_0.PerformClick())
                    writtenAfterCancel = IO.File.Exists(file)
 
                    settings._comPrnSetOK_2.PerformClick()
                    choose = PrnFrm2.Instance
                    kept = ClassNames.Select(Function(n) choose.chkSenPrn2(Timetable.Index(Class_Renamed, gintClass, n)).CheckState).ToArray()
-                   written = UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(file))
+                   written = UI.ChoosingFile(file, Sub() choose._comSenPrn2_0.PerformClick())
                    Timetable.CloseAll()
                End Sub)
 
@@ -153,19 +153,19 @@ Public Class PrintTests
                    PrnSet3.Instance._comPrnSetOK_2.PerformClick()
                    Dim choose = PrnFrm2.Instance
                    ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1")
-                   UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(school))
+                   UI.ChoosingFile(school, Sub() choose._comSenPrn2_0.PerformClick())
 
                    settings = PrnSet1.Instance
                    settings.Option3(6).Checked = True
                    settings._comPrnSetOK_2.PerformClick()
                    PrnFrm4.Instance._OptJun_1.Checked = True
-                   UI.Answering(Sub() PrnFrm4.Instance._comSenPrn4_0.PerformClick(), SavingAs(remaining))
+                   UI.ChoosingFile(remaining, Sub() PrnFrm4.Instance._comSenPrn4_0.PerformClick())
 
                    settings = PrnSet1.Instance
                    settings.Option3(12).Checked = True
                    settings._comPrnSetOK_2.PerformClick()
                    ticking.AddRange(Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "体育", "国語"))
-                   UI.Answering(Sub() PrnFrm6.Instance._comSenPrn2_0.PerformClick(), SavingAs(subjects))
+                   UI.ChoosingFile(subjects, Sub() PrnFrm6.Instance._comSenPrn2_0.PerformClick())
                    Timetable.CloseAll()
                End Sub)
 
@@ -213,12 +213,12 @@ Public Class PrintTests
                    PrnSet2.Instance._comHTML_15.PerformClick()
                    Dim choose = PrnFrm2.Instance
                    ticking.AddRange(Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1", "1-3"))
-                   UI.Answering(Sub() choose._comSenPrn2_0.PerformClick(), SavingAs(classes))
+                   UI.ChoosingFile(classes, Sub() choose._comSenPrn2_0.PerformClick())
 
                    PrnSet2.Instance.CheckFRAME.CheckState = CheckState.Checked
                    PrnSet2.Instance._comHTML_14.PerformClick()
                    ticking.AddRange(Tick(PrnFrm1.Instance.chkSenPrn1, Teach, gintTeach, "青木", "江藤"))
-                   UI.Answering(Sub() PrnFrm1.Instance._comSenPrn1_0.PerformClick(), SavingAs(teachers))
+                   UI.ChoosingFile(teachers, Sub() PrnFrm1.Instance._comSenPrn1_0.PerformClick())
                    Timetable.CloseAll()
                End Sub)
 
@@ -262,10 +262,10 @@ Public Class PrintTests
                    pics.txtPicHoriz.Text = CStr(80 * (slots + 1))
                    pics.txtPicVert.Text = "250"
                    pics._Option1_0.Checked = True
-                   UI.Answering(Sub() pics.btnFileFind.PerformClick(), SavingAs(teachers))
+                   UI.ChoosingFile(teachers, Sub() pics.btnFileFind.PerformClick())
                    pics._Option1_1.Checked = True
                    pics.txtPicVert.Text = "200"
-                   UI.Answering(Sub() pics.btnFileFind.PerformClick(), SavingAs(classes))
+                   UI.ChoosingFile(classes, Sub() pics.btnFileFind.PerformClick())
 
                    refused = UI.AnsweringOK(Sub()
                                                 For Each item In {pics._Check1_0, pics._Check1_1, pics._Check1_2, pics._Check1_3}
@@ -308,10 +308,6 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
-    ''' Answers a save dialog with the file name (Mono's: its file-name box, then Save), or cancels it
-    ''' when name is Nothing; message boxes with OK.
-    ''' </summary>
-    ''' <summary>
     ''' Ticks the named entries (Class_Renamed, Teach, ...) in a choice window's check boxes, in that
     ''' order, as a user clicks them; returns the messages shown meanwhile.
     ''' </summary>
@@ -321,19 +317,6 @@ Public Class PrintTests
                                       boxes(Timetable.Index(table, count, name)).CheckState = CheckState.Checked
                                   Next
                               End Sub)
-    End Function
-
-    Private Function SavingAs(ByVal name As String) As Func(Of Form, DialogResult)
-        Return Function(f)
-                   Dim fileName = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList)
-                   If fileName IsNot Nothing AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.GetType().Name = "MWFFileView") Then
-                       If name Is Nothing Then Return DialogResult.Cancel
-                       fileName.Text = name
-                   End If
-                   If f.AcceptButton Is Nothing Then Return DialogResult.OK
-                   f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
-                   Return DialogResult.None
-               End Function
     End Function
 
     Private Function NewFolder() As String

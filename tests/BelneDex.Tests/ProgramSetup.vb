@@ -83,6 +83,55 @@ Public Module UI
     End Function
 
     ''' <summary>
+    ''' Answers the program's file dialog (Mono's own) that opens while body runs: types path into its
+    ''' file-name box and presses Open/Save, again on each tick while the dialog stays up; path
+    ''' Nothing presses Cancel. Other modal windows are answered by answer (default:
+    ''' Timetable.NotSaving). The dialog starts in the file's folder, as a user browses there: Mono's
+    ''' dialog otherwise starts in the last folder it used, or on a Desktop that may not exist.
+    ''' </summary>
+    Public Function ChoosingFile(ByVal path As String, ByVal body As Action, Optional ByVal answer As Func(Of Form, DialogResult) = Nothing) As List(Of String)
+        Dim isFileDialog = Function(f As Form) f.GetType().Name = "DialogForm"
+        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
+        Dim typing = False
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) isFileDialog(f) AndAlso f.Visible)
+                                   If dialog Is Nothing OrElse typing Then Exit Sub
+                                   typing = True
+                                   dialog.BeginInvoke(Sub()
+                                                          Dim all = Descendants(dialog)
+                                                          If path Is Nothing Then
+                                                              all.OfType(Of Button)().First(Function(c) c.Text = "Cancel").PerformClick()
+                                                          Else
+                                                              all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                                              all.OfType(Of Button)().First(Function(c) c.Text = "Open" OrElse c.Text = "Save").PerformClick()
+                                                          End If
+                                                          typing = False
+                                                      End Sub)
+                               End Sub
+        If path IsNot Nothing Then
+            mdi2020.Instance.CmnDialogOpen.InitialDirectory = IO.Path.GetDirectoryName(path)
+            mdi2020.Instance.CmnDialogSave.InitialDirectory = IO.Path.GetDirectoryName(path)
+        End If
+        If answer Is Nothing Then answer = AddressOf Timetable.NotSaving
+        timer.Start()
+        Try
+            Return Answering(body, Function(f) If(isFileDialog(f), DialogResult.None, answer(f)))
+        Finally
+            timer.Stop()
+            timer.Dispose()
+        End Try
+    End Function
+
+    Private Function Descendants(ByVal c As Control) As List(Of Control)
+        Dim all As New List(Of Control)
+        For Each child As Control In c.Controls
+            all.Add(child)
+            all.AddRange(Descendants(child))
+        Next
+        Return all
+    End Function
+
+    ''' <summary>
     ''' Answers every modal window with its accept button (OK or Yes), or OK where it has none. Mono's
     ''' message boxes give their buttons no DialogResult: the button's own click sets the answer.
     ''' </summary>

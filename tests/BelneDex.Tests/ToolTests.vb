@@ -126,7 +126,7 @@ Public Class ToolTests
                    MergeOptions(True)
                    Assert.Equal("1", GetSetting("belneDexT", "OPTION", "OPTMC"))
                    Assert.Equal("1", GetSetting("belneDexT", "OPTION", "OPTMdbl"))
-                   Dim seen = ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
+                   Dim seen = UI.ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
                    Assert.Contains(seen, Function(s) s.Contains("ほかの授業と重複するコマが残りゴマとなりました"))
                    Assert.Equal(3, gintClass)
                    Assert.Equal(4, gintTeach)
@@ -141,7 +141,7 @@ Public Class ToolTests
 
                    Timetable.Open(a)
                    MergeOptions(False)
-                   ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
+                   UI.ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
                    Assert.Equal(6, gintClass)
                    Assert.Equal(8, gintTeach)
                    Assert.Equal({"1-1", "1-2", "1-3", "1-1", "1-2", "1-3"}, Enumerable.Range(1, 6).Select(Function(c) Trim(Class_Renamed(c).strName)))
@@ -150,7 +150,7 @@ Public Class ToolTests
                    IO.File.WriteAllText(junk, "時間割ではありません" & vbCrLf & "1,2,3" & vbCrLf)
                    Timetable.Open(a)
                    ' The loader's prompt on a failed read, システムのエンコード, answered いいえ.
-                   seen = ChoosingFile(junk, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty), DialogResult.No)
+                   seen = UI.ChoosingFile(junk, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty), Function(f) If(f.Controls.Cast(Of Control)().Any(Function(c) c.Text = "No"), DialogResult.No, Timetable.NotSaving(f)))
                    Assert.Contains(seen, Function(s) s.Contains("データを正しく読み込めませんでした"))
                    Assert.Equal(3, gintClass)
                    Assert.Equal(7, gintJyugyo)
@@ -174,7 +174,7 @@ Public Class ToolTests
                    Timetable.Open(a)
                    MergeOptions(True)
 
-                   ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
+                   UI.ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
                    Assert.Equal(10, gintDay)
                    Assert.Equal({"月曜日", "火曜日", "水曜日", "木曜日", "金曜日"}, gstrDay.Skip(6).Take(5))
                    Assert.Equal(3, gintClass)
@@ -184,7 +184,7 @@ Public Class ToolTests
                    Assert.Equal({"10-2", "10-3", "5-2", "5-3"}, Pieces(6))
                    Assert.EndsWith(" ＋ a.idex", mdi2020.Instance.Text)
 
-                   Dim seen = ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
+                   Dim seen = UI.ChoosingFile(a, Sub() mdi2020.Instance.menuketuJ_Click(Nothing, EventArgs.Empty))
                    Assert.Contains(seen, Function(s) s.Contains("日数の合計が１２日をこえるため連結処理できません"))
                    Assert.Equal(10, gintDay)
                    Assert.Equal(8, JUGYO(1).numMAX)
@@ -409,51 +409,6 @@ Public Class ToolTests
         Assert.Equal(If(onoff, 1, 0), ketugou.gintOPTDbl)
     End Sub
 
-    ''' <summary>
-    ''' Runs body, choosing path in the file dialog it shows: Mono's dialog is typed into and its
-    ''' Open/Save pressed (it stays among the open forms, hidden, and is shown again next time). Other
-    ''' windows are answered by Timetable.NotSaving, or いいえ where they ask and yesNo says so. Returns
-    ''' what was shown.
-    ''' </summary>
-    Private Shared Function ChoosingFile(ByVal path As String, ByVal body As Action, Optional ByVal yesNo As DialogResult = DialogResult.Yes) As List(Of String)
-        Dim isFileDialog = Function(f As Form) f.GetType().Name = "DialogForm"
-        Dim timer As New System.Windows.Forms.Timer() With {.Interval = 100}
-        Dim typing = False
-        AddHandler timer.Tick, Sub()
-                                   Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) isFileDialog(f) AndAlso f.Visible)
-                                   If dialog Is Nothing OrElse typing Then Exit Sub
-                                   typing = True
-                                   dialog.BeginInvoke(Sub()
-                                                          Dim all = Descendants(dialog)
-                                                          all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                                                          all.OfType(Of Button)().First(Function(c) c.Text = "Open" OrElse c.Text = "Save").PerformClick()
-                                                          typing = False
-                                                      End Sub)
-                               End Sub
-        ' The dialog starts in the file's folder, as a user would browse there: Mono's dialog
-        ' otherwise starts in the last folder it used, or on its Desktop, which may not exist.
-        mdi2020.Instance.CmnDialogOpen.InitialDirectory = IO.Path.GetDirectoryName(path)
-        timer.Start()
-        Try
-            Return UI.Answering(body, Function(f)
-                                          If isFileDialog(f) Then Return DialogResult.None
-                                          If yesNo = DialogResult.No AndAlso f.Controls.Cast(Of Control)().Any(Function(c) c.Text = "No") Then Return DialogResult.No
-                                          Return Timetable.NotSaving(f)
-                                      End Function)
-        Finally
-            timer.Stop()
-            timer.Dispose()
-        End Try
-    End Function
-
-    Private Shared Function Descendants(ByVal c As Control) As List(Of Control)
-        Dim all As New List(Of Control)
-        For Each child As Control In c.Controls
-            all.Add(child)
-            all.AddRange(Descendants(child))
-        Next
-        Return all
-    End Function
 
     ''' <summary>
     ''' Opens 一括入替え (modeless) and lets act drag, click and close it (given the form and its
