@@ -211,11 +211,11 @@ lblExit1:
 
 
     Public Function fJYUGo(ByVal sGoFlg As Integer) As Integer
-        ' Always passes 4, whatever sGoFlg holds.
         Return fJYUDO2020(sGoFlg, False, 0.1) '正規にはるまでのしのぎ
     End Function
 
     Public Function fJYURGo(ByVal sGoFlg As Integer) As Integer
+        ' Always passes 4 (the linked lessons' pass), whatever sGoFlg holds.
         Return fJYUDO2020(4, False, 0.1) '正規にはるまでのしのぎ
     End Function
 

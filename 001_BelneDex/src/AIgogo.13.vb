@@ -26,7 +26,7 @@ Partial Module AIgogo
         ''''''''''残り駒の試行 20040914
         rtn = frmCName.Instance.ShowDialog(mdi2020.Instance)
         If rtn = System.Windows.Forms.DialogResult.Cancel Then
-            ' TimerP is turned off even when the run continues because a limit is set.
+            ' Cancel sets gintLIMIT to 0 (frmCName), and the run returns.
             frmTenall2.Instance.TimerP = False
             If gintLIMIT = 0 Then
                 fTuduki = -1

@@ -86,7 +86,8 @@ Partial Module AIgogo
     ''' order fChkSRT leaves in setJugyo, each block handled as FJyuDOAK2020 handles one piece
     ''' (sJOutTujyo/sJSetTujyo). It stops placing once gintCHUDAN is set and returns the number of
     ''' pieces (periods) still unplaced; 0 means done. sGoFlg 2 and 3 lower gintSIKO while
-    ''' gintLIMIT is low, as in FJyuDOAK2020.
+    ''' gintLIMIT is low, as in FJyuDOAK2020; sGoFlg 4 (fJYURGo) takes only blocks of two or more
+    ''' periods.
     ''' </summary>
     Public Function fJYUDO2020(ByVal sGoFlg As Integer, ByVal flag As Boolean, ByVal ratio As Double) As Integer
         Dim SikoBackup As Integer = gintSIKO
@@ -122,6 +123,9 @@ Partial Module AIgogo
                 If Array.IndexOf(JUGYO(SS).intJnum, JUGYO(SS).intJnum(i), 1) <> i Then Continue For
                 jn = JUGYO(SS).intJnum(i)
                 ln = fDOLen2020(JUGYO(SS), jn)
+                ' sGoFlg 4 is fJYURGo's pass over the linked lessons (連駒): single periods are left
+                ' to the other passes and not counted.
+                If sGoFlg = 4 AndAlso ln < 2 Then Continue For
                 If gintCHUDAN = 0 Then Application.DoEvents() 'フリーズ防止策
                 If gintCHUDAN = 0 AndAlso Not JUGYO(SS).CannotIn Then
                     fDOBlock2020(1, SS, jn, ln, flag, ratio)

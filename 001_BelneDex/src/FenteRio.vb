@@ -38,23 +38,23 @@ Module FenteRio
     Public Sub IcnMakeT2(ByRef NIcn As Icon, ByRef DIcn As Bitmap, ByVal Frm As Form)
         ' The plain cursor image is cut from DIcn before the arrows are drawn, so PictIcnDrg is
         ' unmarked and PictIcnDrg2 carries the arrows.
-        NIcn = Icon.FromHandle(DIcn.Clone(New Rectangle(0, 0, Frm.Cursor.Size.Width, Frm.Cursor.Size.Height), Imaging.PixelFormat.DontCare).GetHicon)
+        NIcn = Icon.FromHandle(DIcn.Clone(New Rectangle(0, 0, SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height), Imaging.PixelFormat.DontCare).GetHicon)
 
         Dim GPC = Graphics.FromImage(DIcn)
         ' The pen is a tenth of the cursor width, and 2 when that is not positive (CInt(True) is
         ' -1, Abs makes it 1, then times 2). A 32 px cursor gives 3.2.
-        Dim PenRed As New Pen(Brushes.Red, Frm.Cursor.Size.Width / 10! + Math.Abs(CInt(Frm.Cursor.Size.Width / 10! <= 0)) * 2)
+        Dim PenRed As New Pen(Brushes.Red, SystemInformation.CursorSize.Width / 10! + Math.Abs(CInt(SystemInformation.CursorSize.Width / 10! <= 0)) * 2)
 
         PenRed.SetLineCap(System.Drawing.Drawing2D.LineCap.NoAnchor, System.Drawing.Drawing2D.LineCap.ArrowAnchor, System.Drawing.Drawing2D.DashCap.Round)
         ' The curves are laid out on a 20x20 grid of the cursor size. The left curve runs upward
         ' and the right one downward, each with an arrowhead at its end.
-        Dim pointX = Frm.Cursor.Size.Width / 20!
-        Dim pointY = Frm.Cursor.Size.Height / 20!
+        Dim pointX = SystemInformation.CursorSize.Width / 20!
+        Dim pointY = SystemInformation.CursorSize.Height / 20!
         GPC.DrawCurve(PenRed, New PointF() {New PointF(pointX * 4, pointY * 16), New PointF(pointX * 3, pointY * 10), New PointF(pointX * 4, pointY * 4)})
         GPC.DrawCurve(PenRed, New PointF() {New PointF(pointX * 16, pointY * 4), New PointF(pointX * 17, pointY * 10), New PointF(pointX * 16, pointY * 16)})
 
         Dim ICnT As Icon
-        ICnT = Icon.FromHandle(DIcn.Clone(New Rectangle(0, 0, Frm.Cursor.Size.Width, Frm.Cursor.Size.Height), Imaging.PixelFormat.DontCare).GetHicon)
+        ICnT = Icon.FromHandle(DIcn.Clone(New Rectangle(0, 0, SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height), Imaging.PixelFormat.DontCare).GetHicon)
         PictIcnDrg2 = New Cursor(ICnT.Handle)
         PictIcnDrg = New Cursor(NIcn.Handle)
 

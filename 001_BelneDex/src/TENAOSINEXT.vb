@@ -178,8 +178,7 @@ Module TENAOSINEXT
         Dim AnSubYouhiKodeSTeg = frmLearnGo.Instance.ShowDialog(mdi2020.Instance)
         Dim bolBreakOff As Boolean
         bolBreakOff = True
-        ' Cancel still continues when a limit remains from before; it only returns when gintLIMIT
-        ' is 0.
+        ' Cancel sets gintLIMIT to 0 (frmCName), and the run returns.
         If AnSubYouhiKodeSTeg = Windows.Forms.DialogResult.Cancel Then
 
             frmTenall2.Instance.TimerP = False

@@ -4,8 +4,8 @@ Option Explicit On
 ''' <summary>
 ''' Asks for the time limit of a timetable run in seconds and whether the lesson counts are checked.
 ''' OK stores them in gintSEIGEN (also saved to the registry), gintLIMIT and gintCheckCHK; Cancel
-''' leaves all three as they were, and the callers then decide by gintLIMIT. frmLearnGo inherits
-''' this dialog and its controls.
+''' sets gintLIMIT to 0, by which the callers (fSakusei, fTuduki, MenuLearnClick) stop. frmLearnGo
+''' inherits this dialog and its controls.
 ''' </summary>
 Partial Public Class frmCName
 	Inherits System.Windows.Forms.Form
@@ -38,6 +38,7 @@ Partial Public Class frmCName
 		' Tag 0 is Cancel and Tag 1 is Start, as set in the designer.
 		Select Case CInt(eventSender.Tag)
 			Case 0
+				gintLIMIT = 0
 				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 			Case 1
 				' Full-width digits are narrowed so that Val can read them.

@@ -122,7 +122,8 @@ Partial Public Class frmTenall2
         '----基ｸﾗｽ表示TENA生成
         TeBlue = TenaDDSClones(TeDDS)
         '----ドラッグ対象の原板作成
-        DispIcn = New Bitmap(Cursor.Size.Width, Cursor.Size.Height)
+        ' The system's cursor size: a Cursor's own Size is 0 x 0 under Mono.
+        DispIcn = New Bitmap(SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height)
         GRPICN = Graphics.FromImage(DispIcn)
         GRPICN.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
         FntSaveName = CType(Pic3.Font.Clone, Font)
@@ -155,7 +156,7 @@ Partial Public Class frmTenall2
 
             Call GnumSort(SndIcnNo)
 
-            If SndIcnNo <> 0 Then Call PRcaMaker(ClsO(SndIcnNo), GRPICN, 0, 0, Cursor.Size.Width, Cursor.Size.Height)
+            If SndIcnNo <> 0 Then Call PRcaMaker(ClsO(SndIcnNo), GRPICN, 0, 0, SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height)
 
             '----先生名ドラッグ用ファイルの表示
             If gintTColorFlg = 0 Then
@@ -167,7 +168,7 @@ Partial Public Class frmTenall2
 
             ' The base text size scales with cursor height: a 32-pixel cursor and gintFontRatio 6
             ' give 32 / 58 * 6 ≈ 3.3.
-            FntSaveName = CFontSize(FntSaveName, Cursor.Size.Height / 58.0F * gintFontRatio)
+            FntSaveName = CFontSize(FntSaveName, SystemInformation.CursorSize.Height / 58.0F * gintFontRatio)
             ' Names of 4 or more characters shrink in proportion: a 6-character name drops to half
             ' the size (size / 6 * 3).
             If Teach(iTT).strName.Length >= 4 Then
@@ -175,7 +176,7 @@ Partial Public Class frmTenall2
             End If
             Call PSTRMaker(1, 1, FntSaveName, ColorSave, GRPICN, Trim(Teach(iTT).strName))
 
-            FntSaveName = CFontSize(FntSaveName, Cursor.Size.Height / 58.0F * gintFontRatio)
+            FntSaveName = CFontSize(FntSaveName, SystemInformation.CursorSize.Height / 58.0F * gintFontRatio)
 
             If iSJ = 2 Then
                 If gintSColorFlg = 0 Then
@@ -188,11 +189,11 @@ Partial Public Class frmTenall2
                 ' Long names are sized to fit the width: a 32-pixel cursor and an 8-character name
                 ' give 32 / 8 = 4.
                 If Sgomi.Length >= 5 Then
-                    FntSaveName = CFontSize(FntSaveName, CSng(Cursor.Size.Width) / CSng(Sgomi.Length))
+                    FntSaveName = CFontSize(FntSaveName, CSng(SystemInformation.CursorSize.Width) / CSng(Sgomi.Length))
                 End If
                 ' The three text rows sit at the top, one third and two thirds of the cursor
                 ' height.
-                Call PSTRMaker(1, Cursor.Size.Height / 3.0F, FntSaveName, ColorSave, GRPICN, Sgomi)
+                Call PSTRMaker(1, SystemInformation.CursorSize.Height / 3.0F, FntSaveName, ColorSave, GRPICN, Sgomi)
             Else
                 '----科目名ドラッグ用ファイルの表示
                 If gintLColorFlg = 0 Then
@@ -202,12 +203,12 @@ Partial Public Class frmTenall2
                 End If
 
                 If Lesson(iLL).strName.Length >= 5 Then
-                    FntSaveName = CFontSize(FntSaveName, CSng(Cursor.Size.Width) / CSng(Lesson(iLL).strName.Length))
+                    FntSaveName = CFontSize(FntSaveName, CSng(SystemInformation.CursorSize.Width) / CSng(Lesson(iLL).strName.Length))
                 End If
-                Call PSTRMaker(1, Cursor.Size.Height / 3.0F, FntSaveName, ColorSave, GRPICN, Trim(Lesson(iLL).strName))
+                Call PSTRMaker(1, SystemInformation.CursorSize.Height / 3.0F, FntSaveName, ColorSave, GRPICN, Trim(Lesson(iLL).strName))
             End If
 
-            FntSaveName = CFontSize(FntSaveName, Cursor.Size.Height / 58.0F * gintFontRatio)
+            FntSaveName = CFontSize(FntSaveName, SystemInformation.CursorSize.Height / 58.0F * gintFontRatio)
 
             '----クラス名ドラッグ用ファイルの表示
             If gintCColorFlg = 0 Then
@@ -219,14 +220,14 @@ Partial Public Class frmTenall2
             If Len(Trim(Class_Renamed(iCC).strName)) > 4 Then
                 ' This reduces to (W - 1) * gintFontRatio / (18 * length). With W 32, ratio 6 and
                 ' 6 characters, that gives about 1.72.
-                FntSaveName = CFontSize(FntSaveName, (Cursor.Size.Width - 1) / 18 / 3 * gintFontRatio * 3 / Len(Trim(Class_Renamed(iCC).strName)))
+                FntSaveName = CFontSize(FntSaveName, (SystemInformation.CursorSize.Width - 1) / 18 / 3 * gintFontRatio * 3 / Len(Trim(Class_Renamed(iCC).strName)))
             End If
-            Call PSTRMaker(1, Cursor.Size.Height / 3.0F * 2.0F, FntSaveName, ColorSave, GRPICN, Trim(Class_Renamed(iCC).strName))
+            Call PSTRMaker(1, SystemInformation.CursorSize.Height / 3.0F * 2.0F, FntSaveName, ColorSave, GRPICN, Trim(Class_Renamed(iCC).strName))
 
-            FntSaveName = CFontSize(FntSaveName, Cursor.Size.Height / 58.0F * gintFontRatio)
+            FntSaveName = CFontSize(FntSaveName, SystemInformation.CursorSize.Height / 58.0F * gintFontRatio)
         End If
         '----画面手前側にあるアイコンシンボルを表示
-        Call PRLNMaker(GRPICN, 0, 0, Cursor.Size.Width, Cursor.Size.Width, RGB(0, 0, 255), 2)
+        Call PRLNMaker(GRPICN, 0, 0, SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Width, RGB(0, 0, 255), 2)
         Call IcnMakeT2(NewIcn, DispIcn, Me)
 
         ' Cleared before the right-button exit so the next press is not taken for a double click.

@@ -431,7 +431,8 @@ Partial Public Class frmTenav2
         End If
 
         ' The icon is one cell drawn at cursor size. SplitFlg is True only while it is drawn.
-        DispIcn = New System.Drawing.Bitmap(Cursor.Size.Width, Cursor.Size.Height)
+        ' The system's cursor size: a Cursor's own Size is 0 x 0 under Mono.
+        DispIcn = New System.Drawing.Bitmap(SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height)
         GRPICN = System.Drawing.Graphics.FromImage(DispIcn)
         SplitFlg = True
 
@@ -446,8 +447,8 @@ Partial Public Class frmTenav2
         ' Disp1 draws with the grid cell size and font size, so these are swapped for the cursor
         ' size while the icon is drawn and restored afterwards. An error in between would leave
         ' the grid drawing at icon scale.
-        Xdiff = Cursor.Size.Width
-        Ydiff = Cursor.Size.Height
+        Xdiff = SystemInformation.CursorSize.Width
+        Ydiff = SystemInformation.CursorSize.Height
 
         ' The font scales with the height, using the saved cell height: P1FS 9 with a 30-pixel
         ' cell and a 32-pixel cursor gives 9.6.

@@ -64,7 +64,8 @@ Partial Public Class frmTenav3
             Exit Sub
         End If
 
-        DispIcn = New Drawing.Bitmap(Me.Cursor.Size.Width, Me.Cursor.Size.Height)
+        ' The system's cursor size: a Cursor's own Size is 0 x 0 under Mono.
+        DispIcn = New Drawing.Bitmap(SystemInformation.CursorSize.Width, SystemInformation.CursorSize.Height)
         NewIcnGraph = Graphics.FromImage(DispIcn)
         SplitFlg = True
         NewIcnGraph.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
@@ -74,8 +75,8 @@ Partial Public Class frmTenav3
         ' Xdiff, Ydiff and P1FS are set to the cursor size only for the Disp1 call and are
         ' restored right after it. P1FS scales by the width ratio: a cell width of 80, a cursor
         ' width of 32 and a P1FS of 10 give 10 * 32 / 80 = 4.
-        Xdiff = CType(Me.Cursor.Size.Width, Single)
-        Ydiff = CType(Me.Cursor.Size.Height, Single)
+        Xdiff = CType(SystemInformation.CursorSize.Width, Single)
+        Ydiff = CType(SystemInformation.CursorSize.Height, Single)
         P1FS = P1FS * Xdiff / yy
         Disp1(curOptLesxMS, curOptLesyMS, 0, NewIcnGraph)
         Call IcnMakeT2(NewIcn, DispIcn, Me)

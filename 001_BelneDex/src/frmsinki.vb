@@ -1400,6 +1400,9 @@ Partial Public Class frmsinki
                         gintKihon.Initialize(Val(_Text2_0.Text), Val(_Text2_1.Text))
                         Call ClsP(PicJigen)
                         Call ClsP(PicJ)
+                        ' ClsP disposed the images the earlier Graphics draw on: take them anew.
+                        gJ = System.Drawing.Graphics.FromImage(PicJ.Image)
+                        gJigen = System.Drawing.Graphics.FromImage(PicJigen.Image)
 
                         w2 = 15 * PicJ.Height / Val(_Text2_1.Text) / 20
                         w0 = w2

@@ -23,9 +23,10 @@ Partial Public Class mdi2020
             Me.pop2Koma.Enabled = True
             Me.pop2Kanren.Enabled = True
         End If
-        ' This brings forward the form that owns the clicked control.
-        popITIRANN.SourceControl.FindForm.BringToFront()
-        popITIRANN.SourceControl.FindForm.Focus()
+        ' This brings forward the form that owns the clicked control (SourceControl stays Nothing
+        ' under Mono when the menu is opened by Show(control, x, y)).
+        popITIRANN.SourceControl?.FindForm?.BringToFront()
+        popITIRANN.SourceControl?.FindForm?.Focus()
     End Sub
 
 
@@ -216,8 +217,8 @@ Partial Public Class mdi2020
 
     Private Sub popITIRANK_Opening(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles popITIRANK.Opening
         'すけじゅーる表クリック用ポップアップ
-        popITIRANK.SourceControl.FindForm.BringToFront()
-        popITIRANK.SourceControl.FindForm.Focus()
+        popITIRANK.SourceControl?.FindForm?.BringToFront()
+        popITIRANK.SourceControl?.FindForm?.Focus()
         ' When sCRLT is 3, the five placement commands are disabled. pop1KinseiK is enabled only
         ' when sCRLT is 4.
         If TeDDS.sCRLT = 3 Then

@@ -71,6 +71,35 @@ Partial Public Class mdi2020
         gintShiteFLG = 0
     End Sub
 
+    '指定授業を駒入れ
+    Public Sub menuSHITEI6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menuSHITEI6.Click
+        ' The teachers, subjects, classes and rooms are chosen in turn (frmAIT, frmAIL, frmAIC,
+        ' frmAIR; each leaves a count of 0 when cancelled). gintShiteFLG = 1 then limits the run to
+        ' the lessons and electives whose teacher, subject, class and room are all chosen (fJMatch,
+        ' fSMatch). It is cleared again for the runs that follow.
+        ReDim Preserve gintSELClass(gintClass + 1)
+        ReDim Preserve gintSELRoom(gintRoom + 1)
+        ReDim Preserve gintSELLesson(gintLesson + 1)
+        ReDim Preserve gintSELTeach(gintTeach + 1)
+        gintSELTeach(0).iNum = 0
+        frmAIT.Instance.ShowDialog(Me)
+        If gintSELTeach(0).iNum = 0 Then Exit Sub
+        gintSELLesson(0).iNum = 0
+        frmAIL.Instance.ShowDialog(Me)
+        If gintSELLesson(0).iNum = 0 Then Exit Sub
+        gintSELClass(0).iNum = 0
+        frmAIC.Instance.ShowDialog(Me)
+        If gintSELClass(0).iNum = 0 Then Exit Sub
+        gintSELRoom(0).iNum = 0
+        frmAIR.Instance.ShowDialog(Me)
+        If gintSELRoom(0).iNum = 0 Then Exit Sub
+        gintShiteFLG = 1
+        BGIndex = 0
+        frmTenall2.Instance.TimerP = True
+        BGWork()
+        gintShiteFLG = 0
+    End Sub
+
     '指定授業を確定授業に
     Public Sub menuSHITEI3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles menuSHITEI3.Click
         sShiteiJ(3)

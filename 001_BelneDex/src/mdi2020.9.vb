@@ -709,9 +709,9 @@ Partial Public Class mdi2020
         Else
             pop1Kinsei.Enabled = False
         End If
-        ' Assumes the menu was opened from a control, so SourceControl is set.
-        Me.popITIRAN.SourceControl.FindForm().BringToFront()
-        Me.popITIRAN.SourceControl.FindForm().Focus()
+        ' SourceControl stays Nothing under Mono when the menu is opened by Show(control, x, y).
+        Me.popITIRAN.SourceControl?.FindForm()?.BringToFront()
+        Me.popITIRAN.SourceControl?.FindForm()?.Focus()
     End Sub
 
 End Class
