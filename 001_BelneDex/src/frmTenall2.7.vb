@@ -49,8 +49,14 @@ Partial Public Class frmTenall2
             Try
                 un = True
                 If Me.IsHandleCreated Then
+                    ' The thread only posts the move back to the UI thread, where ep.bew handles it
+                    ' (drag preview, cursor, tooltip) and clears un, as PrnPICS_Shown posts its
+                    ' redraw.
                     MThread = New Threading.Thread(Sub()
-
+                                                       Me.BeginInvoke(New MethodInvoker(Sub()
+                                                                                            Dim w As New ep With {.bes = eventArgs, .bet = Me}
+                                                                                            w.bew()
+                                                                                        End Sub))
                                                    End Sub)
                 End If
                 If Not MThread Is Nothing Then

@@ -41,6 +41,165 @@ Public Class MakeTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The stages of 作成 from the same placed timetable: （続き＋選択+連続授業のみ） keeps every
+    ''' placed piece; （確定＋選択+連続授業のみ） keeps the fixed piece and places only the elective
+    ''' and the 2-period 理科 block (the single periods stay remaining pieces); （確定＋選択授業のみ）
+    ''' only the elective; （確定のみ） only the fixed piece. Each stage ends with its question and
+    ''' opens the remaining-pieces window when pieces are left.
+    ''' </summary>
+    <Fact>
+    Public Sub MakeStagesStopWhereTheMenuSays()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(7, 3, 2)
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   AssertWhole(26, 0)
+
+                   Dim seen = Run(Sub() m.menuSMake3.PerformClick())
+                   Assert.Contains(seen, Function(s) s.Contains("時間割作成を完了しました"))
+                   AssertWhole(26, 0)
+
+                   Run(Sub() m._menuSMake2_3.PerformClick())
+                   AssertWhole(5, 21)
+                   Assert.True(JUGYO(6).intDnum(1) > 0 AndAlso Sentaku(1).intDnum(1) > 0 AndAlso Sentaku(1).intDnum(2) > 0)
+                   Assert.Equal({3S, 2S}, {JUGYO(7).intDnum(1), JUGYO(7).intHnum(1)})
+                   Assert.True(frmNOKORI.Instance.Visible)
+
+                   Run(Sub() m._menuSMake2_2.PerformClick())
+                   AssertWhole(3, 23)
+                   Assert.True(Sentaku(1).intDnum(1) > 0 AndAlso Sentaku(1).intDnum(2) > 0)
+
+                   Run(Sub() m._menuSMake2_1.PerformClick())
+                   AssertWhole(1, 25)
+                   Assert.Equal({3S, 2S}, {JUGYO(7).intDnum(1), JUGYO(7).intHnum(1)})
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 作成（指定科目のみ） places only the chosen subject's pieces (国語, 8); キャンセル in its subject
+    ''' dialog stops the run with its message. 作成（続き） then places the rest, and 作成（続き
+    ''' 赤駒の自動振替） places the pieces taken off again (its log names the run).
+    ''' </summary>
+    <Fact>
+    Public Sub ContinueRunsPlaceWhatIsLeft()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Dim kokugo = Timetable.Index(Lesson, gintLesson, "国語")
+                   Dim seen = Run(Sub() m.menuDMake2.PerformClick(), choose:=Sub(f) CType(f, frmMLessonSEL)._comSenPrn1_1.PerformClick())
+                   Assert.Contains(seen, Function(s) s.Contains("時間割作成を中断しました"))
+                   AssertWhole(0, 26)
+
+                   Run(Sub() m.menuDMake2.PerformClick(), choose:=Sub(f)
+                                                                     Dim d = CType(f, frmMLessonSEL)
+                                                                     d.OptionLL(kokugo).Checked = True
+                                                                     d._comSenPrn1_0.PerformClick()
+                                                                 End Sub)
+                   AssertWhole(8, 18)
+                   For j = 1 To gintJyugyo
+                       For i = 1 To JUGYO(j).numMAX
+                           Assert.Equal(JUGYO(j).CRLT(0).intL = kokugo, JUGYO(j).intDnum(i) > 0)
+                       Next
+                   Next
+
+                   seen = Run(Sub() m.menuDMake.PerformClick())
+                   Assert.Contains(seen, Function(s) s.Contains("時間割作成を完了しました"))
+                   AssertWhole(26, 0)
+
+                   UI.AnsweringOK(Sub() m.menuHAZUSHIT.PerformClick())
+                   AssertWhole(4, 22)
+                   Run(Sub() m.menuSMake4.PerformClick())
+                   AssertWhole(26, 0)
+                   Assert.Contains("赤駒の自動振替", fmLOG.Instance.Text1.Text)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' (issue 6) A piece that can't be placed is left as a remaining piece: 江藤 (体育 2 and 選択A 2)
+    ''' is forbidden in all but two periods through the AI overview's 先生禁制 (which refuses a
+    ''' period that holds a lesson). 作成 warns of the overloaded teacher, places every other piece
+    ''' without clashes and leaves two 江藤 pieces unplaced, listed in NOKORI and in the
+    ''' remaining-pieces window, which 残り駒表示 closes and opens again.
+    ''' </summary>
+    <Fact>
+    Public Sub APieceThatCannotBePlacedIsLeftRemaining()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 1, 3)
+                   Dim m = mdi2020.Instance
+                   Dim etou = Timetable.Index(Teach, gintTeach, "江藤")
+                   Dim aoki = Timetable.Index(Teach, gintTeach, "青木")
+                   Dim ai = Overview(teachers:=True)
+                   Dim refused = UI.AnsweringOK(Sub()
+                                                    RightClick(ai, aoki, 1, 3)
+                                                    m.pop1Kinsei.PerformClick()
+                                                End Sub)
+                   Assert.Contains(refused, Function(s) s.Contains("この時限には授業があります"))
+                   Assert.True(Teach(aoki).iOPT.iNM(1, 3) < 90)
+                   For d = 1 To gintDay
+                       For h = 1 To gintHour
+                           If d = 1 AndAlso h <= 2 Then Continue For
+                           RightClick(ai, etou, d, h)
+                           m.pop1Kinsei.PerformClick()
+                           Assert.Equal(90, Teach(etou).iOPT.iNM(d, h))
+                       Next
+                   Next
+
+                   Dim seen = Run(Sub() m.menuSMake.PerformClick(), seconds:="4")
+                   Assert.Contains(seen, Function(s) s.Contains("授業の多すぎる先生がいます") AndAlso s.Contains("江藤"))
+                   AssertWhole(24, 2)
+                   For j = 1 To gintJyugyo
+                       For i = 1 To JUGYO(j).numMAX
+                           If JUGYO(j).intDnum(i) = 0 Then Assert.Equal(etou, JUGYO(j).CRLT(0).intT)
+                       Next
+                   Next
+                   Assert.Equal(2, NOKORI(0).intNum)
+                   Assert.True(frmNOKORI.Instance.Visible)
+                   Assert.True(m.menuNOKORIKOMA.Checked)
+                   m.menuNOKORIKOMA.PerformClick()
+                   Assert.False(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "frmNOKORI" AndAlso f.Visible))
+                   m.menuNOKORIKOMA.PerformClick()
+                   Assert.True(frmNOKORI.Instance.Visible)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 学習駒入れ places every piece through its own dialog (frmLearnGo) and says so; 授業設定の
+    ''' チェック writes its findings to the log: none on the small timetable, then the teacher with
+    ''' more lessons than periods once 井上 gets 19 more 数学 periods.
+    ''' </summary>
+    <Fact>
+    Public Sub LearningPlacementAndTheLessonCheck()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Dim seen = Run(Sub() m.MenuLearn.PerformClick(), choose:=Sub(f)
+                                                                               Dim d = CType(f, frmLearnGo)
+                                                                               d.Text1.Text = Limit
+                                                                               d._Command1_1.PerformClick()
+                                                                           End Sub)
+                   Assert.Contains(seen, Function(s) s.Contains("駒入れを終了しました"))
+                   AssertWhole(26, 0)
+
+                   Run(Sub() m.menuchekSJ.PerformClick())
+                   Dim log = fmLOG.Instance.Text1.Text
+                   Assert.Contains("登録済み授業が多すぎるクラスや先生は見つかりませんでした", log)
+                   Assert.Contains("授業のチェックを終了しました", log)
+
+                   m.menuJyugyo_Click(m.menuJyugyo, EventArgs.Empty)
+                   Timetable.AddLessons("井上", "数学", 19, {"1-1"})
+                   frmJyugyo.Instance.Close()
+                   Run(Sub() m.menuchekSJ.PerformClick())
+                   Assert.Contains("授業の多すぎる先生がいます。（井上）", fmLOG.Instance.Text1.Text)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- helpers
 
     ''' <summary>
@@ -48,16 +207,16 @@ Public Class MakeTests
     ''' time limit and 開始 (or キャンセル), the choice dialogs get choose, a message box its accept
     ''' button (OK / はい). Returns the dialogs' captions and texts.
     ''' </summary>
-    Private Function Run(ByVal body As Action, Optional ByVal cancel As Boolean = False, Optional ByVal choose As Action(Of Form) = Nothing) As List(Of String)
+    Private Function Run(ByVal body As Action, Optional ByVal cancel As Boolean = False, Optional ByVal choose As Action(Of Form) = Nothing, Optional ByVal seconds As String = Limit) As List(Of String)
         Return UI.Answering(Sub()
                                 body()
                                 Timetable.Settle()
                             End Sub,
                             Function(f)
                                 f.BeginInvoke(Sub()
-                                                  If TypeOf f Is frmCName Then
+                                                  If TypeOf f Is frmCName AndAlso Not TypeOf f Is frmLearnGo Then
                                                       Dim d = CType(f, frmCName)
-                                                      d.Text1.Text = Limit
+                                                      d.Text1.Text = seconds
                                                       If cancel Then d._Command1_0.PerformClick() Else d._Command1_1.PerformClick()
                                                   ElseIf f.GetType().Name = "MessageBoxForm" Then
                                                       f.AcceptButton.PerformClick()
@@ -72,6 +231,35 @@ Public Class MakeTests
                                 Return DialogResult.None
                             End Function)
     End Function
+
+    ''' <summary>The AI overview (ＡＩ一覧表示), its rows teachers or classes.</summary>
+    Private Function Overview(ByVal teachers As Boolean) As frmTenall2
+        UI.AnsweringOK(Sub() mdi2020.Instance.menuITIRAN.PerformClick())
+        Dim f = frmTenall2.Instance
+        If teachers Then f._Option1_0.Checked = True Else f._Option1_1.Checked = True
+        Timetable.Settle()
+        Return f
+    End Function
+
+    ''' <summary>The centre of day d, period h in the overview's row for entry row (teacher or class).</summary>
+    Private Function Cell(ByVal f As frmTenall2, ByVal row As Integer, ByVal d As Integer, ByVal h As Integer) As Drawing.Point
+        For c = 1 To intNarabiD.GetUpperBound(0) - f.Xstart + 1
+            If intNarabiD(c + f.Xstart - 1) = d AndAlso intNarabiH(c + f.Xstart - 1) = h Then
+                Return New Drawing.Point(CInt((c + 0.5) * f.Xdiff), CInt((row - f.Ystart + 1.5) * f.Ydiff))
+            End If
+        Next
+        Throw New ArgumentException("day " & d & " period " & h & " is not shown")
+    End Function
+
+    ''' <summary>A right click on a cell of the overview: it picks the piece (TeMigi) and shows popITIRAN.</summary>
+    Private Sub RightClick(ByVal f As frmTenall2, ByVal row As Integer, ByVal d As Integer, ByVal h As Integer)
+        Dim p = Cell(f, row, d, h)
+        Dim e As New MouseEventArgs(MouseButtons.Right, 1, p.X, p.Y, 0)
+        CallPrivate(f.Pic1, "OnMouseDown", e)
+        CallPrivate(f.Pic1, "OnMouseUp", e)
+        Assert.True(mdi2020.Instance.popITIRAN.Visible)
+        mdi2020.Instance.popITIRAN.Close()
+    End Sub
 
     ''' <summary>Where every piece is: lesson kind (J/S), number, slot, day.period and HOPT.</summary>
     Private Function Where() As String
