@@ -200,6 +200,135 @@ Public Class MakeTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' 駒はずし: 指定時限・曜日 takes off what stands in the clicked periods (a 2-period block
+    ''' whole), keeps the fixed piece there with its message, and キャンセル changes nothing; 単駒
+    ''' すべて takes off the single ordinary pieces only; 全駒はずし takes off all but the fixed one.
+    ''' Every piece taken off is a remaining piece.
+    ''' </summary>
+    <Fact>
+    Public Sub UnplacingTakesOffWhatIsAsked()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(7, 3, 2)
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   AssertWhole(26, 0)
+                   Dim before = Where()
+                   UI.Answering(Sub() m.menuHAZUSHIDH.PerformClick(), Function(f)
+                                                                          f.BeginInvoke(Sub() CType(f, frmJDHHaz).Command1.PerformClick())
+                                                                          Return DialogResult.None
+                                                                      End Function)
+                   Assert.Equal(before, Where())
+
+                   Dim rika = {JUGYO(6).intDnum(2), JUGYO(6).intHnum(2)}
+                   Dim seen = Run(Sub() m.menuHAZUSHIDH.PerformClick(), choose:=Sub(f)
+                                                                                   Dim d = CType(f, frmJDHHaz)
+                                                                                   ClickCell(d, rika(0), rika(1))
+                                                                                   ClickCell(d, 3, 2)
+                                                                                   d.Command4.PerformClick()
+                                                                               End Sub)
+                   Assert.Contains(seen, Function(s) s.Contains("確定授業は駒はずしできませんでした"))
+                   Assert.Equal(0, CInt(JUGYO(6).intDnum(1)))
+                   Assert.Equal({3S, 2S}, {JUGYO(7).intDnum(1), JUGYO(7).intHnum(1)})
+                   Dim others = Enumerable.Range(1, gintJyugyo).Where(Function(j) j <> 6).Sum(Function(j) Enumerable.Range(1, JUGYO(j).numMAX).Count(Function(i) JUGYO(j).intDnum(i) = rika(0) AndAlso JUGYO(j).intHnum(i) = rika(1)))
+                   Assert.Equal(0, others)
+                   Dim left = 26 - Where().Split(" "c).Count(Function(w) w.Contains("@0.0"))
+                   AssertWhole(left, 26 - left)
+
+                   Run(Sub() m.menuSMake3.PerformClick())
+                   seen = Run(Sub() m.menuHAZUSHIT.PerformClick())
+                   Assert.Contains(seen, Function(s) s.Contains("連続授業や確定授業は駒はずしできませんでした"))
+                   AssertWhole(5, 21)
+
+                   seen = Run(Sub() m.menuHAZUSHIZ.PerformClick())
+                   Assert.Contains(seen, Function(s) s.Contains("確定授業は駒はずしできませんでした"))
+                   AssertWhole(1, 25)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The specified-lesson items: 指定授業を確定授業に / 確定解除 / 駒はずし act on the lessons ticked in
+    ''' frmJyuSen only (キャンセル: nothing); the same for the elective ticked in frmSChoicee; 指定選択
+    ''' 授業を駒入れ places only that elective; 指定授業を駒入れ places only the lessons whose
+    ''' teacher, subject, class and room are chosen in turn (青木, 国語, 1-1: 国語 in 1-1, not in 1-2).
+    ''' </summary>
+    <Fact>
+    Public Sub SpecifiedLessonsAndElectives()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   Dim before = Where()
+                   Run(Sub() m.menuSHITEI3.PerformClick(), choose:=Sub(f) CType(f, frmJyuSen)._comSenPrn3_1.PerformClick())
+                   Assert.Equal(before, Where())
+
+                   Run(Sub() m.menuSHITEI3.PerformClick(), choose:=Tick(1, 6))
+                   Assert.All(Enumerable.Range(1, 4), Sub(i) Assert.Equal(20, CInt(JUGYO(1).intHOPT(i))))
+                   Assert.Equal({21, 23}, {CInt(JUGYO(6).intHOPT(1)), CInt(JUGYO(6).intHOPT(2))})
+                   Assert.All(Enumerable.Range(1, 4), Sub(i) Assert.Equal(10, CInt(JUGYO(2).intHOPT(i))))
+                   Run(Sub() m.menuSHITEI4.PerformClick(), choose:=Tick(6))
+                   Assert.Equal({11, 13}, {CInt(JUGYO(6).intHOPT(1)), CInt(JUGYO(6).intHOPT(2))})
+                   Assert.Equal(20, CInt(JUGYO(1).intHOPT(1)))
+                   Run(Sub() m.menuSHITEI5.PerformClick(), choose:=Tick(1, 2))
+                   AssertWhole(18, 8)
+                   Assert.True(JUGYO(3).intDnum(1) > 0 AndAlso JUGYO(1).intDnum(1) = 0 AndAlso JUGYO(2).intDnum(1) = 0)
+
+                   Run(Sub() m.menuSHITEIs3.PerformClick(), choose:=TickElective)
+                   Assert.Equal({40, 40}, {CInt(Sentaku(1).intHOPT(1)), CInt(Sentaku(1).intHOPT(2))})
+                   Run(Sub() m.menuSHITEIs4.PerformClick(), choose:=TickElective)
+                   Assert.Equal({30, 30}, {CInt(Sentaku(1).intHOPT(1)), CInt(Sentaku(1).intHOPT(2))})
+                   Run(Sub() m.menuSHITEIs5.PerformClick(), choose:=TickElective)
+                   AssertWhole(16, 10)
+                   Run(Sub() m.menuSHITEIs6.PerformClick(), choose:=TickElective)
+                   AssertWhole(18, 8)
+                   Assert.True(Sentaku(1).intDnum(1) > 0 AndAlso Sentaku(1).intDnum(2) > 0 AndAlso JUGYO(1).intDnum(1) = 0)
+
+                   Dim names As New Dictionary(Of Type, String) From {{GetType(frmAIT), "青木"}, {GetType(frmAIL), "国語"}, {GetType(frmAIC), "1-1"}}
+                   Run(Sub() m.menuSHITEI6.PerformClick(), choose:=Sub(f)
+                                                                      Dim boxes As CheckBox() = If(TypeOf f Is frmAIT, CObj(f).chkSenPrn1, CObj(f).chkSenPrn2)
+                                                                      For i = 1 To boxes.Length - 1
+                                                                          If boxes(i) IsNot Nothing AndAlso (If(names.ContainsKey(f.GetType()), boxes(i).Text = names(f.GetType()), boxes(i).Enabled)) Then boxes(i).CheckState = CheckState.Checked Else If boxes(i) IsNot Nothing Then boxes(i).CheckState = CheckState.Unchecked
+                                                                      Next
+                                                                      If TypeOf f Is frmAIT Then CObj(f)._comSenPrn1_0.PerformClick() Else CObj(f)._comSenPrn2_0.PerformClick()
+                                                                  End Sub)
+                   AssertWhole(22, 4)
+                   Assert.True(Enumerable.Range(1, 4).All(Function(i) JUGYO(1).intDnum(i) > 0 AndAlso JUGYO(2).intDnum(i) = 0))
+                   Assert.Equal(0, gintShiteFLG)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 全授業を確定授業に fixes every placed piece (ordinary 10–13 → 20–23, elective 30 → 40);
+    ''' 単駒すべて確定解除 unfixes only the fixed single ordinary pieces; 全授業を確定解除 unfixes the
+    ''' rest. Nothing moves.
+    ''' </summary>
+    <Fact>
+    Public Sub FixAllUnfixSinglesAndUnfixAll()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   Dim places = Where().Split(" "c).Select(Function(w) w.Split(":"c)(0)).ToList()
+                   m.menuSHITEIA.PerformClick()
+                   Assert.All(Where().Split(" "c), Sub(w) Assert.True(CInt(w.Split(":"c)(1)) >= 20 AndAlso CInt(w.Split(":"c)(1)) Mod 20 <= 3 OrElse CInt(w.Split(":"c)(1)) >= 40, w))
+                   Assert.Equal({21, 23}, {CInt(JUGYO(6).intHOPT(1)), CInt(JUGYO(6).intHOPT(2))})
+                   Assert.Equal(40, CInt(Sentaku(1).intHOPT(1)))
+                   m.menuSHITEIC.PerformClick()
+                   Assert.Equal(10, CInt(JUGYO(1).intHOPT(1)))
+                   Assert.Equal({21, 23}, {CInt(JUGYO(6).intHOPT(1)), CInt(JUGYO(6).intHOPT(2))})
+                   Assert.Equal(40, CInt(Sentaku(1).intHOPT(1)))
+                   m.menuSHITEIB.PerformClick()
+                   Assert.Equal({11, 13}, {CInt(JUGYO(6).intHOPT(1)), CInt(JUGYO(6).intHOPT(2))})
+                   Assert.Equal(30, CInt(Sentaku(1).intHOPT(1)))
+                   Assert.Equal(places, Where().Split(" "c).Select(Function(w) w.Split(":"c)(0)).ToList())
+                   AssertWhole(26, 0)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- helpers
 
     ''' <summary>
@@ -259,6 +388,30 @@ Public Class MakeTests
         CallPrivate(f.Pic1, "OnMouseUp", e)
         Assert.True(mdi2020.Instance.popITIRAN.Visible)
         mdi2020.Instance.popITIRAN.Close()
+    End Sub
+
+    ''' <summary>frmJyuSen: only the lessons given ticked, then 実行.</summary>
+    Private Function Tick(ParamArray lessons() As Integer) As Action(Of Form)
+        Return Sub(f)
+                   Dim d = CType(f, frmJyuSen)
+                   For j = 1 To gintJyugyo
+                       d.chkSenPrn3(j).CheckState = If(lessons.Contains(j), CheckState.Checked, CheckState.Unchecked)
+                   Next
+                   d._comSenPrn3_0.PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>frmSChoicee: 選択A ticked, then 決定 (its confirmation is answered OK).</summary>
+    Private ReadOnly TickElective As Action(Of Form) = Sub(f)
+                                                          Dim d = CType(f, frmSChoicee)
+                                                          d.chkSenPrn3(1).CheckState = CheckState.Checked
+                                                          d._comSenPrn3_0.PerformClick()
+                                                      End Sub
+
+    ''' <summary>A click on day d, period h of frmJDHHaz's grid.</summary>
+    Private Sub ClickCell(ByVal d As frmJDHHaz, ByVal day As Integer, ByVal period As Integer)
+        Dim w = d.Picture1.ClientRectangle.Width / gintDay, h = d.Picture1.ClientRectangle.Height / gintHour
+        CallPrivate(d.Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt((day - 0.5) * w), CInt((period - 0.5) * h), 0))
     End Sub
 
     ''' <summary>Where every piece is: lesson kind (J/S), number, slot, day.period and HOPT.</summary>
