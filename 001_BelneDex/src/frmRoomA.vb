@@ -353,7 +353,7 @@ LOADERR:
                     Picture1(I).Height = (15 / 225) * ViewYpR
                     ' Column is (I-1) Mod XX and row is ((I-1) Mod Pcount)\XX. With XX 3 and
                     ' Pcount 6, room 8 lands at column 1, row 0. Top also skips the button strip.
-                    Picture1(I).Left = (15 / 225) * ((I - 1) Mod XX * (ViewXpR * 1.05) + 10)
+                    Picture1(I).Left = (15 / 225) * (((I - 1) Mod XX) * (ViewXpR * 1.05) + 10)
                     Picture1(I).Top = (15 / 225) * (Int(((I - 1) Mod Pcount) / XX) * (ViewYpR * 1.05) + 52 * 15 / GSngSysFntHRatio)
                     Picture1(I).Visible = True
                     Picture1_Paint(Picture1(I))

@@ -509,7 +509,7 @@ FORM_LOAD_ERR:
                     Picture1(ITEM).Height = 0.0666666666666667 * ViewYpT
                     ' Tiles fill row by row with a 5% gap. With XX 3 and ViewXpT 650, teacher 5 is
                     ' in column (4 Mod 3) = 1, so Left = (682.5 + 10) / 15, about 46 pixels.
-                    Picture1(ITEM).Left = 0.0666666666666667 * ((ITEM - 1) Mod XX * ViewXpT * 1.05 + 10)
+                    Picture1(ITEM).Left = 0.0666666666666667 * (((ITEM - 1) Mod XX) * ViewXpT * 1.05 + 10)
                     ' The row is the position within the page divided by XX. With Pcount 6 and XX
                     ' 3, teacher 5 is at (4 Mod 6) \ 3, which is row 1. The constant keeps room
                     ' below the button strip.

@@ -6,9 +6,16 @@ Partial Public Class frmTenav2
 
     ' 2003.02.09      「簡易グラフ表示」
 
+    Private ShownDone As Boolean
+
     Private Sub frmTenav2_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Shown
         Dim i, J, oneD, oneS As Integer
         Dim II As Integer
+
+        ' Shown comes once per window. Mono raises it again when Visible turns True below, so a
+        ' second one is ignored.
+        If ShownDone Then Exit Sub
+        ShownDone = True
 
         Option1 = {_Option1_0, _Option1_1, _Option1_2}
 

@@ -8,8 +8,15 @@ Partial Module MainAndSub
 
         On Error Resume Next
         Dim h, i, O2, s, x, y, flgA, j, k, p As Short
+        Dim jCR As Integer
         j = 0
         gintNOKORI = 0
+
+        ' The class, room, subject and teacher tables (In*2020) are rebuilt from the placed pieces,
+        ' as MsJSSETALL does for the merge tables: emptied here, each placed block is booked again
+        ' below (sJSetKakutei/sJSetTujyo, sJSetKakutei2/sJSetTujyo2), so pieces taken off or fixed
+        ' by setting JUGYO/Sentaku alone leave no stale entry.
+        sInEmpty(InClass2020) : sInEmpty(InRoom2020) : sInEmpty(InLesson2020) : sInEmpty(InTeach2020)
 
         '# 通常授業
         If gintJyugyo > 0 Then
@@ -24,7 +31,16 @@ Partial Module MainAndSub
 
                     If JUGYO(h).numMAX > 0 Then
                         y = 0
+                        jCR = 0
                         For i = 1 To JUGYO(h).numMAX
+                            If JUGYO(h).intDnum(i) > 0 And JUGYO(h).intHnum(i) > 0 And jCR <> JUGYO(h).intJnum(i) Then
+                                If JUGYO(h).intHOPT(i) > 19 Then
+                                    sJSetKakutei(h, i, 0, JUGYO(h).intDnum(i), JUGYO(h).intHnum(i))
+                                Else
+                                    sJSetTujyo(h, i, 0, JUGYO(h).intDnum(i), JUGYO(h).intHnum(i), JUGYO(h).intKnum(i))
+                                End If
+                            End If
+                            jCR = JUGYO(h).intJnum(i)
                             If JUGYO(h).intDnum(i) > 0 And JUGYO(h).intHnum(i) > 0 Then
                                 JUGYO(h).iOPT(JUGYO(h).intDnum(i), JUGYO(h).intHnum(i)) = JUGYO(h).intHOPT(i)
                             End If
@@ -77,7 +93,16 @@ Partial Module MainAndSub
                         Else
 
                             y = 0
+                            jCR = 0
                             For i = 1 To Sentaku(O2).numMAX
+                                If Sentaku(O2).intDnum(i) > 0 And Sentaku(O2).intHnum(i) > 0 And jCR <> Sentaku(O2).intJnum(i) Then
+                                    If Sentaku(O2).intHOPT(i) > 39 Then
+                                        sJSetKakutei2(O2, i, 0, Sentaku(O2).intDnum(i), Sentaku(O2).intHnum(i))
+                                    Else
+                                        sJSetTujyo2(O2, i, 0, Sentaku(O2).intDnum(i), Sentaku(O2).intHnum(i))
+                                    End If
+                                End If
+                                jCR = Sentaku(O2).intJnum(i)
 
                                 If Sentaku(O2).intDnum(i) > 0 And Sentaku(O2).intHnum(i) > 0 Then
                                     Sentaku(O2).iOPT(Sentaku(O2).intDnum(i), Sentaku(O2).intHnum(i)) = Sentaku(O2).intHOPT(i)
@@ -110,6 +135,20 @@ Partial Module MainAndSub
         End If
         Application.DoEvents()
         gintKOMA = j
+    End Sub
+
+    ' Empties every cell of one of the In*2020 tables (the count in intNum(0)).
+    Private Sub sInEmpty(ByVal tbl() As TblIN2020)
+        If tbl Is Nothing Then Exit Sub
+        For Each t As TblIN2020 In tbl
+            If t.DDHH Is Nothing Then Continue For
+            For Each dd As tblINDH2020() In t.DDHH
+                If dd Is Nothing Then Continue For
+                For Each c As tblINDH2020 In dd
+                    If c.intNum IsNot Nothing Then c.intNum(0) = 0
+                Next
+            Next
+        Next
     End Sub
 
 End Module

@@ -136,7 +136,7 @@ Public Class MakeTests
                    Dim ai = Overview(teachers:=True)
                    Dim refused = UI.AnsweringOK(Sub()
                                                     RightClick(ai, aoki, 1, 3)
-                                                    m.pop1Kinsei.PerformClick()
+                                                    Choose(m.pop1Kinsei)
                                                 End Sub)
                    Assert.Contains(refused, Function(s) s.Contains("この時限には授業があります"))
                    Assert.True(Teach(aoki).iOPT.iNM(1, 3) < 90)
@@ -144,7 +144,7 @@ Public Class MakeTests
                        For h = 1 To gintHour
                            If d = 1 AndAlso h <= 2 Then Continue For
                            RightClick(ai, etou, d, h)
-                           m.pop1Kinsei.PerformClick()
+                           Choose(m.pop1Kinsei)
                            Assert.Equal(90, Teach(etou).iOPT.iNM(d, h))
                        Next
                    Next
@@ -329,6 +329,125 @@ Public Class MakeTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The AI overview's popup on a placed piece (数学 in 1-1): 確定-通常 fixes and frees it;
+    ''' 振替提案 / 移動提案 open the proposals (frmTEIAN) in their mode, a fixed piece gets the
+    ''' message instead; 駒はずし takes it off (a fixed one is refused); この駒を削除 / この駒を追加
+    ''' take a period from the lesson and give one back (unplaced); 授業設定を開く opens the lesson
+    ''' (or elective) settings; 関連情報表示 lists the piece's teacher, subject, class and room;
+    ''' 自習監督を設定 gives the period to a free teacher as a 補 lesson; 駒書き換え moves the
+    ''' period to another room as its own lesson.
+    ''' </summary>
+    <Fact>
+    Public Sub OverviewPopupActsOnThePiece()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(7, 3, 2)
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   Dim ai = Overview(teachers:=False)
+                   Dim c11 = JUGYO(3).CRLT(0).intC
+                   Dim at = Function(j As Integer, i As Integer) New Integer() {JUGYO(j).intDnum(i), JUGYO(j).intHnum(i)}
+                   Dim p = at(3, 1)
+
+                   RightClick(ai, c11, p(0), p(1))
+                   Assert.Equal({1, 3, p(0), p(1)}, {TeMigi.sSJ, TeMigi.sJJ, TeMigi.sDD, TeMigi.sHH})
+                   Choose(m.pop1TuKaku)
+                   Assert.Equal(20, CInt(JUGYO(3).intHOPT(1)))
+                   RightClick(ai, c11, p(0), p(1))
+                   Dim seen = UI.AnsweringOK(Sub() Choose(m.pop1Huri))
+                   Assert.Contains(seen, Function(s) s.Contains("確定授業は振替提案できません"))
+                   seen = UI.AnsweringOK(Sub() Choose(m.pop1Hazusi))
+                   Assert.Contains(seen, Function(s) s.Contains("確定授業は駒はずしできません"))
+                   Assert.Equal(p, at(3, 1))
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.pop1TuKaku)
+                   Assert.Equal(10, CInt(JUGYO(3).intHOPT(1)))
+
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.pop1Huri)
+                   Assert.True(frmTEIAN.Instance.Visible)
+                   Assert.Equal({1, 3, 1}, {TeachTeNaMode, tenaNUM, TenaSJ})
+                   Choose(m.pop1ido)
+                   Assert.Equal(2, TeachTeNaMode)
+                   frmTEIAN.Instance.Close()
+
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.pop1Hazusi)
+                   AssertWhole(25, 1)
+                   Assert.Equal({0, 0}, at(3, 1))
+
+                   p = at(3, 2)
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.Pop1komaDel)
+                   Assert.Equal(3, JUGYO(3).numMAX)
+                   AssertWhole(24, 1)
+                   p = at(3, 2)
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.Pop1komaAdd)
+                   Assert.Equal(4, JUGYO(3).numMAX)
+                   AssertWhole(24, 2)
+
+                   p = at(3, 2)
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.pop1Jyugyou)
+                   Assert.True(frmJyugyo.Instance.Visible)
+                   frmJyugyo.Instance.Close()
+                   Dim s1 = {Sentaku(1).intDnum(1), Sentaku(1).intHnum(1)}
+                   RightClick(ai, Sentaku(1).CRLT(1).intC, s1(0), s1(1))
+                   Choose(m.pop1Jyugyou)
+                   Assert.True(frmSJyugyo.Instance.Visible)
+                   Assert.Equal(1, frmSJyugyo.Instance.ComboS.SelectedIndex)
+                   frmSJyugyo.Instance.Close()
+
+                   ' The kinds listed are options that a passed start-up check reads (LicRegCheck;
+                   ' ProgramSetup starts behind it): by default classes and teachers.
+                   TenaVFLGC = 1 : TenaVFLGR = 0 : TenaVFLGL = 0 : TenaVFLGT = 1
+                   RightClick(ai, c11, p(0), p(1))
+                   Choose(m.pop1Kanren)
+                   Assert.True(frmJohoV.Instance.Visible)
+                   Dim shown = Enumerable.Range(1, TenatblVICnt).Select(Function(i) TenatblVI(i).crltV & ":" & TenatblVI(i).crltNumV).ToList()
+                   Assert.Equal({"1:" & c11, "4:" & JUGYO(3).CRLT(0).intT}, shown)
+                   frmJohoV.Instance.Close()
+
+                   Dim free = Enumerable.Range(1, gintTeach).First(Function(t) InTeach2020(t).DDHH(p(0))(p(1)).intNum(0) = 0 AndAlso Teach(t).iOPT.iNM(p(0), p(1)) < 90)
+                   Dim lessons = gintJyugyo
+                   RightClick(ai, c11, p(0), p(1))
+                   Run(Sub() Choose(m.pop1Jisyu), choose:=Sub(f)
+                                                                    Dim radios = CType(f, frmJiTeachSEL).chkSenPrn1
+                                                                    For t = 1 To gintTeach
+                                                                        radios(t).Checked = (t = free)
+                                                                    Next
+                                                                    CType(f, frmJiTeachSEL)._comSenPrn1_0.PerformClick()
+                                                                End Sub)
+                   Assert.Equal(lessons + 1, gintJyugyo)
+                   Assert.Equal(free, JUGYO(gintJyugyo).CRLT(0).intT)
+                   Assert.StartsWith("補:", JUGYO(gintJyugyo).strName)
+                   Assert.Equal(3, JUGYO(3).numMAX)
+                   ' The period stays where it was when the program's re-check (sJchange) lets it,
+                   ' and is otherwise left a remaining piece.
+                   Dim kept = If(p.SequenceEqual(at(gintJyugyo, 1)), 1, 0)
+                   Assert.True(kept = 1 OrElse at(gintJyugyo, 1).Sum() = 0)
+                   AssertWhole(23 + kept, 3 - kept)
+
+                   p = at(4, 1)
+                   free = Enumerable.Range(1, gintTeach).First(Function(t) InTeach2020(t).DDHH(p(0))(p(1)).intNum(0) = 0 AndAlso Teach(t).iOPT.iNM(p(0), p(1)) < 90)
+                   RightClick(ai, JUGYO(4).CRLT(0).intC, p(0), p(1))
+                   Run(Sub() Choose(m.pop1Kakikae), choose:=Sub(f)
+                                                                Dim d = CType(f, frmKMKakikae)
+                                                                d.comboT.SelectedIndex = free
+                                                                d._Command1_1.PerformClick()
+                                                            End Sub)
+                   Assert.Equal(lessons + 2, gintJyugyo)
+                   Assert.StartsWith("変更:", JUGYO(gintJyugyo).strName)
+                   Assert.Equal(free, JUGYO(gintJyugyo).CRLT(0).intT)
+                   Dim kept2 = If(p.SequenceEqual(at(gintJyugyo, 1)), 1, 0)
+                   Assert.True(kept2 = 1 OrElse at(gintJyugyo, 1).Sum() = 0)
+                   AssertWhole(22 + kept + kept2, 4 - kept - kept2)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- helpers
 
     ''' <summary>
@@ -387,7 +506,12 @@ Public Class MakeTests
         CallPrivate(f.Pic1, "OnMouseDown", e)
         CallPrivate(f.Pic1, "OnMouseUp", e)
         Assert.True(mdi2020.Instance.popITIRAN.Visible)
-        mdi2020.Instance.popITIRAN.Close()
+    End Sub
+
+    ''' <summary>Clicks an item of the open popup, as a user does (it closes as ItemClicked).</summary>
+    Private Sub Choose(ByVal item As ToolStripMenuItem)
+        item.PerformClick()
+        If item.Owner IsNot Nothing AndAlso item.Owner.Visible Then CType(item.Owner, ToolStripDropDown).Close(ToolStripDropDownCloseReason.ItemClicked)
     End Sub
 
     ''' <summary>frmJyuSen: only the lessons given ticked, then 実行.</summary>
@@ -453,8 +577,7 @@ Public Class MakeTests
                     take("T", JUGYO(j).CRLT(0).intT, d, h, "J" & j)
                     take("R", JUGYO(j).CRLT(0).intR, d, h, "J" & j)
                     Dim first = Array.IndexOf(JUGYO(j).intJnum, JUGYO(j).intJnum(i), 1)
-                    Assert.Equal(JUGYO(j).intDnum(first), d)
-                    Assert.Equal(JUGYO(j).intHnum(first) + i - first, CInt(h))
+                    Assert.True(JUGYO(j).intDnum(first) = d AndAlso JUGYO(j).intHnum(first) + i - first = h, "block J" & j & "." & i & " at " & d & "." & h)
                 Else
                     nUnplaced += 1
                     If Array.IndexOf(JUGYO(j).intJnum, JUGYO(j).intJnum(i), 1) = i Then blocks += 1
@@ -479,8 +602,27 @@ Public Class MakeTests
                 End If
             Next
         Next
-        Assert.Equal(placed, nPlaced)
-        Assert.Equal(unplaced, nUnplaced)
+        Assert.True(placed = nPlaced AndAlso unplaced = nUnplaced, "placed " & nPlaced & ", unplaced " & nUnplaced & " (expected " & placed & ", " & unplaced & ")")
+        ' The program's own tables of who is where (In*2020, which the windows draw and the runs
+        ' search) hold exactly these pieces, with their kind (HOPT).
+        Dim tables = {Tuple.Create("C", InClass2020, gintClass), Tuple.Create("T", InTeach2020, gintTeach), Tuple.Create("R", InRoom2020, gintRoom)}
+        Dim held As New Dictionary(Of String, String)
+        For Each tb In tables
+            For id = 1 To tb.Item3
+                For d = 1 To gintDay
+                    For h = 1 To gintHour
+                        Dim cell = tb.Item2(id).DDHH(d)(h)
+                        For e = 1 To cell.intNum(0)
+                            Dim kind = If(cell.intHOPT(e) > 29, "S", "J")
+                            Dim hopt = If(kind = "J", JUGYO(cell.intNum(e)).intHOPT(cell.intKnum(e)), Sentaku(cell.intNum(e)).intHOPT(cell.intKnum(e)))
+                            Assert.True(hopt = cell.intHOPT(e), tb.Item1 & id & "@" & d & "." & h & " holds " & kind & cell.intNum(e) & "." & cell.intKnum(e) & " as " & cell.intHOPT(e) & ", the lesson says " & hopt)
+                            held(tb.Item1 & id & "@" & d & "." & h) = If(held.ContainsKey(tb.Item1 & id & "@" & d & "." & h), "twice", kind & cell.intNum(e))
+                        Next
+                    Next
+                Next
+            Next
+        Next
+        Assert.Equal(used.OrderBy(Function(kv) kv.Key).Select(Function(kv) kv.Key & "=" & kv.Value), held.OrderBy(Function(kv) kv.Key).Select(Function(kv) kv.Key & "=" & kv.Value))
         sJSSETALL(False)
         Assert.Equal(unplaced, gintNOKORI)
         sJSSETNOKORI()
