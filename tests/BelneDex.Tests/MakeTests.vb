@@ -448,6 +448,86 @@ Public Class MakeTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The windows that show the made timetable: the tile views (先生/クラス/教室/科目) open in the
+    ''' fixing mode with one tile per entry side by side; dragging a piece in the AI overview to a
+    ''' period free for its class, teacher and room moves it there; the related-info list in its
+    ''' tile form (frmTenav3) and the 補助一覧表示 (frmTenav2, whose button only the school editions
+    ''' show) pick a piece with a right click and fix it through their popups.
+    ''' </summary>
+    <Fact>
+    Public Sub TimetableWindowsShowAndMovePieces()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   Dim views = {Tuple.Create(CType(m.menuTAIRUT, ToolStripItem), "frmTeachA", gintTeach),
+                                Tuple.Create(CType(m.menuTAIRUC, ToolStripItem), "frmClassA", gintClass),
+                                Tuple.Create(CType(m.menuTAIRUR, ToolStripItem), "frmRoomA", gintRoom),
+                                Tuple.Create(CType(m.menuTAIRUL, ToolStripItem), "frmLessonA", gintLesson)}
+                   For Each v In views
+                       v.Item1.PerformClick()
+                       Timetable.Settle()
+                       Dim f = Application.OpenForms.Cast(Of Form)().Single(Function(x) x.Name = v.Item2)
+                       Assert.True(f.Visible)
+                       Dim tiles As PictureBox() = CObj(f).Picture1
+                       Assert.Equal(v.Item3, tiles.Skip(1).Count(Function(t) t.Visible))
+                       Assert.Equal(v.Item3, tiles.Skip(1).Select(Function(t) t.Left).Distinct().Count())
+                   Next
+                   Assert.All(Enumerable.Range(1, gintTeach), Sub(t) Assert.Equal(1, Teach(t).iLock Mod 10))
+                   Timetable.CloseAll()
+
+                   ' Dragging in the overview: the real pointer (xdotool), as the drag reads the
+                   ' mouse buttons held.
+                   Dim ai = Overview(teachers:=False)
+                   Dim c = JUGYO(3).CRLT(0).intC, t3 = JUGYO(3).CRLT(0).intT, r = JUGYO(3).CRLT(0).intR
+                   Dim target = (From d In Enumerable.Range(1, gintDay) From h In Enumerable.Range(1, gintHour)
+                                 Where InClass2020(c).DDHH(d)(h).intNum(0) = 0 AndAlso InTeach2020(t3).DDHH(d)(h).intNum(0) = 0 AndAlso
+                                       InRoom2020(r).DDHH(d)(h).intNum(0) = 0 AndAlso Cell(ai, c, d, h).X < ai.Pic1.Width
+                                 Select New Integer() {d, h}).First()
+                   Drag(ai.Pic1, Cell(ai, c, JUGYO(3).intDnum(1), JUGYO(3).intHnum(1)), Cell(ai, c, target(0), target(1)))
+                   Assert.Equal(target, {CInt(JUGYO(3).intDnum(1)), CInt(JUGYO(3).intHnum(1))})
+                   AssertWhole(26, 0)
+
+                   ' 関連情報表示 in its list form (the option gintSPv3), then its popup's 確定-通常.
+                   gintSPv3 = 1
+                   TenaVFLGC = 1 : TenaVFLGR = 0 : TenaVFLGL = 0 : TenaVFLGT = 1
+                   Dim p = {CInt(JUGYO(4).intDnum(1)), CInt(JUGYO(4).intHnum(1))}
+                   RightClick(ai, JUGYO(4).CRLT(0).intC, p(0), p(1))
+                   Choose(m.pop1Kanren)
+                   Dim v3 = frmTenav3.Instance
+                   Assert.True(v3.Visible)
+                   Timetable.Settle()
+                   Dim row = Enumerable.Range(1, TenatblVICnt).First(Function(i) TenatblVI(i).crltV = 1 AndAlso TenatblVI(i).crltNumV = JUGYO(4).CRLT(0).intC)
+                   Dim col = Enumerable.Range(1, 200).First(Function(x) intNarabiD(x + v3.Xstart - 1) = p(0) AndAlso intNarabiH(x + v3.Xstart - 1) = p(1))
+                   Dim e As New MouseEventArgs(MouseButtons.Right, 1, CInt((col + 0.5) * v3.Xdiff), CInt((row - v3.Ystart + 1.5) * v3.Ydiff), 0)
+                   CallPrivate(v3.Pic1, "OnMouseDown", e)
+                   CallPrivate(v3.Pic1, "OnMouseUp", e)
+                   Assert.True(m.popITIRANK.Visible)
+                   Choose(m.pop1TuKakuK)
+                   Assert.Equal(20, CInt(JUGYO(4).intHOPT(1)))
+
+                   ' 補助一覧表示 (Command11 of the overview).
+                   CallPrivate(ai, "Command11_Click", ai.Command11, EventArgs.Empty)
+                   Dim v2 = frmTenav2.Instance
+                   Timetable.Settle()
+                   Assert.True(v2.Visible)
+                   v2._Option1_1.Checked = True
+                   Timetable.Settle()
+                   col = Enumerable.Range(1, 200).First(Function(x) intNarabiD(x + v2.Xstart - 1) = p(0) AndAlso intNarabiH(x + v2.Xstart - 1) = p(1))
+                   e = New MouseEventArgs(MouseButtons.Right, 1, CInt((col + 0.5) * v2.Xdiff), CInt((JUGYO(4).CRLT(0).intC - v2.Ystart + 1.5) * v2.Ydiff), 0)
+                   CallPrivate(v2.Pic1, "OnMouseDown", e)
+                   CallPrivate(v2.Pic1, "OnMouseUp", e)
+                   Assert.True(m.popITIRAN.Visible)
+                   Assert.Equal(4, TeMigi.sJJ)
+                   Choose(m.pop1TuKaku)
+                   Assert.Equal(10, CInt(JUGYO(4).intHOPT(1)))
+                   AssertWhole(26, 0)
+                   gintSPv3 = 0
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- helpers
 
     ''' <summary>
@@ -536,6 +616,25 @@ Public Class MakeTests
     Private Sub ClickCell(ByVal d As frmJDHHaz, ByVal day As Integer, ByVal period As Integer)
         Dim w = d.Picture1.ClientRectangle.Width / gintDay, h = d.Picture1.ClientRectangle.Height / gintHour
         CallPrivate(d.Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt((day - 0.5) * w), CInt((period - 0.5) * h), 0))
+    End Sub
+
+    ''' <summary>
+    ''' Drags with the real pointer (xdotool on the test's display) from p to q in ctl, letting
+    ''' the program handle each step.
+    ''' </summary>
+    Private Sub Drag(ByVal ctl As Control, ByVal p As Drawing.Point, ByVal q As Drawing.Point)
+        ctl.FindForm().Activate()
+        Dim sp = ctl.PointToScreen(p), sq = ctl.PointToScreen(q)
+        Dim x = Sub(args As String)
+                    Process.Start("xdotool", args).WaitForExit()
+                    Timetable.Settle()
+                End Sub
+        x("mousemove " & sp.X & " " & sp.Y)
+        x("mousedown 1")
+        For i = 1 To 5
+            x("mousemove " & (sp.X + (sq.X - sp.X) * i \ 5) & " " & (sp.Y + (sq.Y - sp.Y) * i \ 5))
+        Next
+        x("mouseup 1")
     End Sub
 
     ''' <summary>Where every piece is: lesson kind (J/S), number, slot, day.period and HOPT.</summary>
