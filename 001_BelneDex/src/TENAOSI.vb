@@ -252,9 +252,9 @@ Partial Module TENAOSI
                 OneOsi.intSHH = 0
                 OneOsi.intDDD = 0
                 OneOsi.intDHH = 0
-                ' The block must end within gintHour. For example, i=5 with length 2 passes only
-                ' if gintHour >= 7.
-                If (OneOsi.intLEN + i <= gintHour) AndAlso
+                ' The block must end within gintHour. For example, i=5 with length 2 ends at 6
+                ' and passes when gintHour >= 6.
+                If (OneOsi.intLEN + i - 1 <= gintHour) AndAlso
                         (JUGYO(JJ).intJnum(k) = JUGYO(JJ).intKnum(k)) Then
 
                     ' Removal runs with the old CRLT restored. The new CRLT is put back right
@@ -401,7 +401,7 @@ Partial Module TENAOSI
                 OneOsi.intDDD = 0
                 OneOsi.intDHH = 0
 
-                If OneOsi.intLEN + i <= gintHour _
+                If OneOsi.intLEN + i - 1 <= gintHour _
                         AndAlso Sentaku(SS).intJnum(k) = Sentaku(SS).intKnum(k) Then
                     ' Only entry iJUN is rolled back for removal. Other entries already hold their
                     ' current values.
