@@ -68,10 +68,12 @@ Public Class ToolTests
     Public Sub WindowMenuLaysOutTheChildWindows()
         UI.Run(Sub()
                    ProgramSetup.Start()
+                   Timetable.CloseAll()
                    Dim main = mdi2020.Instance
                    main.menuketugoOP_Click(main.menuketugoOP, EventArgs.Empty)
                    frmAutoReport.Instance.Show()
-                   Dim children = main.MdiChildren
+                   ' A window an earlier job only hid (subUNLoadAll leaves hidden windows open) is not laid out.
+                   Dim children = main.MdiChildren.Where(Function(c) c.Visible).ToArray()
                    Assert.Equal(2, children.Length)
                    Try
                        For Each c In children : c.Location = New Drawing.Point(40, 40) : Next
