@@ -418,7 +418,8 @@ Module Define
     Public gintNOKORISentaku As Integer
     Public gintNOKORIJugyo As Integer
     Public gintMatteFLG As Integer
-    Public gSavedDate As Date
+    ' The zero date means never saved, as the info window and the printouts read it.
+    Public gSavedDate As Date = Date.FromOADate(0)
     Public gSavedTime As Date
 
     ''' <summary>

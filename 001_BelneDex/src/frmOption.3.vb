@@ -294,18 +294,17 @@ Partial Public Class frmOption
         Option2(2).Text = GetSetting("belneDexT", "OPTION2", "SetteiName", "オプション２")
         Option2(3).Text = GetSetting("belneDexT", "OPTION3", "SetteiName", "オプション３")
 
-        ' With gintUsers = 1, only the piece and display tabs remain, and Redesign is not called
-        ' here.
+        ' With gintUsers = 1, only the piece and display tabs remain. Either way Redesign fills
+        ' the selected tab from the globals.
         If gintUsers = 1 Then
             'フレックス対応オプション
             'TabControl を 駒設定と表示設定とする
             TabOptions.Controls.Clear()
             TabOptions.Controls.Add(TabKoma)
             TabOptions.Controls.Add(TabHyoji)
-        Else
-            'frmOptについて通常バージョンでは、frmOptでコントロールを表示するかしないか
-            Redesign()
         End If
+        'frmOptについて通常バージョンでは、frmOptでコントロールを表示するかしないか
+        Redesign()
         ' Set only after Redesign has pushed stored values into the checkboxes. Those programmatic
         ' CheckState changes reach the handlers while sFin is still False, so they are neither
         ' saved nor repainted.

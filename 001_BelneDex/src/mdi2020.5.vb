@@ -156,7 +156,7 @@ Partial Public Class mdi2020
                 ItteModosi.gintItteView = 1
             Else
                 menuItteView.Checked = False
-                menuItteViewAll.Checked = False
+                menuItteViewAll.Checked = True
                 ItteModosi.gintItteView = 2
             End If
             Call SaveSetting("belneDexT", "OPTION", "ITTEVIEW", ItteModosi.gintItteView & "")
