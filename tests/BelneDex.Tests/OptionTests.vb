@@ -1,0 +1,571 @@
+Option Strict Off
+Option Explicit On
+
+''' <summary>
+''' Options (frmOption's tabs, frmOptionSP), auto colours, the info window, mark help, the
+''' detail-window layout items, the undo menu and the settings menu's enabling.
+''' </summary>
+Public Class OptionTests
+
+    ''' <summary>
+    ''' Keeps the named registry sections of the program as they are and puts them back when
+    ''' disposed: keys added since are deleted, changed ones rewritten. Keys that did not change
+    ''' are not written, so the USER section's other values stay untouched.
+    ''' </summary>
+    Private Class SavedRegistry
+        Implements IDisposable
+        Private ReadOnly saved As New Dictionary(Of String, Dictionary(Of String, String))
+
+        Public Sub New(ParamArray sections() As String)
+            For Each s In sections
+                saved(s) = Settings(s)
+            Next
+        End Sub
+
+        Private Shared Function Settings(ByVal section As String) As Dictionary(Of String, String)
+            Dim d As New Dictionary(Of String, String)
+            Dim all As String(,) = Nothing
+            Try
+                all = GetAllSettings(DefinitionOfL.gconstRegName, section)
+            Catch ex As ArgumentException
+            End Try
+            If all IsNot Nothing Then
+                For i = 0 To all.GetUpperBound(0)
+                    d(all(i, 0)) = all(i, 1)
+                Next
+            End If
+            Return d
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For Each s In saved.Keys
+                Dim now = Settings(s)
+                For Each k In now.Keys
+                    If Not saved(s).ContainsKey(k) Then DeleteSetting(DefinitionOfL.gconstRegName, s, k)
+                Next
+                For Each kv In saved(s)
+                    If Not now.ContainsKey(kv.Key) OrElse now(kv.Key) <> kv.Value Then SaveSetting(DefinitionOfL.gconstRegName, s, kv.Key, kv.Value)
+                Next
+            Next
+        End Sub
+    End Class
+
+    Private Shared Function Reg(ByVal section As String, ByVal key As String) As String
+        Return GetSetting(DefinitionOfL.gconstRegName, section, key, "(none)")
+    End Function
+
+    Private Shared Sub CloseIfOpen(ByVal f As Form)
+        If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+    End Sub
+
+    ''' <summary>Lets the windows just opened run their Load and Shown.</summary>
+    Private Shared Sub Settle()
+        For i = 1 To 10
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' オプション: each menu item opens frmOption on its own tab, filled from the option globals
+    ''' (as start-up reads them); a box changed there goes into its global and into the key that
+    ''' start-up reads (section OPTION), and closing the window writes the options into the
+    ''' current option set (section OPTION and the set's number).
+    ''' </summary>
+    <Fact>
+    Public Sub OptionTabsShowTheGlobalsAndSaveEachChangeWhereStartUpReadsIt()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Using New SavedRegistry("OPTION", "OPTION0", "USER")
+                       SaveSetting(DefinitionOfL.gconstRegName, "USER", "gstrOptReg", "0")
+                       gintOPTMAX = 5
+                       gintOPTREN = -4
+                       gintSIKO = 6
+                       gintJOHOV = 1
+                       gintItteView = 0
+                       CloseIfOpen(frmOption.Instance)
+                       UI.AnsweringOK(Sub()
+                                          main.menuOption1_Click(main.menuOption1, EventArgs.Empty)
+                                          Settle()
+                                      End Sub)
+                       Dim f = frmOption.Instance
+                       Try
+                       Assert.True(f.Visible)
+                       Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
+                       Assert.Equal(CheckState.Checked, f.CheckJIKAN.CheckState)
+                       Assert.Equal("5", f.TextDAY.Text)
+                       Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
+                       Assert.Equal("4", f.TextRen.Text)
+                       Assert.False(f.TextRen.Enabled)
+                       Assert.True(f._Option1_6.Checked)
+
+                       ' A number kept with its sign: ticking brings back the size.
+                       f.CheckREN.CheckState = CheckState.Checked
+                       Assert.Equal(4, gintOPTREN)
+                       Assert.True(f.TextRen.Enabled)
+                       Assert.Equal("4", Reg("OPTION", "OPTREN"))
+                       f._Option1_18.Checked = True
+                       Assert.Equal(18, gintSIKO)
+                       Assert.Equal("18", Reg("OPTION", "SIKO"))
+
+                       ' 表示＆その他ｵﾌﾟｼｮﾝを開く: the other tab, filled when it is shown.
+                       UI.AnsweringOK(Sub() f.Command5.PerformClick())
+                       Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
+                       Assert.Equal(CheckState.Checked, f.CheckRY.CheckState)
+                       f.CheckRY.CheckState = CheckState.Unchecked
+                       Assert.Equal(0, gintJOHOV)
+                       Assert.Equal("0", Reg("OPTION", "JOHOV"))
+                       ' Blue frames: every remembered change, then only the last one.
+                       Assert.False(f.CheckItteV.Enabled)
+                       f.CheckItteVA.CheckState = CheckState.Checked
+                       Assert.Equal(2, gintItteView)
+                       Assert.True(f.CheckItteV.Enabled)
+                       f.CheckItteV.CheckState = CheckState.Checked
+                       Assert.Equal(1, gintItteView)
+                       Assert.Equal("1", Reg("OPTION", "ITTEVIEW"))
+
+                       ' The piece tab's own item brings the same window back to its tab.
+                       main.menuOptionV_Click(main.menuOptionV, EventArgs.Empty)
+                       Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
+                       main.menuOption1_Click(main.menuOption1, EventArgs.Empty)
+                       Assert.Same(f, frmOption.Instance)
+                       Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
+
+                       ' 閉じる: the options go into the current set too.
+                       f.Command1.PerformClick()
+                       Assert.True(f.IsDisposed)
+                       Assert.Equal("4", Reg("OPTION0", "OPTREN"))
+                       Assert.Equal("18", Reg("OPTION0", "SIKO"))
+                       Assert.Equal("5", Reg("OPTION0", "OPTMAX"))
+                       Finally
+                           CloseIfOpen(f)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The number boxes take a number in their range (full-width digits too), keep the sign of
+    ''' their check box, and refuse anything else with their message, keeping the value.
+    ''' </summary>
+    <Fact>
+    Public Sub NumberBoxesRefuseAValueOutOfRangeWithTheirMessage()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Using New SavedRegistry("OPTION", "OPTION0", "USER")
+                       gintOPTREN = 4
+                       gintOPT1JKN = -1
+                       gintTryLIMIT = 30
+                       CloseIfOpen(frmOption.Instance)
+                       UI.AnsweringOK(Sub()
+                                          mdi2020.Instance.menuOption1_Click(mdi2020.Instance.menuOption1, EventArgs.Empty)
+                                          Settle()
+                                      End Sub)
+                       Dim f = frmOption.Instance
+                       Try
+
+                       f.TextRen.Text = "２"
+                       f.TextRen.ForceLeave()
+                       Assert.Equal(2, gintOPTREN)
+                       Assert.Equal("2", Reg("OPTION", "OPTREN"))
+                       For Each wrong In {"7", "0", "x"}
+                           f.TextRen.Text = wrong
+                           Dim seen = UI.AnsweringOK(Sub() f.TextRen.ForceLeave())
+                           Assert.Contains(seen, Function(s) s.Contains("時限数は１～一日の時限数までの範囲で"))
+                           Assert.Equal(2, gintOPTREN)
+                           Assert.Equal("2", Reg("OPTION", "OPTREN"))
+                       Next
+
+                       ' 一日に最低何時間空ける: fewer than the periods of a day (6).
+                       f.Check1Jikan.CheckState = CheckState.Checked
+                       Assert.Equal(1, gintOPT1JKN)
+                       f.Text1JKN.Text = "6"
+                       Dim refused = UI.AnsweringOK(Sub() f.Text1JKN.ForceLeave())
+                       Assert.Contains(refused, Function(s) s.Contains("時限数は１日の時限数より少ない範囲で"))
+                       Assert.Equal(1, gintOPT1JKN)
+                       f.Text1JKN.Text = "2"
+                       f.Text1JKN.ForceLeave()
+                       Assert.Equal(2, gintOPT1JKN)
+                       Assert.Equal("2", Reg("OPTION", "OPT1JKN"))
+
+                       ' The time limit: 5 to 600 seconds.
+                       f.TextTRY.Text = "700"
+                       refused = UI.AnsweringOK(Sub() f.TextTRY.ForceLeave())
+                       Assert.Contains(refused, Function(s) s.Contains("考慮時間は５～６００秒の範囲で"))
+                       Assert.Equal(30, gintTryLIMIT)
+                       f.TextTRY.Text = "120"
+                       f.TextTRY.ForceLeave()
+                       Assert.Equal(120, gintTryLIMIT)
+                       Assert.Equal("120", Reg("OPTION", "OPTTRYLIMIT"))
+                       Finally
+                           CloseIfOpen(f)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' オプション設定の切り替え: leaving a set keeps its values in its own section, choosing a set
+    ''' brings its values back (and remembers it for the next start), 全解除 switches the options
+    ''' off and remembers the set it came from; a double-click renames a set (an empty name keeps
+    ''' the old one).
+    ''' </summary>
+    <Fact>
+    Public Sub SwitchingOptionSetsKeepsEachSetsValues()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Using New SavedRegistry("OPTION", "OPTION0", "OPTION1", "OPTION2", "OPTION4", "USER")
+                       SaveSetting(DefinitionOfL.gconstRegName, "USER", "gstrOptReg", "0")
+                       gintOPTREN = 4
+                       gintOPTMAX = 5
+                       gintABC = 1
+                       CloseIfOpen(frmOption.Instance)
+                       UI.AnsweringOK(Sub()
+                                          mdi2020.Instance.menuOption1_Click(mdi2020.Instance.menuOption1, EventArgs.Empty)
+                                          Settle()
+                                      End Sub)
+                       Dim f = frmOption.Instance
+                       Try
+                       Assert.True(f._Option2_0.Checked)
+
+                       f._Option2_1.Checked = True
+                       Assert.Equal("1", gstrOptReg)
+                       Assert.Equal("1", Reg("USER", "gstrOptReg"))
+                       Assert.Equal("4", Reg("OPTION0", "OPTREN"))
+                       f.CheckREN.CheckState = CheckState.Unchecked
+                       Assert.Equal(-4, gintOPTREN)
+
+                       f._Option2_0.Checked = True
+                       Assert.Equal("-4", Reg("OPTION1", "OPTREN"))
+                       Assert.Equal(4, gintOPTREN)
+                       Assert.Equal(CheckState.Checked, f.CheckREN.CheckState)
+
+                       f._Option2_4.Checked = True
+                       Assert.Equal("4", Reg("USER", "gstrOptReg"))
+                       Assert.Equal("0", Reg("USER", "gstrPRVOptReg"))
+                       Assert.Equal(-4, gintOPTREN)
+                       Assert.Equal(-5, gintOPTMAX)
+                       Assert.Equal(0, gintABC)
+                       Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
+                       Assert.Equal(CheckState.Unchecked, f.CheckJIKAN.CheckState)
+
+                       f._Option2_0.Checked = True
+                       Assert.Equal(4, gintOPTREN)
+                       Assert.Equal(5, gintOPTMAX)
+                       Assert.Equal(1, gintABC)
+
+                       ' A double-click on a set's button asks for its name.
+                       Dim press = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       For Each name In {"夏の設定", "  "}
+                           Dim asked = UI.Answering(Sub() press.Invoke(f._Option2_2, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)}),
+                                                    Function(box)
+                                                        box.Controls.OfType(Of TextBox)().Single().Text = name
+                                                        Return DialogResult.OK
+                                                    End Function)
+                           Assert.Contains(asked, Function(s) s.Contains("オプション設定名変更"))
+                       Next
+                       Assert.Equal("夏の設定", f._Option2_2.Text)
+                       Assert.Equal("夏の設定", Reg("OPTION2", "SetteiName"))
+                       Finally
+                           CloseIfOpen(f)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' カラー自動設定: 自動設定 gives each class and teacher a colour and ticks its box; 全クリア
+    ''' takes the colours away and unticks it.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoColoursColourTheClassesAndTeachers()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   main.menuColor_Click(main.menuColor, EventArgs.Empty)
+                   Dim c = frmColor.Instance
+                   Try
+                       Assert.True(c.Visible)
+                       c._Command1_0.PerformClick()
+                       c._Command4_0.PerformClick()
+                       For i = 1 To gintClass
+                           Assert.NotEqual(0, Class_Renamed(i).lngColor)
+                       Next
+                       For i = 1 To gintTeach
+                           Assert.NotEqual(0, Teach(i).lngColor)
+                       Next
+                       ' Names with another first letter get another colour.
+                       Assert.NotEqual(Teach(1).lngColor, Teach(2).lngColor)
+                       Assert.Equal(CheckState.Checked, c.Check1.CheckState)
+                       Assert.Equal(1, gintCColorFlg)
+                       Assert.Equal(1, gintTColorFlg)
+
+                       c._Command1_1.PerformClick()
+                       For i = 1 To gintClass
+                           Assert.Equal(0, Class_Renamed(i).lngColor)
+                       Next
+                       Assert.Equal(CheckState.Unchecked, c.Check1.CheckState)
+                       Assert.Equal(0, gintCColorFlg)
+                       Assert.NotEqual(0, Teach(1).lngColor)
+                   Finally
+                       CloseIfOpen(c)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 情報表示 opens the info window with the timetable's counts and ticks the item; the item
+    ''' again closes it. マークヘルプ shows the mark legend, and again brings the same window.
+    ''' </summary>
+    <Fact>
+    Public Sub InfoWindowAndMarkHelpOpenFromTheirItems()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   CloseIfOpen(frmAutoReport.Instance)
+                   Assert.False(main.menuView.Checked)
+                   main.menuView_Click(main.menuView, EventArgs.Empty)
+                   Settle()
+                   Dim report = frmAutoReport.Instance
+                   Assert.True(report.Visible)
+                   Assert.True(main.menuView.Checked)
+                   Assert.Contains("3 クラス", report._Label2_1.Text)
+                   Assert.Contains("4 人", report._Label2_4.Text)
+                   Assert.Contains("テスト時間割", report._Label1_1.Text)
+                   main.menuView_Click(main.menuView, EventArgs.Empty)
+                   Assert.True(report.IsDisposed)
+                   Assert.False(main.menuView.Checked)
+
+                   CloseIfOpen(frmMark.Instance)
+                   main.menuMKHelp_Click(main.menuMKHelp, EventArgs.Empty)
+                   Dim mark = frmMark.Instance
+                   Try
+                       Assert.True(mark.Visible)
+                       Assert.NotNull(mark.Picture1.Image)
+                       main.menuMKHelp_Click(main.menuMKHelp, EventArgs.Empty)
+                       Assert.Same(mark, frmMark.Instance)
+                       Assert.Equal(1, main.MdiChildren.Count(Function(f) f.Name = "frmMark"))
+                   Finally
+                       CloseIfOpen(mark)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 詳細表示の設定 and タイル表示の設定 (the same four items): 上部を隠す / 隠さず hide or show the top
+    ''' of every detail window, 設定モード / 手直しモード switch them between setting and fixing; an
+    ''' open teacher window follows at once.
+    ''' </summary>
+    <Fact>
+    Public Sub DetailLayoutItemsSwitchEveryDetailWindow()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   frmShows.TeaShow("1")
+                   Settle()
+                   Dim t = main.MdiChildren.OfType(Of frmTeachS)().Single()
+                   Try
+                       main.menuLock.PerformClick()
+                       Assert.All(Enumerable.Range(1, gintTeach), Sub(i) Assert.Equal(10, Teach(i).iLock))
+                       Assert.Equal(10, Class_Renamed(1).iLock)
+                       Assert.False(t.TabControl1.Visible)
+                       Assert.Equal("全て表示", t.comMODE.Text)
+
+                       main.menuZen22.PerformClick()
+                       Assert.Equal(11, Teach(2).iLock)
+                       Assert.Equal(11, Lesson(1).iLock)
+                       Assert.True(t.Frame3.Visible)
+                       Assert.Equal("設定へ", t.Command2.Text)
+
+                       main.menuUnlock2.PerformClick()
+                       Assert.Equal(1, Teach(1).iLock)
+                       Assert.Equal(1, Room(1).iLock)
+                       Assert.True(t.TabControl1.Visible)
+
+                       main.menuZen1.PerformClick()
+                       Assert.Equal(0, Teach(1).iLock)
+                       Assert.True(t.Frame2.Visible)
+                       Assert.Equal("手直しへ", t.Command2.Text)
+
+                       main.menuLock2.PerformClick()
+                       main.menuZen2.PerformClick()
+                       Assert.Equal(11, Teach(3).iLock)
+                       main.menuUnlock.PerformClick()
+                       main.menuZen12.PerformClick()
+                       Assert.Equal(0, Teach(3).iLock)
+                   Finally
+                       CloseIfOpen(t)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 一手戻し: a change (auto colours of the teachers) is remembered, 一手戻す restores the table,
+    ''' 一手戻しUndo applies the change again, 記憶のクリア forgets it (undo then changes nothing);
+    ''' the menu tells how many steps it remembers.
+    ''' </summary>
+    <Fact>
+    Public Sub UndoRestoresAChangeAndRedoReappliesIt()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   ' Remembering on, as start-up reads it (USER ITTE).
+                   gintItteFLG = 1
+                   subMenuSET()
+                   main.menuIttecls_Click(main.menuIttecls, EventArgs.Empty)
+                   main.menuItte.ShowDropDown()
+                   Assert.False(main.menuItteModosi.Enabled)
+                   main.menuItte.HideDropDown()
+
+                   main.menuColor_Click(main.menuColor, EventArgs.Empty)
+                   Dim c = frmColor.Instance
+                   Try
+                       For i = 1 To gintTeach
+                           Teach(i).lngColor = 0
+                       Next
+                       c._Command4_0.PerformClick()
+                       Dim coloured = Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray()
+                       Assert.DoesNotContain(0, coloured)
+
+                       main.menuItte.ShowDropDown()
+                       Assert.True(main.menuItteModosi.Enabled)
+                       Assert.Equal(" (1手記憶)", main.MenuIttebar.Text)
+                       Assert.False(main.menuItteModosiUndo.Enabled)
+                       main.menuItte.HideDropDown()
+
+                       main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                       Assert.All(Enumerable.Range(1, gintTeach), Sub(i) Assert.Equal(0, Teach(i).lngColor))
+                       main.menuItte.ShowDropDown()
+                       Assert.True(main.menuItteModosiUndo.Enabled)
+                       Assert.Equal(" (1手記憶)", main.MenuIttebarU.Text)
+                       main.menuItte.HideDropDown()
+
+                       main.menuItteModosiUndo_Click(main.menuItteModosiUndo, EventArgs.Empty)
+                       Assert.Equal(coloured, Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray())
+
+                       main.menuIttecls_Click(main.menuIttecls, EventArgs.Empty)
+                       Assert.Equal(0, ItteCount)
+                       main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                       Assert.Equal(coloured, Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray())
+                       main.menuItte.ShowDropDown()
+                       Assert.False(main.menuItteModosi.Enabled)
+                       main.menuItte.HideDropDown()
+                   Finally
+                       CloseIfOpen(c)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 記憶しない: nothing is remembered (undo leaves the change) and the choice is saved for the
+    ''' next start; 処理優先の控えめ記憶: the history is capped by the timetable's size, so the
+    ''' oldest step goes once the cap is passed.
+    ''' </summary>
+    <Fact>
+    Public Sub RememberingOffAndModestRememberingAreSavedAndKeepTheirHistory()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Using New SavedRegistry("USER")
+                       gintItteFLG = 1
+                       subMenuSET()
+                       main.menuColor_Click(main.menuColor, EventArgs.Empty)
+                       Dim c = frmColor.Instance
+                       Try
+                           main.menuItteNot_Click(main.menuItteNot, EventArgs.Empty)
+                           Assert.True(main.menuItteNot.Checked)
+                           Assert.Equal(0, gintItteFLG)
+                           Assert.Equal("0", Reg("USER", "ITTE"))
+                           c._Command1_0.PerformClick()
+                           main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                           Assert.NotEqual(0, Class_Renamed(1).lngColor)
+
+                           main.menuItteNot_Click(main.menuItteNot, EventArgs.Empty)
+                           Assert.False(main.menuItteNot.Checked)
+                           Assert.Equal(1, gintItteFLG)
+                           Assert.Equal("1", Reg("USER", "ITTE"))
+                           Assert.Equal(0, ItteCount)
+
+                           main.menuItteLittle_Click(main.menuItteLittle, EventArgs.Empty)
+                           Assert.True(main.menuItteLittle.Checked)
+                           Assert.Equal(2, gintItteFLG)
+                           Assert.Equal("2", Reg("USER", "ITTE"))
+                           Assert.Equal(gintClass * 10, ItteCMAX)
+                           ' Each auto colouring remembers every class: the cap (10 a class) is
+                           ' passed at the twelfth, which drops the oldest step.
+                           For k = 1 To 12
+                               c._Command1_0.PerformClick()
+                           Next
+                           Assert.Equal(11, ItteCount)
+                           main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                           Assert.Equal(10, ItteCount)
+
+                           main.menuItteLittle_Click(main.menuItteLittle, EventArgs.Empty)
+                           Assert.False(main.menuItteLittle.Checked)
+                           Assert.Equal(1, gintItteFLG)
+                           Assert.Equal("1", Reg("USER", "ITTE"))
+                       Finally
+                           CloseIfOpen(c)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 青枠: 記憶している変更を青枠で示す shows every remembered change, 直前の一手の変更だけ shows
+    ''' only the last; switching the latter off goes back to every change; each choice is saved
+    ''' where start-up reads it and the menu shows it.
+    ''' </summary>
+    <Fact>
+    Public Sub BlueFrameItemsChooseWhichChangesAreFramed()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Using New SavedRegistry("OPTION")
+                       gintItteView = 0
+                       subMenuSET()
+                       main.menuItteViewAll_Click(main.menuItteViewAll, EventArgs.Empty)
+                       Assert.Equal(2, gintItteView)
+                       Assert.Equal("2", Reg("OPTION", "ITTEVIEW"))
+                       Assert.True(main.menuItteViewAll.Checked)
+                       main.menuItteView_Click(main.menuItteView, EventArgs.Empty)
+                       Assert.Equal(1, gintItteView)
+                       Assert.True(main.menuItteView.Checked)
+                       Assert.False(main.menuItteViewAll.Checked)
+                       main.menuItteView_Click(main.menuItteView, EventArgs.Empty)
+                       Assert.Equal(2, gintItteView)
+                       Assert.False(main.menuItteView.Checked)
+                       Assert.True(main.menuItteViewAll.Checked)
+                       Assert.Equal("2", Reg("OPTION", "ITTEVIEW"))
+                       main.menuItteViewAll_Click(main.menuItteViewAll, EventArgs.Empty)
+                       Assert.Equal(0, gintItteView)
+                       Assert.False(main.menuItteViewAll.Checked)
+                       Assert.Equal("0", Reg("OPTION", "ITTEVIEW"))
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 設定と表示 opening: the lesson items are usable once classes, rooms, subjects and teachers
+    ''' exist.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsMenuEnablesTheLessonItemsOnceNamesExist()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   main.menuJyugyo.Enabled = False
+                   main.menuSettei.ShowDropDown()
+                   main.menuSettei.HideDropDown()
+                   Assert.True(main.menuJyugyo.Enabled)
+                   Assert.True(main.menuSjyugyo.Enabled)
+                   Assert.True(main.menuSjyugyoA.Enabled)
+               End Sub)
+    End Sub
+
+    Private Shared Sub Shot(ByVal name As String)
+        Settle()
+        Process.Start("import", "-window root /tmp/j11d/" & name & ".png").WaitForExit()
+    End Sub
+End Class
