@@ -690,6 +690,7 @@ Partial Class frmOption
         '
         'grdABC
         '
+        Me.grdABC.AllowUserToAddRows = False
         Me.grdABC.AllowUserToResizeColumns = False
         Me.grdABC.AllowUserToResizeRows = False
         Me.grdABC.CausedByMouse = False

@@ -214,9 +214,9 @@ Partial Public Class frmOption
     ''' Fills grdABC from gintOPTKam. Grid row i is entry i, and grid column j shows
     ''' gintOPTKam(j - 1, i), the mapping ComboL_Leave writes back: column 1 (無効) shows whether
     ''' the entry is switched off (a negative A lesson), columns 2 to 4 the A/B/C lesson names. One
-    ''' blank row stays under the last entry for a new one.
+    ''' blank row stays under the last entry for a new one. Public: FrmTHREAD repaints it by name.
     ''' </summary>
-    Private Sub Picture2_Paint(ByVal eventSender As System.Object)
+    Public Sub Picture2_Paint(ByVal eventSender As System.Object)
         Dim i, j As Integer
 
         grdABC.Enabled = False

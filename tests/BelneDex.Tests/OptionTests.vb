@@ -564,6 +564,119 @@ Public Class OptionTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' 提案マスクの設定: a click on a period of the mask panel masks it or clears it, saved where
+    ''' start-up reads the mask. 科目の組合せ設定: a double-click on an A/B/C cell puts the subject
+    ''' list over it and Enter keeps the choice (the blank row takes a new combination); 無効
+    ''' switches a row off and 行削除 deletes it; each change can be undone.
+    ''' </summary>
+    <Fact>
+    Public Sub MaskAndSubjectCombinationPanelsEditTheirTables()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Using New SavedRegistry("OPTION", "OPTION0", "USER")
+                       gintItteFLG = 1
+                       gintMASK = New tbl1416(True)
+                       gintMASK.iNM(0, 0) = 1
+                       gintABC = 1
+                       Array.Clear(gintOPTKam, 0, gintOPTKam.Length)
+                       gintOPTKamMAX = 0
+                       CloseIfOpen(frmOption.Instance)
+                       UI.AnsweringOK(Sub()
+                                          main.menuOption1_Click(main.menuOption1, EventArgs.Empty)
+                                          Settle()
+                                      End Sub)
+                       Dim f = frmOption.Instance
+                       Try
+                           f.CommandMASK.PerformClick()
+                           Assert.True(f.Picture5.Visible)
+                           Dim up = GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           Dim cell = New MouseEventArgs(MouseButtons.Left, 1, CInt(f.Picture1.ClientRectangle.Width / gintDay * 1.5), CInt(f.Picture1.ClientRectangle.Height / gintHour * 2.5), 0)
+                           up.Invoke(f.Picture1, {cell})
+                           Assert.Equal(1, gintMASK.iNM(2, 3))
+                           Assert.Equal(1, fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
+                           up.Invoke(f.Picture1, {cell})
+                           Assert.Equal(0, gintMASK.iNM(2, 3))
+                           Assert.Equal(0, fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
+                           f.Command4.PerformClick()
+                           Assert.False(f.Picture5.Visible)
+
+                           f.CommandABC.PerformClick()
+                           Assert.True(f.Picture2.Visible)
+                           Dim dbl = GetType(DataGridView).GetMethod("OnCellMouseDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           Dim enter = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           For Each pick In {(2, "数学"), (3, "理科")}
+                               dbl.Invoke(f.grdABC, {New DataGridViewCellMouseEventArgs(pick.Item1, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))})
+                               Assert.True(f.ComboL.Visible)
+                               f.ComboL.SelectedIndex = Array.IndexOf(Timetable.SubjectNames, pick.Item2) + 1
+                               enter.Invoke(f.ComboL, {New KeyPressEventArgs(Chr(13))})
+                               Assert.False(f.ComboL.Visible)
+                               Assert.Equal(pick.Item2, f.grdABC.Item(pick.Item1, 1).Value)
+                           Next
+                           Assert.Equal(1, gintOPTKamMAX)
+                           Assert.Equal(2, gintOPTKam(1, 1))
+                           Assert.Equal(3, gintOPTKam(2, 1))
+
+                           dbl.Invoke(f.grdABC, {New DataGridViewCellMouseEventArgs(1, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))})
+                           Assert.Equal(-2, gintOPTKam(1, 1))
+                           Assert.Equal("無効", f.grdABC.Item(1, 1).Value)
+                           main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                           Assert.Equal(2, gintOPTKam(1, 1))
+                           f.CommandABC.PerformClick()
+                           Assert.Equal("", f.grdABC.Item(1, 1).Value)
+                           Assert.Equal("数学", f.grdABC.Item(2, 1).Value)
+                           Assert.Equal(3, f.grdABC.RowCount)
+
+                           dbl.Invoke(f.grdABC, {New DataGridViewCellMouseEventArgs(0, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))})
+                           Assert.Equal(0, gintOPTKamMAX)
+                           Assert.Equal(0, gintOPTKam(1, 1))
+                           f.Command2.PerformClick()
+                           Assert.False(f.Picture2.Visible)
+                       Finally
+                           CloseIfOpen(f)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' スクールパック・オプション設定 (frmOptionSP): its boxes show the flags and save a change where
+    ''' start-up reads it.
+    ''' </summary>
+    <Fact>
+    Public Sub SchoolPackOptionsSaveTheirBoxes()
+        UI.Run(Sub()
+                   ProgramSetup.Start()
+                   Using New SavedRegistry("OPTION")
+                       gSPFlg = 0
+                       gintClassMASK = 1
+                       CloseIfOpen(frmOptionSP.Instance)
+                       UI.AnsweringOK(Sub()
+                                          frmOptionSP.Instance.Show()
+                                          Settle()
+                                      End Sub)
+                       Dim f = frmOptionSP.Instance
+                       Try
+                           Assert.Equal(CheckState.Unchecked, f.CheckTNULL.CheckState)
+                           Assert.Equal(CheckState.Checked, f.CheckMASKC.CheckState)
+                           Assert.True(f.CommandMASKC.Enabled)
+                           f.CheckTNULL.CheckState = CheckState.Checked
+                           Assert.Equal(5, gSPFlg)
+                           Assert.Equal("5", Reg("OPTION", "GSPFLG"))
+                           f.CheckMASKC.CheckState = CheckState.Unchecked
+                           Assert.Equal(0, gintClassMASK)
+                           Assert.False(f.CommandMASKC.Enabled)
+                           Assert.Equal("0", Reg("OPTION", "OPTMASKC"))
+                           f.Command1.PerformClick()
+                           Assert.True(f.IsDisposed)
+                       Finally
+                           CloseIfOpen(f)
+                       End Try
+                   End Using
+               End Sub)
+    End Sub
+
     Private Shared Sub Shot(ByVal name As String)
         Settle()
         Process.Start("import", "-window root /tmp/j11d/" & name & ".png").WaitForExit()
