@@ -58,14 +58,6 @@ Public Class OptionTests
         If Not f.IsDisposed AndAlso f.Visible Then f.Close()
     End Sub
 
-    ''' <summary>Lets the windows just opened run their Load and Shown.</summary>
-    Private Shared Sub Settle()
-        For i = 1 To 10
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Next
-    End Sub
-
     ''' <summary>
     ''' オプション: each menu item opens frmOption on its own tab, filled from the option globals
     ''' (as start-up reads them); a box changed there goes into its global and into the key that
@@ -176,6 +168,8 @@ Public Class OptionTests
                            Assert.Equal(2, gintOPTREN)
                            Assert.Equal("2", Reg("OPTION", "OPTREN"))
                        Next
+                       ' The refused box keeps the focus until it holds a number it takes.
+                       f.TextRen.Text = "2"
 
                        ' 一日に最低何時間空ける: fewer than the periods of a day (6).
                        f.Check1Jikan.CheckState = CheckState.Checked
