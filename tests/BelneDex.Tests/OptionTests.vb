@@ -395,9 +395,10 @@ Public Class OptionTests
     End Sub
 
     ''' <summary>
-    ''' 一手戻し: a change (auto colours of the teachers) is remembered, 一手戻す restores the table,
-    ''' 一手戻しUndo applies the change again, 記憶のクリア forgets it (undo then changes nothing);
-    ''' the menu tells how many steps it remembers.
+    ''' 一手戻し: changes to the lesson and teacher tables (a lesson placed in 授業の設定, the
+    ''' teachers' auto colours) are remembered step by step; 一手戻す restores the tables one step at
+    ''' a time, 一手戻しUndo applies the steps again, 記憶のクリア forgets them (undo then changes
+    ''' nothing); the menu tells how many steps it remembers each way.
     ''' </summary>
     <Fact>
     Public Sub UndoRestoresAChangeAndRedoReappliesIt()
@@ -412,38 +413,50 @@ Public Class OptionTests
                    Assert.False(main.menuItteModosi.Enabled)
                    main.menuItte.HideDropDown()
 
+                   Timetable.Place(1, 2, 3)
+                   Assert.Equal(2, JUGYO(1).intDnum(1))
                    main.menuColor_Click(main.menuColor, EventArgs.Empty)
                    Dim c = frmColor.Instance
                    Try
-                       For i = 1 To gintTeach
-                           Teach(i).lngColor = 0
-                       Next
+                       Dim colours = Function() Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray()
+                       Dim plain = colours()
                        c._Command4_0.PerformClick()
-                       Dim coloured = Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray()
-                       Assert.DoesNotContain(0, coloured)
+                       Dim coloured = colours()
+                       Assert.NotEqual(plain, coloured)
 
                        main.menuItte.ShowDropDown()
                        Assert.True(main.menuItteModosi.Enabled)
-                       Assert.Equal(" (1手記憶)", main.MenuIttebar.Text)
+                       Assert.Equal(" (2手記憶)", main.MenuIttebar.Text)
                        Assert.False(main.menuItteModosiUndo.Enabled)
                        main.menuItte.HideDropDown()
 
                        main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
-                       Assert.All(Enumerable.Range(1, gintTeach), Sub(i) Assert.Equal(0, Teach(i).lngColor))
+                       Assert.Equal(plain, colours())
+                       Assert.Equal(2, JUGYO(1).intDnum(1))
+                       main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
+                       Assert.Equal(0, JUGYO(1).intDnum(1))
+                       Assert.Equal(0, JUGYO(1).intHnum(1))
                        main.menuItte.ShowDropDown()
+                       Assert.False(main.menuItteModosi.Enabled)
                        Assert.True(main.menuItteModosiUndo.Enabled)
-                       Assert.Equal(" (1手記憶)", main.MenuIttebarU.Text)
+                       Assert.Equal(" (2手記憶)", main.MenuIttebarU.Text)
                        main.menuItte.HideDropDown()
 
                        main.menuItteModosiUndo_Click(main.menuItteModosiUndo, EventArgs.Empty)
-                       Assert.Equal(coloured, Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray())
+                       Assert.Equal(2, JUGYO(1).intDnum(1))
+                       Assert.Equal(3, JUGYO(1).intHnum(1))
+                       Assert.Equal(plain, colours())
+                       main.menuItteModosiUndo_Click(main.menuItteModosiUndo, EventArgs.Empty)
+                       Assert.Equal(coloured, colours())
 
                        main.menuIttecls_Click(main.menuIttecls, EventArgs.Empty)
                        Assert.Equal(0, ItteCount)
                        main.menuItteModosi_Click(main.menuItteModosi, EventArgs.Empty)
-                       Assert.Equal(coloured, Enumerable.Range(1, gintTeach).Select(Function(i) Teach(i).lngColor).ToArray())
+                       Assert.Equal(coloured, colours())
+                       Assert.Equal(2, JUGYO(1).intDnum(1))
                        main.menuItte.ShowDropDown()
                        Assert.False(main.menuItteModosi.Enabled)
+                       Assert.False(main.menuItteModosiUndo.Enabled)
                        main.menuItte.HideDropDown()
                    Finally
                        CloseIfOpen(c)
@@ -509,7 +522,8 @@ Public Class OptionTests
     ''' <summary>
     ''' 青枠: 記憶している変更を青枠で示す shows every remembered change, 直前の一手の変更だけ shows
     ''' only the last; switching the latter off goes back to every change; each choice is saved
-    ''' where start-up reads it and the menu shows it.
+    ''' where start-up reads it and the menu shows it. A piece moved in the last step is framed
+    ''' only while one of them is on.
     ''' </summary>
     <Fact>
     Public Sub BlueFrameItemsChooseWhichChangesAreFramed()
@@ -518,15 +532,22 @@ Public Class OptionTests
                    Dim main = mdi2020.Instance
                    Using New SavedRegistry("OPTION")
                        gintItteView = 0
+                       gintItteFLG = 1
                        subMenuSET()
+                       Timetable.Place(1, 2, 3)
+                       ' A piece of the last step is framed only while a blue-frame item is on.
+                       Assert.Equal(0, sItteModosiTZN(1, 1, 0, 2, 3))
                        main.menuItteViewAll_Click(main.menuItteViewAll, EventArgs.Empty)
                        Assert.Equal(2, gintItteView)
                        Assert.Equal("2", Reg("OPTION", "ITTEVIEW"))
                        Assert.True(main.menuItteViewAll.Checked)
+                       Assert.Equal(1, sItteModosiTZN(1, 1, 0, 2, 3))
+                       Assert.Equal(0, sItteModosiTZN(1, 3, 1, 0, 0))
                        main.menuItteView_Click(main.menuItteView, EventArgs.Empty)
                        Assert.Equal(1, gintItteView)
                        Assert.True(main.menuItteView.Checked)
                        Assert.False(main.menuItteViewAll.Checked)
+                       Assert.Equal(1, sItteModosiTZN(1, 1, 0, 2, 3))
                        main.menuItteView_Click(main.menuItteView, EventArgs.Empty)
                        Assert.Equal(2, gintItteView)
                        Assert.False(main.menuItteView.Checked)
@@ -536,19 +557,30 @@ Public Class OptionTests
                        Assert.Equal(0, gintItteView)
                        Assert.False(main.menuItteViewAll.Checked)
                        Assert.Equal("0", Reg("OPTION", "ITTEVIEW"))
+                       Assert.Equal(0, sItteModosiTZN(1, 1, 0, 2, 3))
                    End Using
                End Sub)
     End Sub
 
     ''' <summary>
-    ''' 設定と表示 opening: the lesson items are usable once classes, rooms, subjects and teachers
-    ''' exist.
+    ''' 設定と表示 opening: the lesson items wait until classes, rooms, subjects and teachers exist
+    ''' (the info window says so), and are usable once they do.
     ''' </summary>
     <Fact>
     Public Sub SettingsMenuEnablesTheLessonItemsOnceNamesExist()
         UI.Run(Sub()
-                   Timetable.NewSmall()
+                   Timetable.NewEmpty()
                    Dim main = mdi2020.Instance
+                   main.menuSettei.ShowDropDown()
+                   main.menuSettei.HideDropDown()
+                   Assert.False(main.menuJyugyo.Enabled)
+                   Assert.False(main.menuSjyugyo.Enabled)
+                   Assert.False(main.menuSjyugyoA.Enabled)
+                   main.menuView_Click(main.menuView, EventArgs.Empty)
+                   Timetable.Settle()
+                   Assert.Contains("ｸﾗｽ等の登録が必須", frmAutoReport.Instance._Label2_5.Text)
+
+                   Timetable.NewSmall()
                    main.menuJyugyo.Enabled = False
                    main.menuSettei.ShowDropDown()
                    main.menuSettei.HideDropDown()

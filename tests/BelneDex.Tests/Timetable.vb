@@ -213,4 +213,21 @@ Public Module Timetable
         box.Controls.OfType(Of TextBox)().Single().Text = CStr(units)
         box.AcceptButton.PerformClick()
     End Sub
+
+    ''' <summary>
+    ''' A new timetable of 5 days × 6 periods with nothing in it yet: 新規 → frmsinki → 終了, its
+    ''' set-up wizard cancelled (the first steps of NewSmall).
+    ''' </summary>
+    Public Sub NewEmpty()
+        ProgramSetup.Start()
+        UI.Answering(Sub() mdi2020.Instance.menuShinki_Click(mdi2020.Instance.menuShinki, EventArgs.Empty), AddressOf NotSaving)
+        Dim sinki = frmsinki.Instance
+        sinki._Text1_0.Text = "テスト学校"
+        sinki._Text1_1.Text = "テスト時間割"
+        sinki._Text2_0.Text = "5"
+        sinki._Text2_1.Text = "6"
+        UI.AnsweringOK(Sub() sinki._Command1_0.PerformClick())
+        frmSetteiWZ.Instance._ComMae_0.PerformClick()
+        CloseAll()
+    End Sub
 End Module
