@@ -702,9 +702,4 @@ Public Class OptionTests
                    End Using
                End Sub)
     End Sub
-
-    Private Shared Sub Shot(ByVal name As String)
-        Settle()
-        Process.Start("import", "-window root /tmp/j11d/" & name & ".png").WaitForExit()
-    End Sub
 End Class
