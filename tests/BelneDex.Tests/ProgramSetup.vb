@@ -132,6 +132,11 @@ Public Module ProgramSetup
         gintResolution = Screen.PrimaryScreen.Bounds.Width
         gstrAplPath = AppDir
         gintUsers = 1
+        ' After the check, LicRegCheck reads the chosen print and text-output setting sets and the
+        ' undo setting (一手戻し: 2 = on by default).
+        gstrPrtReg = GetSetting(gconstRegName, "USER", "gstrPrtReg", "0")
+        gstrCSVReg = GetSetting(gconstRegName, "USER", "gstrCSVReg", "0")
+        gintItteFLG = GetSetting(gconstRegName, "USER", "ITTE", 2)
         gintSIKO = 4
         gintSEIGEN = 300
         subInitTBL()
