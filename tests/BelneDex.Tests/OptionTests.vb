@@ -534,6 +534,7 @@ Public Class OptionTests
                        gintItteView = 0
                        gintItteFLG = 1
                        subMenuSET()
+                       main.menuIttecls_Click(main.menuIttecls, EventArgs.Empty)
                        Timetable.Place(1, 2, 3)
                        ' A piece of the last step is framed only while a blue-frame item is on.
                        Assert.Equal(0, sItteModosiTZN(1, 1, 0, 2, 3))
