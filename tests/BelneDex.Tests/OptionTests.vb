@@ -83,53 +83,53 @@ Public Class OptionTests
                                       End Sub)
                        Dim f = frmOption.Instance
                        Try
-                       Assert.True(f.Visible)
-                       Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
-                       Assert.Equal(CheckState.Checked, f.CheckJIKAN.CheckState)
-                       Assert.Equal("5", f.TextDAY.Text)
-                       Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
-                       Assert.Equal("4", f.TextRen.Text)
-                       Assert.False(f.TextRen.Enabled)
-                       Assert.True(f._Option1_6.Checked)
+                           Assert.True(f.Visible)
+                           Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
+                           Assert.Equal(CheckState.Checked, f.CheckJIKAN.CheckState)
+                           Assert.Equal("5", f.TextDAY.Text)
+                           Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
+                           Assert.Equal("4", f.TextRen.Text)
+                           Assert.False(f.TextRen.Enabled)
+                           Assert.True(f._Option1_6.Checked)
 
-                       ' A number kept with its sign: ticking brings back the size.
-                       f.CheckREN.CheckState = CheckState.Checked
-                       Assert.Equal(4, gintOPTREN)
-                       Assert.True(f.TextRen.Enabled)
-                       Assert.Equal("4", Reg("OPTION", "OPTREN"))
-                       f._Option1_18.Checked = True
-                       Assert.Equal(18, gintSIKO)
-                       Assert.Equal("18", Reg("OPTION", "SIKO"))
+                           ' A number kept with its sign: ticking brings back the size.
+                           f.CheckREN.CheckState = CheckState.Checked
+                           Assert.Equal(4, gintOPTREN)
+                           Assert.True(f.TextRen.Enabled)
+                           Assert.Equal("4", Reg("OPTION", "OPTREN"))
+                           f._Option1_18.Checked = True
+                           Assert.Equal(18, gintSIKO)
+                           Assert.Equal("18", Reg("OPTION", "SIKO"))
 
-                       ' 表示＆その他ｵﾌﾟｼｮﾝを開く: the other tab, filled when it is shown.
-                       UI.AnsweringOK(Sub() f.Command5.PerformClick())
-                       Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
-                       Assert.Equal(CheckState.Checked, f.CheckRY.CheckState)
-                       f.CheckRY.CheckState = CheckState.Unchecked
-                       Assert.Equal(0, gintJOHOV)
-                       Assert.Equal("0", Reg("OPTION", "JOHOV"))
-                       ' Blue frames: every remembered change, then only the last one.
-                       Assert.False(f.CheckItteV.Enabled)
-                       f.CheckItteVA.CheckState = CheckState.Checked
-                       Assert.Equal(2, gintItteView)
-                       Assert.True(f.CheckItteV.Enabled)
-                       f.CheckItteV.CheckState = CheckState.Checked
-                       Assert.Equal(1, gintItteView)
-                       Assert.Equal("1", Reg("OPTION", "ITTEVIEW"))
+                           ' 表示＆その他ｵﾌﾟｼｮﾝを開く: the other tab, filled when it is shown.
+                           UI.AnsweringOK(Sub() f.Command5.PerformClick())
+                           Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
+                           Assert.Equal(CheckState.Checked, f.CheckRY.CheckState)
+                           f.CheckRY.CheckState = CheckState.Unchecked
+                           Assert.Equal(0, gintJOHOV)
+                           Assert.Equal("0", Reg("OPTION", "JOHOV"))
+                           ' Blue frames: every remembered change, then only the last one.
+                           Assert.False(f.CheckItteV.Enabled)
+                           f.CheckItteVA.CheckState = CheckState.Checked
+                           Assert.Equal(2, gintItteView)
+                           Assert.True(f.CheckItteV.Enabled)
+                           f.CheckItteV.CheckState = CheckState.Checked
+                           Assert.Equal(1, gintItteView)
+                           Assert.Equal("1", Reg("OPTION", "ITTEVIEW"))
 
-                       ' The piece tab's own item brings the same window back to its tab.
-                       main.menuOptionV_Click(main.menuOptionV, EventArgs.Empty)
-                       Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
-                       main.menuOption1_Click(main.menuOption1, EventArgs.Empty)
-                       Assert.Same(f, frmOption.Instance)
-                       Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
+                           ' The piece tab's own item brings the same window back to its tab.
+                           main.menuOptionV_Click(main.menuOptionV, EventArgs.Empty)
+                           Assert.Same(f.TabHyoji, f.TabOptions.SelectedTab)
+                           main.menuOption1_Click(main.menuOption1, EventArgs.Empty)
+                           Assert.Same(f, frmOption.Instance)
+                           Assert.Same(f.TabKoma, f.TabOptions.SelectedTab)
 
-                       ' 閉じる: the options go into the current set too.
-                       f.Command1.PerformClick()
-                       Assert.True(f.IsDisposed)
-                       Assert.Equal("4", Reg("OPTION0", "OPTREN"))
-                       Assert.Equal("18", Reg("OPTION0", "SIKO"))
-                       Assert.Equal("5", Reg("OPTION0", "OPTMAX"))
+                           ' 閉じる: the options go into the current set too.
+                           f.Command1.PerformClick()
+                           Assert.True(f.IsDisposed)
+                           Assert.Equal("4", Reg("OPTION0", "OPTREN"))
+                           Assert.Equal("18", Reg("OPTION0", "SIKO"))
+                           Assert.Equal("5", Reg("OPTION0", "OPTMAX"))
                        Finally
                            CloseIfOpen(f)
                        End Try
@@ -156,42 +156,41 @@ Public Class OptionTests
                                       End Sub)
                        Dim f = frmOption.Instance
                        Try
-
-                       f.TextRen.Text = "２"
-                       f.TextRen.ForceLeave()
-                       Assert.Equal(2, gintOPTREN)
-                       Assert.Equal("2", Reg("OPTION", "OPTREN"))
-                       For Each wrong In {"7", "0", "x"}
-                           f.TextRen.Text = wrong
-                           Dim seen = UI.AnsweringOK(Sub() f.TextRen.ForceLeave())
-                           Assert.Contains(seen, Function(s) s.Contains("時限数は１～一日の時限数までの範囲で"))
+                           f.TextRen.Text = "２"
+                           f.TextRen.ForceLeave()
                            Assert.Equal(2, gintOPTREN)
                            Assert.Equal("2", Reg("OPTION", "OPTREN"))
-                       Next
-                       ' The refused box keeps the focus until it holds a number it takes.
-                       f.TextRen.Text = "2"
+                           For Each wrong In {"7", "0", "x"}
+                               f.TextRen.Text = wrong
+                               Dim seen = UI.AnsweringOK(Sub() f.TextRen.ForceLeave())
+                               Assert.Contains(seen, Function(s) s.Contains("時限数は１～一日の時限数までの範囲で"))
+                               Assert.Equal(2, gintOPTREN)
+                               Assert.Equal("2", Reg("OPTION", "OPTREN"))
+                           Next
+                           ' The refused box keeps the focus until it holds a number it takes.
+                           f.TextRen.Text = "2"
 
-                       ' 一日に最低何時間空ける: fewer than the periods of a day (6).
-                       f.Check1Jikan.CheckState = CheckState.Checked
-                       Assert.Equal(1, gintOPT1JKN)
-                       f.Text1JKN.Text = "6"
-                       Dim refused = UI.AnsweringOK(Sub() f.Text1JKN.ForceLeave())
-                       Assert.Contains(refused, Function(s) s.Contains("時限数は１日の時限数より少ない範囲で"))
-                       Assert.Equal(1, gintOPT1JKN)
-                       f.Text1JKN.Text = "2"
-                       f.Text1JKN.ForceLeave()
-                       Assert.Equal(2, gintOPT1JKN)
-                       Assert.Equal("2", Reg("OPTION", "OPT1JKN"))
+                           ' 一日に最低何時間空ける: fewer than the periods of a day (6).
+                           f.Check1Jikan.CheckState = CheckState.Checked
+                           Assert.Equal(1, gintOPT1JKN)
+                           f.Text1JKN.Text = "6"
+                           Dim refused = UI.AnsweringOK(Sub() f.Text1JKN.ForceLeave())
+                           Assert.Contains(refused, Function(s) s.Contains("時限数は１日の時限数より少ない範囲で"))
+                           Assert.Equal(1, gintOPT1JKN)
+                           f.Text1JKN.Text = "2"
+                           f.Text1JKN.ForceLeave()
+                           Assert.Equal(2, gintOPT1JKN)
+                           Assert.Equal("2", Reg("OPTION", "OPT1JKN"))
 
-                       ' The time limit: 5 to 600 seconds.
-                       f.TextTRY.Text = "700"
-                       refused = UI.AnsweringOK(Sub() f.TextTRY.ForceLeave())
-                       Assert.Contains(refused, Function(s) s.Contains("考慮時間は５～６００秒の範囲で"))
-                       Assert.Equal(30, gintTryLIMIT)
-                       f.TextTRY.Text = "120"
-                       f.TextTRY.ForceLeave()
-                       Assert.Equal(120, gintTryLIMIT)
-                       Assert.Equal("120", Reg("OPTION", "OPTTRYLIMIT"))
+                           ' The time limit: 5 to 600 seconds.
+                           f.TextTRY.Text = "700"
+                           refused = UI.AnsweringOK(Sub() f.TextTRY.ForceLeave())
+                           Assert.Contains(refused, Function(s) s.Contains("考慮時間は５～６００秒の範囲で"))
+                           Assert.Equal(30, gintTryLIMIT)
+                           f.TextTRY.Text = "120"
+                           f.TextTRY.ForceLeave()
+                           Assert.Equal(120, gintTryLIMIT)
+                           Assert.Equal("120", Reg("OPTION", "OPTTRYLIMIT"))
                        Finally
                            CloseIfOpen(f)
                        End Try
@@ -221,46 +220,46 @@ Public Class OptionTests
                                       End Sub)
                        Dim f = frmOption.Instance
                        Try
-                       Assert.True(f._Option2_0.Checked)
+                           Assert.True(f._Option2_0.Checked)
 
-                       f._Option2_1.Checked = True
-                       Assert.Equal("1", gstrOptReg)
-                       Assert.Equal("1", Reg("USER", "gstrOptReg"))
-                       Assert.Equal("4", Reg("OPTION0", "OPTREN"))
-                       f.CheckREN.CheckState = CheckState.Unchecked
-                       Assert.Equal(-4, gintOPTREN)
+                           f._Option2_1.Checked = True
+                           Assert.Equal("1", gstrOptReg)
+                           Assert.Equal("1", Reg("USER", "gstrOptReg"))
+                           Assert.Equal("4", Reg("OPTION0", "OPTREN"))
+                           f.CheckREN.CheckState = CheckState.Unchecked
+                           Assert.Equal(-4, gintOPTREN)
 
-                       f._Option2_0.Checked = True
-                       Assert.Equal("-4", Reg("OPTION1", "OPTREN"))
-                       Assert.Equal(4, gintOPTREN)
-                       Assert.Equal(CheckState.Checked, f.CheckREN.CheckState)
+                           f._Option2_0.Checked = True
+                           Assert.Equal("-4", Reg("OPTION1", "OPTREN"))
+                           Assert.Equal(4, gintOPTREN)
+                           Assert.Equal(CheckState.Checked, f.CheckREN.CheckState)
 
-                       f._Option2_4.Checked = True
-                       Assert.Equal("4", Reg("USER", "gstrOptReg"))
-                       Assert.Equal("0", Reg("USER", "gstrPRVOptReg"))
-                       Assert.Equal(-4, gintOPTREN)
-                       Assert.Equal(-5, gintOPTMAX)
-                       Assert.Equal(0, gintABC)
-                       Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
-                       Assert.Equal(CheckState.Unchecked, f.CheckJIKAN.CheckState)
+                           f._Option2_4.Checked = True
+                           Assert.Equal("4", Reg("USER", "gstrOptReg"))
+                           Assert.Equal("0", Reg("USER", "gstrPRVOptReg"))
+                           Assert.Equal(-4, gintOPTREN)
+                           Assert.Equal(-5, gintOPTMAX)
+                           Assert.Equal(0, gintABC)
+                           Assert.Equal(CheckState.Unchecked, f.CheckREN.CheckState)
+                           Assert.Equal(CheckState.Unchecked, f.CheckJIKAN.CheckState)
 
-                       f._Option2_0.Checked = True
-                       Assert.Equal(4, gintOPTREN)
-                       Assert.Equal(5, gintOPTMAX)
-                       Assert.Equal(1, gintABC)
+                           f._Option2_0.Checked = True
+                           Assert.Equal(4, gintOPTREN)
+                           Assert.Equal(5, gintOPTMAX)
+                           Assert.Equal(1, gintABC)
 
-                       ' A double-click on a set's button asks for its name.
-                       Dim press = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
-                       For Each name In {"夏の設定", "  "}
-                           Dim asked = UI.Answering(Sub() press.Invoke(f._Option2_2, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)}),
-                                                    Function(box)
-                                                        box.Controls.OfType(Of TextBox)().Single().Text = name
-                                                        Return DialogResult.OK
-                                                    End Function)
-                           Assert.Contains(asked, Function(s) s.Contains("オプション設定名変更"))
-                       Next
-                       Assert.Equal("夏の設定", f._Option2_2.Text)
-                       Assert.Equal("夏の設定", Reg("OPTION2", "SetteiName"))
+                           ' A double-click on a set's button asks for its name.
+                           Dim press = GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance)
+                           For Each name In {"夏の設定", "  "}
+                               Dim asked = UI.Answering(Sub() press.Invoke(f._Option2_2, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)}),
+                                                        Function(box)
+                                                            box.Controls.OfType(Of TextBox)().Single().Text = name
+                                                            Return DialogResult.OK
+                                                        End Function)
+                               Assert.Contains(asked, Function(s) s.Contains("オプション設定名変更"))
+                           Next
+                           Assert.Equal("夏の設定", f._Option2_2.Text)
+                           Assert.Equal("夏の設定", Reg("OPTION2", "SetteiName"))
                        Finally
                            CloseIfOpen(f)
                        End Try
