@@ -214,9 +214,9 @@ Partial Public Class frmOption
     ''' Fills grdABC from gintOPTKam. Grid row i is entry i, and grid column j shows
     ''' gintOPTKam(j - 1, i), the mapping ComboL_Leave writes back: column 1 (無効) shows whether
     ''' the entry is switched off (a negative A lesson), columns 2 to 4 the A/B/C lesson names. One
-    ''' blank row stays under the last entry for a new one.
+    ''' blank row stays under the last entry for a new one. Public: FrmTHREAD repaints it by name.
     ''' </summary>
-    Private Sub Picture2_Paint(ByVal eventSender As System.Object)
+    Public Sub Picture2_Paint(ByVal eventSender As System.Object)
         Dim i, j As Integer
 
         grdABC.Enabled = False
@@ -294,18 +294,17 @@ Partial Public Class frmOption
         Option2(2).Text = GetSetting("belneDexT", "OPTION2", "SetteiName", "オプション２")
         Option2(3).Text = GetSetting("belneDexT", "OPTION3", "SetteiName", "オプション３")
 
-        ' With gintUsers = 1, only the piece and display tabs remain, and Redesign is not called
-        ' here.
+        ' With gintUsers = 1, only the piece and display tabs remain. Either way Redesign fills
+        ' the selected tab from the globals.
         If gintUsers = 1 Then
             'フレックス対応オプション
             'TabControl を 駒設定と表示設定とする
             TabOptions.Controls.Clear()
             TabOptions.Controls.Add(TabKoma)
             TabOptions.Controls.Add(TabHyoji)
-        Else
-            'frmOptについて通常バージョンでは、frmOptでコントロールを表示するかしないか
-            Redesign()
         End If
+        'frmOptについて通常バージョンでは、frmOptでコントロールを表示するかしないか
+        Redesign()
         ' Set only after Redesign has pushed stored values into the checkboxes. Those programmatic
         ' CheckState changes reach the handlers while sFin is still False, so they are neither
         ' saved nor repainted.
