@@ -48,9 +48,9 @@ Partial Module fileinout
                         strWord = Trim(Join(aWord))
                         aWord = Split(strWord, Chr(34))
                         strWord = Trim(Join(aWord))
-                        aWord = Split(strWord, Chr(&H8168S))
+                        aWord = Split(strWord, ChrW(&H201D))
                         strWord = Trim(Join(aWord))
-                        aWord = Split(strWord, Chr(&H8167S))
+                        aWord = Split(strWord, ChrW(&H201C))
                         strWord = Trim(Join(aWord))
 
                         ' The limit of 9 still lets "a=b=c" split into three parts, so only lines

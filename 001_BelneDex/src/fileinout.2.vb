@@ -32,10 +32,10 @@ Partial Module fileinout
         strB = Split(strAA, Chr(&H22S))
         strAA = Trim(Join(strB))
 
-        strB = Split(strAA, Chr(&H8168S))
+        strB = Split(strAA, ChrW(&H201D))
         strAA = Trim(Join(strB))
 
-        strB = Split(strAA, Chr(&H8167S))
+        strB = Split(strAA, ChrW(&H201C))
         strAA = Trim(Join(strB))
 
         ' The limit of 8 means a longer line leaves its trailing commas inside the last element. A
@@ -368,10 +368,10 @@ lbE2:
         strB = Split(strAA, Chr(&H22S))
         strAA = Trim(Join(strB))
 
-        strB = Split(strAA, Chr(&H8168S))
+        strB = Split(strAA, ChrW(&H201D))
         strAA = Trim(Join(strB))
 
-        strB = Split(strAA, Chr(&H8167S))
+        strB = Split(strAA, ChrW(&H201C))
         strAA = Trim(Join(strB))
 
         strB = Split(strAA, ",", 8)

@@ -165,9 +165,9 @@ FINISH:
         strAA = Trim(Join(sData))
         sData = Split(strAA, """")
         strAA = Trim(Join(sData))
-        sData = Split(strAA, Chr(-32408)) '"
+        sData = Split(strAA, ChrW(&H201D)) '"
         strAA = Trim(Join(sData))
-        sData = Split(strAA, Chr(-32409)) '"
+        sData = Split(strAA, ChrW(&H201C)) '"
         strAA = Trim(Join(sData))
 
         ' The limit of 9 keeps at most nine fields, and anything after the eighth comma stays in
@@ -463,9 +463,9 @@ FINISH:
         strAA = Trim(Join(Data))
         Data = Split(strAA, """")
         strAA = Trim(Join(Data))
-        Data = Split(strAA, Chr(-32408)) '"
+        Data = Split(strAA, ChrW(&H201D)) '"
         strAA = Trim(Join(Data))
-        Data = Split(strAA, Chr(-32409)) '"
+        Data = Split(strAA, ChrW(&H201C)) '"
         strAA = Trim(Join(Data))
 
         ' There is no field limit here, so every comma starts a new field.
