@@ -84,6 +84,9 @@ LaboUNLoadAll:
         For Each AAform As Form In Application.OpenForms
             If Not (mdi2020.Instance Is AAform) Then
                 If AAform.Visible Then
+                    ' A disabled form ignores Close under Mono (the scan would never end), so the
+                    ' form is enabled again just before it closes.
+                    AAform.Enabled = True
                     AAform.Close()
                     Application.DoEvents()
                     GoTo LaboUNLoadAll

@@ -330,7 +330,7 @@ Public Class frmSetteiWZ1a
 				Me.ComCSVFile(1).Focus()
 				Exit Sub
 			End If
-			TextCSVFile_Leave(TextCSVFile(Index), New System.EventArgs())
+			TextCSVFile_Leave(TextCSVFile(1), New System.EventArgs())
 			If TextCSVFile(1).SelectionLength > 0 Then
 				ComCSVFile(1).Focus()
 				Exit Sub
@@ -354,7 +354,7 @@ Public Class frmSetteiWZ1a
 				Me.ComCSVFile(3).Focus()
 				Exit Sub
 			End If
-			TextCSVFile_Leave(TextCSVFile(0), New System.EventArgs())
+			TextCSVFile_Leave(TextCSVFile(3), New System.EventArgs())
 			If TextCSVFile(3).SelectionLength > 0 Then
 				ComCSVFile(3).Focus()
 				Exit Sub
@@ -556,28 +556,28 @@ Public Class frmSetteiWZ1a
 		
 		Select Case Index
 			Case 0
-				If ChkClass.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name = "ComTUGI" Then
+				If ChkClass.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 					If Not basCommon.FileExists(TextCSVFile(Index).Text) Then
 						MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
 						MainAndSub.Text_Sel(TextCSVFile(Index))
 					End If
 				End If
 			Case 1
-				If ChkLesson.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name = "ComTUGI" Then
+				If ChkLesson.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 					If Not basCommon.FileExists(TextCSVFile(Index).Text) Then
 						MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
 						MainAndSub.Text_Sel(TextCSVFile(Index))
 					End If
 				End If
 			Case 2
-				If ChkTeach.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name = "ComTUGI" Then
+				If ChkTeach.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 					If Not basCommon.FileExists(TextCSVFile(Index).Text) Then
 						MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
 						MainAndSub.Text_Sel(TextCSVFile(Index))
 					End If
 				End If
 			Case 3
-				If ChkRoom.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name = "ComTUGI" Then
+				If ChkRoom.CheckState = System.Windows.Forms.CheckState.Checked And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 					If Not basCommon.FileExists(TextCSVFile(Index).Text) Then
 						MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
 						MainAndSub.Text_Sel(TextCSVFile(Index))

@@ -158,7 +158,7 @@ Partial Public Class frmSetteiWZ1b
                 ComCSVFile(1).Focus()
                 Exit Sub
             End If
-            Call TextCSVFile_Leave(TextCSVFile(Index), New System.EventArgs())
+            Call TextCSVFile_Leave(TextCSVFile(1), New System.EventArgs())
             If TextCSVFile(1).SelectionLength > 0 Then
                 Me.ComCSVFile(1).Focus()
                 Exit Sub
@@ -186,7 +186,7 @@ Partial Public Class frmSetteiWZ1b
                 ComCSVFile(3).Focus()
                 Exit Sub
             End If
-            Call TextCSVFile_Leave(TextCSVFile(0), New System.EventArgs())
+            Call TextCSVFile_Leave(TextCSVFile(3), New System.EventArgs())
             If TextCSVFile(3).SelectionLength > 0 Then
                 Me.ComCSVFile(3).Focus()
                 Exit Sub
@@ -450,7 +450,7 @@ Partial Public Class frmSetteiWZ1b
 
             Case 0
 
-                If Me.ChkClass.CheckState = 1 And Me.ActiveControl.Name = "ComTUGI" Then
+                If Me.ChkClass.CheckState = 1 And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 
                     If fileExists(TextCSVFile(Index).Text) = False Then
                         MsgBox("指定された時間割ファイルは、存在しないか現在使用できません。" & _
@@ -463,7 +463,7 @@ Partial Public Class frmSetteiWZ1b
 
             Case 1
 
-                If Me.ChkLesson.CheckState = 1 And Me.ActiveControl.Name = "ComTUGI" Then
+                If Me.ChkLesson.CheckState = 1 And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 
                     If fileExists(TextCSVFile(Index).Text) = False Then
                         MsgBox("指定された時間割ファイルは、存在しないか現在使用できません。" & _
@@ -476,7 +476,7 @@ Partial Public Class frmSetteiWZ1b
 
             Case 2
 
-                If Me.ChkTeach.CheckState = 1 And Me.ActiveControl.Name = "ComTUGI" Then
+                If Me.ChkTeach.CheckState = 1 And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 
                     If fileExists(TextCSVFile(Index).Text) = False Then
                         MsgBox("指定された時間割ファイルは、存在しないか現在使用できません。" & _
@@ -489,7 +489,7 @@ Partial Public Class frmSetteiWZ1b
 
             Case 3
 
-                If Me.ChkRoom.CheckState = 1 And Me.ActiveControl.Name = "ComTUGI" Then
+                If Me.ChkRoom.CheckState = 1 And Me.ActiveControl.Name Like "_ComTUGI_*" Then
 
                     If fileExists(TextCSVFile(Index).Text) = False Then
                         MsgBox("指定された時間割ファイルは、存在しないか現在使用できません。" & _

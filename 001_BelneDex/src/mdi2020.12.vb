@@ -18,7 +18,7 @@ Partial Public Class mdi2020
             gintDAME = 1
             frmAutoReport.Instance.Hide()
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 sinkiMODE = 0
                 frmsinki.Instance.Show()
                 frmsinki.Instance.BringToFront()
@@ -212,7 +212,7 @@ Partial Public Class mdi2020
             gintDAME = 1
             frmAutoReport.Instance.Hide()
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 sinkiMODE = 2
                 frmsinki.Instance.Show()
                 frmsinki.Instance.BringToFront()

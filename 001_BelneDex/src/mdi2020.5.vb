@@ -190,9 +190,10 @@ Partial Public Class mdi2020
             gintDAME = 1
             frmAutoReport.Instance.Hide()
             Call subUNLoadAll()
-            ' subUNLoadAll is expected to close every other form. A count of 1 means only this
-            ' window is left, and only then is the next screen opened.
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            ' subUNLoadAll closes every other visible form. Only this window may still be visible
+            ' (the hidden info window stays open, and counts among the open forms under Mono), and
+            ' only then is the next screen opened.
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 sinkiMODE = 1
                 frmsinki.Instance.Show()
                 frmsinki.Instance.BringToFront()
@@ -207,7 +208,7 @@ Partial Public Class mdi2020
             gintDAME = 1
             frmAutoReport.Instance.Hide()
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 frmJName.Instance.Show()
                 frmJName.Instance.BringToFront()
                 frmJName.Instance.WindowState = FormWindowState.Normal
@@ -562,7 +563,7 @@ Partial Public Class mdi2020
         Try
 
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 frmSetteiWZ.Instance.ShowDialog(Me)
             End If
         Catch ex As Exception
@@ -572,7 +573,7 @@ Partial Public Class mdi2020
         Try
 
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 frmSetteiWZ1a.Instance.ShowDialog(Me)
             End If
         Catch ex As Exception
@@ -596,7 +597,7 @@ Partial Public Class mdi2020
             Call ItteModosi.sItteS(0)
 
             Call subUNLoadAll()
-            If System.Windows.Forms.Application.OpenForms.Count = 1 Then
+            If System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) = 1 Then
                 ' When lessons already exist, the wizard variant frmSetteiWZ2a is opened;
                 ' otherwise frmSetteiWZ2 is opened.
                 If gintJyugyo > 0 Or gintSJyugyo > 0 Then
