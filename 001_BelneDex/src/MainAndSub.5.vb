@@ -84,8 +84,8 @@ LaboUNLoadAll:
         For Each AAform As Form In Application.OpenForms
             If Not (mdi2020.Instance Is AAform) Then
                 If AAform.Visible Then
-                    ' A disabled form ignores Close under Mono (the scan would never end), so the
-                    ' form is enabled again just before it closes.
+                    ' Each form is enabled again just before its Close: a disabled form ignores
+                    ' Close under Mono, and the scan would then never end.
                     AAform.Enabled = True
                     AAform.Close()
                     Application.DoEvents()
