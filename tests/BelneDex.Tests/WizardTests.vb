@@ -25,7 +25,7 @@ Partial Public Class WizardTests
                                    seen.Add(f.Text & ": " & text)
                                    Dim name = If(choose Is Nothing, Nothing, choose(text))
                                    Dim b As IButtonControl = If(name Is Nothing, f.AcceptButton, f.Controls.OfType(Of Button)().First(Function(c) c.Text = name))
-                                   b.PerformClick()
+                                   f.BeginInvoke(New Action(Sub() b.PerformClick()))
                                ElseIf fill IsNot Nothing Then
                                    seen.Add(f.Name)
                                    ' Posted, so that the boxes the dialog opens are answered too.
@@ -199,6 +199,188 @@ Partial Public Class WizardTests
                    Assert.Equal(3, Teach(2).intRoom)
                    Assert.Contains(seen, Function(m) m.Contains("引き続き、授業の簡単設定"))
                    Assert.True(mdi2020.Instance.Enabled)
+               End Sub)
+    End Sub
+End Class
+
+Partial Public Class WizardTests
+    ''' <summary>
+    ''' 名称の簡単設定>既存時間割から (frmSetteiWZ1b): the names of a timetable file written by the
+    ''' program's writer are read into an empty timetable (classes, rooms, subjects with their room,
+    ''' teachers). A file that is not a timetable is refused with the loader's message and nothing
+    ''' is read.
+    ''' </summary>
+    <Fact>
+    Public Sub NameWizardReadsAnExistingTimetable()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim path = TextFile("small.idex")
+                   Assert.Equal(0, Timetable.Save(path))
+                   Dim notTimetable = TextFile("not-a-timetable.idex", "これは時間割ではありません")
+                   EmptyTimetable()
+                   Dim fromFile = Function(file As String, all As Boolean) Answer(
+                       Sub() mdi2020.Instance.menuKantanJK_Click(Nothing, EventArgs.Empty),
+                       Function(text) If(text.Contains("引き続き"), "No", Nothing),
+                       Sub(f)
+                           Dim d = CType(f, frmSetteiWZ1b)
+                           Tick(d.ChkClass, True) : Tick(d.ChkRoom, all) : Tick(d.ChkLesson, all) : Tick(d.ChkTeach, all)
+                           For i = 0 To 3 : d.TextCSVFile(i).Text = file : Next
+                           Click(d._ComTUGI_2)
+                       End Sub)
+
+                   Dim seen = fromFile(notTimetable, False)
+                   Assert.Contains(seen, Function(m) m.StartsWith("エラー: "))
+                   Assert.Equal(0, gintClass)
+
+                   seen = fromFile(path, True)
+                   Assert.Equal(ClassNames, Names(gintClass, Function(i) Trim(Class_Renamed(i).strName)))
+                   Assert.Equal(RoomNames, Names(gintRoom, Function(i) Trim(Room(i).strName)))
+                   Assert.Equal(SubjectNames, Names(gintLesson, Function(i) Trim(Lesson(i).strName)))
+                   Assert.Equal(TeacherNames, Names(gintTeach, Function(i) Trim(Teach(i).strName)))
+                   Assert.Equal(0, gintJyugyo)
+                   Assert.Contains(seen, Function(m) m.Contains("引き続き、授業の簡単設定"))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 名称の簡単設定>直接入力 (frmTsuika): its automatic part generates classes with their rooms
+    ''' and the special rooms of 特別教室.dat, and reads two subject sets (高校普通科, 高校工業科);
+    ''' the grids show them, a teacher typed into its grid is applied with 適用. 適用 with an empty
+    ''' first row in the class grid says so and changes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub DirectInputGeneratesReadsSetsAndApplies()
+        UI.Run(Sub()
+                   EmptyTimetable()
+                   Dim direct = frmTsuika.Instance
+                   Boxes(Sub()
+                             mdi2020.Instance.menuKantanDE.PerformClick()
+                             Settle(Function() direct.Complete)
+                         End Sub)
+                   Tick(direct.CheckAutosetVis, True)
+                   direct.setTabs.SelectedTab = direct.TabPage1
+                   direct._OptClass_0.Checked = True
+                   direct._Text1_0.Text = "2" : direct._Text1_1.Text = "3"
+                   Tick(direct._CheckNen_0, True) : Tick(direct._CheckNen_1, False)
+                   Tick(direct._CheckCLS_0, False) : Tick(direct._CheckCLS_1, False) : Tick(direct._CheckCLS_2, True)
+                   Tick(direct._Checkh_0, False) : Tick(direct._Checkh_1, True)
+                   Tick(direct.ChkClsRoomRep, True) : Tick(direct.ChkLoadDefaultRoom, True)
+                   Boxes(Sub() direct._ComTUGI_0.PerformClick())
+                   Assert.Equal({"1A", "1B", "1C", "2A", "2B", "2C"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+                   Assert.Equal(6 + 9, gintRoom)
+                   Assert.Equal("コンピュータ室", Room(15).strName)
+                   Assert.Equal("2C", direct.DGVclass.Rows(5).Cells(1).Value)
+                   Assert.Equal("理科室", direct.DGVroom.Rows(6).Cells(1).Value)
+
+                   direct.setTabs.SelectedTab = direct.TabPage3
+                   direct._OptLesson_0.Checked = True
+                   For i = 0 To 15 : Tick(direct.CheckKamoku(i), i = 2 Or i = 4) : Next
+                   Boxes(Sub() direct._ComTUGI_1.PerformClick())
+                   Dim lessons = Names(gintLesson, Function(i) Lesson(i).strName)
+                   Assert.Equal(57 + 12, lessons.Length)
+                   Assert.Equal({"現代の国語", "工業技術基礎"}, {lessons(0), lessons(57)})
+                   Assert.Equal("数学Ⅰ", lessons(14))
+                   Assert.Equal("工業", Lesson(60).strZoku2)
+                   Assert.Equal("工業化学", direct.DGVLesson.Rows(68).Cells(1).Value)
+
+                   direct.setTabs.SelectedTab = direct.TabPage4
+                   direct.DGVteach.Rows(0).Cells(0).Value = "鈴木"
+                   direct.DGVteach.Rows(0).Cells(1).Value = "鈴木"
+                   direct.DGVteach.Rows(0).Cells(5).Value = "1B"
+                   direct.DGVteach.Rows.Add()
+                   direct.DGVteach.Rows(1).Cells(0).Value = "田中"
+                   direct.DGVteach.Rows(1).Cells(1).Value = "田中"
+                   Dim seen = Boxes(Sub() direct.BtnReplace.PerformClick())
+                   Assert.Contains(seen, Function(m) m.Contains("正しく適用されました"))
+                   Assert.Equal({"鈴木", "田中"}, Names(gintTeach, Function(i) Teach(i).strName))
+                   Assert.Equal(2, Teach(1).intRoom)
+                   Assert.Equal(6, gintClass)
+
+                   direct.setTabs.SelectedTab = direct.TabPage1
+                   direct.DGVclass.Rows(0).Cells(1).Value = ""
+                   seen = Boxes(Sub() direct.BtnReplace.PerformClick())
+                   Assert.Contains(seen, Function(m) m.Contains("クラスの情報がありません"))
+                   Assert.Equal("1A", Class_Renamed(1).strName)
+                   direct.Complete = True
+                   direct.ComClose.PerformClick()
+               End Sub)
+    End Sub
+End Class
+
+Partial Public Class WizardTests
+    ''' <summary>Rows of the lesson wizard's list, as typed: subject, teacher, units, group, classes, grade.</summary>
+    Private Shared Sub LessonRows(ByVal d As frmSetteiWZ2, ParamArray rows()() As String)
+        d.grdJyu.RowCount = rows.Length + 1
+        For r = 0 To rows.Length - 1
+            Dim subject = Timetable.Index(Lesson, gintLesson, rows(r)(0))
+            Dim teacher = Timetable.Index(Teach, gintTeach, rows(r)(1))
+            Dim cells = {rows(r)(0), CStr(subject), rows(r)(1), CStr(teacher), rows(r)(2), rows(r)(3), If(rows(r)(3) = "", "0", "1"), rows(r)(4), "", rows(r)(5)}
+            For c = 0 To 9 : d.grdJyu(c, r).Value = cells(c) : Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The names wizard with teachers from a text file goes on into the lesson wizard
+    ''' (frmSetteiWZ2): one row gives an ordinary lesson per class of its list, the rows of a group
+    ''' one elective for the classes taught together. 登録 with an empty list says so. A second run
+    ''' (授業の簡単設定) first asks, in frmSetteiWZ2a, whether to keep the registered lessons; kept,
+    ''' a 2-period block is added.
+    ''' </summary>
+    <Fact>
+    Public Sub LessonWizardRegistersLessonsAndElectives()
+        UI.Run(Sub()
+                   Dim teachers = TextFile("teachers-jhs.txt", "山田,山田,山", "佐藤,佐藤,佐", "鈴木,鈴木,鈴")
+                   Dim w = NewTimetable()
+                   ClassPage(w, 2, 2)
+                   w.OptLesson(0).Checked = True
+                   For i = 0 To 15 : Tick(w.CheckKamoku(i), i = 1) : Next
+                   Click(w._ComTUGI_1)
+                   w._OptTeach_2.Checked = True
+                   w.TextCSVFile(2).Text = teachers
+                   Dim emptyStays As Boolean
+                   Dim seen = Answer(Sub() Click(w._ComTUGI_2),
+                                     Function(text) If(text.Contains("引き続き"), "Yes", Nothing),
+                                     Sub(f)
+                                         Dim d = CType(f, frmSetteiWZ2)
+                                         d.ComToroku.PerformClick()
+                                         emptyStays = d.Visible
+                                         LessonRows(d, {"国語", "山田", "3", "", "1,2", "１年"},
+                                                       {"社会", "佐藤", "2", "選択A", "1-2", "２年"},
+                                                       {"数学", "鈴木", "2", "選択A", "1-2", "２年"})
+                                         d.ComToroku.PerformClick()
+                                     End Sub)
+                   Assert.Contains(seen, Function(m) m.Contains("登録できる授業がありません"))
+                   Assert.True(emptyStays)
+                   Assert.Equal({"山田", "佐藤", "鈴木"}, Names(gintTeach, Function(i) Teach(i).strName))
+                   Assert.Equal(2, gintJyugyo)
+                   Assert.Equal({1, 2}, {JUGYO(1).CRLT(0).intC, JUGYO(2).CRLT(0).intC})
+                   Assert.Equal({1, 1, 3}, {JUGYO(2).CRLT(0).intL, JUGYO(2).CRLT(0).intT, JUGYO(2).numMAX})
+                   Assert.Equal(2, JUGYO(2).CRLT(0).intR)
+                   Assert.Equal(1, gintSJyugyo)
+                   Assert.Equal("選択A", Sentaku(1).strName)
+                   Assert.Equal(2, Sentaku(1).numMAX)
+                   Assert.Equal({"3 2 2", "4 2 2", "3 3 3", "4 3 3"},
+                                Enumerable.Range(1, Sentaku(1).intCRLTMAX).Select(Function(m) Sentaku(1).CRLT(m).intC & " " & Sentaku(1).CRLT(m).intL & " " & Sentaku(1).CRLT(m).intT).ToArray())
+                   Assert.True(mdi2020.Instance.Enabled)
+
+                   Dim asked As Boolean
+                   Answer(Sub() mdi2020.Instance.menuKantanJ_Click(Nothing, EventArgs.Empty), Nothing,
+                          Sub(f)
+                              If TypeOf f Is frmSetteiWZ2a Then
+                                  asked = True
+                                  CType(f, frmSetteiWZ2a)._OptTouroku_0.Checked = True
+                                  CType(f, frmSetteiWZ2a).ComTUGI.PerformClick()
+                              Else
+                                  LessonRows(CType(f, frmSetteiWZ2), {"理科", "鈴木", "2②", "", "2", "１年"})
+                                  CType(f, frmSetteiWZ2).ComToroku.PerformClick()
+                              End If
+                          End Sub)
+                   Assert.True(asked)
+                   Assert.Equal(3, gintJyugyo)
+                   Assert.Equal(1, gintSJyugyo)
+                   Assert.Equal({2, 4, 3}, {JUGYO(3).CRLT(0).intC, JUGYO(3).CRLT(0).intL, JUGYO(3).CRLT(0).intT})
+                   Assert.Equal("理科室", Room(JUGYO(3).CRLT(0).intR).strName)
+                   Assert.Equal({11, 13}, {JUGYO(3).intHOPT(1), JUGYO(3).intHOPT(2)})
                End Sub)
     End Sub
 End Class
