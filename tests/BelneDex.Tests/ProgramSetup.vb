@@ -134,6 +134,8 @@ Public Module ProgramSetup
         gintUsers = 1
         gintSIKO = 4
         gintSEIGEN = 300
+        ' fiRegCheck reads the undo setting (一手戻し) after the check; without it undo stays off.
+        gintItteFLG = GetSetting("belneDexT", "USER", "ITTE", 2)
         subInitTBL()
         For i = 0 To 63
             ClsO(i) = Global.BelneDex.My.Resources.Resources.ResourceManager.GetObject("New_Mark_" & i.ToString)

@@ -384,3 +384,98 @@ Partial Public Class WizardTests
                End Sub)
     End Sub
 End Class
+
+Partial Public Class WizardTests
+    ''' <summary>
+    ''' In one of the elective choice dialogs (a check box per teacher, subject, room or class):
+    ''' tick the names, then 完了.
+    ''' </summary>
+    Private Shared Sub Choose(Of T)(ByVal d As Form, ByVal table As T(), ByVal count As Integer, ParamArray names() As String)
+        Dim dialog As Object = d
+        Dim boxes As CheckBox() = dialog.chkSenPrn3
+        For Each n In names
+            boxes(Timetable.Index(table, count, n)).CheckState = CheckState.Checked
+        Next
+        dialog._comSenPrn1_0.PerformClick()
+    End Sub
+
+    ''' <summary>
+    ''' 行事の簡単設定 (frmSetteiWZ3): periods clicked once are the event, twice a lesson cut. The
+    ''' event becomes an elective of type 行事 (a new subject of its name) for the chosen teacher and
+    ''' classes, its periods fixed (a run of periods on one day chained 41–43); a lesson placed
+    ''' there for those classes is taken off; the cut period is closed for the classes (0) and
+    ''' the teacher (90). Registering with no period clicked says so.
+    ''' </summary>
+    <Fact>
+    Public Sub EventWizardRegistersAnEventAndCutsLessons()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 2, 3)
+                   Assert.Equal({2, 3}, {JUGYO(1).intDnum(1), JUGYO(1).intHnum(1)})
+                   Dim seen = Answer(Sub() mdi2020.Instance.menuKantanG.PerformClick(), Nothing,
+                          Sub(f)
+                              If TypeOf f Is frmSetteiWZ3 Then
+                                  Dim d = CType(f, frmSetteiWZ3)
+                                  d.Text1.Text = "体育祭"
+                                  d.Command4.PerformClick()
+                                  Dim w = d.Picture1.ClientRectangle.Width / gintDay, h = d.Picture1.ClientRectangle.Height / gintHour
+                                  For Each cell In New Integer()() {New Integer() {2, 3}, New Integer() {2, 4}, New Integer() {4, 1}, New Integer() {5, 6}, New Integer() {5, 6}}
+                                      CallPrivate(d.Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt((cell(0) - 0.5) * w), CInt((cell(1) - 0.5) * h), 0))
+                                  Next
+                                  d.Command4.PerformClick()
+                              ElseIf TypeOf f Is frmSName Then
+                                  CType(f, frmSName)._Command1_1.PerformClick()
+                              ElseIf TypeOf f Is frmSTeachSEL Then
+                                  Choose(f, Teach, gintTeach, "青木")
+                              Else
+                                  Choose(f, Class_Renamed, gintClass, "1-1", "1-2")
+                              End If
+                          End Sub)
+                   Assert.Contains(seen, Function(m) m.Contains("行事の時間をクリックして設定してください"))
+                   Assert.Equal({"frmSetteiWZ3", "frmSName", "frmSTeachSEL", "frmSClassSEL"}, seen.Where(Function(m) m.StartsWith("frm")).ToArray())
+                   Assert.Equal(2, gintSJyugyo)
+                   Dim ev = Sentaku(2)
+                   Assert.Equal({"体育祭", "行事"}, {ev.strName, ev.JName(0)})
+                   Assert.Equal("体育祭", Lesson(ev.CRLT(1).intL).strName)
+                   Assert.Equal({"1 1", "2 1"}, Enumerable.Range(1, ev.intCRLTMAX).Select(Function(m) ev.CRLT(m).intC & " " & ev.CRLT(m).intT).ToArray())
+                   Assert.Equal({"2 3 41", "2 4 43", "4 1 40"}, Enumerable.Range(1, ev.numMAX).Select(Function(m) ev.intDnum(m) & " " & ev.intHnum(m) & " " & ev.intHOPT(m)).ToArray())
+                   Assert.Equal({0, 0}, {JUGYO(1).intDnum(1), JUGYO(1).intHnum(1)})
+                   Assert.Equal({0, 0, 1}, {Class_Renamed(1).iOPT.iNM(5, 6), Class_Renamed(2).iOPT.iNM(5, 6), Class_Renamed(3).iOPT.iNM(5, 6)})
+                   Assert.Equal({90, 1}, {Teach(1).iOPT.iNM(5, 6), Teach(2).iOPT.iNM(5, 6)})
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 会議の簡単設定: a meeting is an elective of type 会議 for the chosen teachers, held in a
+    ''' 会議 class and a 会議室 room that the dialogs add (with a 会議 subject). Cancel in its first
+    ''' dialog (frmSName) undoes the new entry.
+    ''' </summary>
+    <Fact>
+    Public Sub MeetingSetUpAddsAMeetingForTheTeachers()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Answer(Sub() mdi2020.Instance.menuKantanK_Click(Nothing, EventArgs.Empty), Nothing, Sub(f) CType(f, frmSName)._Command1_0.PerformClick())
+                   Assert.Equal(1, gintSJyugyo)
+                   Assert.Equal(4, gintLesson)
+
+                   Dim seen = Answer(Sub() mdi2020.Instance.menuKantanK_Click(Nothing, EventArgs.Empty), Nothing,
+                          Sub(f)
+                              If TypeOf f Is frmSName Then
+                                  CType(f, frmSName)._Command1_1.PerformClick()
+                              ElseIf TypeOf f Is frmSTeachSEL Then
+                                  Choose(f, Teach, gintTeach, "青木", "井上")
+                              Else
+                                  Choose(f, Teach, 0)
+                              End If
+                          End Sub)
+                   Assert.Contains(seen, Function(m) m.Contains("会議を登録しました"))
+                   Assert.Equal(2, gintSJyugyo)
+                   Dim meeting = Sentaku(2)
+                   Assert.Equal({"会議", "会議"}, {meeting.strName, meeting.JName(0)})
+                   Assert.Equal(1, meeting.numMAX)
+                   Assert.Equal({"会議", "会議室", "会議"}, {Class_Renamed(gintClass).strName, Room(gintRoom).strName, Lesson(gintLesson).strName})
+                   Assert.Equal({gintClass & " " & gintRoom & " " & gintLesson & " 1", gintClass & " " & gintRoom & " " & gintLesson & " 2"},
+                                Enumerable.Range(1, meeting.intCRLTMAX).Select(Function(m) meeting.CRLT(m).intC & " " & meeting.CRLT(m).intR & " " & meeting.CRLT(m).intL & " " & meeting.CRLT(m).intT).ToArray())
+               End Sub)
+    End Sub
+End Class
