@@ -44,6 +44,11 @@ Partial Public Class WizardTests
         Return seen
     End Function
 
+    ''' <summary>That one of the messages seen says text.</summary>
+    Private Shared Sub Said(ByVal seen As List(Of String), ByVal text As String)
+        Assert.True(seen.Any(Function(m) m.Contains(text)), "no message says " & text & ": " & String.Join(" / ", seen))
+    End Sub
+
     ''' <summary>Every message box gets its default button (OK, Yes).</summary>
     Private Shared Function Boxes(ByVal body As Action) As List(Of String)
         Return Answer(body)
@@ -129,7 +134,7 @@ Partial Public Class WizardTests
                    w.OptLesson(0).Checked = True
                    For i = 0 To 15 : Tick(w.CheckKamoku(i), False) : Next
                    Dim seen = Boxes(Sub() Click(w._ComTUGI_1))
-                   Assert.Contains(seen, Function(m) m.Contains("読み込む科目名セットをクリックして"))
+                   Said(seen, "読み込む科目名セットをクリックして")
                    Assert.True(w.FLesson.Visible)
 
                    Tick(w.CheckKamoku(1), True)
@@ -138,7 +143,7 @@ Partial Public Class WizardTests
                    w._OptTeach_3.Checked = True
                    seen = Boxes(Sub() Click(w._ComTUGI_2))
                    Assert.False(w.Visible)
-                   Assert.Contains(seen, Function(m) m.Contains("授業の簡単設定を行うと"))
+                   Said(seen, "授業の簡単設定を行うと")
 
                    Assert.Equal({"１－１", "１－２", "２－１", "２－２", "３－１", "３－２"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
                    Assert.Equal("２年", Trim(Class_Renamed(3).strZoku1))
@@ -186,7 +191,7 @@ Partial Public Class WizardTests
                                          d.TextCSVFile(1).Text = lessons
                                          Click(d._ComTUGI_2)
                                      End Sub)
-                   Assert.Contains(seen, Function(m) m.Contains("存在しないか現在使用できません"))
+                   Said(seen, "存在しないか現在使用できません")
                    Assert.True(stayed)
                    Assert.Equal({"1A", "1B", "2A"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
                    Assert.Equal("２年", Class_Renamed(3).strZoku1)
@@ -197,7 +202,7 @@ Partial Public Class WizardTests
                    Assert.Equal({"山田一郎", "佐藤花子"}, Names(gintTeach, Function(i) Teach(i).strName))
                    Assert.Equal("山田一郎", Class_Renamed(1).strZoku3)
                    Assert.Equal(3, Teach(2).intRoom)
-                   Assert.Contains(seen, Function(m) m.Contains("引き続き、授業の簡単設定"))
+                   Said(seen, "引き続き、授業の簡単設定")
                    Assert.True(mdi2020.Instance.Enabled)
                End Sub)
     End Sub
@@ -238,7 +243,7 @@ Partial Public Class WizardTests
                    Assert.Equal(SubjectNames, Names(gintLesson, Function(i) Trim(Lesson(i).strName)))
                    Assert.Equal(TeacherNames, Names(gintTeach, Function(i) Trim(Teach(i).strName)))
                    Assert.Equal(0, gintJyugyo)
-                   Assert.Contains(seen, Function(m) m.Contains("引き続き、授業の簡単設定"))
+                   Said(seen, "引き続き、授業の簡単設定")
                End Sub)
     End Sub
 
@@ -291,7 +296,7 @@ Partial Public Class WizardTests
                    direct.DGVteach.Rows(1).Cells(0).Value = "田中"
                    direct.DGVteach.Rows(1).Cells(1).Value = "田中"
                    Dim seen = Boxes(Sub() direct.BtnReplace.PerformClick())
-                   Assert.Contains(seen, Function(m) m.Contains("正しく適用されました"))
+                   Said(seen, "正しく適用されました")
                    Assert.Equal({"鈴木", "田中"}, Names(gintTeach, Function(i) Teach(i).strName))
                    Assert.Equal(2, Teach(1).intRoom)
                    Assert.Equal(6, gintClass)
@@ -299,7 +304,7 @@ Partial Public Class WizardTests
                    direct.setTabs.SelectedTab = direct.TabPage1
                    direct.DGVclass.Rows(0).Cells(1).Value = ""
                    seen = Boxes(Sub() direct.BtnReplace.PerformClick())
-                   Assert.Contains(seen, Function(m) m.Contains("クラスの情報がありません"))
+                   Said(seen, "クラスの情報がありません")
                    Assert.Equal("1A", Class_Renamed(1).strName)
                    direct.Complete = True
                    direct.ComClose.PerformClick()
@@ -349,7 +354,7 @@ Partial Public Class WizardTests
                                                        {"数学", "鈴木", "2", "選択A", "1-2", "２年"})
                                          d.ComToroku.PerformClick()
                                      End Sub)
-                   Assert.Contains(seen, Function(m) m.Contains("登録できる授業がありません"))
+                   Said(seen, "登録できる授業がありません")
                    Assert.True(emptyStays)
                    Assert.Equal({"山田", "佐藤", "鈴木"}, Names(gintTeach, Function(i) Teach(i).strName))
                    Assert.Equal(2, gintJyugyo)
@@ -431,7 +436,7 @@ Partial Public Class WizardTests
                                   Choose(f, Class_Renamed, gintClass, "1-1", "1-2")
                               End If
                           End Sub)
-                   Assert.Contains(seen, Function(m) m.Contains("行事の時間をクリックして設定してください"))
+                   Said(seen, "行事の時間をクリックして設定してください")
                    Assert.Equal({"frmSetteiWZ3", "frmSName", "frmSTeachSEL", "frmSClassSEL"}, seen.Where(Function(m) m.StartsWith("frm")).ToArray())
                    Assert.Equal(2, gintSJyugyo)
                    Dim ev = Sentaku(2)
@@ -468,7 +473,7 @@ Partial Public Class WizardTests
                                   Choose(f, Teach, 0)
                               End If
                           End Sub)
-                   Assert.Contains(seen, Function(m) m.Contains("会議を登録しました"))
+                   Said(seen, "会議を登録しました")
                    Assert.Equal(2, gintSJyugyo)
                    Dim meeting = Sentaku(2)
                    Assert.Equal({"会議", "会議"}, {meeting.strName, meeting.JName(0)})
@@ -476,6 +481,196 @@ Partial Public Class WizardTests
                    Assert.Equal({"会議", "会議室", "会議"}, {Class_Renamed(gintClass).strName, Room(gintRoom).strName, Lesson(gintLesson).strName})
                    Assert.Equal({gintClass & " " & gintRoom & " " & gintLesson & " 1", gintClass & " " & gintRoom & " " & gintLesson & " 2"},
                                 Enumerable.Range(1, meeting.intCRLTMAX).Select(Function(m) meeting.CRLT(m).intC & " " & meeting.CRLT(m).intR & " " & meeting.CRLT(m).intL & " " & meeting.CRLT(m).intT).ToArray())
+               End Sub)
+    End Sub
+End Class
+
+Partial Public Class WizardTests
+    ''' <summary>
+    ''' A new timetable through the names wizard: grades × classes generated (１－１ style), the
+    ''' 中学校 subjects, teachers read from a text file (name, short names, subject, grade,
+    ''' homeroom class); then, when rows are given, the lesson wizard registers them.
+    ''' </summary>
+    Private Shared Sub GradedTimetable(ByVal grades As Integer, ByVal classes As Integer, ByVal teachers As String(), ParamArray lessons()() As String)
+        Dim file = TextFile("teachers-graded.txt", teachers)
+        Dim w = NewTimetable()
+        ClassPage(w, grades, classes)
+        w.OptLesson(0).Checked = True
+        For i = 0 To 15 : Tick(w.CheckKamoku(i), i = 1) : Next
+        Click(w._ComTUGI_1)
+        w._OptTeach_2.Checked = True
+        w.TextCSVFile(2).Text = file
+        Answer(Sub() Click(w._ComTUGI_2),
+               Function(text) If(text.Contains("引き続き"), If(lessons.Length > 0, "Yes", "No"), Nothing),
+               Sub(f)
+                   LessonRows(CType(f, frmSetteiWZ2), lessons)
+                   CType(f, frmSetteiWZ2).ComToroku.PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 試験時間割の作成: frmsinki in its exam mode sets the exam frame (3 days × 4 periods); on 終了
+    ''' each grade gets its exam timetable (a class and a room 「n年試験時間割」), the lessons are
+    ''' set aside (HnJUGYO) and frmTestV shows the exam timetables. Its 完了 with no exam subjects
+    ''' yet says so.
+    ''' </summary>
+    <Fact>
+    Public Sub ExamTimetableSetsUpAnExamPerGrade()
+        UI.Run(Sub()
+                   GradedTimetable(2, 2, {"山田,山田,山", "佐藤,佐藤,佐"}, {"国語", "山田", "3", "", "1,2", "１年"}, {"数学", "佐藤", "4", "", "1,2", "２年"})
+                   Assert.Equal(4, gintJyugyo)
+                   Boxes(Sub() mdi2020.Instance.menuKantanT_Click(Nothing, EventArgs.Empty))
+                   Dim s = frmsinki.Instance
+                   Assert.True(s.Visible)
+                   Assert.Equal("試験時間割の作成", s.Text)
+                   s._Text2_0.Text = "3" : CallPrivate(s, "Text2_Leave", s._Text2_0, EventArgs.Empty)
+                   s._Text2_1.Text = "4" : CallPrivate(s, "Text2_Leave", s._Text2_1, EventArgs.Empty)
+                   Boxes(Sub() s._Command1_0.PerformClick())
+                   Assert.Equal({3, 4}, {gintDay, gintHour})
+                   Assert.Equal({"１－１", "１－２", "２－１", "２－２", "１年試験時間割", "２年試験時間割"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+                   Assert.Equal({"１年試験時間割", "２年試験時間割"}, Names(gintRoom, Function(i) Room(i).strName).Skip(4 + 9).ToArray())
+                   Assert.Equal({0, 0, 4}, {gintJyugyo, gintSJyugyo, HnJUGYO(0).intNum})
+                   Assert.Equal("試験時間割.idex", gstrDataFileName)
+                   Dim view = frmTestV.Instance
+                   Assert.True(view.Visible)
+                   Assert.Equal({False, True, True}, {view.Picture1(1).Visible, view.Picture1(5).Visible, view.Picture1(6).Visible})
+
+                   Dim seen = Boxes(Sub() view.Command1.PerformClick())
+                   Said(seen, "学年別の試験科目と待機する先生を設定してください")
+                   ' Closing the view goes on to the exam's teacher choice, cancelled here.
+                   Answer(Sub() view.Close(), Nothing, Sub(f) CObj(f)._comSenPrn1_1.PerformClick())
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 年度変更（持ち上がり）: the top grade leaves, every other class and home room moves up a
+    ''' grade (１－２ → ２－２), the new first grade gets the class count asked for, teachers move
+    ''' up with their homerooms (a top-grade teacher to the first grade, without a homeroom), the
+    ''' lessons are deleted on request. With no classes it says so.
+    ''' </summary>
+    <Fact>
+    Public Sub YearRolloverMovesClassesUpAGrade()
+        UI.Run(Sub()
+                   EmptyTimetable()
+                   Dim seen = Boxes(Sub() mdi2020.Instance.menuKantanN_Click(Nothing, EventArgs.Empty))
+                   Said(seen, "年度変更するクラスが登録されていません")
+
+                   GradedTimetable(3, 2, {"山田,山田,山,,３年,３－１", "佐藤,佐藤,佐,,１年,１－２"}, {"国語", "山田", "3", "", "1,2", "１年"})
+                   Assert.Equal(2, gintJyugyo)
+                   seen = Answer(Sub() mdi2020.Instance.menuKantanN_Click(Nothing, EventArgs.Empty), Nothing,
+                                 Sub(f)
+                                     f.Controls.OfType(Of TextBox)().Single().Text = "3"
+                                     f.AcceptButton.PerformClick()
+                                 End Sub)
+                   Said(seen, "年度変更（持ち上がり）の設定を終わりました")
+                   Assert.Equal({"１－１", "１－２", "１－３", "２－１", "２－２", "３－１", "３－２"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+                   Assert.Equal({"１年", "１年", "１年", "２年", "２年", "３年", "３年"}, Names(gintClass, Function(i) Trim(Class_Renamed(i).strZoku1)))
+                   Assert.Equal({"１－１", "１－２", "１－３", "２－１", "２－２", "３－１", "３－２", "理科室"}, Names(gintRoom, Function(i) Room(i).strName).Take(8).ToArray())
+                   Assert.Equal(7 + 9, gintRoom)
+                   Assert.Equal({"１年", "", "２年", "２－２"}, {Teach(1).strZoku1, Teach(1).strZoku3, Teach(2).strZoku1, Teach(2).strZoku3})
+                   Assert.Equal(0, gintJyugyo)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 基本設定変更 (frmsinki, change mode) and 時間割名変更 (frmJName). Fewer periods: the frame
+    ''' follows, the classes' frames too, and a lesson placed in the period that went is taken off.
+    ''' Closing frmsinki without its buttons asks, and いいえ changes nothing. The timetable is
+    ''' renamed with 変更; closing frmJName without its buttons and answering いいえ keeps the name.
+    ''' </summary>
+    <Fact>
+    Public Sub BasicSettingsAndRenaming()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(3, 1, 6)
+                   Assert.Equal({1, 6}, {JUGYO(3).intDnum(1), JUGYO(3).intHnum(1)})
+                   Dim s As frmsinki = Nothing
+                   Dim change = Sub(no As Boolean)
+                                    Dim seen = Boxes(Sub() mdi2020.Instance.menuJName_Click(Nothing, EventArgs.Empty))
+                                    Said(seen, "基本設定を変更しても")
+                                    s = frmsinki.Instance
+                                    Assert.Equal({"基本設定の変更", "テスト時間割", "5", "6"}, {s.Text, s._Text1_1.Text, s._Text2_0.Text, s._Text2_1.Text})
+                                    s._Text2_1.Text = "5" : CallPrivate(s, "Text2_Leave", s._Text2_1, EventArgs.Empty)
+                                    If no Then
+                                        seen = Answer(Sub() s.Close(), Function(text) "No")
+                                        Said(seen, "基本設定の変更を有効にして終了しますか")
+                                    Else
+                                        Boxes(Sub() s._Command1_0.PerformClick())
+                                    End If
+                                End Sub
+                   change(True)
+                   Assert.Equal(6, gintHour)
+                   Assert.Equal({1, 6}, {JUGYO(3).intDnum(1), JUGYO(3).intHnum(1)})
+                   change(False)
+                   Assert.False(s.Visible)
+                   Assert.Equal(5, gintHour)
+                   Assert.Equal({0, 0}, {JUGYO(3).intDnum(1), JUGYO(3).intHnum(1)})
+                   Assert.Equal(1, Class_Renamed(1).iOPT.iNM(1, 5))
+
+                   Boxes(Sub() mdi2020.Instance.menuJName2_Click(Nothing, EventArgs.Empty))
+                   Dim n = frmJName.Instance
+                   Assert.Equal("テスト時間割", n.lbloldName.Text)
+                   n.Text1.Text = "2025年度 前期"
+                   Boxes(Sub() n._Command1_1.PerformClick())
+                   Assert.Equal("2025年度 前期", gstrJName)
+                   Boxes(Sub() mdi2020.Instance.menuJName2_Click(Nothing, EventArgs.Empty))
+                   n = frmJName.Instance
+                   n.Text1.Text = "別の名前"
+                   Dim asked = Answer(Sub() n.Close(), Function(text) "No")
+                   Said(asked, "時間割名を変更しますか")
+                   Assert.Equal("2025年度 前期", gstrJName)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' gakuji.ini beside the exe names the files the school office system exports: an entry found
+    ''' (as given, or in the program folder; quotes and spaces around it dropped) preselects that
+    ''' kind in エクセル出力から, an entry whose file is missing or whose key is written in another
+    ''' casing is ignored. The file is rewritten with the entries that resolved (INIT and GOUT
+    ''' always). The shipped file preselects nothing and is rewritten the same.
+    ''' </summary>
+    <Fact>
+    Public Sub GakujiIniPreselectsTheExportedFilesAndIsRewritten()
+        UI.Run(Sub()
+                   Dim ini = AppDir & "gakuji.ini"
+                   Dim shipped = "INIT=AUTO" & vbCrLf & "GOUT=時間割data.txt" & vbCrLf
+                   Dim teachers = AppDir & "gakuji-teachers.txt"
+                   Dim folder = CurDir()
+                   Try
+                       EmptyTimetable()
+                       ' A name that is not found from the current folder is looked up in the program folder.
+                       ChDir(IO.Path.GetTempPath())
+                       Dim classes = TextFile("gakuji-classes.txt", ",3A,,,３年", ",3B,,,３年")
+                       IO.File.Copy(TextFile("gakuji-teachers.txt", "高橋,高橋,高,,３年,3B"), teachers, True)
+                       IO.File.WriteAllText(ini, String.Join(vbCrLf, "CLASS=""" & classes & """", "Teach = gakuji-teachers.txt", "ROOM=/nonexistent/rooms.txt", "lEsson=" & classes) & vbCrLf)
+                       Dim chosen As String = Nothing
+                       Dim readIn = Sub(proceed As Boolean)
+                                        Answer(Sub() mdi2020.Instance.menuKantanE_Click(Nothing, EventArgs.Empty),
+                                               Function(text) If(text.Contains("引き続き"), "No", Nothing),
+                                               Sub(f)
+                                                   Dim d = CType(f, frmSetteiWZ1a)
+                                                   chosen = String.Join("|", d.ChkClass.CheckState, d.ChkRoom.CheckState, d.ChkLesson.CheckState, d.ChkTeach.CheckState, d.TextCSVFile(0).Text, d.TextCSVFile(2).Text)
+                                                   Click(If(proceed, d._ComTUGI_2, d._ComMae_0))
+                                               End Sub)
+                                    End Sub
+                       readIn(True)
+                       Assert.Equal(String.Join("|", "Checked", "Unchecked", "Unchecked", "Checked", classes, teachers), chosen)
+                       Assert.Equal({"3A", "3B"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+                       Assert.Equal({"高橋"}, Names(gintTeach, Function(i) Teach(i).strName))
+                       Assert.Equal("高橋", Class_Renamed(2).strZoku3)
+                       Assert.Equal({"INIT=AUTO", "CLASS=" & classes, "TEACH=" & teachers, "GOUT=時間割data.txt"}, IO.File.ReadAllLines(ini))
+
+                       ' The shipped file names nothing, and reads back the same.
+                       IO.File.WriteAllText(ini, shipped)
+                       readIn(False)
+                       Assert.Equal(String.Join("|", "Unchecked", "Unchecked", "Unchecked", "Unchecked", "", ""), chosen)
+                       Assert.Equal(shipped, IO.File.ReadAllText(ini))
+                   Finally
+                       ChDir(folder)
+                       IO.File.WriteAllText(ini, shipped)
+                       IO.File.Delete(teachers)
+                   End Try
                End Sub)
     End Sub
 End Class
