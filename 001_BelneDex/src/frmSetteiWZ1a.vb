@@ -553,6 +553,8 @@ Public Class frmSetteiWZ1a
 	
 	Private Sub TextCSVFile_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _TextCSVFile_0.Leave, _TextCSVFile_1.Leave, _TextCSVFile_2.Leave, _TextCSVFile_3.Leave
 		Dim Index As Integer = CInt(eventSender.Tag)
+		' A selection left by the focus (a box entered selects its text) is not the error signal.
+		TextCSVFile(Index).SelectionLength = 0
 		
 		Select Case Index
 			Case 0

@@ -646,6 +646,8 @@ Partial Public Class WizardTests
                        IO.File.WriteAllText(ini, String.Join(vbCrLf, "CLASS=""" & classes & """", "Teach = gakuji-teachers.txt", "ROOM=/nonexistent/rooms.txt", "lEsson=" & classes) & vbCrLf)
                        Dim chosen As String = Nothing
                        Dim readIn = Sub(proceed As Boolean)
+                                        ' The dialog is hidden, not disposed, when it closes: a fresh one, as at a program start.
+                                        frmSetteiWZ1a.Instance.Dispose()
                                         Answer(Sub() mdi2020.Instance.menuKantanE_Click(Nothing, EventArgs.Empty),
                                                Function(text) If(text.Contains("引き続き"), "No", Nothing),
                                                Sub(f)
