@@ -97,15 +97,21 @@ Public Module UI
                                    Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) isFileDialog(f) AndAlso f.Visible)
                                    If dialog Is Nothing OrElse typing Then Exit Sub
                                    typing = True
+                                   ' A dialog still coming up may have no window or controls yet: the next tick tries again.
+                                   If Not dialog.IsHandleCreated Then typing = False : Exit Sub
                                    dialog.BeginInvoke(Sub()
-                                                          Dim all = Descendants(dialog)
-                                                          If path Is Nothing Then
-                                                              all.OfType(Of Button)().First(Function(c) c.Text = "Cancel").PerformClick()
-                                                          Else
-                                                              all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
-                                                              all.OfType(Of Button)().First(Function(c) c.Text = "Open" OrElse c.Text = "Save").PerformClick()
-                                                          End If
-                                                          typing = False
+                                                          Try
+                                                              Dim all = Descendants(dialog)
+                                                              If path Is Nothing Then
+                                                                  all.OfType(Of Button)().First(Function(c) c.Text = "Cancel").PerformClick()
+                                                              Else
+                                                                  all.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                                                                  all.OfType(Of Button)().First(Function(c) c.Text = "Open" OrElse c.Text = "Save").PerformClick()
+                                                              End If
+                                                          Catch ex As InvalidOperationException
+                                                          Finally
+                                                              typing = False
+                                                          End Try
                                                       End Sub)
                                End Sub
         If path IsNot Nothing Then
