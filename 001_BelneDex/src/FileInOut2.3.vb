@@ -6,7 +6,7 @@ Imports System.IO
 Partial Public Module FileInOut2
     ''' <summary>
     ''' Reads a whole timetable file into the global tables. It returns 1 if a load is already
-    ''' running (xy True), 0 on success or when the file is not found, and 55 when the user declines
+    ''' running (xy True), 0 on success, 53 when the file is not found, and 55 when the user declines
     ''' a retry on a folder or IO error. Otherwise it returns the Err.Number of the parse failure.
     ''' </summary>
     Function funGetIdexFile(ByRef FileName As String) As Integer
@@ -51,7 +51,7 @@ Partial Public Module FileInOut2
                     gstrDESTPATH = gstrDataFileName
                     MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
                     Err.Clear()
-                    Return e
+                    Return 53
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then
                     If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         'パスの問題は、ネットワークドライブ切断によると推定し、ネットからを試みてみる。

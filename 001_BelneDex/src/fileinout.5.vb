@@ -77,6 +77,8 @@ Partial Module fileinout
         Dim Jcii As Integer
 
         subGetiddFILE = 0
+        ' A file that is missing or is not an old timetable is refused at ErrRead below.
+        On Error GoTo ErrRead
         fileno = FreeFile()
         FileOpen(fileno, file, OpenMode.Input)
 
@@ -91,7 +93,6 @@ Partial Module fileinout
         rc4 = gintLesson
         m4 = gintTeach
         m1 = gintSJyugyo
-        On Error GoTo 0
 
         Input(fileno, getDay)
         Input(fileno, getRENGOU)
@@ -813,6 +814,15 @@ Partial Module fileinout
     Call SentakuPrepareAI()
 
     FileClose(fileno)
+    Exit Function
+ErrRead:
+    subGetiddFILE = Err.Number
+    FileClose(fileno)
+    If subGetiddFILE = 53 Then
+        MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
+    Else
+        MsgBox("指定されたファイルは、データが壊れているか、以前の時間割データのファイルではありません。読み込むことができません。", MsgBoxStyle.Exclamation, "エラー")
+    End If
     End Function
 
 End Module

@@ -16,7 +16,8 @@ Partial Module fileinout
         ' file decides how many of the following lines belong to a section. One wrong count
         ' therefore shifts every later section and usually ends in error 1099 at the next
         ' header check.
-        CheckFileDate(FileName)
+        ' A file that is not there has no date; the loaders below say it is not found.
+        If File.Exists(FileName) Then CheckFileDate(FileName)
 
         ' Files with the .idex extension are loaded by funGetIdexFile instead, and its result
         ' is returned as is. Everything below handles the line-based format only.
@@ -60,8 +61,8 @@ Partial Module fileinout
         Else
             Exit Function
         End If
-        ' Return values are 0 for success, 1 for a re-entrant call, 55 when the user declines
-        ' a retry, and otherwise the error number of a parse failure.
+        ' Return values are 0 for success, 1 for a re-entrant call, 53 for a missing file, 55 when
+        ' the user declines a retry, and otherwise the error number of a parse failure.
         funGetIdeFile = 0
 
         Do
@@ -92,6 +93,7 @@ Partial Module fileinout
                 If TypeOf ex Is FileNotFoundException Then
                     gstrDESTPATH = gstrDataFileName
                     MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
+                    funGetIdeFile = 53
                     GoTo ExitFunction
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then
                     If MsgBox("フォルダが見つかりません。" & Chr(13) & Chr(10) &

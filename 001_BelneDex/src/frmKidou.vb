@@ -17,9 +17,9 @@ Public Class frmKidou
 		
 		If FileExists(gstrLastFile) = True Then
 			
-			' The trailing backslash is needed because folder and file name are joined by plain
+			' The trailing separator is needed because folder and file name are joined by plain
 			' concatenation below.
-			gstrDataPathName = Path.GetDirectoryName(gstrLastFile) & "\"
+			gstrDataPathName = Path.GetDirectoryName(gstrLastFile) & Path.DirectorySeparatorChar
 			gstrDataFileName = Path.GetFileName(gstrLastFile)
 			gstrDESTPATH = Trim(gstrLastFile)
 			

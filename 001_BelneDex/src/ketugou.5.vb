@@ -40,6 +40,8 @@ Partial Module ketugou
         ' Opening with append False empties an existing file at once. An error later leaves only
         ' the lines written so far.
         Dim stw As New System.IO.StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
+        ' Lines end in CR LF whatever the system's own line end: funGetIdeFile splits on CR.
+        stw.NewLine = vbCrLf
         '出力モード、カンマ、ダブルコーテーションで上書き
         funBunIdeFile = 0
         ' "hh" is the 12-hour clock, so 13:05:09 is written as "01:05:09".

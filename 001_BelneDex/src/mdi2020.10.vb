@@ -411,7 +411,7 @@ Partial Public Class mdi2020
                         ' A return of 0 means the file loaded.
                         If funGetIdeFile(data(0)) = 0 Then
                             gstrDataFileName = IO.Path.GetFileName(data(0))
-                            gstrDataPathName = IO.Path.GetDirectoryName(data(0))
+                            gstrDataPathName = IO.Path.GetDirectoryName(data(0)) & IO.Path.DirectorySeparatorChar
                             Me.Text = "ミライのＡＩ時間割 2021 Pro 体験版" & "　" & gstrDataFileName
                             gintModeFLG = 2
                             subMenuSET()

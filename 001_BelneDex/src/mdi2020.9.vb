@@ -350,8 +350,12 @@ Partial Public Class mdi2020
                     End If
                     Me.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & ChrW(12288) & gstrDataFileName
                     MsgBox("このデータを新たに保存する際には、新しいファイル形式で保存されます。", MsgBoxStyle.OkOnly, "確認")
+                Else
+                    ' The older reader has said why; as a failed .ide/.idex load above.
+                    Me.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & ChrW(12288) & "(エラー)"
+                    xp = False : gintModeFLG = 0 : Call subMenuSET()
+                    Exit Sub
                 End If
-                ' Set whether or not the older reader succeeded.
                 gintUpdateFlg = 1
             End If
             SetREPandTena()

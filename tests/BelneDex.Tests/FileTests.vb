@@ -95,6 +95,241 @@ Public Class FileTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' The start window (frmKidou, shown by Main after the trial check): its recent list comes from
+    ''' the registry; 直前の時間割を開く opens the last timetable, a recent entry opens that one (the
+    ''' window closes itself a second later), 時間割を指定して開く opens the one chosen in the open
+    ''' dialog, and 新規時間割の作成 opens the basic set-up. A last timetable that is gone says so and
+    ''' offers the open dialog (cancelled here: nothing changes).
+    ''' </summary>
+    <Fact>
+    Public Sub StartWindowOpensTheLastAChosenOrARecentTimetable()
+        Dim restore = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Dim a = IO.Path.Combine(folder, "前期.idex")
+                       Dim b = IO.Path.Combine(folder, "後期.idex")
+                       Assert.Equal(0, Timetable.Save(a))
+                       Timetable.Place(1, 1, 1)
+                       Assert.Equal(0, Timetable.Save(b))
+                       ' As earlier runs left them: b, then a last.
+                       DeleteSetting("belneDexT", "Recent")
+                       subPutRecentFiles(b)
+                       subPutRecentFiles(a)
+                       subGetReg(0)
+
+                       Dim kidou = frmKidou.Instance
+                       kidou.Show()
+                       Assert.Equal({"以前の時間割ファイルを指定", a, b}, kidou.Combo1.Items.Cast(Of String)())
+                       Assert.True(kidou._Command1_1.Enabled)
+                       UI.Answering(Sub() kidou._Command1_1.PerformClick(), AddressOf Timetable.NotSaving)
+                       Assert.True(kidou.IsDisposed)
+                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(2, gintModeFLG)
+                       Assert.Equal(0, JUGYO(1).intDnum(1))
+
+                       kidou = frmKidou.Instance
+                       kidou.Show()
+                       UI.Answering(Sub() kidou.Combo1.SelectedIndex = 2, AddressOf Timetable.NotSaving)
+                       Assert.EndsWith("後期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(1, JUGYO(1).intDnum(1))
+                       Timetable.Settle(Function() kidou.IsDisposed)
+                       Assert.True(kidou.IsDisposed)
+                       Assert.Equal(b, GetSetting("belneDexT", "Recent", "1"))
+
+                       kidou = frmKidou.Instance
+                       kidou.Show()
+                       UI.Answering(Sub() kidou._Command1_2.PerformClick(), Choosing(a))
+                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(0, JUGYO(1).intDnum(1))
+                       Assert.Equal(a, GetSetting("belneDexT", "Recent", "1"))
+
+                       gstrLastFile = IO.Path.Combine(folder, "消えた.idex")
+                       kidou = frmKidou.Instance
+                       kidou.Show()
+                       Dim seen = UI.Answering(Sub() kidou._Command1_1.PerformClick(), Choosing(Nothing))
+                       Assert.Contains(seen, Function(m) m.Contains("ファイルを指定して開いて下さい"))
+                       Assert.Contains(seen, Function(m) m.StartsWith("時間割データファイル名を指定（入力）"))
+                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(7, gintJyugyo)
+
+                       kidou = frmKidou.Instance
+                       kidou.Show()
+                       UI.Answering(Sub() kidou._Command1_0.PerformClick(), AddressOf Timetable.NotSaving)
+                       Assert.True(kidou.IsDisposed)
+                       Assert.True(frmsinki.Instance.Visible)
+                       Timetable.CloseAll()
+                   End Sub)
+        Finally
+            restore()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The line-based .ide format: the program writes it only through the split's writer
+    ''' (funBunIdeFile, from the tables sbunGM fills; all days kept). Dropped on the main window,
+    ''' one .ide or .idex file is taken (several files or another kind are not), the drop is
+    ''' confirmed, and funGetIdeFile reads back the same timetable; the file heads the recent list.
+    ''' A drop that is not confirmed changes nothing.
+    ''' </summary>
+    <Fact>
+    Public Sub DroppedIdeFileOpensTheSameTimetable()
+        Dim restore = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Timetable.Place(6, 2, 3)
+                       Timetable.Place(1, 1, 1)
+                       Dim before = Describe()
+                       Dim path = IO.Path.Combine(folder, "前期.ide")
+                       Dim days(14) As Short
+                       days(0) = gintDay
+                       For d = 1 To gintDay : days(d) = d : Next
+                       ketugou.sbunGM(days, 1)
+                       Assert.Equal(0, ketugou.funBunIdeFile(path))
+
+                       Dim main = mdi2020.Instance
+                       Assert.Equal(DragDropEffects.Copy, Drag(main, "OnDragEnter", path))
+                       Assert.Equal(DragDropEffects.None, Drag(main, "OnDragEnter", path, path))
+                       Assert.Equal(DragDropEffects.None, Drag(main, "OnDragEnter", IO.Path.ChangeExtension(path, ".txt")))
+
+                       Dim seen = UI.Answering(Sub() Drag(main, "OnDragDrop", path), Function(f) DialogResult.Cancel)
+                       Assert.Equal({"ドラッグ＆ドロップの確認: ドロップされたファイルを開きますか？ OK Cancel"}, seen)
+                       Assert.Equal(before, Describe())
+                       Assert.EndsWith("(新規)", main.Text)
+
+                       seen = UI.AnsweringOK(Sub() Drag(main, "OnDragDrop", path))
+                       Assert.Single(seen)
+                       Assert.Equal(before, Describe())
+                       Assert.EndsWith("前期.ide", main.Text)
+                       Assert.Equal(2, gintModeFLG)
+                       Assert.Equal(path, GetSetting("belneDexT", "Recent", "1"))
+                       Assert.Equal(path, main.menuFile.DropDownItems("MRecent1").Text)
+                   End Sub)
+        Finally
+            restore()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The File menu lists the recent timetables, the last opened first; clicking one opens it
+    ''' and moves it to the top. One whose file is gone, and an old-format (.idd) file that is not
+    ''' a timetable (the program has no writer for .idd), are refused with the loader's message:
+    ''' the window says (エラー) and returns to start mode.
+    ''' </summary>
+    <Fact>
+    Public Sub RecentFilesReopenAndAGoneOrBrokenOneIsRefused()
+        Dim restore = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Dim a = IO.Path.Combine(folder, "前期.idex")
+                       Dim b = IO.Path.Combine(folder, "後期.idex")
+                       Assert.Equal(0, Timetable.Save(a))
+                       Timetable.Place(1, 1, 1)
+                       Assert.Equal(0, Timetable.Save(b))
+                       DeleteSetting("belneDexT", "Recent")
+                       RegSort(0)
+                       Timetable.Open(a)
+                       Timetable.Open(b)
+
+                       Dim menu = mdi2020.Instance.menuFile.DropDownItems
+                       Assert.Equal(b, menu("MRecent1").Text)
+                       Assert.Equal(a, menu("MRecent2").Text)
+                       UI.Answering(Sub() menu("MRecent2").PerformClick(), AddressOf Timetable.NotSaving)
+                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(0, JUGYO(1).intDnum(1))
+                       Assert.Equal(a, menu("MRecent1").Text)
+                       Assert.Equal(b, menu("MRecent2").Text)
+
+                       IO.File.Delete(b)
+                       Dim seen = UI.Answering(Sub() menu("MRecent2").PerformClick(), AddressOf Timetable.NotSaving)
+                       Assert.Contains(seen, Function(m) m.Contains("指定されたファイルが見つかりません。"))
+                       Assert.EndsWith("(エラー)", mdi2020.Instance.Text)
+                       Assert.Equal(0, gintModeFLG)
+
+                       Dim old = IO.Path.Combine(folder, "以前.idd")
+                       IO.File.WriteAllText(old, "買い物メモ" & vbCrLf & "牛乳" & vbCrLf, Text.Encoding.GetEncoding("shift_jis"))
+                       Timetable.Open(a)
+                       seen = Timetable.Open(old)
+                       Assert.Contains(seen, Function(m) m.Contains("読み込むことができません"))
+                       Assert.EndsWith("(エラー)", mdi2020.Instance.Text)
+                       Assert.Equal(0, gintModeFLG)
+                   End Sub)
+        Finally
+            restore()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>Raises a drag event (OnDragEnter/OnDragDrop) on form with files dropped; returns its effect.</summary>
+    Private Function Drag(ByVal form As Form, ByVal raise As String, ParamArray files() As String) As DragDropEffects
+        Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 10, 10, DragDropEffects.Copy, DragDropEffects.None)
+        CallPrivate(form, raise, e)
+        Return e.Effect
+    End Function
+
+    ''' <summary>
+    ''' Answers the program's open and save dialogs (CmnDialogOpen/CmnDialogSave) with path typed
+    ''' in as the file name, or with キャンセル when path is Nothing; other windows as NotSaving.
+    ''' </summary>
+    Private Function Choosing(ByVal path As String) As Func(Of Form, DialogResult)
+        Return Function(f)
+                   Dim field = Function(type As Type, o As Object, name As String) type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
+                   Dim dialog = New FileDialog() {mdi2020.Instance.CmnDialogOpen, mdi2020.Instance.CmnDialogSave}.FirstOrDefault(
+                       Function(d) field(GetType(CommonDialog), d, "form") Is f)
+                   If dialog Is Nothing Then Return Timetable.NotSaving(f)
+                   If path IsNot Nothing Then CType(field(GetType(FileDialog), dialog, "fileNameComboBox"), ComboBox).Text = path
+                   Dim button = CType(field(GetType(FileDialog), dialog, If(path Is Nothing, "cancelButton", "openSaveButton")), Button)
+                   f.BeginInvoke(Sub() button.PerformClick())
+                   Return DialogResult.None
+               End Function
+    End Function
+
+    ''' <summary>A new empty folder under the temp folder.</summary>
+    Private Function NewFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    ''' <summary>
+    ''' Keeps the program's registry values of section (or only its keys) and returns what puts
+    ''' them back as they were.
+    ''' </summary>
+    Private Function KeepSettings(ByVal section As String, ParamArray keys() As String) As Action
+        Dim all = GetAllSettings("belneDexT", section)
+        Dim saved As New Dictionary(Of String, String)
+        If all IsNot Nothing Then
+            For i = 0 To all.GetUpperBound(0)
+                If keys.Length = 0 OrElse keys.Contains(all(i, 0)) Then saved(all(i, 0)) = all(i, 1)
+            Next
+        End If
+        Return Sub()
+                   Dim now = GetAllSettings("belneDexT", section)
+                   If now IsNot Nothing Then
+                       For i = 0 To now.GetUpperBound(0)
+                           If keys.Length = 0 OrElse keys.Contains(now(i, 0)) Then DeleteSetting("belneDexT", section, now(i, 0))
+                       Next
+                   End If
+                   For Each kv In saved
+                       SaveSetting("belneDexT", section, kv.Key, kv.Value)
+                   Next
+               End Sub
+    End Function
+
     ''' <summary>The timetable's names, lessons (with their pieces' day.period.kind) and electives.</summary>
     Private Function Describe() As String
         Dim s As New Text.StringBuilder()
