@@ -116,7 +116,7 @@ Public Class FileTests
                        Timetable.Place(1, 1, 1)
                        Assert.Equal(0, Timetable.Save(b))
                        ' As earlier runs left them: b, then a last.
-                       DeleteSetting("belneDexT", "Recent")
+                       ClearSettings("Recent")
                        subPutRecentFiles(b)
                        subPutRecentFiles(a)
                        subGetReg(0)
@@ -239,7 +239,7 @@ Public Class FileTests
                        Assert.Equal(0, Timetable.Save(a))
                        Timetable.Place(1, 1, 1)
                        Assert.Equal(0, Timetable.Save(b))
-                       DeleteSetting("belneDexT", "Recent")
+                       ClearSettings("Recent")
                        RegSort(0)
                        Timetable.Open(a)
                        Timetable.Open(b)
@@ -274,6 +274,229 @@ Public Class FileTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A timetable named on the command line, as Main loads it after the trial check (which ends
+    ''' an unregistered start, so Main's lines are followed here as it runs them): the name's quotes
+    ''' go, funGetIdeFile loads it, it heads the recent list and SetREPandTena sets up the window.
+    ''' </summary>
+    <Fact>
+    Public Sub FileNamedOnTheCommandLineOpens()
+        Dim restore = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Timetable.Place(1, 1, 1)
+                       Dim before = Describe()
+                       Dim path = IO.Path.Combine(folder, "前期.idex")
+                       Assert.Equal(0, Timetable.Save(path))
+                       subInitTBL()
+
+                       ' MainAndSub.Main, from Environment.GetCommandLineArgs()(1) on.
+                       Dim sbuf = Trim(("""" & path & """").Replace("""", "").Trim)
+                       Assert.True(basCommon.FileExists(sbuf))
+                       SeparatePathAndFile(Trim(sbuf), gstrDataPathName, gstrDataFileName)
+                       gstrDESTPATH = Trim(sbuf)
+                       Assert.Equal(0, fileinout.funGetIdeFile(gstrDESTPATH))
+                       subPutRecentFiles(gstrDataPathName & gstrDataFileName)
+                       SetREPandTena()
+
+                       Assert.Equal(before, Describe())
+                       Assert.Equal(2, gintModeFLG)
+                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
+                       Assert.Equal(path, GetSetting("belneDexT", "Recent", "1"))
+                   End Sub)
+        Finally
+            restore()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' In this trial edition saving refuses with funPutIdeFile's message and writes nothing.
+    ''' 上書き保存 of a new timetable asks the file name first (名前を付けて保存; キャンセル there
+    ''' refuses nothing); given a name it is refused and the timetable stays new and unsaved.
+    ''' 上書き保存 of an opened file is refused without asking and the file stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub SavingIsRefusedInTheTrialAndWritesNothing()
+        Dim restore = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Dim main = mdi2020.Instance
+                       Dim refusal = gconstProgramName & ": 体験版では保存機能をご利用いただけません。"
+                       Dim path = IO.Path.Combine(folder, "新しい.idex")
+
+                       Dim seen = UI.Answering(Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty), Choosing(Nothing))
+                       Assert.Single(seen)
+                       Assert.StartsWith("出力先のファイル名を指定", seen(0))
+                       Assert.Equal(0, gintCHUDAN)
+
+                       seen = UI.Answering(Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty), Choosing(path))
+                       Assert.Equal(2, seen.Count)
+                       Assert.StartsWith("出力先のファイル名を指定", seen(0))
+                       Assert.StartsWith(refusal, seen(1))
+                       Assert.False(IO.File.Exists(path))
+                       Assert.Empty(IO.Directory.GetFiles(folder))
+                       Assert.Equal(0, gintCHUDAN)
+                       Assert.Equal(1, gintUpdateFlg)
+                       Assert.Equal("", gstrDataFileName)
+                       Assert.EndsWith("(新規)", main.Text)
+
+                       Assert.Equal(0, Timetable.Save(path))
+                       Timetable.Open(path)
+                       Dim written = IO.File.ReadAllBytes(path)
+                       Dim changed = IO.File.GetLastWriteTimeUtc(path)
+                       seen = UI.AnsweringOK(Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty))
+                       Assert.Single(seen)
+                       Assert.StartsWith(refusal, seen(0))
+                       Assert.Equal(written, IO.File.ReadAllBytes(path))
+                       Assert.Equal(changed, IO.File.GetLastWriteTimeUtc(path))
+                   End Sub)
+        Finally
+            restore()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 自動バックアップの設定 keeps the minutes typed in (registry OPTION\SAVEAUTO) and shows them on
+    ''' the menu item; text that is not a number changes nothing, 0 turns it off. Timer1 (a tick
+    ''' every 6 s) then backs up once every 10 ticks a minute: subSaveAuto tries to write to
+    ''' OPTION\SAVEPATH and the trial refuses with its message; nothing is written.
+    ''' </summary>
+    <Fact>
+    Public Sub AutoBackupKeepsItsMinutesAndItsSaveIsRefused()
+        Dim restore = KeepSettings("OPTION", "SAVEAUTO", "SAVEPATH")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Dim main = mdi2020.Instance
+                       SaveSetting("belneDexT", "OPTION", "SAVEPATH", IO.Path.Combine(folder, "自動バックアップ.ide"))
+                       Dim setting = Sub(minutes As String) UI.Answering(Sub() main.menuSaveAuto_Click(main.menuSaveAuto, EventArgs.Empty),
+                                                                          Function(f) Typing(f, minutes))
+                       Try
+                           setting("2")
+                           Assert.Equal(2, gintSaveAuto)
+                           Assert.Equal("2", GetSetting("belneDexT", "OPTION", "SAVEAUTO"))
+                           Assert.True(main.menuSaveAuto.Checked)
+                           Assert.Equal("自動バックアップ（約2分間隔）", main.menuSaveAuto.Text)
+                           Assert.True(main.Timer1.Enabled)
+                           setting("二分")
+                           Assert.Equal(2, gintSaveAuto)
+                           Assert.Equal("2", GetSetting("belneDexT", "OPTION", "SAVEAUTO"))
+
+                           ' The ticks are raised here; wherever the count stood, 20 ticks back up once.
+                           main.Timer1.Enabled = False
+                           Dim seen = UI.AnsweringOK(Sub()
+                                                         For t = 1 To 20
+                                                             CallPrivate(main, "Timer1_Tick", main.Timer1, EventArgs.Empty)
+                                                         Next
+                                                     End Sub)
+                           Assert.Equal({gconstProgramName & ": 体験版では保存機能をご利用いただけません。 OK"}, seen)
+                           Assert.Empty(IO.Directory.GetFiles(folder))
+                           Assert.Equal("ファイル(&F)", main.menuFile.Text)
+
+                           setting("0")
+                           Assert.Equal(0, gintSaveAuto)
+                           Assert.False(main.menuSaveAuto.Checked)
+                           Assert.Equal("自動バックアップの設定", main.menuSaveAuto.Text)
+                       Finally
+                           gintSaveAuto = 0
+                           main.Timer1.Enabled = False
+                       End Try
+                   End Sub)
+        Finally
+            restore()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 終了 with unsaved changes asks 終了の確認: キャンセル keeps the program open (the info window
+    ''' comes back); はい asks the file name, the trial refuses the save and the program stays open;
+    ''' いいえ lets it close, keeping the window's state and place (in twips) in the registry. With
+    ''' no changes it closes without asking. The test itself cancels each close that the program
+    ''' lets through: mdi2020's FormClosed ends the process.
+    ''' </summary>
+    <Fact>
+    Public Sub ExitAsksToSaveAndKeepsTheWindowPlace()
+        Dim restore = KeepSettings("Rect")
+        Dim restoreRecent = KeepSettings("Recent")
+        Dim restoreLast = KeepSettings("USER", "LastFile")
+        Dim folder = NewFolder()
+        Try
+            UI.Run(Sub()
+                       Timetable.NewSmall()
+                       Dim main = mdi2020.Instance
+                       Dim path = IO.Path.Combine(folder, "前期.idex")
+                       Dim state = main.WindowState
+                       Dim goesOn As Boolean? = Nothing
+                       Dim guard As FormClosingEventHandler = Sub(s, e)
+                                                                  goesOn = Not e.Cancel
+                                                                  e.Cancel = True
+                                                              End Sub
+                       AddHandler main.FormClosing, guard
+                       Dim ending = Function(answer As DialogResult) UI.Answering(Sub() main.menuEnd_Click(main.menuEnd, EventArgs.Empty),
+                                                                                   Function(f) If(f.Text = "終了の確認", answer, Choosing(path)(f)))
+                       Try
+                           ClearSettings("Rect")
+                           Dim seen = ending(DialogResult.Cancel)
+                           Assert.Equal({"終了の確認: 現在の編集内容をファイルに保存しますか Yes No Cancel"}, seen)
+                           Assert.False(goesOn)
+                           Assert.True(frmAutoReport.Instance.Visible)
+                           Assert.Equal("", GetSetting("belneDexT", "Rect", "top", ""))
+
+                           seen = ending(DialogResult.Yes)
+                           Assert.Equal(3, seen.Count)
+                           Assert.StartsWith("出力先のファイル名を指定", seen(1))
+                           Assert.StartsWith(gconstProgramName & ": 体験版では保存機能をご利用いただけません。", seen(2))
+                           Assert.False(goesOn)
+                           Assert.False(IO.File.Exists(path))
+                           Assert.Equal("", GetSetting("belneDexT", "Rect", "top", ""))
+
+                           seen = ending(DialogResult.No)
+                           Assert.Single(seen)
+                           Assert.True(goesOn)
+                           Assert.Equal(CStr(CInt(state)), GetSetting("belneDexT", "Rect", "state"))
+                           Assert.Equal(CStr(15 * main.Top), GetSetting("belneDexT", "Rect", "top"))
+                           Assert.Equal(CStr(15 * main.Left), GetSetting("belneDexT", "Rect", "left"))
+                           Assert.Equal(CStr(15 * main.Height), GetSetting("belneDexT", "Rect", "height"))
+                           Assert.Equal(CStr(15 * main.Width), GetSetting("belneDexT", "Rect", "width"))
+
+                           Assert.Equal(0, Timetable.Save(path))
+                           Timetable.Open(path)
+                           goesOn = Nothing
+                           Assert.Empty(ending(DialogResult.Cancel))
+                           Assert.True(goesOn)
+                       Finally
+                           RemoveHandler main.FormClosing, guard
+                           GBolAppClosing = False
+                           main.WindowState = state
+                       End Try
+                   End Sub)
+        Finally
+            restore()
+            restoreRecent()
+            restoreLast()
+            IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ''' <summary>Answers an input box with text typed in and OK, as a user does.</summary>
+    Private Function Typing(ByVal box As Form, ByVal text As String) As DialogResult
+        box.Controls.OfType(Of TextBox)().Single().Text = text
+        box.BeginInvoke(Sub() box.AcceptButton.PerformClick())
+        Return DialogResult.None
+    End Function
+
     ''' <summary>Raises a drag event (OnDragEnter/OnDragDrop) on form with files dropped; returns its effect.</summary>
     Private Function Drag(ByVal form As Form, ByVal raise As String, ParamArray files() As String) As DragDropEffects
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 10, 10, DragDropEffects.Copy, DragDropEffects.None)
@@ -304,6 +527,11 @@ Public Class FileTests
         IO.Directory.CreateDirectory(folder)
         Return folder
     End Function
+
+    ''' <summary>Removes the program's registry section, if it is there.</summary>
+    Private Sub ClearSettings(ByVal section As String)
+        If GetAllSettings("belneDexT", section) IsNot Nothing Then DeleteSetting("belneDexT", section)
+    End Sub
 
     ''' <summary>
     ''' Keeps the program's registry values of section (or only its keys) and returns what puts
