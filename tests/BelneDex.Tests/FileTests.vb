@@ -142,7 +142,7 @@ Public Class FileTests
 
                        kidou = frmKidou.Instance
                        kidou.Show()
-                       UI.Answering(Sub() kidou._Command1_2.PerformClick(), Choosing(a))
+                       UI.ChoosingFile(a, Sub() kidou._Command1_2.PerformClick())
                        Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
                        Assert.Equal(0, JUGYO(1).intDnum(1))
                        Assert.Equal(a, GetSetting("belneDexT", "Recent", "1"))
@@ -150,7 +150,7 @@ Public Class FileTests
                        gstrLastFile = IO.Path.Combine(folder, "消えた.idex")
                        kidou = frmKidou.Instance
                        kidou.Show()
-                       Dim seen = UI.Answering(Sub() kidou._Command1_1.PerformClick(), Choosing(Nothing))
+                       Dim seen = UI.ChoosingFile(Nothing, Sub() kidou._Command1_1.PerformClick())
                        Assert.Contains(seen, Function(m) m.Contains("ファイルを指定して開いて下さい"))
                        Assert.Contains(seen, Function(m) m.StartsWith("時間割データファイル名を指定（入力）"))
                        Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
@@ -332,12 +332,12 @@ Public Class FileTests
                        Dim refusal = gconstProgramName & ": 体験版では保存機能をご利用いただけません。"
                        Dim path = IO.Path.Combine(folder, "新しい.idex")
 
-                       Dim seen = UI.Answering(Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty), Choosing(Nothing))
+                       Dim seen = UI.ChoosingFile(Nothing, Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty))
                        Assert.Single(seen)
                        Assert.StartsWith("出力先のファイル名を指定", seen(0))
                        Assert.Equal(0, gintCHUDAN)
 
-                       seen = UI.Answering(Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty), Choosing(path))
+                       seen = UI.ChoosingFile(path, Sub() main.menuSave_Click(main.menuSave, EventArgs.Empty))
                        Assert.Equal(2, seen.Count)
                        Assert.StartsWith("出力先のファイル名を指定", seen(0))
                        Assert.StartsWith(refusal, seen(1))
@@ -444,8 +444,8 @@ Public Class FileTests
                                                                   e.Cancel = True
                                                               End Sub
                        AddHandler main.FormClosing, guard
-                       Dim ending = Function(answer As DialogResult) UI.Answering(Sub() main.menuEnd_Click(main.menuEnd, EventArgs.Empty),
-                                                                                   Function(f) If(f.Text = "終了の確認", answer, Choosing(path)(f)))
+                       Dim ending = Function(answer As DialogResult) UI.ChoosingFile(path, Sub() main.menuEnd_Click(main.menuEnd, EventArgs.Empty),
+                                                                                      Function(f) If(f.Text = "終了の確認", answer, Timetable.NotSaving(f)))
                        Try
                            ClearSettings("Rect")
                            Dim seen = ending(DialogResult.Cancel)
@@ -502,23 +502,6 @@ Public Class FileTests
         Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, files), 0, 10, 10, DragDropEffects.Copy, DragDropEffects.None)
         CallPrivate(form, raise, e)
         Return e.Effect
-    End Function
-
-    ''' <summary>
-    ''' Answers the program's open and save dialogs (CmnDialogOpen/CmnDialogSave) with path typed
-    ''' in as the file name, or with キャンセル when path is Nothing; other windows as NotSaving.
-    ''' </summary>
-    Private Function Choosing(ByVal path As String) As Func(Of Form, DialogResult)
-        Return Function(f)
-                   Dim field = Function(type As Type, o As Object, name As String) type.GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(o)
-                   Dim dialog = New FileDialog() {mdi2020.Instance.CmnDialogOpen, mdi2020.Instance.CmnDialogSave}.FirstOrDefault(
-                       Function(d) field(GetType(CommonDialog), d, "form") Is f)
-                   If dialog Is Nothing Then Return Timetable.NotSaving(f)
-                   If path IsNot Nothing Then CType(field(GetType(FileDialog), dialog, "fileNameComboBox"), ComboBox).Text = path
-                   Dim button = CType(field(GetType(FileDialog), dialog, If(path Is Nothing, "cancelButton", "openSaveButton")), Button)
-                   f.BeginInvoke(Sub() button.PerformClick())
-                   Return DialogResult.None
-               End Function
     End Function
 
     ''' <summary>A new empty folder under the temp folder.</summary>
