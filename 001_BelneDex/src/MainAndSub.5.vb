@@ -96,7 +96,8 @@ LaboUNLoadAll:
             End If
         Next
 
-        Return Application.OpenForms.Count - 1
+        ' Only windows still shown count: Mono keeps its hidden print status dialogs among the open forms.
+        Return Application.OpenForms.Cast(Of Form)().Count(Function(f) f.Visible) - 1
     End Function
 
     Function subUNLoadAllWithOutAI() As Integer
