@@ -225,7 +225,9 @@ Public Class PrintTests
         Assert.True(backAfterCancel)
         Assert.Empty(ticking)
         Assert.Equal({"class.html", "teach.html", "teach000.html", "teach001.html", "teach002.html"}, IO.Directory.GetFiles(folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
-        Dim page = ReadOutput(classes)
+        ' Names are set in their colours when the colour option (gintJColorFlg, kept in the registry
+        ' from an earlier run) says so: the font tags are left out here.
+        Dim page = Text.RegularExpressions.Regex.Replace(ReadOutput(classes), "</?font[^>]*>", "")
         Assert.Contains("<A NAME=""1-1"">クラス：　1-1</A>", page)
         Assert.Contains("<A NAME=""1-3"">クラス：　1-3</A>", page)
         Assert.DoesNotContain("クラス：　1-2", page)
@@ -246,8 +248,9 @@ Public Class PrintTests
     ''' </summary>
     <Fact>
     Public Sub ImageOutputSavesTheTeacherAndClassListsAsBitmaps()
-        Dim folder = NewFolder()
-        Dim teachers = IO.Path.Combine(folder, "teach.bmp"), classes = IO.Path.Combine(folder, "class.bmp")
+        ' Each bitmap goes to a folder of its own: Mono's file dialog, shown on a folder that holds a
+        ' picture, makes its thumbnail on another thread, and pressing 保存 meanwhile deadlocks it.
+        Dim teachers = IO.Path.Combine(NewFolder(), "teach.bmp"), classes = IO.Path.Combine(NewFolder(), "class.bmp")
         Dim opening As List(Of String) = Nothing, refused As List(Of String) = Nothing
         Dim itemsLeft As Boolean, slots As Integer
         UI.Run(Sub()
