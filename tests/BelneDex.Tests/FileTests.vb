@@ -504,13 +504,6 @@ Public Class FileTests
         Return e.Effect
     End Function
 
-    ''' <summary>A new empty folder under the temp folder.</summary>
-    Private Function NewFolder() As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>Removes the program's registry section, if it is there.</summary>
     Private Sub ClearSettings(ByVal section As String)
         If GetAllSettings("belneDexT", section) IsNot Nothing Then DeleteSetting("belneDexT", section)

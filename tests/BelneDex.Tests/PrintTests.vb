@@ -322,12 +322,6 @@ Public Class PrintTests
                               End Sub)
     End Function
 
-    Private Function NewFolder() As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-out-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>
     ''' A file the program wrote: its text output goes through VB's FileOpen, which writes the ANSI
     ''' code page (Shift_JIS) on Japanese Windows and UTF-8 under Mono.

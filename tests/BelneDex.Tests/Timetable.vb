@@ -193,6 +193,13 @@ Public Module Timetable
         Loop Until If(done Is Nothing, wait.ElapsedMilliseconds > 200, done() OrElse wait.ElapsedMilliseconds > 10000)
     End Sub
 
+    ''' <summary>A new empty folder under the temp folder, for the files a test writes.</summary>
+    Public Function NewFolder() As String
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
     ''' <summary>Closes the program's windows, as a test leaves them (mdi2020 stays).</summary>
     Public Sub CloseAll()
         UI.AnsweringOK(Sub() subUNLoadAll())

@@ -387,12 +387,6 @@ Public Class ToolTests
 
     ' --- helpers ---
 
-    Private Shared Function NewFolder() As String
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "belnedex-tools-" & Guid.NewGuid().ToString("N"))
-        IO.Directory.CreateDirectory(folder)
-        Return folder
-    End Function
-
     ''' <summary>The day-period ("d-p") of each placed piece of JUGYO(lesson), sorted.</summary>
     Private Shared Function Pieces(ByVal lesson As Integer) As String()
         Return Enumerable.Range(1, JUGYO(lesson).numMAX).Where(Function(k) JUGYO(lesson).intDnum(k) > 0).
