@@ -54,6 +54,7 @@ Module Define
     Public GintThrCur As Integer
 
     Public GintFileState As Integer = 1     '0:生成直後 1:保存済・取込済
+    Public GintFileSuccess As Integer       ' written by FunGetIdeFileJ (002 fileinout.vb), read nowhere
 
     Public GBolAppClosing As Boolean = False
 

@@ -383,7 +383,7 @@ L3:
         TenaVFLGL = GetSetting(gconstRegName, "OPTION", "TenaVFLGL", 0)
         TenaVFLGT = GetSetting(gconstRegName, "OPTION", "TenaVFLGT", 1)                    '02/07/20
 
-        gintMASK = fstriNMExpand(GetSetting(gconstRegName, "OPTION", "OPTMASK", "0"))
+        gintMASK = MainAndSub.fstriNMExpand(GetSetting(gconstRegName, "OPTION", "OPTMASK", "0"))
 
         gintTeachMASK = GetSetting(gconstRegName, "OPTION", "OPTMASKT", 0)
         gintSMASK = GetSetting(gconstRegName, "OPTION", "SMASK", 0)
@@ -446,7 +446,7 @@ L3:
             gintOPTGOZEN = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTGOZEN", gintOPTGOZEN)  'ON/0522
             gintTCLSRen = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTTCLSREN", gintTCLSRen)    '02/0801
             gintOPTYOKO = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTYOKO", gintOPTYOKO)
-            gintMASK = fstriNMExpand(GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTMASK", "0"))
+            gintMASK = MainAndSub.fstriNMExpand(GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTMASK", "0"))
             gintTeachMASK = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OPTMASKT", gintTeachMASK)
             gintSMASK = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "SMASK", gintSMASK)
             gintOBIFLG = GetSetting(gconstRegName, "OPTION" & gstrOptReg, "OBIFLG", gintOBIFLG)        '01/07/23

@@ -186,7 +186,7 @@ Partial Public Module FileInOut2
                 ReDim Preserve gstrHour(gintHour)
             End If
             Array.Copy(cb.Clone, 1, gstrHour, 1, cb.Length - 1)
-            gintKihon = fstriNMExpand(KKK(i))
+            gintKihon = MainAndSub.fstriNMExpand(KKK(i))
             i = i + 1   'EEEE
             'オプション　見出し
             cb = Split(KKK(i), ",")           '操作説明　≒ 見出し
@@ -255,7 +255,7 @@ Partial Public Module FileInOut2
             Else
                 gintTCLSRen = 0
             End If
-            gintMASK = fstriNMExpand(cb(3))
+            gintMASK = MainAndSub.fstriNMExpand(cb(3))
             i = i + 1   'EEEE
             cb = KKK(i).Split(",")           'gintAutoNUM,gintLCNT,gintTEIANColor,gintJColorFlg
             gintAutoNUM = CInt(cb(0))
@@ -304,7 +304,7 @@ Partial Public Module FileInOut2
                 dt = KKK(i).Split(",")                '0 intLOCK, 1 strZoku4 = ""
                 Class_Renamed(j).iLock = CInt(dt(0))
                 Class_Renamed(j).strZoku4 = ""              'オプションは一旦クリア
-                Class_Renamed(j).iOPT = fstriNMExpand(CStr(dt(1)))
+                Class_Renamed(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(1)))
                 Call ilColorJunCONV(Class_Renamed(j).iOPT, Class_Renamed(j).lngColor, Class_Renamed(j).intPRTJun)
                 '各クラス項目埋め込み終了
                 'ここからクラスマスク初期化のためのデータ形成
@@ -350,7 +350,7 @@ Partial Public Module FileInOut2
                 dt = KKK(i).Split(",")
                 Room(j).iLock = CInt(dt(0))
                 Room(j).strZoku4 = ""               'オプションは一旦クリア
-                Room(j).iOPT = fstriNMExpand(CStr(dt(1)))
+                Room(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(1)))
                 Call ilColorJunCONV(Room(j).iOPT, Room(j).lngColor, Room(j).intPRTJun)
                 i = i + 1   'change EEEE
                 i = i + 1   'OPEE
@@ -395,7 +395,7 @@ Partial Public Module FileInOut2
                 ' Rooms are read before lessons, so gintRoom is final here. A lesson room index
                 ' past the room count falls back to 0.
                 If Lesson(j).intRoom > gintRoom Then Lesson(j).intRoom = 0
-                Lesson(j).iOPT = fstriNMExpand(CStr(dt(1)))
+                Lesson(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(1)))
                 Call ilColorJunCONV(Lesson(j).iOPT, Lesson(j).lngColor, Lesson(j).intPRTJun)
                 Lesson(j).intNOCount = Lesson(j).iOPT.iNM(0, 8)
                 ' The option is stored as 1 or 2, and subtracting 1 gives 0 or 1. Any other stored
@@ -481,7 +481,7 @@ Partial Public Module FileInOut2
                 Teach(j).optMAX = CInt(dt(1))
                 Teach(j).optMASK = CInt(dt(2))
                 Teach(j).iLock = CInt(dt(3))
-                Teach(j).iOPT = fstriNMExpand(CStr(dt(4)))
+                Teach(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(4)))
                 ' A length of 0 is raised to 1.
                 If Teach(j).intLEN = 0 Then
                     Teach(j).intLEN = 1
@@ -539,7 +539,7 @@ Partial Public Module FileInOut2
                 i = i + 1   '	0	0	-1	/     'iLOCK, iOPT()
                 dt = KKK(i).Split(",")
                 Sentaku(j).iLock = CInt(dt(0))
-                Sentaku(j).iOPT = fstriNMExpand(CStr(dt(1))).iNM.Clone
+                Sentaku(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(1))).iNM.Clone
                 i = i + 1   'EEEE
                 ' This line holds only the entry count. Entries 0 to intCRLTMAX take 3 lines each,
                 ' and entries past 50 are skipped 3 lines at a time. For example, 53 skips 9 lines
@@ -731,7 +731,7 @@ Partial Public Module FileInOut2
                 i = i + 1   '	0	0	-1	/     'iLOCK
                 dt = KKK(i).Split(",")           'iLOCK, iOPT()
                 JUGYO(j).iLock = CInt(dt(0))
-                JUGYO(j).iOPT = fstriNMExpand(CStr(dt(1))).iNM.Clone
+                JUGYO(j).iOPT = MainAndSub.fstriNMExpand(CStr(dt(1))).iNM.Clone
                 i = i + 1   'EEEE
                 dt = KKK(i).Split(",")
                 JUGYO(j).CRLT(0).intC = CInt(dt(0))

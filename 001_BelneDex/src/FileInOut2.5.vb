@@ -181,7 +181,7 @@ TryNewFile1:
                     Array.Copy(vSpilt.Clone, 1, gstrHour, 1, vSpilt.Length - 1)
 
                     '基本設定
-                    gintKihon = fstriNMExpand(sFile(iii))
+                    gintKihon = MainAndSub.fstriNMExpand(sFile(iii))
                     iii = iii + 1
                 Else
                     ' Skips the five lines the H branch reads: schools, name, days, hours and base
@@ -355,7 +355,7 @@ TryNewFile1:
                         Class_Renamed(iiii).iLock = CInt(value(0))  'ロック度合い
                         Class_Renamed(iiii).strZoku4 = ""
 
-                        ili = fstriNMExpand(value(1))
+                        ili = MainAndSub.fstriNMExpand(value(1))
                         ' Each record gets its own copy of the base settings array, so changes to
                         ' one record leave gintKihon and other records unchanged.
                         Class_Renamed(iiii).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
@@ -425,7 +425,7 @@ TryNewFile1:
 
                         Room(iiii).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
 
-                        ili = fstriNMExpand(value(1))
+                        ili = MainAndSub.fstriNMExpand(value(1))
                         colorSet.ilColorJunCONV(ili, Room(iiii).lngColor, Room(iiii).intPRTJun)
 
                         iii = iii + 1
@@ -512,7 +512,7 @@ TryNewFile1:
 
                         Lesson(iiii).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
 
-                        ili = fstriNMExpand(value(1))
+                        ili = MainAndSub.fstriNMExpand(value(1))
                         colorSet.ilColorJunCONV(ili, Lesson(iiii).lngColor, Lesson(iiii).intPRTJun)
 
                         ' These settings are stored as 1 or 2 and mapped to 0 or 1; any other
@@ -621,7 +621,7 @@ TryNewFile1:
                         Teach(iiii).optMASK = CInt(value(2))
                         Teach(iiii).iLock = CInt(value(3))  'ロック度合い
 
-                        ili = fstriNMExpand(value(4))
+                        ili = MainAndSub.fstriNMExpand(value(4))
 
                         Teach(iiii).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
                         '時数０は１として計算する
@@ -706,7 +706,7 @@ TryNewFile1:
 
                         Sentaku(iiii).iOPT = CType(gintKihon.iNM.Clone, Integer(,))
 
-                        ili = fstriNMExpand(value(1))
+                        ili = MainAndSub.fstriNMExpand(value(1))
 
                         iii = iii + 1
 

@@ -138,7 +138,7 @@ Partial Module fileinout
             ' The last header field is the default option table, which is later cloned into each
             ' merged record.
             Input(intFILE, strzzz)
-            gintKihon = fstriNMExpand(strzzz)
+            gintKihon = MainAndSub.fstriNMExpand(strzzz)
         Else
             ' Input is sequential, so an unselected section must still be read field by field.
             ' This branch consumes the same 42 fields as the 'H' branch and must change with it.
@@ -289,7 +289,7 @@ Partial Module fileinout
                     Class_Renamed(I).intRoom = intAllRoom + intCNT
                     Input(intFILE, Class_Renamed(I).iLock)
                     Input(intFILE, strzzz)
-                    tblExp = fstriNMExpand(strzzz)
+                    tblExp = MainAndSub.fstriNMExpand(strzzz)
                     ilColorJunCONV(tblExp, Class_Renamed(I).lngColor, Class_Renamed(I).intPRTJun)
                     ' The school field read above is replaced, so every merged record belongs to
                     ' gstrGakkoFLG.
@@ -378,7 +378,7 @@ Partial Module fileinout
                     End If
                     Input(intFILE, Room(I).iLock)
                     Input(intFILE, strzzz)
-                    tblExp = fstriNMExpand(strzzz)
+                    tblExp = MainAndSub.fstriNMExpand(strzzz)
                     ilColorJunCONV(tblExp, Room(I).lngColor, Room(I).intPRTJun)
                     Room(I).strsCHOOL = gstrGakkoFLG
                     Room(I).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
@@ -457,7 +457,7 @@ Partial Module fileinout
                     End If
                     Input(intFILE, Lesson(I).iLock)
                     Input(intFILE, strzzz)
-                    tblExp = fstriNMExpand(strzzz)
+                    tblExp = MainAndSub.fstriNMExpand(strzzz)
                     ilColorJunCONV(tblExp, Lesson(I).lngColor, Lesson(I).intPRTJun)
                     ' Flags in tblExp are stored as 1 or 2 and become 0 or 1, and any other value
                     ' falls back to 0. For example, iNM(0, 7) = 2 gives int2PerDay 1, while 0 or 3
@@ -598,7 +598,7 @@ Partial Module fileinout
                     Input(intFILE, Teach(I).optMASK)
                     Input(intFILE, Teach(I).iLock)
                     Input(intFILE, strzzz)
-                    tblExp.iNM = CType(fstriNMExpand(strzzz).iNM.Clone, Integer(,))
+                    tblExp.iNM = CType(MainAndSub.fstriNMExpand(strzzz).iNM.Clone, Integer(,))
                     ilColorJunCONV(tblExp, Teach(I).lngColor, Teach(I).intPRTJun)
                     Teach(I).strsCHOOL = gstrGakkoFLG
                     Teach(I).iOPT.iNM = CType(gintKihon.iNM.Clone, Integer(,))
@@ -679,7 +679,7 @@ Partial Module fileinout
                     Sentaku(I).intNum = intAllSJyu + intCntTch2
                     Input(intFILE, Sentaku(I).iLock)
                     Input(intFILE, strzzz)
-                    tblExp = fstriNMExpand(strzzz)
+                    tblExp = MainAndSub.fstriNMExpand(strzzz)
                     ilColorJunCONV(tblExp, Sentaku(I).lngColor, Sentaku(I).intPRTJun)
                     Sentaku(I).iOPT = CType(gintKihon.iNM.Clone, Integer(,))
 

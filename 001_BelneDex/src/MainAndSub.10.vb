@@ -15,7 +15,7 @@ Partial Module MainAndSub
         Dim intCnt As Integer
 
         errJUGYO = 0
-        errSJUGYO = 0
+        AIgogo.errSJUGYO = 0
         gintKOMA = 0
         gintNOKORI = 0
         If gintJyugyo > 0 Then
@@ -146,7 +146,7 @@ Partial Module MainAndSub
                 If Sentaku(intSCnt).intCRLTMAX > 0 Then
                     For intCnt = 1 To Sentaku(intSCnt).intCRLTMAX
                         If Sentaku(intSCnt).CRLT(intCnt).intC = 0 Or Sentaku(intSCnt).CRLT(intCnt).intR = 0 Or Sentaku(intSCnt).CRLT(intCnt).intL = 0 Or Sentaku(intSCnt).CRLT(intCnt).intT = 0 Then 'エラー
-                            errSJUGYO = errSJUGYO + 1
+                            AIgogo.errSJUGYO = AIgogo.errSJUGYO + 1
                             ' errSJUGYO counts every incomplete row, but intFlg limits the log to
                             ' one line per Sentaku entry, built from its first incomplete row.
                             If intFlg = 0 Then
@@ -250,7 +250,7 @@ Partial Module MainAndSub
         Dim intCnt As Integer
 
         errJUGYO = 0
-        errSJUGYO = 0
+        AIgogo.errSJUGYO = 0
         gintKOMA = 0
         gintNOKORI = 0
 

@@ -191,7 +191,7 @@ Partial Module fileinout
 
             Array.Copy(strh, 1, gstrHour, 1, 16)
 
-            gintKihon = (fstriNMExpand(strs(6)))  '7
+            gintKihon = (MainAndSub.fstriNMExpand(strs(6)))  '7
 
             strh = Split(strs(7), ",")       '7
             strStr = strh(0)
@@ -235,7 +235,7 @@ Partial Module fileinout
                 gintTCLSRen = 0
             End If
 
-            gintMASK = fstriNMExpand(strh(3))
+            gintMASK = MainAndSub.fstriNMExpand(strh(3))
             ' str1 is left-padded to four digits and read from its last four. For "1234",
             ' gintAutoNUM is 12, gintLCNT is 3 and gintTEIANColor is 4. For "5", the padded
             ' value "0005" gives 0, 0 and 5.
@@ -305,7 +305,7 @@ Partial Module fileinout
                 ii = strs(iBufPtr).Split(",")       '11
                 Class_Renamed(i).iLock = ii(0)
                 Class_Renamed(i).strZoku4 = ""
-                Class_Renamed(i).iOPT = fstriNMExpand(ii(1))   '7
+                Class_Renamed(i).iOPT = MainAndSub.fstriNMExpand(ii(1))   '7
                 ilColorJunCONV(Class_Renamed(i).iOPT, Class_Renamed(i).lngColor,
                                      Class_Renamed(i).intPRTJun)
                 If Class_Renamed(i).iOPT.iNM(0, 7) = 2 Then
@@ -361,7 +361,7 @@ Partial Module fileinout
                 ii = strs(iBufPtr).Split(",")  '17
                 Room(i).iLock = ii(0)
                 Room(i).strZoku4 = ""
-                Room(i).iOPT = fstriNMExpand(ii(1))  '7
+                Room(i).iOPT = MainAndSub.fstriNMExpand(ii(1))  '7
                 ilColorJunCONV(Room(i).iOPT, Room(i).lngColor, Room(i).intPRTJun)
             Next i
             ' 2018.10.30　色番号フラグを追加
@@ -418,7 +418,7 @@ Partial Module fileinout
                     Lesson(i).intRoom = 0
                 End If
 
-                Lesson(i).iOPT = fstriNMExpand(ii(1))
+                Lesson(i).iOPT = MainAndSub.fstriNMExpand(ii(1))
                 ilColorJunCONV(Lesson(i).iOPT, Lesson(i).lngColor, Lesson(i).intPRTJun)
                 Lesson(i).intNOCount = Lesson(i).iOPT.iNM(0, 8)
 
@@ -511,7 +511,7 @@ Partial Module fileinout
                 ' optRENBRK is always 1 after loading, whatever the file holds.
                 Teach(i).optRENBRK = 1                 'v16.05.09
 
-                Teach(i).iOPT = fstriNMExpand(ii(4))
+                Teach(i).iOPT = MainAndSub.fstriNMExpand(ii(4))
                 If Teach(i).intLEN = 0 Then Teach(i).intLEN = 1
                 ' For a teacher, intRoom is checked against the class count, not the room
                 ' count. A value out of range clears both intRoom and strZoku3.
@@ -568,7 +568,7 @@ Partial Module fileinout
                 Sentaku(i).iLock = ii(0)
                 ' Only the iNM array of the expanded option is stored here, unlike the class,
                 ' room, subject and teacher entries, which keep the whole result.
-                Sentaku(i).iOPT = fstriNMExpand(ii(1)).iNM.Clone ' 7
+                Sentaku(i).iOPT = MainAndSub.fstriNMExpand(ii(1)).iNM.Clone ' 7
                 '---------------------------------------------------
                 iBufPtr = iBufPtr + 1
                 ' intCRLTMAX is an inclusive upper index, so intCRLTMAX+1 resource rows
@@ -752,7 +752,7 @@ Partial Module fileinout
                 ii = strs(iBufPtr).Split(",")
 
                 JUGYO(i).iLock = ii(0)
-                JUGYO(i).iOPT = fstriNMExpand(ii(1)).iNM.Clone ' 7
+                JUGYO(i).iOPT = MainAndSub.fstriNMExpand(ii(1)).iNM.Clone ' 7
 
                 iBufPtr = iBufPtr + 1 '42 39
                 ii = strs(iBufPtr).Split(",")

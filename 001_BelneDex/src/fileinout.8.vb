@@ -106,7 +106,7 @@ Partial Module fileinout
         Input(fileP, gstrHour(16))
 
         Input(fileP, Dummyline)
-        gintKihon = fstriNMExpand(Dummyline)
+        gintKihon = MainAndSub.fstriNMExpand(Dummyline)
         Input(fileP, Dummyline)
         Input(fileP, nok)
         If Dummyline <> "OPTION:" Then
@@ -142,7 +142,7 @@ Partial Module fileinout
         Else
             gintTCLSRen = 0
         End If
-        gintMASK = fstriNMExpand(Dummyline)
+        gintMASK = MainAndSub.fstriNMExpand(Dummyline)
 
         ' Padding with "0000" lets a short strBUF10 still yield digits. The last four digits are
         ' read as: two digits for AutoNUM, one for LCNT, one for TEIANColor. For example, "123"
@@ -205,7 +205,7 @@ Partial Module fileinout
             Input(fileP, Dummyline)
 
             Class_Renamed(j).strZoku4 = ""
-            Class_Renamed(j).iOPT = fstriNMExpand(Dummyline)
+            Class_Renamed(j).iOPT = MainAndSub.fstriNMExpand(Dummyline)
             Call ilColorJunCONV(Class_Renamed(j).iOPT, Class_Renamed(j).lngColor, Class_Renamed(j).intPRTJun)
             If Class_Renamed(j).iOPT.iNM(0, 7) = 2 Then
                 Class_Renamed(j).optMASK = 1
@@ -248,7 +248,7 @@ Partial Module fileinout
             Input(fileP, Room(j).iLock)
             Input(fileP, Dummyline)
             Room(j).strZoku4 = ""
-            Room(j).iOPT = fstriNMExpand(Dummyline)
+            Room(j).iOPT = MainAndSub.fstriNMExpand(Dummyline)
             Call ilColorJunCONV(Room(j).iOPT, Room(j).lngColor, Room(j).intPRTJun)
         Next j
 
@@ -298,7 +298,7 @@ Partial Module fileinout
                 Lesson(j).intRoom = 0
             End If
 
-            Lesson(j).iOPT = fstriNMExpand(Dummyline)
+            Lesson(j).iOPT = MainAndSub.fstriNMExpand(Dummyline)
             Call ilColorJunCONV(Lesson(j).iOPT, Lesson(j).lngColor, Lesson(j).intPRTJun)
 
             Lesson(j).intNOCount = Lesson(j).iOPT.iNM(0, 8)
@@ -376,7 +376,7 @@ Partial Module fileinout
             Input(fileP, Teach(j).optMASK)
             Input(fileP, Teach(j).iLock)
             Input(fileP, Dummyline)
-            Teach(j).iOPT = fstriNMExpand(Dummyline)
+            Teach(j).iOPT = MainAndSub.fstriNMExpand(Dummyline)
 
             ' A stored length of 0 is treated as 1.
             If Teach(j).intLEN = 0 Then Teach(j).intLEN = 1
@@ -432,7 +432,7 @@ Partial Module fileinout
 
             ' Clone gives each entry its own option array instead of sharing the one returned by
             ' fstriNMExpand.
-            Sentaku(j).iOPT = fstriNMExpand(Dummyline).iNM.Clone
+            Sentaku(j).iOPT = MainAndSub.fstriNMExpand(Dummyline).iNM.Clone
             Input(fileP, Sentaku(j).intCRLTMAX)
             For i = 0 To Sentaku(j).intCRLTMAX
                 Sentaku(j).JName(0) = "" 'push 1.17.5.3  2020/10/25
@@ -585,7 +585,7 @@ Partial Module fileinout
             Input(fileP, JUGYO(j).iLock)
             Input(fileP, Dummyline)
 
-            JUGYO(j).iOPT = fstriNMExpand(Dummyline).iNM.Clone
+            JUGYO(j).iOPT = MainAndSub.fstriNMExpand(Dummyline).iNM.Clone
             Input(fileP, JUGYO(j).CRLT(0).intC)
             Input(fileP, JUGYO(j).CRLT(0).intL)
             Input(fileP, JUGYO(j).CRLT(0).intR)

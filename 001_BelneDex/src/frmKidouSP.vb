@@ -35,7 +35,7 @@ Partial Public Class frmKidouSP
             If LCase(VB.Right(Trim(gstrDataFileName), 3)) = "ide" OrElse LCase(VB.Right(Trim(gstrDataFileName), 4)) = "idex" Then
                 If funGetIdeFile(gstrDESTPATH) = 0 Then
                     mdi2020.Instance.Text = "イデアのＡＩ時間割 2021 Pro 体験版　" & gstrDataFileName
-                    subPutRecentFiles(gstrDataPathName + gstrDataFileName)
+                    MainAndSub.subPutRecentFiles(gstrDataPathName + gstrDataFileName)
                 Else
                     mdi2020.Instance.Text = "イデアのＡＩ時間割 2021 Pro 体験版　" & gstrDataFileName & "（エラー）"
                     ' On a read error the path is cleared and the method exits before

@@ -410,7 +410,7 @@ gtnext:     Next
                     For j = 1 To MSentaku(i).intCRLTMAX
                         If MSentaku(i).CRLT(j).intC = 0 Or MSentaku(i).CRLT(j).intR = 0 Or MSentaku(i).CRLT(j).intL = 0 Or MSentaku(i).CRLT(j).intT = 0 Then
                             'error
-                            errSJUGYO = errSJUGYO + 1
+                            AIgogo.errSJUGYO = AIgogo.errSJUGYO + 1
                             errflg = 1
                         End If
                     Next
@@ -418,7 +418,7 @@ gtnext:     Next
                     If errflg = 0 Then
                         If MSentaku(i).numMAX = 0 Then
                             'error
-                            errSJUGYO = errSJUGYO + 1
+                            AIgogo.errSJUGYO = AIgogo.errSJUGYO + 1
 
                         Else
 

@@ -416,7 +416,7 @@ Partial Public Class mdi2020
                             Me.Text = "ミライのＡＩ時間割 2021 Pro 体験版" & "　" & gstrDataFileName
                             gintModeFLG = 2
                             subMenuSET()
-                            subPutRecentFiles(gstrDataPathName & gstrDataFileName)
+                            MainAndSub.subPutRecentFiles(gstrDataPathName & gstrDataFileName)
                             RegSort(0)
                             SetREPandTena()
                         Else

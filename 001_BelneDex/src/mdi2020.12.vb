@@ -37,7 +37,7 @@ Partial Public Class mdi2020
         If strPath = "" Then Exit Sub
         ' The chosen file goes to the top of the recent list, and RecentOpen(1) then opens it the
         ' same way a recent-file item does (save prompt, load, title, recent menu, SetREPandTena).
-        subPutRecentFiles(strPath)
+        MainAndSub.subPutRecentFiles(strPath)
         RecentOpen(1)
     End Sub
 
@@ -67,7 +67,7 @@ Partial Public Class mdi2020
         If funPutIdeFile(strPath) = 0 Then
             SeparatePathAndFile(strPath, gstrDataPathName, gstrDataFileName)
             Me.Text = gconstProgramName & gstrDataFileName
-            subPutRecentFiles(strPath)
+            MainAndSub.subPutRecentFiles(strPath)
             RegSort(0)
             gintUpdateFlg = 0
         Else

@@ -297,7 +297,7 @@ Partial Public Class mdi2020
 
             ' The path comes from the registry slot numbered index.
             xFNAME = GetSetting("belneDexT", "Recent", CStr(index))
-            subPutRecentFiles(xFNAME)
+            MainAndSub.subPutRecentFiles(xFNAME)
 
             'ファイルの先頭に移動
 

@@ -117,8 +117,8 @@ Public Class FileTests
                        Assert.Equal(0, Timetable.Save(b))
                        ' As earlier runs left them: b, then a last.
                        ClearSettings("Recent")
-                       subPutRecentFiles(b)
-                       subPutRecentFiles(a)
+                       MainAndSub.subPutRecentFiles(b)
+                       MainAndSub.subPutRecentFiles(a)
                        subGetReg(0)
 
                        Dim kidou = frmKidou.Instance
@@ -299,7 +299,7 @@ Public Class FileTests
                        SeparatePathAndFile(Trim(sbuf), gstrDataPathName, gstrDataFileName)
                        gstrDESTPATH = Trim(sbuf)
                        Assert.Equal(0, fileinout.funGetIdeFile(gstrDESTPATH))
-                       subPutRecentFiles(gstrDataPathName & gstrDataFileName)
+                       MainAndSub.subPutRecentFiles(gstrDataPathName & gstrDataFileName)
                        SetREPandTena()
 
                        Assert.Equal(before, Describe())

@@ -621,10 +621,10 @@ Public Class OptionTests
                            Dim cell = New MouseEventArgs(MouseButtons.Left, 1, CInt(f.Picture1.ClientRectangle.Width / gintDay * 1.5), CInt(f.Picture1.ClientRectangle.Height / gintHour * 2.5), 0)
                            up.Invoke(f.Picture1, {cell})
                            Assert.Equal(1, gintMASK.iNM(2, 3))
-                           Assert.Equal(1, fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
+                           Assert.Equal(1, MainAndSub.fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
                            up.Invoke(f.Picture1, {cell})
                            Assert.Equal(0, gintMASK.iNM(2, 3))
-                           Assert.Equal(0, fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
+                           Assert.Equal(0, MainAndSub.fstriNMExpand(Reg("OPTION", "OPTMASK")).iNM(2, 3))
                            f.Command4.PerformClick()
                            Assert.False(f.Picture5.Visible)
 

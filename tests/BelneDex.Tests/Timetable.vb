@@ -161,7 +161,7 @@ Public Module Timetable
     ''' </summary>
     Public Function Open(ByVal path As String) As List(Of String)
         Return UI.Answering(Sub()
-                                subPutRecentFiles(path)
+                                MainAndSub.subPutRecentFiles(path)
                                 mdi2020.Instance.RecentOpen(1)
                                 Settle()
                             End Sub,
