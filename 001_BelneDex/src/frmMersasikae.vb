@@ -471,12 +471,13 @@ Public Class frmMersasikae
     '
     Private Sub frmsasikae_FormClosing(ByVal eventSender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' modeFLG 1 is set only by a double-click change, and then the user is asked. MsgBox
-        ' returns 6 for Yes, 7 for No and 2 for Cancel. Cancel keeps the form open. Drag swaps
-        ' leave modeFLG as it was, so closing by the window box after drags alone (still 2 from
-        ' Load) discards them.
+        ' returns 6 for Yes, 7 for No and 2 for Cancel. Cancel keeps the form open, and modeFLG 1
+        ' so that the next close asks again. Drag swaps leave modeFLG as it was, so closing by the
+        ' window box after drags alone (still 2 from Load) discards them.
         If modeFLG = 1 Then
             modeFLG = MsgBox("一括入替えを行いますか", MsgBoxStyle.YesNoCancel, "終了")
             If modeFLG = 2 Then
+                modeFLG = 1
                 e.Cancel = True
                 Exit Sub
             End If

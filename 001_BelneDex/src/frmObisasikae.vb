@@ -683,14 +683,14 @@ Partial Public Class frmObisasikae
 
     ''' <summary>
     ''' modeFLG 1 means the grid was edited without pressing execute, and the Yes/No/Cancel answer
-    ''' (6, 7 or 2) replaces it. Cancel keeps the form open. No (7) and 2 close without changes. 0
-    ''' and 6 confirm and apply.
+    ''' (6, 7 or 2) replaces it. Cancel keeps the form open and modeFLG 1, so the next close asks
+    ''' again. No (7) and 2 close without changes. 0 and 6 confirm and apply.
     ''' </summary>
     Private Sub frmsasikae_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If modeFLG = 1 Then
             Dim XX, YY, ZZ As Short
             modeFLG = MsgBox("帯スライド処理を行いますか", MsgBoxStyle.YesNoCancel, "終了")
-            If modeFLG = 2 Then eventArgs.Cancel = True : Exit Sub
+            If modeFLG = 2 Then eventArgs.Cancel = True : modeFLG = 1 : Exit Sub
         End If
         Select Case modeFLG
             Case 7, 2

@@ -261,7 +261,8 @@ Public Class ToolTests
     ''' 一括入替え (frmMersasikae) moves the placed pieces with what is dragged: a day header onto
     ''' another swaps the two days, a period header the two periods, a cell another cell; a cell
     ''' double-clicked takes the day and period chosen in frmMerDayHourSet. OK applies it all (and
-    ''' a block split apart becomes single pieces); キャンセル changes nothing.
+    ''' a block split apart becomes single pieces); キャンセル changes nothing. Closing after a
+    ''' change asks, and キャンセル there keeps the window and the change until the next close.
     ''' </summary>
     <Fact>
     Public Sub BulkSwapMovesThePlacedPieces()
@@ -290,14 +291,17 @@ Public Class ToolTests
                    Assert.Equal({20, 20}, JUGYO(6).intHOPT.Skip(1).Take(2).Select(Function(o) CInt(o)))
                    Assert.Equal(4, JUGYO(1).numMAX)
 
-                   ' 水1 takes what is on 木2.
+                   ' 水1 takes what is on 木2; closed, キャンセル keeps the window and the change, and
+                   ' the next close asks again.
                    Dim seen = SwapWindow(Sub(f, w, h)
                                              Dim cell As New Drawing.Point(CInt(2.5 * w), CInt(0.5 * h))
                                              Drag(f.Picture1, cell, cell)
                                              CallPrivate(f.Picture1, "OnDoubleClick", EventArgs.Empty)
                                              f.Close()
-                                         End Sub)
-                   Assert.Contains(seen, Function(s) s.Contains("一括入替えを行いますか"))
+                                             Assert.True(f.Visible)
+                                             f.Close()
+                                         End Sub, cancels:=1)
+                   Assert.Equal(2, seen.Where(Function(s) s.Contains("一括入替えを行いますか")).Count())
                    Assert.Equal({"3-1", "4-2"}, Pieces(1))
                    Timetable.CloseAll()
                End Sub)
@@ -308,8 +312,8 @@ Public Class ToolTests
     ''' (frmObisasikae) numbers the band periods from the start number on and moves every piece to
     ''' the period that now carries its band, past a fixed period, which becomes a lesson of its own
     ''' for every class and teacher; a cell double-clicked takes the band chosen in frmObiDayHourSet.
-    ''' Unplaced pieces stay. A start number outside the bands, and a double click on a fixed period,
-    ''' are refused with messages.
+    ''' Unplaced pieces stay. Closing after a change asks as 一括入替え does. A start number outside
+    ''' the bands, and a double click on a fixed period, are refused with messages.
     ''' </summary>
     <Fact>
     Public Sub BandSlideMovesThePiecesWithTheirBands()
@@ -350,10 +354,17 @@ Public Class ToolTests
                                                                      CallPrivate(slide.Picture1, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, cell.X, cell.Y, 0))
                                                                      CallPrivate(slide.Picture1, "OnDoubleClick", EventArgs.Empty)
                                                                  Next
+                                                                 ' 月5 dragged onto 月4 and back; closed, キャンセル keeps the
+                                                                 ' window and the changes, and the next close asks again.
+                                                                 Drag(slide.Picture1, New Drawing.Point(CInt(0.5 * w), CInt(4.5 * h)), New Drawing.Point(CInt(0.5 * w), CInt(3.5 * h)))
+                                                                 Drag(slide.Picture1, New Drawing.Point(CInt(0.5 * w), CInt(3.5 * h)), New Drawing.Point(CInt(0.5 * w), CInt(4.5 * h)))
+                                                                 slide.Close()
+                                                                 slide.Close()
                                                                  slide._Command1_0.PerformClick()
                                                              End Sub)
                                                Return DialogResult.None
                                            End If
+                                           If f.Text = "終了" Then Return DialogResult.Cancel
                                            If TypeOf f Is frmObiDayHourSet Then
                                                f.BeginInvoke(Sub()
                                                                  Dim pick = CType(f, frmObiDayHourSet)
@@ -367,6 +378,7 @@ Public Class ToolTests
                                            Return Timetable.NotSaving(f)
                                        End Function)
                    Assert.Contains(seen, Function(s) s.Contains("固定の時間の設定済みです"))
+                   Assert.Equal(2, seen.Where(Function(s) s.Contains("帯スライド処理を行いますか")).Count())
                    Assert.Contains(seen, Function(s) s.Contains("帯スライドを実行しますか"))
                    ' From 月1 on the periods carry bands 7, 8, ... (水6, fixed, left out; 30 wraps
                    ' to 1): 火1's piece (band 7) is on 月1, 月1's (1) on 金2, 金2-3's (26, 27) on
@@ -408,9 +420,10 @@ Public Class ToolTests
 
     ''' <summary>
     ''' Opens 一括入替え (modeless) and lets act drag, click and close it (given the form and its
-    ''' cell width and height); the messages are answered OK/Yes, frmMerDayHourSet with 木曜日 2.
+    ''' cell width and height); the messages are answered OK/Yes (the first cancels 「終了」 boxes
+    ''' キャンセル) and frmMerDayHourSet with 木曜日 2.
     ''' </summary>
-    Private Shared Function SwapWindow(ByVal act As Action(Of frmMersasikae, Double, Double)) As List(Of String)
+    Private Shared Function SwapWindow(ByVal act As Action(Of frmMersasikae, Double, Double), Optional ByVal cancels As Integer = 0) As List(Of String)
         Return UI.Answering(Sub()
                                 mdi2020.Instance.menuketuSASIKAE.PerformClick()
                                 Dim f = Application.OpenForms.OfType(Of frmMersasikae)().Single()
@@ -427,6 +440,7 @@ Public Class ToolTests
                                                   End Sub)
                                     Return DialogResult.None
                                 End If
+                                If f.Text = "終了" AndAlso cancels > 0 Then cancels -= 1 : Return DialogResult.Cancel
                                 Return Timetable.NotSaving(f)
                             End Function)
     End Function
