@@ -166,6 +166,9 @@ Partial Public Class frmObisasikae
         Next D
         '帯の位置座標を直す
         For TT = 1 To Define.gintJyugyo
+            ' Pieces whose band no cell carries (a fixed period took its cell) stay as unplaced
+            ' entries: the emptied entries past the placed ones are counted back in.
+            If ketugou.MJUGYO(TT).numMAX < Define.JUGYO(TT).numMAX Then ketugou.MJUGYO(TT).numMAX = Define.JUGYO(TT).numMAX
             For K = 1 To ketugou.MJUGYO(TT).numMAX
                 ' HOPT is first reduced to its family: below 19 becomes 10, otherwise 20. Within a
                 ' family, +0 is a lone period, +1 the first of a run, +2 a middle and +3 the last.
@@ -224,6 +227,7 @@ Partial Public Class frmObisasikae
             Define.JUGYO(TT) = ketugou.MJUGYO(TT).Clones
         Next TT
         For TT = 1 To Define.gintSJyugyo
+            If ketugou.MSentaku(TT).numMAX < Define.Sentaku(TT).numMAX Then ketugou.MSentaku(TT).numMAX = Define.Sentaku(TT).numMAX
             For K = 1 To ketugou.MSentaku(TT).numMAX
                 ' Selection lessons use the same scheme, with the 30 and 40 families and a
                 ' threshold of 39.

@@ -312,8 +312,9 @@ Public Class ToolTests
     ''' (frmObisasikae) numbers the band periods from the start number on and moves every piece to
     ''' the period that now carries its band, past a fixed period, which becomes a lesson of its own
     ''' for every class and teacher; a cell double-clicked takes the band chosen in frmObiDayHourSet.
-    ''' Unplaced pieces stay. Closing after a change asks as 一括入替え does. A start number outside
-    ''' the bands, and a double click on a fixed period, are refused with messages.
+    ''' Unplaced pieces stay, and so do (unplaced) those of a band no period carries. Closing after a
+    ''' change asks as 一括入替え does. A start number outside the bands, and a double click on a
+    ''' fixed period, are refused with messages.
     ''' </summary>
     <Fact>
     Public Sub BandSlideMovesThePiecesWithTheirBands()
@@ -322,6 +323,18 @@ Public Class ToolTests
                    Timetable.Place(1, 1, 1)
                    Timetable.Place(2, 2, 1)
                    Timetable.Place(6, 5, 2)
+                   Timetable.Place(3, 1, 6)
+                   ' 選択A on 金5, placed in 選択授業の設定 as Place does in 授業の設定.
+                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+                   Dim elective = frmSJyugyo.Instance
+                   elective.Picture1_Paint(elective.Picture1)
+                   Dim fri5 As New MouseEventArgs(MouseButtons.Left, 1, CInt(4.5 * elective.Picture1.ClientRectangle.Width / 5 * 0.98), CInt(4.5 * elective.Picture1.ClientRectangle.Height / 6 * 0.98), 0)
+                   UI.AnsweringOK(Sub()
+                                      CallPrivate(elective.Picture1, "OnMouseDown", fri5)
+                                      CallPrivate(elective.Picture1, "OnMouseUp", fri5)
+                                  End Sub)
+                   elective.Close()
+                   Assert.Equal(5, Sentaku(1).intDnum(1))
                    mdi2020.Instance.menuObiO_Click(mdi2020.Instance.menuObiO, EventArgs.Empty)
                    Dim o = Application.OpenForms.OfType(Of frmObiOption)().Single()
                    Dim seen = UI.AnsweringOK(Sub()
@@ -382,12 +395,15 @@ Public Class ToolTests
                    Assert.Contains(seen, Function(s) s.Contains("帯スライドを実行しますか"))
                    ' From 月1 on the periods carry bands 7, 8, ... (水6, fixed, left out; 30 wraps
                    ' to 1): 火1's piece (band 7) is on 月1, 月1's (1) on 金2, 金2-3's (26, 27) on
-                   ' 木3-4; 木6 took band 1 by the double click.
+                   ' 木3-4; 木6 took band 1 by the double click. No period carries 月6 (6) or 金5
+                   ' (29): their pieces stay, unplaced.
                    Assert.Equal({"1-1"}, Pieces(2))
                    Assert.Equal({"4-6", "5-2"}, Pieces(1))
                    Assert.Equal({"4-3", "4-4"}, Pieces(6))
                    Assert.Equal(5, JUGYO(1).numMAX)
+                   Assert.Empty(Pieces(3))
                    Assert.Equal(4, JUGYO(3).numMAX)
+                   Assert.True(Sentaku(1).intDnum.Skip(1).Take(2).All(Function(d) d = 0))
                    Assert.Equal(2, Sentaku(1).numMAX)
                    Assert.Equal(4, gintClass)
                    Assert.Equal("学活", Trim(Class_Renamed(4).strName))
