@@ -166,6 +166,9 @@ Partial Public Class frmObisasikae
         Next D
         '帯の位置座標を直す
         For TT = 1 To Define.gintJyugyo
+            ' Pieces whose band no cell carries (a fixed period took its cell) stay as unplaced
+            ' entries: the emptied entries past the placed ones are counted back in.
+            If ketugou.MJUGYO(TT).numMAX < Define.JUGYO(TT).numMAX Then ketugou.MJUGYO(TT).numMAX = Define.JUGYO(TT).numMAX
             For K = 1 To ketugou.MJUGYO(TT).numMAX
                 ' HOPT is first reduced to its family: below 19 becomes 10, otherwise 20. Within a
                 ' family, +0 is a lone period, +1 the first of a run, +2 a middle and +3 the last.
@@ -224,6 +227,7 @@ Partial Public Class frmObisasikae
             Define.JUGYO(TT) = ketugou.MJUGYO(TT).Clones
         Next TT
         For TT = 1 To Define.gintSJyugyo
+            If ketugou.MSentaku(TT).numMAX < Define.Sentaku(TT).numMAX Then ketugou.MSentaku(TT).numMAX = Define.Sentaku(TT).numMAX
             For K = 1 To ketugou.MSentaku(TT).numMAX
                 ' Selection lessons use the same scheme, with the 30 and 40 families and a
                 ' threshold of 39.
@@ -683,14 +687,14 @@ Partial Public Class frmObisasikae
 
     ''' <summary>
     ''' modeFLG 1 means the grid was edited without pressing execute, and the Yes/No/Cancel answer
-    ''' (6, 7 or 2) replaces it. Cancel keeps the form open. No (7) and 2 close without changes. 0
-    ''' and 6 confirm and apply.
+    ''' (6, 7 or 2) replaces it. Cancel keeps the form open and modeFLG 1, so the next close asks
+    ''' again. No (7) and 2 close without changes. 0 and 6 confirm and apply.
     ''' </summary>
     Private Sub frmsasikae_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If modeFLG = 1 Then
             Dim XX, YY, ZZ As Short
             modeFLG = MsgBox("帯スライド処理を行いますか", MsgBoxStyle.YesNoCancel, "終了")
-            If modeFLG = 2 Then eventArgs.Cancel = True : Exit Sub
+            If modeFLG = 2 Then eventArgs.Cancel = True : modeFLG = 1 : Exit Sub
         End If
         Select Case modeFLG
             Case 7, 2
