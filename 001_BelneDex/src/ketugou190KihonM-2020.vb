@@ -553,7 +553,7 @@ Partial Module ketugou
         str = str & vbCrLf
         fmLOG.Instance.Text1.Text = str
 
-        For i = 0 To MintJyugyo
+        For i = 1 To MintJyugyo
             bk = 0
             ' Lessons match on name, the first CRLT entry's four indices and numMAX. With
             ' gintOPTMAdd off, every lesson is appended.

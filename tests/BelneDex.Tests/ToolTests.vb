@@ -103,8 +103,9 @@ Public Class ToolTests
     ''' 結合オプション keeps its boxes in the settings and in the merge's switches. With the name
     ''' boxes on, 結合 finds the other timetable's classes, teachers and lessons by name and adds only
     ''' the new lesson, whose piece on a period its class already uses is left unplaced (the two
-    ''' clash boxes on) with a message; with them off, every class comes in again. A file that isn't
-    ''' a timetable is refused with the loader's message and changes nothing.
+    ''' clash boxes on) with a message; with them off, every class and lesson comes in again (and
+    ''' nothing more). A file that isn't a timetable is refused with the loader's message and changes
+    ''' nothing.
     ''' </summary>
     <Fact>
     Public Sub MergeBringsInTheOtherTimetableAsItsOptionsSay()
@@ -146,6 +147,7 @@ Public Class ToolTests
                    UI.ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
                    Assert.Equal(6, gintClass)
                    Assert.Equal(8, gintTeach)
+                   Assert.Equal(7 + 9, gintJyugyo)
                    Assert.Equal({"1-1", "1-2", "1-3", "1-1", "1-2", "1-3"}, Enumerable.Range(1, 6).Select(Function(c) Trim(Class_Renamed(c).strName)))
 
                    Dim junk = IO.Path.Combine(folder, "junk.idex")
