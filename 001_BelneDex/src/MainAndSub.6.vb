@@ -457,8 +457,7 @@ Partial Module MainAndSub
                         mdi2020.Instance.CmnDialogOpen.CheckFileExists = True
                         mdi2020.Instance.CmnDialogOpen.CheckPathExists = True
                         mdi2020.Instance.CmnDialogSave.OverwritePrompt = True
-                        mdi2020.Instance.CmnDialogSave.ShowDialog()
-                        fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
+                        If mdi2020.Instance.CmnDialogSave.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel Then fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
                     End With
                 Case -16
                     With mdi2020.Instance.CmnDialogOpen

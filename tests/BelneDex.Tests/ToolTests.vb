@@ -198,8 +198,9 @@ Public Class ToolTests
 
     ''' <summary>
     ''' 分割 writes the days ticked in frmMerBName, with their pieces, the school's names and all
-    ''' lessons, to another timetable file the loader reads; the other days stay here. Splitting
-    ''' with no day ticked is refused with a message, and キャンセル changes nothing.
+    ''' lessons, to another timetable file (chosen in its save dialog) the loader reads; the other
+    ''' days stay here. Splitting with no day ticked is refused with a message, and キャンセル, in
+    ''' the window or in its save dialog, changes nothing.
     ''' </summary>
     <Fact>
     Public Sub SplitWritesTheTickedDaysToAnotherTimetable()
@@ -214,7 +215,7 @@ Public Class ToolTests
                    Assert.Equal(0, Timetable.Save(a))
                    Timetable.Open(a)
 
-                   ' frmMerBName: tick the days, name the file b, then press the buttons in order.
+                   ' frmMerBName: tick the days, empty the file box, then press the buttons in order.
                    Dim ticking = Function(days As Integer(), buttons As String()) As Func(Of Form, DialogResult)
                                      Return Function(f)
                                                 If TypeOf f IsNot frmMerBName Then Return Timetable.NotSaving(f)
@@ -223,7 +224,7 @@ Public Class ToolTests
                                                                   For Each day In days
                                                                       d.ListDay.SetItemChecked(day - 1, True)
                                                                   Next
-                                                                  d.Text1.Text = b
+                                                                  d.Text1.Text = ""
                                                                   For Each button In buttons
                                                                       If button = "分割" Then d._Command1_1.PerformClick() Else d._Command1_0.PerformClick()
                                                                   Next
@@ -239,12 +240,14 @@ Public Class ToolTests
                    Assert.Equal(5, gintDay)
                    Assert.False(IO.File.Exists(b))
 
-                   UI.Answering(Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({4, 5}, {"分割"}))
+                   UI.ChoosingFile(b, Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({4, 5}, {"分割"}))
                    Assert.Equal(3, gintDay)
                    Assert.Equal({"1-1"}, Pieces(1))
                    Assert.Empty(Pieces(2))
                    Assert.Equal(3, JUGYO(2).numMAX)
                    Assert.Equal(0, JUGYO(6).numMAX)
+                   UI.ChoosingFile(Nothing, Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({1}, {"分割", "キャンセル"}))
+                   Assert.Equal(3, gintDay)
 
                    Timetable.Open(b)
                    Assert.Equal(2, gintDay)
