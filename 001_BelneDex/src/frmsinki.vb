@@ -665,7 +665,7 @@ Partial Public Class frmsinki
                         Next i
                         gintDay = Val(_Text2_0.Text)
                         gstrDay = pstrDay.Clone()
-                        If CShort(_Text2_1.Text) <= 0 Then _Text2_1.Text = "6"
+                        If CShort(_Text2_1.Text) <= 0 OrElse CShort(_Text2_1.Text) > 16 Then _Text2_1.Text = "6"
                         For j = 1 To Val(_Text2_1.Text)
                             SaveSetting("belneDexT", "USER", "JIGEN" & String.Format("{0:00}", j), pstrHour(j))
                         Next j

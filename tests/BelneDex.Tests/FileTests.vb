@@ -7,7 +7,8 @@ Public Class FileTests
     ''' <summary>
     ''' 新規 opens the basic set-up window frmsinki; what is typed there becomes the new timetable's
     ''' frame and names, and the main window leaves start mode. A day count out of range is refused
-    ''' on leaving its box (with a message), and one still out of range at 終了 becomes the default 5.
+    ''' on leaving its box (with a message), and one still out of range at 終了 becomes the default 5;
+    ''' a period count over 16 still in its box when the window is closed (×, はい) becomes 6.
     ''' </summary>
     <Fact>
     Public Sub NewTimetableTakesItsFrameAndNamesFromTheBasicSetUp()
@@ -44,6 +45,14 @@ Public Class FileTests
                    Assert.Equal(2, gintModeFLG)
                    Assert.True(mdi2020.Instance.menuSaveAs.Enabled)
                    Assert.EndsWith("(新規)", mdi2020.Instance.Text)
+
+                   UI.Answering(Sub() mdi2020.Instance.menuShinki_Click(mdi2020.Instance.menuShinki, EventArgs.Empty), AddressOf Timetable.NotSaving)
+                   frmsinki.Instance._Text2_1.Text = "20"
+                   UI.AnsweringOK(Sub() frmsinki.Instance.Close())
+                   Assert.True(frmSetteiWZ.Instance.Visible)
+                   frmSetteiWZ.Instance._ComMae_0.PerformClick()
+                   Assert.Equal(6, gintHour)
+                   Assert.Equal(0, gintDAME)
                End Sub)
     End Sub
 
