@@ -103,8 +103,9 @@ Public Class ToolTests
     ''' 結合オプション keeps its boxes in the settings and in the merge's switches. With the name
     ''' boxes on, 結合 finds the other timetable's classes, teachers and lessons by name and adds only
     ''' the new lesson, whose piece on a period its class already uses is left unplaced (the two
-    ''' clash boxes on) with a message; with them off, every class comes in again. A file that isn't
-    ''' a timetable is refused with the loader's message and changes nothing.
+    ''' clash boxes on) with a message; with them off, every class and lesson comes in again (and
+    ''' nothing more). A file that isn't a timetable is refused with the loader's message and changes
+    ''' nothing.
     ''' </summary>
     <Fact>
     Public Sub MergeBringsInTheOtherTimetableAsItsOptionsSay()
@@ -146,6 +147,7 @@ Public Class ToolTests
                    UI.ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
                    Assert.Equal(6, gintClass)
                    Assert.Equal(8, gintTeach)
+                   Assert.Equal(7 + 9, gintJyugyo)
                    Assert.Equal({"1-1", "1-2", "1-3", "1-1", "1-2", "1-3"}, Enumerable.Range(1, 6).Select(Function(c) Trim(Class_Renamed(c).strName)))
 
                    Dim junk = IO.Path.Combine(folder, "junk.idex")
@@ -196,8 +198,9 @@ Public Class ToolTests
 
     ''' <summary>
     ''' 分割 writes the days ticked in frmMerBName, with their pieces, the school's names and all
-    ''' lessons, to another timetable file the loader reads; the other days stay here. Splitting
-    ''' with no day ticked is refused with a message, and キャンセル changes nothing.
+    ''' lessons, to another timetable file (chosen in its save dialog) the loader reads; the other
+    ''' days stay here. Splitting with no day ticked is refused with a message, and キャンセル, in
+    ''' the window or in its save dialog, changes nothing.
     ''' </summary>
     <Fact>
     Public Sub SplitWritesTheTickedDaysToAnotherTimetable()
@@ -212,7 +215,7 @@ Public Class ToolTests
                    Assert.Equal(0, Timetable.Save(a))
                    Timetable.Open(a)
 
-                   ' frmMerBName: tick the days, name the file b, then press the buttons in order.
+                   ' frmMerBName: tick the days, empty the file box, then press the buttons in order.
                    Dim ticking = Function(days As Integer(), buttons As String()) As Func(Of Form, DialogResult)
                                      Return Function(f)
                                                 If TypeOf f IsNot frmMerBName Then Return Timetable.NotSaving(f)
@@ -221,7 +224,7 @@ Public Class ToolTests
                                                                   For Each day In days
                                                                       d.ListDay.SetItemChecked(day - 1, True)
                                                                   Next
-                                                                  d.Text1.Text = b
+                                                                  d.Text1.Text = ""
                                                                   For Each button In buttons
                                                                       If button = "分割" Then d._Command1_1.PerformClick() Else d._Command1_0.PerformClick()
                                                                   Next
@@ -237,12 +240,14 @@ Public Class ToolTests
                    Assert.Equal(5, gintDay)
                    Assert.False(IO.File.Exists(b))
 
-                   UI.Answering(Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({4, 5}, {"分割"}))
+                   UI.ChoosingFile(b, Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({4, 5}, {"分割"}))
                    Assert.Equal(3, gintDay)
                    Assert.Equal({"1-1"}, Pieces(1))
                    Assert.Empty(Pieces(2))
                    Assert.Equal(3, JUGYO(2).numMAX)
                    Assert.Equal(0, JUGYO(6).numMAX)
+                   UI.ChoosingFile(Nothing, Sub() mdi2020.Instance.menuBUN_Click(Nothing, EventArgs.Empty), ticking({1}, {"分割", "キャンセル"}))
+                   Assert.Equal(3, gintDay)
 
                    Timetable.Open(b)
                    Assert.Equal(2, gintDay)
