@@ -4,8 +4,8 @@ Partial Public Class mdi2020
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Inserts a room at popRINDEX. When cutRFLG is 1 the cut or copied room in popROOM/popInROOM
-    ''' goes in; otherwise a blank room named 新規 is created.
+    ''' Inserts a room at popRINDEX: the cut (cutRFLG 1) or copied (2, named (複写), with a number of
+    ''' its own) room in popROOM/popInROOM, or else a blank room named 新規.
     ''' </summary>
     Public Sub popRINS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popRINS.Click
         Dim J As Integer
@@ -33,9 +33,13 @@ Partial Public Class mdi2020
                 Next J
             End If
 
-            If cutRFLG = 1 Then
+            If cutRFLG > 0 Then
                 Room(popRINDEX) = popROOM.Clones
                 InRoom2020(popRINDEX) = popInROOM.Clones
+                If cutRFLG = 2 Then
+                    Room(popRINDEX).intNum = gintRoom
+                    Room(popRINDEX).strName = Trim(Room(popRINDEX).strName) & "(複写)"
+                End If
                 cutRFLG = 0
             Else
                 Room(popRINDEX) = New tblClass(True)
@@ -79,7 +83,7 @@ Partial Public Class mdi2020
         sItteR(popRINDEX)
         tmpNum = Room(popRINDEX).intNum
         Room(popRINDEX) = popROOM.Clones
-        If cutRFLG = 0 Then
+        If cutRFLG <> 1 Then
             Room(popRINDEX).intNum = tmpNum
             Room(popRINDEX).strName = Trim(Room(popRINDEX).strName) & "(複写)"
             InRoom2020(popRINDEX) = New TblIN2020(True)
@@ -507,7 +511,7 @@ Partial Public Class mdi2020
 
         popTCUT.Enabled = True
         popTINS.Text = "挿入"
-        cutTFLG = 1
+        cutTFLG = 2 ' a copy (1 is a cut)
     End Sub
 
     Public Sub popTCUT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popTCUT.Click

@@ -136,8 +136,8 @@ Partial Module MainAndSub
         popupDEF1.popInClass = InClass2020(popupDEF1.popCINDEX).Clones                       ' クラス内必要人数
         mdi2020.Instance.popCCUT.Enabled = True
         mdi2020.Instance.popCINS.Text = "挿入"
-        ' A flag of 1 marks the buffer as holding a copy, and DELClass sets it back to 0.
-        popupDEF1.cutCFLG = 1
+        ' A flag of 2 marks the buffer as holding a copy (1 is a cut), and DELClass sets it back to 0.
+        popupDEF1.cutCFLG = 2
         If RemoveSJ Then ' 関連する選択科目を解除する場合
         End If
     End Function

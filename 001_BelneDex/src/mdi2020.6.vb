@@ -170,10 +170,15 @@ Partial Public Class mdi2020
                 Next i
             End If
 
-            ' A pending cut is pasted at the index. Otherwise a default class named 新規 is created.
-            If popupDEF1.cutCFLG = 1 Then
+            ' A pending cut or copy is pasted at the index, a copy as "(複写)" with a number of its
+            ' own. Otherwise a default class named 新規 is created.
+            If popupDEF1.cutCFLG > 0 Then
                 Class_Renamed(popupDEF1.popCINDEX) = popupDEF1.popClass.Clones
                 InClass2020(popupDEF1.popCINDEX) = popupDEF1.popInClass.Clones
+                If popupDEF1.cutCFLG = 2 Then
+                    Class_Renamed(popupDEF1.popCINDEX).intNum = gintClass
+                    Class_Renamed(popupDEF1.popCINDEX).strName = Trim(Class_Renamed(popupDEF1.popCINDEX).strName) & "(複写)"
+                End If
                 popupDEF1.cutCFLG = 0
             Else
                 Class_Renamed(popupDEF1.popCINDEX) = New tblClass(True)

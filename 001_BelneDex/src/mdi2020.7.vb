@@ -15,7 +15,7 @@ Partial Public Class mdi2020
         ' own number.
         Dim saveINUM As Integer = Class_Renamed(popupDEF1.popCINDEX).intNum '番号保留
         Class_Renamed(popupDEF1.popCINDEX) = popupDEF1.popClass.Clones
-        If popupDEF1.cutCFLG = 0 Then '複写(挿入）の場合
+        If popupDEF1.cutCFLG <> 1 Then '複写(挿入）の場合
             Class_Renamed(popupDEF1.popCINDEX).intNum = saveINUM '番号戻す
             ' A copy is marked "(複写)" and starts with empty in-data. A move keeps the in-data
             ' taken at cut time.
@@ -306,8 +306,8 @@ Partial Public Class mdi2020
         popupDEF1.popInLesson = InLesson2020(popupDEF1.popLINDEX).Clones
         popLCUT.Enabled = True
         popLINS.Text = "挿入"
-        ' Flag 1 makes the next 挿入 place this lesson instead of a blank one.
-        popupDEF1.cutLFLG = 1
+        ' Flag 2 (a copy; 1 is a cut) makes the next 挿入 place this lesson instead of a blank one.
+        popupDEF1.cutLFLG = 2
     End Sub
     Public Sub popLCUT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popLCUT.Click
 
@@ -425,11 +425,15 @@ Partial Public Class mdi2020
                 Next x
             End If
 
-            ' cutLFLG is 1 after either copy or cut, so 挿入 then places the clipboard lesson. With
-            ' 0 it places a blank 新規 lesson instead.
-            If popupDEF1.cutLFLG = 1 Then '選択授業を移動するとき（True）貼り付ける方もcut
+            ' cutLFLG is 1 after a cut and 2 after a copy, so 挿入 then places the clipboard lesson,
+            ' a copy as "(複写)" with a number of its own. With 0 it places a blank 新規 lesson instead.
+            If popupDEF1.cutLFLG > 0 Then
                 Lesson(popupDEF1.popLINDEX) = popupDEF1.popLesson.Clones
                 InLesson2020(popupDEF1.popLINDEX) = popupDEF1.popInLesson.Clones
+                If popupDEF1.cutLFLG = 2 Then
+                    Lesson(popupDEF1.popLINDEX).intNum = gintLesson
+                    Lesson(popupDEF1.popLINDEX).strName = Trim(Lesson(popupDEF1.popLINDEX).strName) & "(複写)"
+                End If
                 popupDEF1.cutLFLG = 0
             Else
                 Lesson(popupDEF1.popLINDEX) = New tblLesson(True)
@@ -468,7 +472,7 @@ Partial Public Class mdi2020
         ' As with classes, the slot's own number is kept so a copy can restore it.
         saveINUM = Lesson(popupDEF1.popLINDEX).intNum '番号保留
         Lesson(popupDEF1.popLINDEX) = popupDEF1.popLesson.Clones
-        If popupDEF1.cutLFLG = 0 Then
+        If popupDEF1.cutLFLG <> 1 Then
             Lesson(popupDEF1.popLINDEX).intNum = saveINUM '番号戻す
             Lesson(popupDEF1.popLINDEX).strName = Trim(Lesson(popupDEF1.popLINDEX).strName) & "(複写)"
             InLesson2020(popupDEF1.popLINDEX) = New TblIN2020(True)
@@ -490,8 +494,8 @@ Partial Public Class mdi2020
         popupDEF1.popInROOM = InRoom2020(popupDEF1.popRINDEX).Clones
         popRCUT.Enabled = True
         popRINS.Text = "挿入"
-        ' Flag 1 makes the next 挿入 place this room instead of a blank one.
-        popupDEF1.cutRFLG = 1
+        ' Flag 2 (a copy; 1 is a cut) makes the next 挿入 place this room instead of a blank one.
+        popupDEF1.cutRFLG = 2
 
     End Sub
     Public Sub popRCUT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popRCUT.Click

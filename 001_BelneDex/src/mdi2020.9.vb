@@ -38,11 +38,15 @@ Partial Public Class mdi2020
                     InTeach2020(I) = InTeach2020(I - 1).Clones()
                 Next I
             End If
-            ' A pending cut inserts the cut record. Otherwise a blank record is numbered with the
-            ' new count and named 新規.
-            If cutTFLG = 1 Then
+            ' A pending cut or copy inserts the record, a copy (2) as "(複写)" with the new count as
+            ' its number. Otherwise a blank record is numbered with the new count and named 新規.
+            If cutTFLG > 0 Then
                 Teach(popTINDEX) = popTeach.Clones()    '常に最新の最後のレコードに高速用です
                 InTeach2020(popTINDEX) = popInTeach.Clones()    '常に最新の最後のレコードに高速用です
+                If cutTFLG = 2 Then
+                    Teach(popTINDEX).intNum = gintTeach
+                    Teach(popTINDEX).strName = Trim(Teach(popTINDEX).strName) + "(複写)"
+                End If
                 cutTFLG = 0
             Else
                 Teach(popTINDEX) = New tblTeach(True)
@@ -90,7 +94,7 @@ Partial Public Class mdi2020
 
         Teach(popTINDEX) = popTeach.Clones()
         ' 変更部分２０２１′２月
-        If cutTFLG = 0 Then
+        If cutTFLG <> 1 Then
             '貼り付けの場合
             Teach(popTINDEX).intNum = intNumBAK '番号は戻し、その後下部で新規番号を検索してる
             Teach(popTINDEX).strName = Trim(Teach(popTINDEX).strName) + "(複写)" '教師名

@@ -94,8 +94,9 @@ Public Class ListTests
 
     ''' <summary>
     ''' The class tiles' popup: 新規挿入 puts a class 新規 before the clicked one, its 詳細 window
-    ''' renames it (an empty name is not taken), 切り取り and 挿入 move a class, 削除 removes one;
-    ''' the lessons keep their classes through the renumbering, and lose a deleted one.
+    ''' renames it (an empty name is not taken), コピー and 貼り付け over it give 1-1(複写), 切り取り and
+    ''' 挿入 move a class, 削除 removes one; the lessons keep their classes through the renumbering
+    ''' (1-1's stay on 1-1, not on its copy), and lose a deleted one.
     ''' </summary>
     <Fact>
     Public Sub ClassPopupInsertsRenamesMovesAndDeletes()
@@ -129,12 +130,19 @@ Public Class ListTests
                    Assert.Equal("1-4", Class_Renamed(2).strName)
 
                    RightClick(list.Picture1(1))
+                   mdi2020.Instance.popCCOPY.PerformClick()
+                   RightClick(list.Picture1(2))
+                   mdi2020.Instance.popCPASTE.PerformClick()
+                   Assert.Equal("1-1,1-1(複写),1-2,1-3", Names(Class_Renamed, gintClass))
+                   Assert.Equal(before, Uses())
+
+                   RightClick(list.Picture1(1))
                    mdi2020.Instance.popCCUT.PerformClick()
-                   Assert.Equal("1-4,1-2,1-3", Names(Class_Renamed, gintClass))
+                   Assert.Equal("1-1(複写),1-2,1-3", Names(Class_Renamed, gintClass))
                    Assert.True(mdi2020.Instance.popCPASTE.Enabled)
                    RightClick(list.Picture1(3))
                    mdi2020.Instance.popCINS.PerformClick()
-                   Assert.Equal("1-4,1-2,1-1,1-3", Names(Class_Renamed, gintClass))
+                   Assert.Equal("1-1(複写),1-2,1-1,1-3", Names(Class_Renamed, gintClass))
                    Assert.Equal(before, Uses())
 
                    RightClick(list.Picture1(1))
@@ -151,9 +159,10 @@ Public Class ListTests
     End Sub
 
     ''' <summary>
-    ''' The room, subject and teacher popups: a copied room 挿入 as a second room without lessons, a
-    ''' cut subject 挿入 elsewhere, a teacher 削除 (its lessons lose their teacher), a new teacher
-    ''' 挿入; the lessons keep the rest through each renumbering.
+    ''' The room, subject and teacher popups: a copied room 挿入 as a second room (複写) without
+    ''' lessons, a cut subject 挿入 elsewhere and a copied one as (複写), a teacher 削除 (its lessons
+    ''' lose their teacher), a new teacher 挿入 and a copied one 貼り付け over it as (複写); the lessons
+    ''' keep the rest through each renumbering.
     ''' </summary>
     <Fact>
     Public Sub RoomSubjectAndTeacherPopupsRenumberTheLessons()
@@ -173,7 +182,7 @@ Public Class ListTests
                    Assert.True(mdi2020.Instance.popRPASTE.Enabled)
                    RightClick(frmRoomA.Instance.Picture1(1))
                    mdi2020.Instance.popRINS.PerformClick()
-                   Assert.Equal("理科室,1-1,1-2,1-3,理科室", Names(Room, gintRoom))
+                   Assert.Equal("理科室(複写),1-1,1-2,1-3,理科室", Names(Room, gintRoom))
                    Assert.Equal(before, Uses())
                    Assert.Equal(5, Lesson(science).intRoom)
                    RightClick(frmRoomA.Instance.Picture1(1))
@@ -189,6 +198,12 @@ Public Class ListTests
                    mdi2020.Instance.popLINS.PerformClick()
                    Assert.Equal("数学,理科,国語,体育", Names(Lesson, gintLesson))
                    Assert.Equal(before, Uses())
+                   RightClick(frmLessonA.Instance.Picture1(3))
+                   mdi2020.Instance.popLCOPY.PerformClick()
+                   RightClick(frmLessonA.Instance.Picture1(1))
+                   mdi2020.Instance.popLINS.PerformClick()
+                   Assert.Equal("国語(複写),数学,理科,国語,体育", Names(Lesson, gintLesson))
+                   Assert.Equal(before, Uses())
 
                    RightClick(frmTeachA.Instance.Picture1(4))
                    mdi2020.Instance.popTDEL.PerformClick()
@@ -198,6 +213,12 @@ Public Class ListTests
                    RightClick(frmTeachA.Instance.Picture1(1))
                    mdi2020.Instance.popTINS.PerformClick()
                    Assert.Equal("新規,青木,井上,上田", Names(Teach, gintTeach))
+                   Assert.Equal(noEto, Uses())
+                   RightClick(frmTeachA.Instance.Picture1(4))
+                   mdi2020.Instance.popTCOPY.PerformClick()
+                   RightClick(frmTeachA.Instance.Picture1(1))
+                   mdi2020.Instance.popTPASTE.PerformClick()
+                   Assert.Equal("上田(複写),青木,井上,上田", Names(Teach, gintTeach))
                    Assert.Equal(noEto, Uses())
                    Assert.Equal("先生：　4人", frmTeachA.Instance.Text)
                    Timetable.CloseAll()
