@@ -41,8 +41,15 @@ Partial Public Class frmCName
 				gintLIMIT = 0
 				Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
 			Case 1
-				' Full-width digits are narrowed so that Val can read them.
-				gintSEIGEN = CInt(Val(StrConv(Text1.Text, VbStrConv.Narrow)))
+				' Full-width digits are narrowed so that Val can read them. A limit that is empty,
+				' not a number or below 1 is refused and the box stays open.
+				Text1.Text = StrConv(Text1.Text, VbStrConv.Narrow)
+				If IsNumeric(Text1.Text) = False OrElse Val(Text1.Text) < 1 Then
+					MsgBox("作成にかける時間は１秒以上で、数字で指定してください", 0, "入力エラー")
+					Text_Sel(Text1)
+					Exit Sub
+				End If
+				gintSEIGEN = CInt(Val(Text1.Text))
 				SaveSetting(gconstRegName, "OPTION", "SEIGEN", CStr(gintSEIGEN))
 				gintLIMIT = gintSEIGEN
 				gintCheckCHK = CInt(CheckCHK.CheckState)

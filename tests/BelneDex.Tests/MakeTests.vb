@@ -16,8 +16,9 @@ Public Class MakeTests
     ''' <summary>
     ''' 作成（最初から）: every piece is placed, no class, teacher or room is used twice in one period
     ''' (read from JUGYO and Sentaku), the fixed piece stays where it was; the run ends with its
-    ''' question and the AI overview opens. キャンセル in frmCName stops a later run before it starts
-    ''' (it once went on with the limit left from the run before).
+    ''' question and the AI overview opens. frmCName refuses an empty limit and stays open; its
+    ''' キャンセル then stops the run before it starts (it once went on with the limit left from the
+    ''' run before).
     ''' </summary>
     <Fact>
     Public Sub MakeFromTheStartPlacesEveryPieceOnce()
@@ -34,7 +35,8 @@ Public Class MakeTests
                    Assert.True(frmTenall2.Instance.Visible)
 
                    Dim before = Where()
-                   seen = Run(Sub() m.menuSMake.PerformClick(), cancel:=True)
+                   seen = Run(Sub() m.menuSMake.PerformClick(), seconds:="")
+                   Assert.Contains(seen, Function(s) s.Contains("入力エラー: 作成にかける時間は１秒以上で、数字で指定してください"))
                    Assert.Contains(seen, Function(s) s.Contains("時間割作成を中断しました"))
                    Assert.Equal(before, Where())
                    Timetable.CloseAll()
@@ -532,10 +534,11 @@ Public Class MakeTests
 
     ''' <summary>
     ''' Runs a menu item's handler and answers the dialogs it opens as a user does: frmCName gets the
-    ''' time limit and 開始 (or キャンセル), the choice dialogs get choose, a message box its accept
-    ''' button (OK / はい). Returns the dialogs' captions and texts.
+    ''' time limit and 開始 (then キャンセル where the limit is no number, which it refuses), the
+    ''' choice dialogs get choose, a message box its accept button (OK / はい). Returns the dialogs'
+    ''' captions and texts.
     ''' </summary>
-    Private Function Run(ByVal body As Action, Optional ByVal cancel As Boolean = False, Optional ByVal choose As Action(Of Form) = Nothing, Optional ByVal seconds As String = Limit) As List(Of String)
+    Private Function Run(ByVal body As Action, Optional ByVal choose As Action(Of Form) = Nothing, Optional ByVal seconds As String = Limit) As List(Of String)
         Return UI.Answering(Sub()
                                 body()
                                 Timetable.Settle()
@@ -545,7 +548,8 @@ Public Class MakeTests
                                                   If TypeOf f Is frmCName AndAlso Not TypeOf f Is frmLearnGo Then
                                                       Dim d = CType(f, frmCName)
                                                       d.Text1.Text = seconds
-                                                      If cancel Then d._Command1_0.PerformClick() Else d._Command1_1.PerformClick()
+                                                      d._Command1_1.PerformClick()
+                                                      If Not IsNumeric(seconds) Then d._Command1_0.PerformClick()
                                                   ElseIf f.GetType().Name = "MessageBoxForm" Then
                                                       f.AcceptButton.PerformClick()
                                                   ElseIf choose IsNot Nothing Then
