@@ -206,7 +206,8 @@ Public Class ListTests
 
     ''' <summary>
     ''' 詳細 opens the detail window of the clicked room, subject or teacher, and its edits land in the
-    ''' tables (a room's capacity below 1 becomes 1); popupClassJ's クラス…先生 items open the same
+    ''' tables (a room's capacity below 1 becomes 1); the teacher's 一手戻し / 一手戻しUndo (in 手直し
+    ''' mode) take his new name back and give it again; popupClassJ's クラス…先生 items open the same
     ''' windows through frmShows and bring forward the one already open; 次へ steps on, wrapping.
     ''' </summary>
     <Fact>
@@ -244,6 +245,11 @@ Public Class ListTests
                    Dim teacher = Open(Of frmTeachS)().Single()
                    Assert.Equal("2", teacher.LblTeach.Text)
                    Type(teacher, teacher._txtName_0, "井上一")
+                   Assert.Equal("井上一", Teach(2).strName)
+                   mdi2020.Instance.menuZen22.PerformClick()
+                   teacher.Command6.PerformClick()
+                   Assert.Equal("井上", Teach(2).strName)
+                   teacher.Command8.PerformClick()
                    Assert.Equal("井上一", Teach(2).strName)
 
                    UI.AnsweringOK(Sub()
@@ -380,7 +386,8 @@ Public Class ListTests
     ''' <summary>
     ''' A subject's detail window: 貼付 before 複写 says so; 全禁制 blocks every period but one with a
     ''' fixed lesson; 複写 there and 貼付 in the next subject copies the periods; 全解除 gives the
-    ''' basic ones back; 週末曜日と週先頭曜日を連続可 is open only with ２単位の時二日連続で配置しない.
+    ''' basic ones back, which 一手戻し (in 手直し mode) takes back and 一手戻しUndo gives again;
+    ''' 週末曜日と週先頭曜日を連続可 is open only with ２単位の時二日連続で配置しない.
     ''' </summary>
     <Fact>
     Public Sub SubjectDetailCopiesBlocksAndClearsItsPeriods()
@@ -413,6 +420,11 @@ Public Class ListTests
                    detail._Command3_1.PerformClick()
                    Assert.Equal(Lesson(japanese).iOPT.iNM, Lesson(maths).iOPT.iNM)
                    detail._Command3_3.PerformClick()
+                   Assert.True(Enumerable.Range(1, gintDay).All(Function(d) Enumerable.Range(1, gintHour).All(Function(h) Lesson(maths).iOPT.iNM(d, h) = gintKihon.iNM(d, h))))
+                   detail.Command2.PerformClick()
+                   detail.Command9.PerformClick()
+                   Assert.Equal(Lesson(japanese).iOPT.iNM, Lesson(maths).iOPT.iNM)
+                   detail.Command10.PerformClick()
                    Assert.True(Enumerable.Range(1, gintDay).All(Function(d) Enumerable.Range(1, gintHour).All(Function(h) Lesson(maths).iOPT.iNM(d, h) = gintKihon.iNM(d, h))))
 
                    detail.Check3.CheckState = CheckState.Unchecked
