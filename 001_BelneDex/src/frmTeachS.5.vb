@@ -268,7 +268,8 @@ Partial Public Class frmTeachS
         End If
         ' fonSZW is half the cell height and is used as the offset of the second text line.
         fonSZW = pY / 2
-        Call ClsP(Picture1)
+        ' A grid with no height (a window at its smallest) has no image to draw on.
+        If Not ClsP(Picture1) Then Exit Sub
         ' Drawing goes into Picture1.Image, so it must be non-null after ClsP.
         Dim G As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Picture1.Image)
         Dim DD, HH As Integer

@@ -227,8 +227,8 @@ Public Class ListTests
 
     ''' <summary>
     ''' 詳細 opens the detail window of the clicked room, subject or teacher, and its edits land in the
-    ''' tables (a room's capacity below 1 becomes 1); the teacher's 一手戻し / 一手戻しUndo (in 手直し
-    ''' mode) take his new name back and give it again; popupClassJ's クラス…先生 items open the same
+    ''' tables (a room's capacity below 1 becomes 1); the teacher's 一手戻し / 一手戻しUndo (after 手直しへ,
+    ''' at the window's first size) take his new name back and give it again; popupClassJ's クラス…先生 items open the same
     ''' windows through frmShows and bring forward the one already open; 次へ steps on, wrapping.
     ''' </summary>
     <Fact>
@@ -267,7 +267,7 @@ Public Class ListTests
                    Assert.Equal("2", teacher.LblTeach.Text)
                    Type(teacher, teacher._txtName_0, "井上一")
                    Assert.Equal("井上一", Teach(2).strName)
-                   mdi2020.Instance.menuZen22.PerformClick()
+                   teacher.Command2.PerformClick()
                    teacher.Command6.PerformClick()
                    Assert.Equal("井上", Teach(2).strName)
                    teacher.Command8.PerformClick()
