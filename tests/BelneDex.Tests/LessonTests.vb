@@ -53,9 +53,6 @@ Public Class LessonTests
     Private Shared Function C(ByVal name As String) As Integer
         Return Timetable.Index(Class_Renamed, gintClass, name)
     End Function
-    Private Shared Function R(ByVal name As String) As Integer
-        Return Timetable.Index(Room, gintRoom, name)
-    End Function
     Private Shared Function L(ByVal name As String) As Integer
         Return Timetable.Index(Lesson, gintLesson, name)
     End Function
@@ -606,47 +603,6 @@ Public Class LessonTests
                                Return False
                            End Function)
                    Assert.Equal("選択B", names())
-               End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' 授業の確認: 全クラス時数 lists each class's hours by subject; クラス別, 教室別 and 先生別 show a
-    ''' tile each, marked when a class, room or teacher has more lessons than periods (1-1, its room
-    ''' and 井上 after a 24-a-week 数学 is added to 1-1) or, for a class, fewer; 科目別 a tile per subject.
-    ''' </summary>
-    <Fact>
-    Public Sub LessonCheckViewsShowHoursAndMarkOverloads()
-        UI.Run(Sub()
-                   Timetable.NewSmall()
-                   Dim main = mdi2020.Instance
-                   main.menuJyugyo_Click(main.menuJyugyo, EventArgs.Empty)
-                   Timetable.AddLessons("井上", "数学", 24, {"1-1"})
-                   Timetable.CloseAll()
-
-                   main.menuCJyugyoA_Click(main.menuCJyugyoA, EventArgs.Empty)
-                   Timetable.Settle()
-                   Dim all = frmClassJSA.Instance.grdJyu
-                   Assert.Equal(gintClass + 1, all.RowCount)
-                   Assert.Equal("1-1", all(0, 1).Value)
-                   Assert.Equal("34", all(1, 1).Value)
-                   Assert.Equal("4", all(1 + L("国語"), 1).Value)
-                   Assert.Equal("28", all(1 + L("数学"), 1).Value)
-                   Assert.Equal("4 (2 +  選択A)", all(1 + L("体育"), 3).Value)
-
-                   Dim tip = Function(f As Form, i As Integer) CType(Field(f, "ToolTip1"), ToolTip).GetToolTip(CType(Field(f, "Picture1"), PictureBox())(i))
-                   main.menuCJyugyo_Click(main.menuCJyugyo, EventArgs.Empty)
-                   Assert.Contains("多すぎます", tip(frmClassJA.Instance, C("1-1")))
-                   Assert.Contains("少なく", tip(frmClassJA.Instance, C("1-2")))
-                   main.menuRJyugyo_Click(main.menuRJyugyo, EventArgs.Empty)
-                   Assert.Contains("多すぎます", tip(frmRoomJA.Instance, R("1-1")))
-                   Assert.DoesNotContain("多すぎます", tip(frmRoomJA.Instance, R("1-2")))
-                   main.menuTJyugyo_Click(main.menuTJyugyo, EventArgs.Empty)
-                   Assert.Contains("多すぎます", tip(frmTeachJA.Instance, T("井上")))
-                   Assert.DoesNotContain("多すぎます", tip(frmTeachJA.Instance, T("青木")))
-                   main.menuLJyugyo_Click(main.menuLJyugyo, EventArgs.Empty)
-                   Assert.True(frmLessonJA.Instance.Visible)
-                   Assert.Equal(gintLesson + 1, frmLessonJA.Instance.Picture1.Length)
-                   Assert.True(frmLessonJA.Instance.Picture1(gintLesson).Visible)
                End Sub)
     End Sub
 

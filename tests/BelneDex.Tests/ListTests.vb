@@ -274,13 +274,18 @@ Public Class ListTests
     End Sub
 
     ''' <summary>
-    ''' 授業の確認: the per-class, room, subject and teacher views show a tile for each entry, the
-    ''' all-class view a row of hours per class, and popupClassJ's 詳細 the lessons of the one clicked.
+    ''' 授業の確認: the per-class, room, subject and teacher views show a tile for each entry, marked
+    ''' when a class, room or teacher has more lessons than periods (1-1, its room and 井上 after a
+    ''' 24-a-week 数学 is added to 1-1) or, for a class, fewer; the all-class view a row of hours per
+    ''' class, and popupClassJ's 詳細 the lessons of the one clicked.
     ''' </summary>
     <Fact>
-    Public Sub LessonCheckViewsListEachEntrysLessons()
+    Public Sub LessonCheckViewsListEachEntrysLessonsAndMarkOverloads()
         UI.Run(Sub()
                    Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Timetable.AddLessons("井上", "数学", 24, {"1-1"})
+                   Timetable.CloseAll()
                    UI.AnsweringOK(Sub()
                                       mdi2020.Instance.menuCJyugyo.PerformClick()
                                       mdi2020.Instance.menuRJyugyo.PerformClick()
@@ -295,8 +300,17 @@ Public Class ListTests
 
                    Dim all = frmClassJSA.Instance.grdJyu
                    Dim row = Function(name As String) Enumerable.Range(0, all.RowCount).Single(Function(r) Trim(CStr(all(0, r).Value)) = name)
-                   Assert.Equal({"10", "4", "4", "2"}, Enumerable.Range(1, 4).Select(Function(c) Trim(CStr(all(c, row("1-1")).Value))))
-                   Assert.Equal("8", Trim(CStr(all(1, row("1-3")).Value)))
+                   Assert.Equal({"34", "4", "28", "2"}, Enumerable.Range(1, 4).Select(Function(c) Trim(CStr(all(c, row("1-1")).Value))))
+                   Assert.Equal({"8", "4 (2 +  選択A)"}, {1, 5}.Select(Function(c) Trim(CStr(all(c, row("1-3")).Value))))
+
+                   ' Tiles 1 and 2: classes and rooms 1-1 and 1-2, teachers 青木 and 井上.
+                   Dim tip = Function(f As Object, tile As Integer) CStr(f.ToolTip1.GetToolTip(f.Picture1(tile)))
+                   Assert.Contains("多すぎます", tip(frmClassJA.Instance, 1))
+                   Assert.Contains("少なく", tip(frmClassJA.Instance, 2))
+                   Assert.Contains("多すぎます", tip(frmRoomJA.Instance, 1))
+                   Assert.DoesNotContain("多すぎます", tip(frmRoomJA.Instance, 2))
+                   Assert.Contains("多すぎます", tip(frmTeachJA.Instance, 2))
+                   Assert.DoesNotContain("多すぎます", tip(frmTeachJA.Instance, 1))
 
                    UI.AnsweringOK(Sub()
                                       RightClick(frmClassJA.Instance.Picture1(1))
@@ -312,19 +326,19 @@ Public Class ListTests
                    Dim rows = Function(grid As DataGridView, col As Integer) Enumerable.Range(1, grid.RowCount - 1).Select(Function(r) CStr(grid(col, r).Value)).ToArray()
                    Dim cls = Open(Of frmClassJS)().Single()
                    Assert.Equal("クラスの詳細（1-1)", cls.Text)
-                   Assert.Equal({"国語", "数学", "理科"}, rows(cls.grdJyu, 3))
-                   Assert.Equal({"青木", "井上", "上田"}, rows(cls.grdJyu, 2))
+                   Assert.Equal({"国語", "数学", "理科", "数学"}, rows(cls.grdJyu, 3))
+                   Assert.Equal({"青木", "井上", "上田", "井上"}, rows(cls.grdJyu, 2))
                    Dim rm = Open(Of frmRoomJS)().Single()
                    Assert.Equal("教室の詳細（理科室)", rm.Text)
                    Assert.Equal({"1-2", "1-1"}, rows(rm.grdJyu, 3))
                    Assert.Equal({"選択A", ""}, rows(rm.grdJyu, 1))
                    Dim subj = Open(Of frmLessonJS)().Single()
                    Assert.Equal("科目の詳細（数学)", subj.Text)
-                   Assert.Equal({"1-1", "1-2", "1-3"}, rows(subj.grdJyu, 3))
+                   Assert.Equal({"1-1", "1-2", "1-3", "1-1"}, rows(subj.grdJyu, 3))
                    Dim tea = Open(Of frmTeachJS)().Single()
                    Assert.Equal("先生の詳細（井上)", tea.Text)
-                   Assert.Equal({"1-1", "1-2", "1-3"}, rows(tea.grdJyu, 2))
-                   Assert.Equal({"4", "4", "4"}, rows(tea.grdJyu, 5))
+                   Assert.Equal({"1-1", "1-2", "1-3", "1-1"}, rows(tea.grdJyu, 2))
+                   Assert.Equal({"4", "4", "4", "24"}, rows(tea.grdJyu, 5))
                    Timetable.CloseAll()
                End Sub)
     End Sub
