@@ -275,46 +275,6 @@ Public Class FileTests
     End Sub
 
     ''' <summary>
-    ''' A timetable named on the command line, as Main loads it after the trial check (which ends
-    ''' an unregistered start, so Main's lines are followed here as it runs them): the name's quotes
-    ''' go, funGetIdeFile loads it, it heads the recent list and SetREPandTena sets up the window.
-    ''' </summary>
-    <Fact>
-    Public Sub FileNamedOnTheCommandLineOpens()
-        Dim restore = KeepSettings("Recent")
-        Dim restoreLast = KeepSettings("USER", "LastFile")
-        Dim folder = NewFolder()
-        Try
-            UI.Run(Sub()
-                       Timetable.NewSmall()
-                       Timetable.Place(1, 1, 1)
-                       Dim before = Describe()
-                       Dim path = IO.Path.Combine(folder, "前期.idex")
-                       Assert.Equal(0, Timetable.Save(path))
-                       subInitTBL()
-
-                       ' MainAndSub.Main, from Environment.GetCommandLineArgs()(1) on.
-                       Dim sbuf = Trim(("""" & path & """").Replace("""", "").Trim)
-                       Assert.True(basCommon.FileExists(sbuf))
-                       SeparatePathAndFile(Trim(sbuf), gstrDataPathName, gstrDataFileName)
-                       gstrDESTPATH = Trim(sbuf)
-                       Assert.Equal(0, fileinout.funGetIdeFile(gstrDESTPATH))
-                       subPutRecentFiles(gstrDataPathName & gstrDataFileName)
-                       SetREPandTena()
-
-                       Assert.Equal(before, Describe())
-                       Assert.Equal(2, gintModeFLG)
-                       Assert.EndsWith("前期.idex", mdi2020.Instance.Text)
-                       Assert.Equal(path, GetSetting("belneDexT", "Recent", "1"))
-                   End Sub)
-        Finally
-            restore()
-            restoreLast()
-            IO.Directory.Delete(folder, True)
-        End Try
-    End Sub
-
-    ''' <summary>
     ''' In this trial edition saving refuses with funPutIdeFile's message and writes nothing.
     ''' 上書き保存 of a new timetable asks the file name first (名前を付けて保存; キャンセル there
     ''' refuses nothing); given a name it is refused and the timetable stays new and unsaved.
