@@ -4,8 +4,8 @@ Option Explicit On
 Public Class StartTests
 
     ''' <summary>
-    ''' The trial check stays in force: an unregistered start shows the trial's message box over the
-    ''' main window, and answering it ends the program.
+    ''' The trial check stays in force: an unregistered start shows the trial's message box (「体験版の
+    ''' 試用期限を超過しました。」) over the main window, and answering it ends the program.
     ''' </summary>
     <Fact>
     Public Sub UnregisteredStartShowsTheTrialMessageAndEnds()
@@ -23,7 +23,17 @@ Public Class StartTests
             Next
             Assert.NotNull(box)
             Assert.False(program.HasExited)
-            Process.Start("xdotool", "key --window " & box.Trim().Split(" "c)(0) & " Return").WaitForExit()
+            ' Mono's message box draws its text itself; Ctrl+C copies its caption and text to the clipboard.
+            Dim window = box.Trim().Split(" "c)(0)
+            Dim copied As String = ""
+            For i = 1 To 20
+                Process.Start("xdotool", "key --window " & window & " ctrl+c").WaitForExit()
+                Thread.Sleep(500)
+                UI.Run(Sub() copied = Clipboard.GetText())
+                If copied.Contains(DefinitionOfL.gconstProgramName) Then Exit For
+            Next
+            Assert.Contains("体験版の試用期限を超過しました。", copied)
+            Process.Start("xdotool", "key --window " & window & " Return").WaitForExit()
             Assert.True(program.WaitForExit(30000), "the program goes on after the trial message")
         End Using
     End Sub
