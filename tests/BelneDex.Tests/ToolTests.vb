@@ -62,7 +62,7 @@ Public Class ToolTests
 
     ''' <summary>
     ''' ウィンドウ>重ねて表示 cascades the open child windows, 並べて表示 tiles them one above the
-    ''' other across the main window; アイコンの整列 lines up the minimised ones.
+    ''' other across the main window; アイコンの整列 lines the minimised ones up along its bottom.
     ''' </summary>
     <Fact>
     Public Sub WindowMenuLaysOutTheChildWindows()
@@ -89,10 +89,18 @@ Public Class ToolTests
                        Assert.Equal(byTop(0).Bottom, byTop(1).Top)
                        Assert.All(children, Sub(c) Assert.Equal(0, c.Left))
 
-                       ' Mono lines minimised children up as they are minimised: アイコンの整列 only
-                       ' has to run.
+                       ' An icon left apart by a child restored from among them goes to the left of the
+                       ' bottom row. Mono keeps a minimised child's place in its window manager's IconicBounds.
+                       Dim manager = GetType(Form).GetField("window_manager", BindingFlags.NonPublic Or BindingFlags.Instance)
+                       Dim icon = Function(c As Form) CType(manager.GetValue(c).GetType().GetProperty("IconicBounds", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(manager.GetValue(c)), Drawing.Rectangle)
                        For Each c In children : c.WindowState = FormWindowState.Minimized : Next
+                       children(0).WindowState = FormWindowState.Normal
+                       Application.DoEvents()
+                       Assert.NotEqual(0, icon(children(1)).Left)
                        main._windowitem_2.PerformClick()
+                       Application.DoEvents()
+                       Assert.Equal(0, icon(children(1)).Left)
+                       Assert.Equal(main.Controls.OfType(Of MdiClient)().Single().ClientSize.Height, icon(children(1)).Bottom)
                    Finally
                        For Each c In children : c.Close() : Next
                    End Try
