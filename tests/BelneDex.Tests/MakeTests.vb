@@ -16,8 +16,9 @@ Public Class MakeTests
     ''' <summary>
     ''' 作成（最初から）: every piece is placed, no class, teacher or room is used twice in one period
     ''' (read from JUGYO and Sentaku), the fixed piece stays where it was; the run ends with its
-    ''' question and the AI overview opens. キャンセル in frmCName stops a later run before it starts
-    ''' (it once went on with the limit left from the run before).
+    ''' message (a question too where the list while making, SINTYOK, is off) and the AI overview
+    ''' opens. キャンセル in frmCName stops a later run before it starts (it once went on with the
+    ''' limit left from the run before).
     ''' </summary>
     <Fact>
     Public Sub MakeFromTheStartPlacesEveryPieceOnce()
@@ -27,7 +28,7 @@ Public Class MakeTests
                    Assert.Equal(20, CInt(JUGYO(7).intHOPT(1)))
                    Dim m = mdi2020.Instance
                    Dim seen = Run(Sub() m.menuSMake.PerformClick())
-                   Assert.Contains(seen, Function(s) s.Contains("時間割作成を完了しました。一覧表示をおこないますか？"))
+                   Assert.Contains(seen, Function(s) s.Contains("時間割作成を完了しました。"))
                    AssertWhole(26, 0)
                    Assert.Equal({3S, 2S}, {JUGYO(7).intDnum(1), JUGYO(7).intHnum(1)})
                    Assert.Equal(20, CInt(JUGYO(7).intHOPT(1)))
