@@ -129,6 +129,7 @@ Public Class LessonTests
     ''' 未設定チェック finding that lesson (and saying when none is left), 一手戻し / 一手戻しUndo,
     ''' the sorts by teacher and by class, 先生サーチ with 次へ/前へ (and a click beside the names),
     ''' 授業ＩＤ設定 naming the lessons from class and subject, 表示幅を戻す and 閉じる.
+    ''' Issue 21: the rows, as the window sizes them, and 先生サーチ hold their text's whole line.
     ''' </summary>
     <Fact>
     Public Sub LessonWindowEditsChecksUndoesSortsSearchesAndNames()
@@ -138,6 +139,16 @@ Public Class LessonTests
                    Dim form = frmJyugyo.Instance
                    Dim grid = form.grdJyu
                    Dim before = Lessons()
+
+                   ' Mono draws a text only where its whole line (its rendered height) fits: a cell's in
+                   ' the row less 5 px (border and padding), a button's in the button less 8 px but at
+                   ' least the font's Height. Else the cell or button shows blank.
+                   Dim g = grid.CreateGraphics()
+                   Dim line = Function(text As String, font As Drawing.Font) Math.Ceiling(g.MeasureString(text, font).Height)
+                   For col = 1 To 7
+                       Assert.True(grid.Rows(1).Height - 5 >= line(CStr(grid(col, 1).Value), grid(col, 1).InheritedStyle.Font), CStr(grid(col, 1).Value))
+                   Next
+                   Assert.True(Math.Max(form._Command4_0.Height - 8, form._Command4_0.Font.Height) >= line(form._Command4_0.Text, form._Command4_0.Font))
 
                    ' Lesson 3's room emptied through the room list.
                    grid.CurrentCell = grid(5, 3)
