@@ -39,7 +39,6 @@ Partial Public Class mdi2020
                 If cutRFLG = 2 Then
                     Room(popRINDEX).intNum = gintRoom
                     Room(popRINDEX).strName = Trim(Room(popRINDEX).strName) & "(複写)"
-                    InRoom2020(popRINDEX) = New TblIN2020(True)
                 End If
                 cutRFLG = 0
             Else

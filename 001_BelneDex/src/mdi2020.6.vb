@@ -178,7 +178,6 @@ Partial Public Class mdi2020
                 If popupDEF1.cutCFLG = 2 Then
                     Class_Renamed(popupDEF1.popCINDEX).intNum = gintClass
                     Class_Renamed(popupDEF1.popCINDEX).strName = Trim(Class_Renamed(popupDEF1.popCINDEX).strName) & "(複写)"
-                    InClass2020(popupDEF1.popCINDEX) = New TblIN2020(True)
                 End If
                 popupDEF1.cutCFLG = 0
             Else

@@ -433,7 +433,6 @@ Partial Public Class mdi2020
                 If popupDEF1.cutLFLG = 2 Then
                     Lesson(popupDEF1.popLINDEX).intNum = gintLesson
                     Lesson(popupDEF1.popLINDEX).strName = Trim(Lesson(popupDEF1.popLINDEX).strName) & "(複写)"
-                    InLesson2020(popupDEF1.popLINDEX) = New TblIN2020(True)
                 End If
                 popupDEF1.cutLFLG = 0
             Else

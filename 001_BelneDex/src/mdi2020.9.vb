@@ -46,7 +46,6 @@ Partial Public Class mdi2020
                 If cutTFLG = 2 Then
                     Teach(popTINDEX).intNum = gintTeach
                     Teach(popTINDEX).strName = Trim(Teach(popTINDEX).strName) + "(複写)"
-                    InTeach2020(popTINDEX) = New TblIN2020(True)
                 End If
                 cutTFLG = 0
             Else
