@@ -211,7 +211,7 @@ Partial Public Class frmClassJS
                 End If
                 grdJyu(0, CJRow).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HF0F0F0)
                 grdJyu(0, CJRow).Value = Trim(Define.JUGYO(SUJyugyoTNO).strName)
-				grdJyu(1, CJRow).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				grdJyu(1, CJRow).Style.BackColor = System.Drawing.SystemColors.Window
 				grdJyu(1, CJRow).Value = ""
 				If Define.JUGYO(SUJyugyoTNO).CRLT(0).intT <= 0 Or Define.JUGYO(SUJyugyoTNO).CRLT(0).intT > Define.gintTeach Then
 					grdJyu(2, CJRow).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFC0FF)

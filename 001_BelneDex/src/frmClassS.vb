@@ -71,7 +71,7 @@ Partial Public Class frmClassS
                 Command7.Enabled = True
                 ' A colour of 0 counts as none and shows the button-face colour.
                 If Class_Renamed(cNO).lngColor = 0 Then
-                    Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                    Picture3.BackColor = SystemColors.Control
                 Else
                     Picture3.BackColor = ColorTranslator.FromOle(Class_Renamed(cNO).lngColor)
                 End If
@@ -80,7 +80,7 @@ Partial Public Class frmClassS
                 _txtName_1.ForeColor = _txtName_0.ForeColor
                 _txtName_2.ForeColor = _txtName_0.ForeColor
                 Command7.Enabled = False
-                Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                Picture3.BackColor = SystemColors.Control
             End If
             _txtName_0.Text = Trim(Class_Renamed(cNO).strName)
             _txtName_1.Text = Trim(Class_Renamed(cNO).strName1)

@@ -586,7 +586,7 @@ Partial Public Class frmKClassSEL
                 s4 = iRE
                 frmSetteiWZ2.Instance.grdJyu.Item(3, jj).Value = CStr(s4)
                 frmSetteiWZ2.Instance.grdJyu.Item(2, jj).Value = Trim(Teach(s4).strName)
-                frmSetteiWZ2.Instance.grdJyu.Item(2, jj).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                frmSetteiWZ2.Instance.grdJyu.Item(2, jj).Style.BackColor = System.Drawing.SystemColors.Window
 
                 If ii > prin.WKintPrnOptLesson(0).iNum Then
                     iRE = prin.WKintPrnOptLesson(prin.WKintPrnOptLesson(0).iNum).iNum
@@ -596,7 +596,7 @@ Partial Public Class frmKClassSEL
                 s4 = iRE
                 frmSetteiWZ2.Instance.grdJyu.Item(1, jj).Value = CStr(s4)
                 frmSetteiWZ2.Instance.grdJyu.Item(0, jj).Value = Trim(Lesson(s4).strName)
-                frmSetteiWZ2.Instance.grdJyu.Item(0, jj).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                frmSetteiWZ2.Instance.grdJyu.Item(0, jj).Style.BackColor = System.Drawing.SystemColors.Window
 
                 ' When subjects differ in units, every row takes the largest. Option 6 multiplies
                 ' by the subject count. Example: 2 units and 3 subjects gives 6.
@@ -622,16 +622,16 @@ Partial Public Class frmKClassSEL
                     frmSetteiWZ2.Instance.grdJyu.Item(4, jj).Value = frmSetteiWZ2.Instance.grdJyu.Item(4, jj).Value & "③"
 
                 End If
-                frmSetteiWZ2.Instance.grdJyu.Item(4, jj).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                frmSetteiWZ2.Instance.grdJyu.Item(4, jj).Style.BackColor = System.Drawing.SystemColors.Window
 
                 frmSetteiWZ2.Instance.grdJyu.Item(5, jj).Value = gstrKJNAME
                 frmSetteiWZ2.Instance.TextName.Text = gstrKJNAME
 
                 frmSetteiWZ2.Instance.grdJyu.Item(6, jj).Value = CStr(s2)
                 frmSetteiWZ2.Instance.grdJyu.Item(7, jj).Value = Trim(wTID(ii))
-                frmSetteiWZ2.Instance.grdJyu.Item(7, jj).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                frmSetteiWZ2.Instance.grdJyu.Item(7, jj).Style.BackColor = System.Drawing.SystemColors.Window
                 frmSetteiWZ2.Instance.grdJyu.Item(8, jj).Value = Trim(Lesson(s4).strName)
-                frmSetteiWZ2.Instance.grdJyu.Item(8, jj).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                frmSetteiWZ2.Instance.grdJyu.Item(8, jj).Style.BackColor = System.Drawing.SystemColors.Window
                 ' Once the grid has scrolled past row 3, each added row scrolls it down one so new
                 ' rows stay in view.
                 If frmSetteiWZ2.Instance.grdJyu.FirstDisplayedScrollingRowIndex > 3 And frmSetteiWZ2.Instance.grdJyu.RowCount > (frmSetteiWZ2.Instance.grdJyu.FirstDisplayedScrollingRowIndex + 1) Then

@@ -175,7 +175,7 @@ Partial Public Class frmLessonJS
                 End If
                 grdJyu.Item(0, r).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HF0F0F0)
                 grdJyu.Item(0, r).Value = Trim(JUGYO(jj).strName)
-                grdJyu.Item(1, r).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                grdJyu.Item(1, r).Style.BackColor = System.Drawing.SystemColors.Window
                 grdJyu.Item(1, r).Value = ""
                 If JUGYO(jj).CRLT(0).intT <= 0 Or JUGYO(jj).CRLT(0).intT > gintTeach Then
                     grdJyu.Item(2, r).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFC0FF)

@@ -52,7 +52,7 @@ Partial Public Class frmLessonS
                 Me.Command6.Enabled = True
                 If Lesson(lNO).lngColor = 0 Then
                     ' A stored colour of 0 shows the system default instead of black.
-                    Picture3.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+                    Picture3.BackColor = System.Drawing.SystemColors.Control
                 Else
                     Picture3.BackColor = System.Drawing.ColorTranslator.FromOle(Lesson(lNO).lngColor)
                 End If
@@ -63,7 +63,7 @@ Partial Public Class frmLessonS
                 Me._txtName_2.ForeColor = System.Drawing.ColorTranslator.FromOle(RGB(0, 0, 0))
 
                 Me.Command6.Enabled = False
-                Picture3.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+                Picture3.BackColor = System.Drawing.SystemColors.Control
 
             End If
 

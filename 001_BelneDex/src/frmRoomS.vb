@@ -70,7 +70,7 @@ Partial Public Class frmRoomS
                 Command7.Enabled = True
                 ' A colour of 0 counts as none and shows the button-face colour.
                 If Room(rNO).lngColor = 0 Then
-                    Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                    Picture3.BackColor = SystemColors.Control
                 Else
                     Picture3.BackColor = ColorTranslator.FromOle(Room(rNO).lngColor)
                 End If
@@ -79,7 +79,7 @@ Partial Public Class frmRoomS
                 _txtName_1.ForeColor = _txtName_0.ForeColor
                 _txtName_2.ForeColor = _txtName_0.ForeColor
                 Command7.Enabled = False
-                Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                Picture3.BackColor = SystemColors.Control
             End If
             _txtName_0.Text = Trim(Room(rNO).strName)
             _txtName_1.Text = Trim(Room(rNO).strName1)

@@ -316,7 +316,7 @@ Partial Public Class frmSJyugyo
                     grdSJyu.Item(2, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFBFFF)
                     Sentaku(SNo).CRLT(I).intT = 0
                 Else
-                    grdSJyu.Item(2, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                    grdSJyu.Item(2, I).Style.BackColor = System.Drawing.SystemColors.Window
                 End If
                 If gintTColorFlg > 0 Then
                     grdSJyu.Item(2, I).Style.ForeColor = System.Drawing.ColorTranslator.FromOle(Teach(Sentaku(SNo).CRLT(I).intT).lngColor)
@@ -328,7 +328,7 @@ Partial Public Class frmSJyugyo
                     grdSJyu.Item(3, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFBFFF)
                     Sentaku(SNo).CRLT(I).intL = 0
                 Else
-                    grdSJyu.Item(3, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                    grdSJyu.Item(3, I).Style.BackColor = System.Drawing.SystemColors.Window
                 End If
                 If gintLColorFlg > 0 Then
                     grdSJyu.Item(3, I).Style.ForeColor = System.Drawing.ColorTranslator.FromOle(Lesson(Sentaku(SNo).CRLT(I).intL).lngColor)
@@ -341,7 +341,7 @@ Partial Public Class frmSJyugyo
                     grdSJyu.Item(4, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFBFFF)
                     Sentaku(SNo).CRLT(I).intC = 0
                 Else
-                    grdSJyu.Item(4, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                    grdSJyu.Item(4, I).Style.BackColor = System.Drawing.SystemColors.Window
                 End If
                 If gintCColorFlg > 0 Then
                     grdSJyu.Item(4, I).Style.ForeColor = System.Drawing.ColorTranslator.FromOle(Class_Renamed(Sentaku(SNo).CRLT(I).intC).lngColor)
@@ -353,7 +353,7 @@ Partial Public Class frmSJyugyo
                     grdSJyu.Item(5, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFBFFF)
                     Sentaku(SNo).CRLT(I).intR = 0
                 Else
-                    grdSJyu.Item(5, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                    grdSJyu.Item(5, I).Style.BackColor = System.Drawing.SystemColors.Window
                 End If
                 If gintRColorFlg > 0 Then
                     grdSJyu.Item(5, I).Style.ForeColor = System.Drawing.ColorTranslator.FromOle(Room(Sentaku(SNo).CRLT(I).intR).lngColor)
@@ -371,7 +371,7 @@ Partial Public Class frmSJyugyo
                     If JCNO = 7 + IJ And I > 0 And (I < grdSJyu.RowCount - 1 Or I = Sentaku(SNo).intCRLTMAX) Then
                         grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFC0)
                     Else
-                        grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                        grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.SystemColors.Window
                     End If
 
                     ' Character IJ of jFlg marks whether the lesson falls in period IJ. II counts
@@ -423,7 +423,7 @@ Partial Public Class frmSJyugyo
                         If JCNO = 7 + IJ And I > 0 And (I < grdSJyu.RowCount - 1 Or I = Sentaku(SNo).intCRLTMAX) Then
                             grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFC0)
                         Else
-                            grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                            grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.SystemColors.Window
                         End If
                     Next
                 Else
@@ -431,7 +431,7 @@ Partial Public Class frmSJyugyo
                         If JCNO = 7 + IJ And I > 0 And (I < grdSJyu.RowCount - 1 Or I = Sentaku(SNo).intCRLTMAX) Then
                             grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&HFFFFC0)
                         Else
-                            grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+                            grdSJyu(7 + IJ, I).Style.BackColor = System.Drawing.SystemColors.Window
                         End If
                     Next
                 End If

@@ -189,9 +189,9 @@ Exit_Renamed:
         intSel = frmSJyugyo.Instance.ComboS.SelectedIndex
         For i = 1 To gintSJyugyo
             prnSColorSet(chkSenPrn3(i), i)
-            ' This is the OLE system colour for button face. It is reset before the checks so a
+            ' This is the system colour for button face. It is reset before the checks so a
             ' reused button loses an earlier pink.
-            chkSenPrn3(i).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+            chkSenPrn3(i).BackColor = System.Drawing.SystemColors.Control
             ' Pink when there are no CRLT entries or numMAX is not positive, or when any entry's
             ' class, room, lesson or teacher is 0 or above its count.
             If Sentaku(i).intCRLTMAX <= 0 Or Sentaku(i).numMAX <= 0 Then

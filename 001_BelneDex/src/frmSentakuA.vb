@@ -661,7 +661,7 @@ NEXT200:
 		ClsP(Picture1(Index))
 		Dim g As Graphics = Graphics.FromImage(Picture1(Index).Image)
 		g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
-		Picture1(Index).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+		Picture1(Index).BackColor = System.Drawing.SystemColors.Control
 		'２．２　選択授業設定にて追加した合同展開の相手クラスが消した後に残っている問題☆
 		For ix1 = 1 To Sentaku(Index).intCRLTMAX
 			If Sentaku(Index).CRLT(ix1).intC = 0 Or Sentaku(Index).CRLT(ix1).intC > gintClass Then

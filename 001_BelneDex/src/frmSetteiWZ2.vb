@@ -208,12 +208,12 @@ Public Class frmSetteiWZ2
 				End If
 			End With
 			For c = 0 To 9
-				grdJyu(c, r - 1).Style.BackColor = System.Drawing.ColorTranslator.FromOle(lngColor)
+				grdJyu(c, r - 1).Style.BackColor = If(lngColor = &H80000005, System.Drawing.SystemColors.Window, System.Drawing.ColorTranslator.FromOle(lngColor))
 			Next c
 		Next r
 		For c = 0 To 9
 			grdJyu(c, grdJyu.RowCount - 1).Value = ""
-			grdJyu(c, grdJyu.RowCount - 1).Style.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+			grdJyu(c, grdJyu.RowCount - 1).Style.BackColor = System.Drawing.SystemColors.Window
 		Next c
 		LblCount.Text = "授業 " & JKantan.intKantanMAX & " 行" & IIf(intNG > 0, "（未設定のある行 " & intNG & "）", "")
 	End Sub

@@ -44,7 +44,7 @@ Partial Public Class frmTeachS
                 ' An OLE colour of 0 counts as no colour and shows the system button-face colour
                 ' instead of black.
                 If Teach(tNO).lngColor = 0 Then
-                    Me.Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                    Me.Picture3.BackColor = SystemColors.Control
                 Else
                     Me.Picture3.BackColor = ColorTranslator.FromOle(Teach(tNO).lngColor)
                 End If
@@ -53,7 +53,7 @@ Partial Public Class frmTeachS
                 Me._txtName_1.ForeColor = ColorTranslator.FromOle(&H0)
                 Me._txtName_2.ForeColor = ColorTranslator.FromOle(&H0)
                 Command7.Enabled = False
-                Me.Picture3.BackColor = ColorTranslator.FromOle(&H8000000F)
+                Me.Picture3.BackColor = SystemColors.Control
             End If
 
             Me._txtName_0.Text = Trim(Teach(tNO).strName)

@@ -154,7 +154,7 @@ Partial Public Class frmTeachJS
             crlt = JUGYO(k).CRLT(0)
             grdJyu(0, r).Style.BackColor = ColorTranslator.FromOle(&HF0F0F0)
             grdJyu(0, r).Value = Trim(JUGYO(k).strName)
-            grdJyu(1, r).Style.BackColor = ColorTranslator.FromOle(&H80000005)
+            grdJyu(1, r).Style.BackColor = SystemColors.Window
             grdJyu(1, r).Value = ""
             h = JUGYO(k).numMAX
             grdJyu(7, r).Value = ""

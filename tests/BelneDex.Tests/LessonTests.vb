@@ -389,6 +389,8 @@ Public Class LessonTests
                    Dim form = frmSJyugyo.Instance
                    Dim grid = form.grdSJyu
                    Assert.Equal(1, form.SNo)
+                   ' A set teacher's cell keeps the window colour (not Mono's near-black FromOle of it).
+                   Assert.Equal(System.Drawing.SystemColors.Window, grid(2, 1).Style.BackColor)
                    form._Command4_0.PerformClick()
                    Assert.Equal(2, form.SNo)
                    form._Command4_0.PerformClick()
@@ -559,6 +561,7 @@ Public Class LessonTests
                    Dim names = Function() String.Join(",", Enumerable.Range(1, gintSJyugyo).Select(Function(s) Trim(Sentaku(s).strName)))
                    Assert.Equal("選択A,選択B", names())
                    Dim b = Rows(2)
+                   Assert.Equal(System.Drawing.SystemColors.Control, CType(Field(list, "Picture1"), PictureBox())(2).BackColor)
 
                    Through(Sub() list.Command4.PerformClick(),
                            Function(f)
