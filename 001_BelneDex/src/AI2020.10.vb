@@ -129,7 +129,7 @@ Partial Module AI2020
                             ' amn records which Jnum of each elective has already been tallied, so
                             ' a repeated (intNum, intJnum) pair is counted once for the life of
                             ' this object.
-                            If ((amp.amr > 2 OrElse amp.amr = 0) AndAlso Not amn.ContainsKey(NKR.intNum)) OrElse Not amn(NKR.intNum).Contains(NKR.intJnum) Then
+                            If (amp.amr > 2 OrElse amp.amr = 0) AndAlso (Not amn.ContainsKey(NKR.intNum) OrElse Not amn(NKR.intNum).Contains(NKR.intJnum)) Then
                                 If Not amn.ContainsKey(NKR.intNum) Then
                                     amn.Add(NKR.intNum, New HashSet(Of Integer)())
                                 End If
