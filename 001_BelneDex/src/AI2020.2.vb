@@ -68,7 +68,7 @@ Partial Module AI2020
                     INMp(iHH).RType = -1
                     INMp(iHH).BolAR(99) = True
                     GoTo FCJTHR2020SKIP '   FCJ-EXIT
-                ElseIf Define.Lesson(LL).iOPT.iNM(iDD, iHH) > 89 Then '関連講義
+                ElseIf Define.Lesson(LL).iOPT.iNM(iDD, nHH) > 89 Then '関連講義
                     INMp(iHH).RType = -1 '     FCJ-EXIT
                     INMp(iHH).BolAR(11) = True
                 ElseIf Define.Teach(TT).iOPT.iNM(iDD, nHH) > 89 Then 'OPTOUTAUT
