@@ -525,7 +525,7 @@ Partial Module AI2020
                                 Next
                             End If
                             If bolRENbrk = 0 Then
-                                If HH > Define.gintHiruyasumi AndAlso HH + 1 = Define.gintHiruyasumi Then KK = 0
+                                If HH > Define.gintHiruyasumi AndAlso HH - 1 = Define.gintHiruyasumi Then KK = jLen
                             End If
                             ' For a block that crosses the boundary, the run up to and including
                             ' the block is checked against RRNG first. KK then restarts with only
