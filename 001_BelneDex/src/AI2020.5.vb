@@ -615,7 +615,7 @@ Partial Module AI2020
                                                 Next
                                             End If
                                             If Define.Lesson(intTL).intNOCount = 0 Then
-                                                If Not INMDay(sHH).Bol62 Then
+                                                If Not INMDay(iHH).Bol62 Then
                                                     intKoma = intKoma + 1
                                                 End If
                                             End If
@@ -926,7 +926,7 @@ Partial Module AI2020
                                             Exit For
                                         End If
                                     Next
-                                    If intKoma > Define.gintOPTREN AndAlso Define.gintOPTREN > 0 Then
+                                    If intKoma > lngHRENsu AndAlso lngHRENsu > 0 Then
                                         INMDay(sHH).RType = -1
                                         INMDay(sHH).BolAR(33) = True
 
