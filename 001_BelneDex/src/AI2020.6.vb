@@ -596,9 +596,9 @@ Partial Module AI2020
                                     If iHour + jLen > Define.gintHiruyasumi + 1 Then cnt = iHour + jLen - Define.gintHiruyasumi - 1
                                 End If
                                 ' The forward walk starts at the period after the block. It is
-                                ' skipped for a one-period block at the last morning period,
+                                ' skipped for a block ending at the last morning period,
                                 ' unless intRENBRK is nonzero.
-                                If iHour + jLen <= Define.gintHour AndAlso (Not (iHour = Define.gintHiruyasumi AndAlso iHour + jLen = Define.gintHiruyasumi + 1) OrElse intRENBRK <> 0) Then
+                                If iHour + jLen <= Define.gintHour AndAlso (Not (iHour + jLen = Define.gintHiruyasumi + 1) OrElse intRENBRK <> 0) Then
                                     For k = iHour + jLen To Define.gintHour
                                         If Define2.InTeach2020(tt).DDHH(iDD)(k).intNum(0) > 0 Then
                                             If Define2.InTeach2020(tt).DDHH(iDD)(k).intHOPT(1) < 29 Then
