@@ -107,7 +107,7 @@ Partial Module AI2020
             (Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intDifficulty <> 0) * 10 +
             ((DicTopofSentaku.ContainsKey(AIgogo.setSentaku(0, j))) AndAlso
              (DicTopofSentaku.ContainsKey(AIgogo.setSentaku(0, j + 1))) AndAlso (DicTopofSentaku(AIgogo.setSentaku(0, j)) < DicTopofSentaku(AIgogo.setSentaku(0, j + 1)))) +
-            (TopofSentaku.FindLastIndex(Function(kv) kv.Key = AIgogo.setSentaku(0, j + 1)) < TopofSentaku.FindLastIndex(Function(kv) kv.Key = AIgogo.setSentaku(0, j))) +
+            (TopofSentaku.FindLastIndex(Function(kv) kv.Key = AIgogo.setSentaku(0, j)) < TopofSentaku.FindLastIndex(Function(kv) kv.Key = AIgogo.setSentaku(0, j + 1))) +
             ((Define.Sentaku(AIgogo.setSentaku(0, j)).intCRLTMAX * Define.Sentaku(AIgogo.setSentaku(0, j)).numMAX) < (Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intCRLTMAX * Define.Sentaku(AIgogo.setSentaku(0, j + 1)).numMAX)) +
             ((Define.Sentaku(AIgogo.setSentaku(0, j)).intDifficulty + Define.Sentaku(AIgogo.setSentaku(0, j)).intDifficulty2) < (Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intDifficulty + Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intDifficulty2)) +
             (AIgogo.setSentaku(1, j) < AIgogo.setSentaku(1, j + 1))
@@ -159,7 +159,7 @@ Partial Module AI2020
         End If
 
         Dim tmpP As Short
-        If DicTopofGakunen.ContainsKey(Define.Class_Renamed(Define.JUGYO(AIgogo.setJugyo(0, j)).CRLT(0).intC).strZoku1) Then
+        If (Define.Class_Renamed(Define.JUGYO(AIgogo.setJugyo(0, j)).CRLT(0).intC).strZoku1 IsNot Nothing) AndAlso DicTopofGakunen.ContainsKey(Define.Class_Renamed(Define.JUGYO(AIgogo.setJugyo(0, j)).CRLT(0).intC).strZoku1) Then
             tmpP += 2
             ' FindLastIndex = 0 means the class's year is the first entry of TopOfGakunen, which
             ' earns the extra +4.
