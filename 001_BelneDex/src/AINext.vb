@@ -752,8 +752,7 @@ NEXTBB31:
                                             Exit For
                                         End If
                                         BBN = bb
-                                        If gintOPTRENBRK = 0 AndAlso hh > gintHiruyasumi AndAlso bb + 1 = gintHiruyasumi Then
-                                            yy = 0
+                                        If gintOPTRENBRK = 0 AndAlso hh > gintHiruyasumi AndAlso bb = gintHiruyasumi + 1 Then
                                             Exit For
                                         End If
                                     Next
