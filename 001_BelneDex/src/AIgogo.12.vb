@@ -18,6 +18,7 @@ Partial Module AIgogo
         pTNum = TENAOSINEXT.PhaseOfTeian
 
         SikoBackup = gintSIKO
+        ModeBackup = TeachTeNaMode
 
         Try
 
@@ -43,7 +44,7 @@ Partial Module AIgogo
                 gintKamokuLLres(1) = 0
                 If gintShiteFLG = 2 Then gintKamokuLLres(0) = 0 : gintKamokuLLres(2) = 0 : gintKamokuLLres(3) = 0
             End If
-            If gintCHUDAN > 0 Then Exit Function 'フリーズ防止策で、DoEventsした後で中止してあったら何もしないで。
+            If gintCHUDAN > 0 Then TeachTeNaMode = ModeBackup : gintSIKO = SikoBackup : Exit Function 'フリーズ防止策で、DoEventsした後で中止してあったら何もしないで。
 
             '2021/06/25保留
             If gintKamokuLL > 0 Then
@@ -360,7 +361,9 @@ lblExit1:
 
         If errJUGYO > 0 Or errSJUGYO > 0 Then '2006/01/25 あたらしいエラー
             Call ClsP(frmMsg.Instance.picBox)
-            Call PSTRMaker(0, 0, frmMsg.Instance.picBox.Font, frmMsg.Instance.picBox.ForeColor, Graphics.FromImage(frmMsg.Instance.picBox.Image), "基本授業エラー：" & errJUGYO & " 件、選択授業エラー" & errSJUGYO & " 件")
+            Using gPic As Graphics = Graphics.FromImage(frmMsg.Instance.picBox.Image)
+                Call PSTRMaker(0, 0, frmMsg.Instance.picBox.Font, frmMsg.Instance.picBox.ForeColor, gPic, "基本授業エラー：" & errJUGYO & " 件、選択授業エラー" & errSJUGYO & " 件")
+            End Using
             fmLOG.Instance.Text1.Text = fmLOG.Instance.Text1.Text & "基本授業エラー：" & errJUGYO & " 件、選択授業エラー" & errSJUGYO & " 件" & vbCrLf
         End If
         If gintCHUDAN > 0 Then
