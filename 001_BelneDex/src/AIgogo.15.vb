@@ -408,26 +408,26 @@ Partial Module AIgogo
             Sentaku(SNo).WK_Dnum(k) = 0
             Sentaku(SNo).WK_Hnum(k) = 0
 
-            If Sentaku(SNo).KCCdict.ContainsKey(CType(jnum + j - 1, Short)) Then
-                For Each k1 As Integer In Sentaku(SNo).KCCdict(CType(jnum + j - 1, Short))
+            If Sentaku(SNo).KCCdict.ContainsKey(CType(Sentaku(SNo).intKnum(k), Short)) Then
+                For Each k1 As Integer In Sentaku(SNo).KCCdict(CType(Sentaku(SNo).intKnum(k), Short))
                     OutKomaC(SNo, jnum, 2, InClass2020(k1).DDHH(iD)(Rw))
                 Next
             End If
 
-            If Sentaku(SNo).KRRdict.ContainsKey(CType(jnum + j - 1, Short)) Then
-                For Each k2 As Integer In Sentaku(SNo).KRRdict(CType(jnum + j - 1, Short))
+            If Sentaku(SNo).KRRdict.ContainsKey(CType(Sentaku(SNo).intKnum(k), Short)) Then
+                For Each k2 As Integer In Sentaku(SNo).KRRdict(CType(Sentaku(SNo).intKnum(k), Short))
                     OutKomaR(SNo, jnum, 2, InRoom2020(k2).DDHH(iD)(Rw))
                 Next
             End If
 
-            If Sentaku(SNo).KLLdict.ContainsKey(CType(jnum + j - 1, Short)) Then
-                For Each k3 As Integer In Sentaku(SNo).KLLdict(CType(jnum + j - 1, Short))
+            If Sentaku(SNo).KLLdict.ContainsKey(CType(Sentaku(SNo).intKnum(k), Short)) Then
+                For Each k3 As Integer In Sentaku(SNo).KLLdict(CType(Sentaku(SNo).intKnum(k), Short))
                     OutKomaL(SNo, jnum, 2, InLesson2020(k3).DDHH(iD)(Rw))
                 Next
             End If
 
-            If Sentaku(SNo).KTTdict.ContainsKey(CType(jnum + j - 1, Short)) Then
-                For Each k4 As Integer In Sentaku(SNo).KTTdict(CType(jnum + j - 1, Short))
+            If Sentaku(SNo).KTTdict.ContainsKey(CType(Sentaku(SNo).intKnum(k), Short)) Then
+                For Each k4 As Integer In Sentaku(SNo).KTTdict(CType(Sentaku(SNo).intKnum(k), Short))
                     OutKomaT(SNo, jnum, 2, InTeach2020(k4).DDHH(iD)(Rw))
                 Next
             End If
