@@ -101,8 +101,10 @@ Partial Module AIgogo
             If Sentaku(SNo).KRRdict.ContainsKey(kNum) Then
                 For Each RR In Sentaku(SNo).KRRdict(kNum)
                     If RR > gintRoom Then
+                        For k = 1 To Sentaku(SNo).intCRLTMAX
+                            If Sentaku(SNo).CRLT(k).intR = RR Then Sentaku(SNo).CRLT(k).intR = 0
+                        Next k
                         RR = 0
-                        Sentaku(SNo).CRLT(k).intR = 0
                     End If
                     ' A session whose first name marks team teaching takes one room entry.
                     ' Otherwise DiciRR_Renamed gives the number of entries this room takes for
@@ -293,7 +295,7 @@ Partial Module AIgogo
         Dim SBLLDAYSHOUR(gintDay) As Integer
         Dim i, k1, j, kk1 As Integer
         Dim LLnumBF As Integer      '20200827
-        kbool1 = JUGYO(JNO).AvailableDays(jnum).Keys.Count < JUGYO(JNO).numMAX
+        kbool1 = JUGYO(JNO).AvailableDays.ContainsKey(jnum) AndAlso JUGYO(JNO).AvailableDays(jnum).Keys.Count < JUGYO(JNO).numMAX
         '20200828S******************
         For j = 1 To gintDay                        'true *******************************     20200827
             For k1 = 1 To gintHour
@@ -541,7 +543,7 @@ Partial Module AIgogo
                             For kk1 = 1 To InClass2020(LLnumBF).DDHH(dayW)(k1).intNum(0)
                                 If InClass2020(LLnumBF).DDHH(dayW)(k1).intHOPT(kk1) < 29 Then    ' OPT(固定) = 30～
                                     If (intSJ = 1 AndAlso InClass2020(LLnumBF).DDHH(dayW)(k1).intNum(kk1) = intN AndAlso _
-                                        Array.Exists(LLAR, Function(LLN) LLN = InClass2020(LLnumBF).DDHH(dayW)(k1).intNum(kk1))) AndAlso _
+                                        Array.Exists(LLAR, Function(LLN) LLN = JUGYO(InClass2020(LLnumBF).DDHH(dayW)(k1).intNum(kk1)).CRLT(0).intL)) AndAlso _
                                         (InClass2020(LLnumBF).DDHH(dayW)(k1).intJnum(kk1) <> jnum OrElse InClass2020(LLnumBF).DDHH(dayW)(k1).intNum(kk1) <> intN OrElse intSJ <> 1) Then
                                         SBLLDaysRR(dayW) = SBLLDaysRR(dayW) + 1
                                         ' At most one hit counts per period. The elective branch
