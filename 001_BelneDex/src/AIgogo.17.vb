@@ -256,7 +256,7 @@ Partial Module AIgogo
                     wPrevAdded = True
                 End If
                 wtxt = "このクラスに設定されている余分な授業は削除してください。"
-                tiptext = "このクラスに設定されている余分な授業は削除してください。" & vbCrLf
+                tiptext &= "このクラスに設定されている余分な授業は削除してください。" & vbCrLf
             End If
             intDmin = 0 : intDmax = 0 : intRmin = 0 : intRmax = 0
             If fRJcheck(intR, intDmin, intDmax, intRmin, intRmax) > 0 Then
@@ -265,7 +265,7 @@ Partial Module AIgogo
                     wPrevAdded = True
                 End If
                 wtxt = "この教室に設定されている余分な授業は削除してください。"
-                tiptext = "この教室に設定されている余分な授業は削除してください。" & vbCrLf
+                tiptext &= "この教室に設定されている余分な授業は削除してください。" & vbCrLf
             End If
             intDmin = 0 : intDmax = 0 : intRmin = 0 : intRmax = 0
             If fTJcheck(intT, intDmin, intDmax, intRmin, intRmax) > 0 Then
