@@ -296,7 +296,7 @@ skip1:
         ReDim LCNT(100), LCNT2(gintDay, gintHour)
         ReDim TTer(100)
         errNUM = 0 : strFLG1 = 0 : cntA = 0 : iRen = 0 : cnt = 0 : ss = 0 : cnt1 = 0 : j = 0
-        aS2 = True : strFLG2 = -99 : strFLG3 = 0
+        aS2 = 0 : strFLG2 = -99 : strFLG3 = 0
 
         '禁止科目
         If gintMASK.iNM(0, 0) > 0 And gintMASK.iNM(iD, iH) > 0 And iD > 0 And iH > 0 Then
@@ -644,10 +644,9 @@ SKIP_KYORI:
 
             End If
 
-            ' aS2 starts at True (-1) and gains one for each counted morning period. The morning rule
-            ' fires only when aS2 ends at 0, and only when the single-period and optNJKN rules do
-            ' not apply.
-            If (gintOPTGOZEN > 0 Or Teach(TT).optGOZEN > 0) AndAlso (aS2 = 0 AndAlso (gintOPT1JKN <= 0 OrElse Teach(TT).opt1JKN > 0) AndAlso Teach(TT).optNJKN <= 0) Then
+            ' aS2 starts at 0 and gains one for each counted morning period. With the morning
+            ' option, at least one of them must fall before the break.
+            If (gintOPTGOZEN > 0 Or Teach(TT).optGOZEN > 0) AndAlso aS2 = 0 Then
                 errNUM = STATE_NTEACH_JIKATSUKIN '35
                 GoTo Errup
             End If
