@@ -150,7 +150,7 @@ Partial Module AIgogo
 				End If
 				If iGday > gintHour Then e = 99 : GoTo errChk
 				'講座回避
-				If Lesson(intL).iOPT.iNM(iD, iH) > 89 Then
+				If Lesson(intL).iOPT.iNM(iD, iGday) > 89 Then
 					e = 11 : GoTo errChk
 				End If
 				If Teach(intT).iOPT.iNM(iD, iGday) > 89 Then
