@@ -213,7 +213,7 @@ L6:
                   GoTo L3
                End If
 
-               If Lesson(L).iOPT.iNM(iD, iH) > 89 Then
+               If Lesson(L).iOPT.iNM(iD, d) > 89 Then
                   fChkTS = 11
                   GoTo L3
                End If
@@ -312,7 +312,7 @@ L8:
                   Case 0, 20, 22, 27, 62, 63
                      If InTeach2020(C2).DDHH(iD)(d).intNum(0) < 1 Then
                         '何も置かれていない時は、それぞれの上の番号ケースへのＧＯは無い
-                     ElseIf InTeach2020(C2).DDHH(iD)(d).INumFind(fm) = False Then
+                     ElseIf InTeach2020(C2).DDHH(iD)(d).INumFind(pb) = False Then
                         '重複の時はこのルートは無い
                         Select Case InTeach2020(C2).DDHH(iD)(d).intHOPT(1)
                            Case 20 To 23
