@@ -47,9 +47,9 @@ Partial Module AIgogo
                                             Ds = 1
                                         End If
                                     End If
-                                    ' Passes over slots whose base-grid value is 0 or 17 so they
+                                    ' Passes over slots whose base-grid value is 0, 17 or 57 so they
                                     ' do not use up a step.
-                                    Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                    Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                         Hs = Hs + 1
                                         If Hs > gintHour Then
                                             Hs = 1
@@ -119,7 +119,7 @@ Partial Module AIgogo
                                             Ds = 1
                                         End If
                                     End If
-                                    Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                    Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                         Hs = Hs + 1
                                         If Hs > gintHour Then
                                             Hs = 1
@@ -191,7 +191,7 @@ Partial Module AIgogo
                                                     Ds = 1
                                                 End If
                                             End If
-                                            Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                            Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                                 Hs = Hs + 1
                                                 If Hs > gintHour Then
                                                     Hs = 1
@@ -264,7 +264,7 @@ Partial Module AIgogo
                                                 Ds = 1
                                             End If
                                         End If
-                                        Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                        Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                             Hs = Hs + 1
                                             If Hs > gintHour Then
                                                 Hs = 1
@@ -334,7 +334,7 @@ Partial Module AIgogo
                                                     Ds = 1
                                                 End If
                                             End If
-                                            Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                            Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                                 Hs = Hs + 1
                                                 If Hs > gintHour Then
                                                     Hs = 1
@@ -405,7 +405,7 @@ Partial Module AIgogo
                                                         Ds = 1
                                                     End If
                                                 End If
-                                                Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds2, Hs2) = 57
+                                                Do While gintKihon.iNM(Ds, Hs) = 0 Or gintKihon.iNM(Ds, Hs) = 17 Or gintKihon.iNM(Ds, Hs) = 57
                                                     Hs = Hs + 1
                                                     If Hs > gintHour Then
                                                         Hs = 1
