@@ -209,9 +209,9 @@ Partial Module AIgogo
                 If gintMASK.iNM(0, 0) = 1 Then
                     If gintMASK.iNM(x, s) = 1 Then
                         sTenaARI.iNM(x, s) = 51
-                        ' Exit For leaves only the period loop, so once a general block is met,
-                        ' the later periods of that day are not counted as free.
-                        Exit For
+                        ' Continue For skips only this period, so the later periods of that day
+                        ' are still checked and counted when free.
+                        Continue For
                     End If
                 End If
                 ' Only slots still 0 are free. Any code, such as 51 to 54, 62, or those written by
