@@ -77,14 +77,14 @@ Partial Module AIgogo
         If gintClassMASK = 0 Or gintUsers <= 1 Then
         ElseIf iOPT < 30 Then
             If iNum <= gintJyugyo Then
-                If Lesson(JUGYO(iNum).CRLT(0).intC).optMASK = 1 Then
+                If Class_Renamed(JUGYO(iNum).CRLT(0).intC).optMASK = 1 Then
                     n = 1
                 End If
             End If
         Else
             If iNum <= gintSJyugyo Then
                 For i = 1 To Sentaku(iNum).intCRLTMAX
-                    If Lesson(Sentaku(iNum).CRLT(i).intC).optMASK = 1 Then
+                    If Class_Renamed(Sentaku(iNum).CRLT(i).intC).optMASK = 1 Then
                         If Mid(Sentaku(iNum).CRLT(i).jFlg, jnum, 1) = "○" Then
                             n = 1
                             Exit For
