@@ -166,6 +166,7 @@ Module CntMake
                 End If
             Next
         End If
+        PG.Dispose()
     End Sub
     Public Sub PictJ_Paint(ByRef Pict As PictureBox)
         Dim i As Integer
@@ -211,6 +212,7 @@ Module CntMake
                     End If
                 End If
             Next
+            PG.Dispose()
         End If
     End Sub
 End Module
