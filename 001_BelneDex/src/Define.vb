@@ -292,13 +292,16 @@ Module Define
                 If TempHour >= initHour Then
 
                 Else
-                    ReDim Preserve temptbl(Define.gintDay, initHour)
+                    ReDim Preserve temptbl(initDay, initHour)
                 End If
-                ' Array.Copy walks both grids in flat row-major order, so each cell lands on the
-                ' same day and hour only while both grids share the same hour bound. Example: a
+                ' Each cell is copied by its day and hour, so it keeps its place. Example: a
                 ' (12,16) grid copied into (14,16) moves 221 cells into days 0 to 12, and days 13
                 ' and 14 stay zero.
-                Array.Copy(Me.iNM, temptbl, Me.iNM.Length)
+                For d As Integer = 0 To TempDay
+                    For h As Integer = 0 To TempHour
+                        temptbl(d, h) = Me.iNM(d, h)
+                    Next h
+                Next d
                 Me.iNM = DirectCast(temptbl.Clone, Integer(,))
             End If
         End Sub
@@ -336,7 +339,11 @@ Module Define
                 Else
                     ReDim Preserve temptbl(Define.gintDay, gintHour)
                 End If
-                Array.Copy(Me.iNM, temptbl, Me.iNM.Length)
+                For d As Integer = 0 To TempDay
+                    For h As Integer = 0 To TempHour
+                        temptbl(d, h) = Me.iNM(d, h)
+                    Next h
+                Next d
                 Me.iNM = DirectCast(temptbl.Clone, Integer(,))
             End If
         End Sub
@@ -551,7 +558,7 @@ Module Define
             If Me.iOPT.iNM IsNot Nothing Then
                 cloned.iOPT.iNM = DirectCast(Me.iOPT.iNM.Clone, Integer(,))
             Else
-                Me.iOPT.Initialize()
+                cloned.iOPT.Initialize()
             End If
             Return cloned
         End Function
