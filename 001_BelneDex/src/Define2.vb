@@ -669,23 +669,23 @@ Module Define2
                         Next
                     End If
                 Next
-                ' Each teacher key gets the union of all K2CCList value sets, the same set for
-                ' every teacher.
+                ' Each teacher key gets the classes whose groups share a group with that
+                ' teacher's groups.
                 For Each kvp As KeyValuePair(Of Integer, HashSet(Of Integer)) In T2ClassList
                     cctt = kvp.Value
                     Dim ckcckey = kvp.Key
                     If DicTTandCC.ContainsKey(ckcckey) Then
-                        For Each iicc In K2CCList.Values
-                            For Each iPrjkcc In iicc
-                                DicTTandCC(ckcckey).Add(iPrjkcc)
-                            Next
+                        For Each iicc In K2CCList
+                            If iicc.Value.Overlaps(cctt) Then
+                                DicTTandCC(ckcckey).Add(iicc.Key)
+                            End If
                         Next
                     Else
                         DicTTandCC.TryAdd(ckcckey, New HashSet(Of Integer))
-                        For Each iicc In K2CCList.Values
-                            For Each iPrjkcc In iicc
-                                DicTTandCC(ckcckey).Add(iPrjkcc)
-                            Next
+                        For Each iicc In K2CCList
+                            If iicc.Value.Overlaps(cctt) Then
+                                DicTTandCC(ckcckey).Add(iicc.Key)
+                            End If
                         Next
                     End If
                 Next
@@ -1010,8 +1010,8 @@ Module Define2
         End Function
         ''' <summary>
         ''' True when the two lessons share a teacher, class or room in any pair of rows. type and
-        ''' tbAllType pick row 0 (value 1) or rows 1 to intCRLTMAX (value 2), and both sides use
-        ''' this instance's intCRLTMAX. A value of 0 on both sides also counts as shared.
+        ''' tbAllType pick row 0 (value 1) or rows 1 to intCRLTMAX (value 2), and each side uses
+        ''' its own intCRLTMAX. A value of 0 on both sides also counts as shared.
         ''' </summary>
         Friend Function HasAnyRelationships(ByVal tbAll As TblAllJYUGYO, ByVal [type] As Short, ByVal tbAllType As Short) As Boolean
             Dim i As Integer
@@ -1025,7 +1025,7 @@ Module Define2
                                 Return True
                             End If
                         Case MultiJyugyo
-                            For i = 1 To intCRLTMAX
+                            For i = 1 To tbAll.intCRLTMAX
                                 If ((tbAll.CRLT(i).intT = CRLT(0).intT) OrElse (tbAll.CRLT(i).intC = CRLT(0).intC)) OrElse tbAll.CRLT(i).intR = CRLT(0).intR Then
                                     Return True
                                 End If
@@ -1039,7 +1039,7 @@ Module Define2
                                     Return True
                                 End If
                             Case MultiJyugyo
-                                For i = 1 To intCRLTMAX
+                                For i = 1 To tbAll.intCRLTMAX
                                     If ((tbAll.CRLT(i).intT = CRLT(ii).intT) OrElse (tbAll.CRLT(i).intC = CRLT(ii).intC)) OrElse tbAll.CRLT(i).intR = CRLT(ii).intR Then
                                         Return True
                                     End If
@@ -1885,11 +1885,7 @@ Module Define2
         End Function
         Friend Function JnumFind(num() As Short, Optional ByRef i As Integer = 0) As Boolean
             i = Array.FindLastIndex(intJnum, Function(ii As Integer) As Boolean
-                                                 Array.ForEach(num, Function(iii As Integer) As Boolean
-                                                                        If ii = iii Then
-                                                                            Return True
-                                                                        End If
-                                                                    End Function)
+                                                 Return Array.Exists(num, Function(iii As Short) iii = ii)
                                              End Function)
             If i <> 0 AndAlso i > 0 Then
                 Return True
