@@ -9,8 +9,8 @@ Module DialogDesigner
     ''' page count, WidthMax the form width in twips, and PageNow lies in 1..PageMax.
     ''' </summary>
     Sub DialogDesign(ByRef frm As System.Windows.Forms.Form, ByVal defaultFrmWidth As Integer, ByVal defaultFrmHeight As Integer, ByVal LeftOffset As Integer, ByVal TopOffset As Integer, ByRef cntArrayT() As System.Windows.Forms.Control, ByRef comHyojiKirikae As System.Windows.Forms.Button, ByVal FntRatio As Integer, ByVal GintCount As Integer, ByRef CallTASK As System.Threading.Tasks.Task, ByRef PageLow As Integer, ByRef LowPer As Integer, ByRef PagePer As Integer, ByRef PageMax As Integer, ByRef WidthMax As Integer, ByRef PageNow As Integer, Optional ByVal ReduceText As Boolean = True)
-        frm.SuspendLayout()
         If frm.Enabled = False Then Exit Sub
+        frm.SuspendLayout()
         '初期設定：dialogX,dialogY
         Dim MaxWidth As Integer = 15 * mdi2020.Instance.ClientRectangle.Width
         ' Column width in twips. CShort(True) is -1 in VB, so 50 is added when FntRatio is not 10,
@@ -49,6 +49,7 @@ Module DialogDesigner
             ' example MaxWidth 19200 with LowPer 20 and ratio 1 gives 9 columns, 16200 + 2300 =
             ' 18500 twips, or 1233 px.
             dialogX = CInt((Int((MaxWidth - 1600) / 1800) * 1800 / LowPer * 20 + 2300 / GSngSysFntHRatio) / 15)
+            If PageLow > Int((MaxWidth - 1600) / 1800) AndAlso MaxWidth >= 3400 Then PageLow = Int((MaxWidth - 1600) / 1800)
             ' The form is about as wide as the screen, so it is moved to the top-left corner.
             frm.Top = 0
             frm.Left = 0
