@@ -162,6 +162,7 @@ Partial Module fileinout
             End Try
 
         Catch ex As Exception
+            MsgBox(strFile & "ファイルが開けません。" & ex.Message, MsgBoxStyle.Critical, "学事システム出力設定ファイル読み込みエラー")
             Err.Clear()
         End Try
 
