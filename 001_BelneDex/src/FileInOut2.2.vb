@@ -47,13 +47,9 @@ Partial Public Module FileInOut2
         srite.WriteLine("2021," & GintFileState)
         srite.WriteLine("")
 
-        ' "hh" is the 12-hour clock with no AM/PM marker, so 15:00 is written as 03:00:00.
+        ' "HH" is the 24-hour clock, so 15:00 is written as 15:00:00.
         srite.WriteLine("2000,0,0,""" & String.Format("{0:yyyy/MM/dd}", Today) & """,""" &
-        String.Format("{0:hh:mm:ss}", Now) & """," & 0)
-        ' The saved date and time are recorded before any data is written, so they are set even if
-        ' a later write fails.
-        gSavedDate = Today
-        gSavedTime = Now
+        String.Format("{0:HH:mm:ss}", Now) & """," & 0)
         srite.WriteLine("""HEAD:""," & 0)
         srite.WriteLine(gintGakko(1) & "," & gintGakko(2) & "," & gintGakko(3) & "," &
                          gintGakko(4) & "," & gintGakko(5) & "," & gintGakko(6) & ",""" & gstrGName & """")
@@ -303,6 +299,9 @@ Partial Public Module FileInOut2
         ' The stream is closed before the backup status is updated, so success is recorded only
         ' after every section has been written.
         srite.Close()
+        ' The saved date and time are recorded only after every section has been written.
+        gSavedDate = Today
+        gSavedTime = Now
 
         If GintFileState = 2 Then sJSswappFileOnly(True)
 
@@ -442,6 +441,10 @@ On_Err_Kakunin:
                         srite.Close()
                     End If
             End Select
+
+            If srite IsNot Nothing Then
+                srite.Close()
+            End If
 
             ' The guard is released so the next save can proceed.
             xx = False
