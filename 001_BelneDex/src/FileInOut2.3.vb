@@ -7,7 +7,7 @@ Partial Public Module FileInOut2
     ''' <summary>
     ''' Reads a whole timetable file into the global tables. It returns 1 if a load is already
     ''' running (xy True), 0 on success, 53 when the file is not found, and 55 when the user declines
-    ''' a retry on a folder or IO error. Otherwise it returns the Err.Number of the parse failure.
+    ''' a retry on a folder or IO error. Otherwise it returns the Err.Number of the read or parse failure.
     ''' </summary>
     Function funGetIdexFile(ByRef FileName As String) As Integer
         Dim e, i, j, o, s, x, y, wkOPT As Integer
@@ -35,10 +35,11 @@ Partial Public Module FileInOut2
         e = 0                       'エラーナンバーにゼロをセット
         Do While True 'TryNETDriveの可否を返すので、無限ループ
             Try
-                Dim sr As New StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
-                key = sr.ReadToEnd
-                sr.Close()
-                sr.Dispose()
+                Using sr As New StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
+                    key = sr.ReadToEnd
+                    sr.Close()
+                    sr.Dispose()
+                End Using
                 'SJISの場合では、２文字目に \ のある漢字はないらしい。
                 'SJIS以外では大問題になるため、保険として置いている
                 key = Replace(key, """", "")
@@ -56,6 +57,7 @@ Partial Public Module FileInOut2
                     If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         'パスの問題は、ネットワークドライブ切断によると推定し、ネットからを試みてみる。
                         If fileinout.TryNETDrive(FileName) Then        '入力ファイル名をパスとフォルダに分解し、対応するドライブが切断されている場合、再接続を試みる。
+                            xy = True
                             Err.Clear()
                             ' Both outcomes of TryNETDrive retry the read. The loop ends only on
                             ' success or when the user answers No.
@@ -83,6 +85,8 @@ Partial Public Module FileInOut2
                         Return e
                     End If
                 ElseIf TypeOf ex Is UnauthorizedAccessException Then
+                    MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
+                    gstrDESTPATH = gstrDataFileName
                 Else
                     Select Case Err.Number
                         Case 61         'ERR_DISK_FULL
@@ -114,10 +118,11 @@ Partial Public Module FileInOut2
                             gstrDESTPATH = gstrDataFileName
                     End Select
                 End If
+                e = Err.Number
                 Err.Clear()
+                Return e
             End Try
-            ' This is reached after a successful read or after an error the user chose not to
-            ' retry.
+            ' This is reached only after a successful read.
             Exit Do
         Loop
         Try
