@@ -47,10 +47,11 @@ Partial Public Module FileInOut2
 TryNewFile1:
             Try
                 'ファイル読み込み
-                Dim oFile As StreamReader = New StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
-                anlFileReadAll = oFile.ReadToEnd()
-                oFile.Close()
-                oFile.Dispose()
+                Using oFile As StreamReader = New StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
+                    anlFileReadAll = oFile.ReadToEnd()
+                    oFile.Close()
+                    oFile.Dispose()
+                End Using
 
                 ' All double quotes are removed before splitting, so no field can keep a quote
                 ' character. Lines are split only on CR LF.
@@ -86,6 +87,7 @@ TryNewFile1:
                     intRetCode = 55
                     Return intRetCode
                 ElseIf TypeOf ex Is UnauthorizedAccessException Then
+                    MsgBox(ex.Message, vbExclamation, "エラー")
                 Else
                     Select Case Err.Number
                         Case 61
@@ -114,10 +116,14 @@ TryNewFile1:
                             gstrDESTPATH = gstrDataFileName
                     End Select
                 End If
+                intRetCode = Err.Number
+                Return intRetCode
             End Try
 
             Try
                 iii = 0
+                COUNTClass = gintClass : COUNTRoom = gintRoom : COUNTLesson = gintLesson
+                COUNTTeach = gintTeach : COUNTSJyugyo = gintSJyugyo : COUNTJyugyo = gintJyugyo
 
                 ' The first two lines are not read; the ID line is the third.
                 iii = iii + 1
@@ -502,7 +508,7 @@ TryNewFile1:
                         ' Room numbers are shifted by the room count before this load. With 5
                         ' rooms already present, file room 2 becomes room 7.
                         If Mid(sReadFLG, 3, 1) = "R" Then
-                            Lesson(iiii).intRoom += COUNTRoom
+                            If Lesson(iiii).intRoom <> 0 Then Lesson(iiii).intRoom += COUNTRoom
                         Else
                             Lesson(iiii).intRoom = 0
                         End If
@@ -629,7 +635,7 @@ TryNewFile1:
 
                         '2.0.3広域対応
                         If Mid(sReadFLG, 2, 1) = "C" Then
-                            Teach(iiii).intRoom += COUNTClass
+                            If Teach(iiii).intRoom <> 0 Then Teach(iiii).intRoom += COUNTClass
                         Else
                             Teach(iiii).intRoom = 0
                         End If
@@ -733,13 +739,13 @@ TryNewFile1:
                             ' loaded. With 10 classes already present, file class 3 becomes class
                             ' 13.
                             If Mid(sReadFLG, 2, 1) = "C" Then
-                                Sentaku(iiii).CRLT(j).intC += COUNTClass
+                                If Sentaku(iiii).CRLT(j).intC <> 0 Then Sentaku(iiii).CRLT(j).intC += COUNTClass
                             Else
                                 Sentaku(iiii).CRLT(j).intC = 0
                             End If
 
                             If Mid(sReadFLG, 3, 1) = "R" Then
-                                Sentaku(iiii).CRLT(j).intR += COUNTRoom
+                                If Sentaku(iiii).CRLT(j).intR <> 0 Then Sentaku(iiii).CRLT(j).intR += COUNTRoom
                             Else
                                 Sentaku(iiii).CRLT(j).intR = 0
                             End If
@@ -750,7 +756,7 @@ TryNewFile1:
                                 Sentaku(iiii).CRLT(j).intL = 0
                             End If
                             If Mid(sReadFLG, 5, 1) = "T" Then
-                                Sentaku(iiii).CRLT(j).intT += COUNTTeach
+                                If Sentaku(iiii).CRLT(j).intT <> 0 Then Sentaku(iiii).CRLT(j).intT += COUNTTeach
                             Else
                                 Sentaku(iiii).CRLT(j).intT = 0
                             End If
@@ -952,13 +958,13 @@ TryNewFile1:
                         JUGYO(iiii).strName2 = fstrCRcut(JUGYO(iiii).strName2, 0)
 
                         If Mid(sReadFLG, 2, 1) = "C" Then
-                            JUGYO(iiii).CRLT(0).intC += COUNTClass
+                            If JUGYO(iiii).CRLT(0).intC <> 0 Then JUGYO(iiii).CRLT(0).intC += COUNTClass
                         Else
                             JUGYO(iiii).CRLT(0).intC = 0
                         End If
 
                         If Mid(sReadFLG, 3, 1) = "R" Then
-                            JUGYO(iiii).CRLT(0).intR += COUNTRoom
+                            If JUGYO(iiii).CRLT(0).intR <> 0 Then JUGYO(iiii).CRLT(0).intR += COUNTRoom
                         Else
                             JUGYO(iiii).CRLT(0).intR = 0
                         End If
@@ -968,7 +974,7 @@ TryNewFile1:
                             JUGYO(iiii).CRLT(0).intL = 0
                         End If
                         If Mid(sReadFLG, 5, 1) = "T" Then
-                            JUGYO(iiii).CRLT(0).intT += COUNTTeach
+                            If JUGYO(iiii).CRLT(0).intT <> 0 Then JUGYO(iiii).CRLT(0).intT += COUNTTeach
                         Else
                             JUGYO(iiii).CRLT(0).intT = 0
                         End If
@@ -1072,6 +1078,8 @@ TryNewFile1:
 
             Catch ex As Exception
                 ya = False
+                gintClass = COUNTClass : gintRoom = COUNTRoom : gintLesson = COUNTLesson
+                gintTeach = COUNTTeach : gintSJyugyo = COUNTSJyugyo : gintJyugyo = COUNTJyugyo
                 ' The VB error number becomes the return code. It is 9 for an index past the end
                 ' of the file or of a short line, 1098 for a bad ID line, and 1099 for a section
                 ' header out of place.
