@@ -662,6 +662,7 @@ Partial Module fileinout
                         Input(intFILE, intCNT)
                         Input(intFILE, intCNT)
                         Input(intFILE, strzzz)
+                        Input(intFILE, strYYY)
                     Next
                     Input(intFILE, intN)
                     For J0 As Integer = 1 To intN
@@ -909,6 +910,7 @@ Err_Renamed:
                 gstrDESTPATH = gstrDataFileName
 
         End Select
+        If intFILE <> 0 Then FileClose(intFILE)
         EvtLock = False
     End Function
 
