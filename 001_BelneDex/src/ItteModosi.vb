@@ -427,7 +427,7 @@ Module ItteModosi
         i = 0
         ' Sized so that the entry written after the increment below lands in the last slot.
         ReDim Preserve ItteK(ItteKNUM + 1)
-        For ii As Integer = 0 To ItteK.Length - 1
+        For ii As Integer = ItteKNUM + 1 To ItteK.Length - 1
             ItteK(ii).Initialize()
         Next
 
@@ -1171,12 +1171,12 @@ fError:
 
         If SNo = 0 Then
             ReDim Preserve ItteS(ItteSNUM + gintSJyugyo)
-            For ii As Integer = ItteSNUM To ItteSNUM + gintSJyugyo
+            For ii As Integer = ItteSNUM + 1 To ItteSNUM + gintSJyugyo
                 ItteS(ii).Initialize()
             Next
         Else
             ReDim Preserve ItteS(ItteSNUM + 1)
-            For ii As Integer = ItteSNUM To ItteSNUM + 1
+            For ii As Integer = ItteSNUM + 1 To ItteSNUM + 1
                 ItteS(ii).Initialize()
             Next
         End If
@@ -1453,7 +1453,7 @@ fError:
                     ItteKNUM = ItteKNUM - itteNo + 1
                     ReDim Preserve ItteK(ItteKNUM)
                     For jj = 0 To ItteKNUM
-                        ItteK(jj).Initialize()
+                        If ItteK(jj).gintGakko Is Nothing Then ItteK(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1471,7 +1471,7 @@ fError:
                     ItteONUM = ItteONUM - itteNo + 1
                     ReDim Preserve ItteO(ItteONUM)
                     For jj = 0 To ItteONUM
-                        ItteO(jj).Initialize()
+                        If ItteO(jj).gintOPTKam Is Nothing Then ItteO(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1492,8 +1492,8 @@ fError:
                     ReDim Preserve ItteC(ItteCNUM)
                     ReDim Preserve ItteC1(ItteCNUM)
                     For jj = 0 To ItteCNUM
-                        ItteC(jj).Initialize()
-                        ItteC1(jj).Initialize()
+                        If ItteC(jj).Class_Renamed.iOPT.iNM Is Nothing Then ItteC(jj).Initialize()
+                        If ItteC1(jj).DDHH Is Nothing Then ItteC1(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1514,8 +1514,8 @@ fError:
                     ReDim Preserve ItteR(ItteRNUM)
                     ReDim Preserve ItteR1(ItteRNUM)
                     For jj = 0 To ItteRNUM
-                        ItteR(jj).Initialize()
-                        ItteR1(jj).Initialize()
+                        If ItteR(jj).Room.iOPT.iNM Is Nothing Then ItteR(jj).Initialize()
+                        If ItteR1(jj).DDHH Is Nothing Then ItteR1(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1536,8 +1536,8 @@ fError:
                     ReDim Preserve ItteL(ItteLNUM)
                     ReDim Preserve ItteL1(ItteLNUM)
                     For jj = 0 To ItteLNUM
-                        ItteL(jj).Initialize()
-                        ItteL1(jj).Initialize()
+                        If ItteL(jj).Lesson.iOPT.iNM Is Nothing Then ItteL(jj).Initialize()
+                        If ItteL1(jj).DDHH Is Nothing Then ItteL1(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1558,8 +1558,8 @@ fError:
                     ReDim Preserve ItteT(ItteTNUM)
                     ReDim Preserve ItteT1(ItteTNUM)
                     For jj = 0 To ItteTNUM
-                        ItteT(jj).Initialize()
-                        ItteT1(jj).Initialize()
+                        If ItteT(jj).Teach.iOPT.iNM Is Nothing Then ItteT(jj).Initialize()
+                        If ItteT1(jj).DDHH Is Nothing Then ItteT1(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1578,7 +1578,7 @@ fError:
                     ItteSNUM = ItteSNUM - itteNo + 1
                     ReDim Preserve ItteS(ItteSNUM)
                     For jj = 0 To ItteSNUM
-                        ItteS(jj).Initialize()
+                        If ItteS(jj).Sentaku.iOPT Is Nothing Then ItteS(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -1596,7 +1596,7 @@ fError:
                     ItteJNUM = ItteJNUM - itteNo + 1
                     ReDim Preserve ItteJ(ItteJNUM)
                     For jj = 0 To ItteJNUM
-                        ItteJ(jj).Initialize()
+                        If ItteJ(jj).JUGYO.iOPT Is Nothing Then ItteJ(jj).Initialize()
                     Next
                     cleared = 0
                 End If
@@ -2323,6 +2323,10 @@ fError:
                         ReDim Preserve Class_Renamed(classMax + 1)
                         ReDim Preserve InClass2020(classMax + 1)
                         InClass2020(gintClass + 1).Initialize()
+                        For ci As Integer = gintClass + 1 To classMax + 1
+                            If Class_Renamed(ci).iOPT.iNM Is Nothing Then Class_Renamed(ci).Initialize()
+                            If InClass2020(ci).DDHH Is Nothing Then InClass2020(ci).Initialize()
+                        Next
                     Else
                         wgintClass = gintClass
                         classMax = ItteC(ItteCNUM).gintClass
@@ -2625,6 +2629,9 @@ fError:
         If ItteCount = 0 Or TesuCNT = 0 Then
             mdi2020.Instance.menuItteModosi.Enabled = False
             mdi2020.Instance.menuIttecls.Enabled = False
+        Else
+            mdi2020.Instance.menuItteModosi.Enabled = True
+            mdi2020.Instance.menuIttecls.Enabled = True
         End If
         BackFLG = 0
 
