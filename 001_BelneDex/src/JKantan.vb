@@ -218,10 +218,9 @@ Module JKantan
                             ' Skips a teacher who has no link to the class, whose last class is
                             ' this one, or who is ahead of the pace left in the week. wkHour
                             ' reaches 2 on the second arrival at the starting teacher C2, which
-                            ' lifts the first and third conditions; the iJUN condition has no such
-                            ' limit.
+                            ' lifts all three conditions.
                             Do While (fTChave(prin.WKintPrnOptTeach(wkDATE).iNum, prin.WKintPrnOptClass(PT1Flg).iNum) = 0 And wkHour < 2) _
-                                    Or prin.WKintPrnOptTeach(wkDATE).iJUN = prin.WKintPrnOptClass(PT1Flg).iNum _
+                                    Or (prin.WKintPrnOptTeach(wkDATE).iJUN = prin.WKintPrnOptClass(PT1Flg).iNum And wkHour < 2) _
                                     Or ((prin.WKintPrnOptTeach(wkDATE).iCNT / prin.WKintPrnOptTeach(0).iCNT <= (Define.gintDay - C3) / Define.gintDay) And wkHour < 2)
                                 If C2 = wkDATE Then wkHour = wkHour + 1
                                 wkDATE = wkDATE + 1
@@ -833,13 +832,13 @@ SKIPfChave:
         intKsenMAX = 0          '簡単入力項目数
         ReDim strKSEN(intKsenMAX + 1)
 
-        ' Only the open is trapped. On Error GoTo 0 right after it means errors while reading
-        ' reach the caller, and the file and working directory are then not restored.
+        ' Only the open is trapped by errorSUB. Errors while reading go to errorREAD, which closes
+        ' the file and restores the working directory before passing the error to the caller.
         On Error GoTo errorSUB
         strFILENAME = sFilename                        ' ﾌｧｲﾙ名を設定します。
         intFNo = FreeFile()                            ' ファイル番号を取得します
         FileOpen(intFNo, strFILENAME, OpenMode.Input)     ' ファイルをオープンします
-        On Error GoTo 0
+        On Error GoTo errorREAD
         Do Until EOF(intFNo)                           ' ファイルの終わりに達した場合に Exitします
             strLine = LineInput(intFNo)                ' データを 1 行単位で変数に読み込みます
             ' Join with no delimiter uses a space. Each character split out here, in the next
@@ -1141,6 +1140,12 @@ SKIPfChave:
 
         On Error GoTo 0
         Exit Sub
+errorREAD:
+        Dim readErr As Exception = Err.GetException()
+        FileClose(intFNo)
+        Call ChDir(wkpath)
+        On Error GoTo 0
+        Throw readErr
 errorSUB:
         MsgBox(strFILENAME & "ファイルが開けません。", MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "ファイルオープンエラー")
         Resume errorEND
@@ -1199,7 +1204,7 @@ errorEND:
         Exit Function
 
 SubErr:
-        FileClose(errnumber)
+        If Err.Number <> 70 And Err.Number <> 68 And Err.Number <> 71 Then FileClose(errnumber)
         ' Err.Number values here are Visual Basic runtime file error codes. Each case points
         ' gstrDESTPATH back to gstrDataFileName.
         Select Case Err.Number
@@ -1339,14 +1344,14 @@ SubErr:
                 Next
 
                 ' An entry whose name equals an earlier one gets the count of earlier matches
-                ' appended. For example, A, A becomes A, A1. The comparison is against names
-                ' already suffixed.
+                ' appended. For example, A, A, A becomes A, A1, A2. The comparison is against the
+                ' original names.
                 For Z2 = 1 To Define.gintSJyugyo
                     If Z2 > 1 Then
                         K1 = 0
 
                         For C4 = 1 To Z2 - 1
-                            If nenjiLESSON(Z2) = nenjiLESSON(C4) Then
+                            If nenjiLESSON(Z2) = Define.Sentaku(C4).strName Then
                                 K1 = K1 + 1
                             End If
                         Next
@@ -1375,7 +1380,7 @@ SubErr:
                             Select Case chkFLG
                                 Case 2
                                     wkJugyoCount = wkJugyoCount & "②"
-                                Case 3
+                                Case Is > 2
                                     wkJugyoCount = wkJugyoCount & "③"
                             End Select
                             ' wkGUMI joins, with "-", the grade positions of the group's classes
@@ -2160,10 +2165,10 @@ SubErr:
             NenNameS = "１－"
         End If
 
-        ' Scans from character Z10 leftwards for a separator. For example, with "１－２" and Z10 = 3
-        ' it stops at "－", giving NenNameS "１－" and NenNameO "１". If no separator lies within the
-        ' first Z10 characters, the whole name is kept and NenNameO stays unset.
-        For C2 = Z10 To 1 Step -1
+        ' Scans from the last character leftwards for a separator. For example, with "１－２"
+        ' it stops at "－", giving NenNameS "１－" and NenNameO "１". If no separator is found,
+        ' the whole name is kept and NenNameO stays unset.
+        For C2 = Len(NenNameS) To 1 Step -1
             If Mid(NenNameS, C2, 1) = "-" Or Mid(NenNameS, C2, 1) = "－" Or Mid(NenNameS, C2, 1) = "ー" Or Mid(NenNameS, C2, 1) = "の" Or Mid(NenNameS, C2, 1) = "年" Then
                 NenNameS = Left(NenNameS, C2)
                 If C2 > 1 Then
