@@ -209,9 +209,9 @@ Partial Module ketugou
             '各Class　の設定
             'クラス　授業
             j = MInClass2020(wkc).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-            ' The cap here is 9, not 10 as in MsJSetKakutei2. When a cell already holds 9 entries,
-            ' the count stays at 9 and entry 10 is overwritten on every later booking.
-            If j > 9 Then   'データー数が10を越えている   エラー
+            ' The cap here is 10, as in MsJSetKakutei2. When a cell already holds 10 entries,
+            ' the count stays at 10 and entry 10 is overwritten on every later booking.
+            If j > 10 Then   'データー数が10を越えている   エラー
                 j = 10
             Else
                 MInClass2020(wkc).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -223,7 +223,7 @@ Partial Module ketugou
             MInClass2020(wkc).DDHH(iD)(wkhh).intJnum(j) = Jnum                '何時間目か
             MInClass2020(wkc).DDHH(iD)(wkhh).intHOPT(j) = MJUGYO(JyUGYO).iOPT(iD, wkhh)       '1
             j = MInRoom2020(wkr).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-            If j > 9 Then   'データー数が10を越えている   エラー
+            If j > 10 Then   'データー数が10を越えている   エラー
                 j = 10
             Else
                 MInRoom2020(wkr).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -235,7 +235,7 @@ Partial Module ketugou
             MInRoom2020(wkr).DDHH(iD)(wkhh).intHOPT(j) = MJUGYO(JyUGYO).iOPT(iD, wkhh)       '1
             'Lesson
             j = MInLesson2020(wkl).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-            If j > 9 Then   'データー数が10を越えている   エラー
+            If j > 10 Then   'データー数が10を越えている   エラー
                 j = 10
             Else
                 MInLesson2020(wkl).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -248,7 +248,7 @@ Partial Module ketugou
 
             'TEACH
             j = MInTeach2020(wkt).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-            If j > 9 Then   'データー数が10を越えている   エラー
+            If j > 10 Then   'データー数が10を越えている   エラー
                 j = 10
             Else
                 MInTeach2020(wkt).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -343,7 +343,7 @@ Partial Module ketugou
 
                     'クラス　授業
                     j = MInClass2020(wkc).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-                    If j > 9 Then   'データー数が10を越えている   エラー
+                    If j > 10 Then   'データー数が10を越えている   エラー
                         j = 10
                     Else
                         MInClass2020(wkc).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -355,7 +355,7 @@ Partial Module ketugou
                     MInClass2020(wkc).DDHH(iD)(wkhh).intHOPT(j) = MSentaku(SNo).iOPT(iD, wkhh)       '2
 
                     j = MInRoom2020(wkr).DDHH(iD)(wkhh).intNum(0) + 1  'データ数を+1
-                    If j > 9 Then   'データー数が10を越えている   エラー
+                    If j > 10 Then   'データー数が10を越えている   エラー
                         j = 10
                     Else
                         MInRoom2020(wkr).DDHH(iD)(wkhh).intNum(0) = j  'データ数を記録
@@ -368,7 +368,7 @@ Partial Module ketugou
 
                     'Lesson
                     j = MInLesson2020(wkl).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-                    If j > 9 Then   'データー数が10を越えている   エラー
+                    If j > 10 Then   'データー数が10を越えている   エラー
                         j = 10
                     Else
                         MInLesson2020(wkl).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
@@ -381,7 +381,7 @@ Partial Module ketugou
 
                     'TEACH
                     j = MInTeach2020(wkt).DDHH(iD)(wkhh).intNum(0) + 1 'データ数を+1
-                    If j > 9 Then   'データー数が10を越えている   エラー
+                    If j > 10 Then   'データー数が10を越えている   エラー
                         j = 10
                     Else
                         MInTeach2020(wkt).DDHH(iD)(wkhh).intNum(0) = j 'データ数を記録
