@@ -90,7 +90,6 @@ Partial Public Class mdi2020
         Else
             InRoom2020(popRINDEX) = popInROOM.Clones
         End If
-        InRoom2020(popROOM.intNum) = New TblIN2020(True)
 
         popRCUT.Enabled = True
         popRINS.Text = "新規挿入"
