@@ -87,6 +87,7 @@ Partial Module MainAndSub
         comb1.Items.Insert(0, "")
         imax = 0
         If gintTeach <= 0 Then
+            If myflg Then comb1.Enabled = myflg
             Exit Sub
         End If
         For j = 1 To gintTeach
@@ -140,6 +141,7 @@ Partial Module MainAndSub
         comb1.Items.Insert(0, "")
         imax = 0
         If gintLesson <= 0 Then
+            If myflg Then comb1.Enabled = myflg
             Exit Sub
         End If
         ' Same scheme as sComb1Set, keyed on Lesson(j).strZoku2.
@@ -423,6 +425,7 @@ Partial Module MainAndSub
         comb3.Items.Insert(0, "")
         imax = 0
         If gintTeach <= 0 Then
+            If myflg Then comb3.Enabled = myflg
             Exit Sub
         End If
         ' Same scheme as sComb1Set, keyed on Teach(j).strZoku4.
