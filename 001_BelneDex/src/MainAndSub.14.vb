@@ -249,6 +249,7 @@ Partial Module MainAndSub
         SaveSetting("belneDexT", "OPTION", "ONAJIJS", gintONAJIJS)
         SaveSetting("belneDexT", "OPTION", "ONAJIJSEN", gintONAJIJSEN)
         SaveSetting("belneDexT", "OPTION", "ABC", gintABC)
+        SaveSetting("belneDexT", "OPTION", "NOTNDM", gintNoTndm)
 
         SaveSetting("belneDexT", "OPTION", "OPTMAX", gintOPTMAX)
         SaveSetting("belneDexT", "OPTION", "OPTREN", gintOPTREN)
