@@ -128,9 +128,10 @@ Partial Module MainAndSub
 
 
         gstrGakkoFLG = "　　　　　　"
-        ' Each school-type flag of 1 writes one character into its own position of a six-wide
-        ' full-width-space string. Other positions stay blank. Mid$ with length 1 replaces exactly
-        ' one character, so the string stays six long.
+        ' Each school-type flag of 1 writes its mark into its own position of a six-wide
+        ' full-width-space string. Other positions stay blank. 高専 takes positions 4 and 5, where
+        ' frmLessonS reads it. The Mid$ statement never changes the length, so the string stays
+        ' six long.
         If GetSetting("belneDexT", "USER", "SYOU", CStr(0)) = 1 Then
             Mid$(gstrGakkoFLG, 1, 1) = "小"
         End If
@@ -141,7 +142,7 @@ Partial Module MainAndSub
             Mid$(gstrGakkoFLG, 3, 1) = "高"
         End If
         If GetSetting("belneDexT", "USER", "TANK", CStr(0)) = 1 Then
-            Mid$(gstrGakkoFLG, 4, 1) = "高専"
+            Mid$(gstrGakkoFLG, 4, 2) = "高専"
         End If
         If GetSetting("belneDexT", "USER", "DAIG", CStr(0)) = 1 Then
             Mid$(gstrGakkoFLG, 5, 1) = "大"
@@ -336,17 +337,17 @@ Partial Module MainAndSub
         gstrNumGN(11) = "ⅩⅠ"
         gstrNumGN(12) = "ⅩⅡ"
         gstrNumGN(13) = "ⅩⅢ"
-        gstrNumGN(14) = "ⅨⅤ"
+        gstrNumGN(14) = "ⅩⅣ"
         gstrNumGN(15) = "ⅩⅤ"
         gstrNumGN(16) = "ⅩⅥ"
         gstrNumGN(17) = "ⅩⅦ"
         gstrNumGN(18) = "ⅩⅧ"
-        gstrNumGN(19) = "ⅨⅩ"
+        gstrNumGN(19) = "ⅩⅨ"
         gstrNumGN(20) = "ⅩⅩ"
         gstrNumGN(21) = "ⅩⅩⅠ"
         gstrNumGN(22) = "ⅩⅩⅡ"
         gstrNumGN(23) = "ⅩⅩⅢ"
-        gstrNumGN(24) = "ⅨⅩⅤ"
+        gstrNumGN(24) = "ⅩⅩⅣ"
         gstrNumGN(25) = "ⅩⅩⅤ"
         gstrNumGN(26) = "ⅩⅩⅥ"
 
@@ -662,8 +663,13 @@ Partial Module MainAndSub
         ' The cursor is then built from that bitmap's icon handle, so drawing must finish before
         ' GetHicon.
         bmp = New Bitmap(Cursors.Default.Size.Width, Cursors.Default.Size.Height)
-        Graphics.FromImage(bmp).DrawImage(CURico.ToBitmap, 0, 0, Cursors.Default.Size.Width, Cursors.Default.Size.Height)
+        Dim gCur As Graphics = Graphics.FromImage(bmp)
+        Dim bmpSrc As Bitmap = CURico.ToBitmap
+        gCur.DrawImage(bmpSrc, 0, 0, Cursors.Default.Size.Width, Cursors.Default.Size.Height)
+        gCur.Dispose()
+        bmpSrc.Dispose()
         CurBring = New Cursor(bmp.GetHicon())
+        bmp.Dispose()
 
     End Sub
 
