@@ -190,7 +190,7 @@ Partial Module MainAndSub
             i = lstTemp.IndexOf(Sentaku(intId))
             ' From the return value, -2 skips the item, -1 reinitialises it, 0 drops the whole
             ' item, and a positive value keeps it.
-            Select Case lstTemp(intId).RemoveCRLT(CRLT)
+            Select Case lstTemp(i).RemoveCRLT(CRLT)
                 Case -2
                     Continue For ' 該当する不可能アイテムが無い
                 Case -1
@@ -278,9 +278,9 @@ Partial Module MainAndSub
         '教師
         If gintTeach > 0 Then
             For SS = 1 To gintTeach
-                ' A teacher's intRoom holds a class number here. A value past the class count is
+                ' A teacher's intRoom holds a class number here. A value past the end of TranTBL is
                 ' reset to 0 and then maps to 0.
-                If Teach(SS).intRoom > gintClass Then
+                If Teach(SS).intRoom > UBound(TranTBL) Then
                     sItteT(SS)
                     Teach(SS).intRoom = 0
                 End If
