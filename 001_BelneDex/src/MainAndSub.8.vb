@@ -379,7 +379,7 @@ Partial Module MainAndSub
         ReDim TranTBL(gintLesson + 1)   ' 科目数が最大(未使用も含む)
 
         For x = 1 To gintLesson                                     ' 登録件数
-            If Lesson(x).intNum > (gintLesson + 1) Then      '最大発見?
+            If Lesson(x).intNum > UBound(TranTBL) Then      '最大発見?
                 ReDim Preserve TranTBL(Lesson(x).intNum + 1)   '拡張
             End If
             TranTBL(Lesson(x).intNum) = x                       ' 変換元を記録
@@ -593,7 +593,7 @@ Partial Module MainAndSub
                     If intCnt < 32 Then
                         intCnt = intCnt + 1                   ' 色一覧の数
                     End If
-                    gstrColor(intCnt) = Lesson(x).strZoku2
+                    gstrColor(intCnt) = Trim(Lesson(x).strZoku2)
                     Lesson(x).lngColor = glngColorTBL(intCnt)
                 End If
             End If
@@ -644,7 +644,7 @@ Partial Module MainAndSub
                     If intCnt < 32 Then
                         intCnt = intCnt + 1                   ' 色一覧の数
                     End If
-                    gstrColor(intCnt) = Teach(x).strZoku2
+                    gstrColor(intCnt) = Trim(Teach(x).strZoku2)
                     Teach(x).lngColor = glngColorTBL(intCnt)
                 End If
             End If
