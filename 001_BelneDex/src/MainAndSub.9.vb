@@ -208,10 +208,12 @@ Partial Module MainAndSub
         Dim ii As Integer
         Dim wstrK, wstrF As String
         On Error Resume Next
-        ' Unlike subMakeClassRoom, InClass2020 is reset here even when classes already exist, and
+        ' As in subMakeClassRoom, InClass2020 is reset only when no classes exist yet, but
         ' the slot 0 names are not cleared.
-        ReDim InClass2020(1)
-        Call InitTbINand2(InClass2020)
+        If gintClass = 0 Then
+            ReDim InClass2020(1)
+            Call InitTbINand2(InClass2020)
+        End If
         If replaceRoom = True Then
             If gintRoom = 0 Then
                 ReDim Room(1)
