@@ -120,6 +120,8 @@ Partial Module MainAndSub
             Next TeachNo
 
         Catch ex As Exception 'わたされた情報がバグっている
+            If Tjikan IsNot Nothing Then Array.Clear(Tjikan, 0, Tjikan.Length)
+            MsgBox("先生占有時間の計算中にエラーが発生しました。" & vbCr & ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "エラーメッセージ")
         End Try
 
     End Sub
@@ -235,9 +237,9 @@ Partial Module MainAndSub
                             gstrDESTPATH = ""
                             gintModeFLG = 0 '通常メニュー
                             subMenuSET()
-                            ' Leaving here also skips subGetReg, the edition menus and showing the
-                            ' main window below.
-                            Exit Sub    '不良ファイルオープン・データ作成なし
+                            ' Processing continues so that subGetReg, the edition menus and the
+                            ' main window below are still set up.
+                            '不良ファイルオープン・データ作成なし
                         End If
                     Else
                         '従来の形式のファイルのとき
@@ -247,6 +249,8 @@ Partial Module MainAndSub
                             Mid(gstrDataFileName, Len(gstrDataFileName), 1) = "e"
                             mdi2020.Instance.Text = "ミライのＡＩ時間割 2021 Pro 体験版" & "　" & gstrDataFileName
                             MsgBox("このデータを新たに保存する際には、新しいファイル形式で保存されます。", MsgBoxStyle.OkOnly, "確認")
+                        Else
+                            gstrDESTPATH = ""
                         End If
                         ' Set whether or not the load succeeded.
                         gintUpdateFlg = 1
@@ -325,6 +329,7 @@ Partial Module MainAndSub
                 End If
             End If
         Catch ex As Exception 'わたされた情報がバグっている
+            MsgBox("起動処理中にエラーが発生しました。" & vbCr & ex.Message, MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "エラーメッセージ")
         End Try
     End Sub
 
