@@ -416,8 +416,10 @@ Partial Module prin
                                 sam = sam + 1
                             Loop
                             '' ふみ込み印刷をもとにもどす
+                            Dim prevFont As Font = PFont
                             PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, _
                             CType(Math.Abs(FontStyle.Bold And CInt(gstrRFontBold)) Or Math.Abs(FontStyle.Italic And CInt(gstrRFontItalic)), FontStyle))
+                            prevFont.Dispose()
 
                             If gintPrintNaname = 0 Then
 
