@@ -92,7 +92,7 @@ Partial Module prin2
 
         'プリンタの初期化
         If prnInit(PPEV) Then
-            PFont = New Font(PFont.FontFamily, FontHeight, PFont.Style)
+            PFont = New Font(PFont.FontFamily, PFont.Size, PFont.Style)
             Exit Sub
         End If
 
@@ -589,6 +589,7 @@ Partial Module prin2
                     End If
 
                     PFont = New Font(PFont.FontFamily, FontHeight, PFont.Style) 'フォントを元に戻す
+                    Xx = Math.Min(K, DH - MyTD + 1)
                     If MaxLetterCount > 1 Then '先生追加2008.12.10
                         ' The hour totals are placed right of the day blocks, offset by half of
                         ' gintLetters-1 character widths.
