@@ -125,19 +125,19 @@ Partial Module prin
                                             tx1 = fstrHead(Class_Renamed(Sentaku(SS).CRLT(x).intC).strName2, txx)
                                     End Select
                                     ' An earlier entry with the same class drops this name. The
-                                    ' field compared here is picked as 4→intT, 3→intL, 1→intC,
-                                    ' 2→intR, which is not the same mapping as the filter near the
+                                    ' field compared here is picked as 1→intT, 2→intL, 3→intC,
+                                    ' 4→intR, which is the same mapping as the filter near the
                                     ' top. old is still updated and an empty string is appended.
                                     For y = 1 To x - 1
                                         If Sentaku(SS).CRLT(x).intC = Sentaku(SS).CRLT(y).intC Then
                                             Select Case iCRLTFlg
-                                                Case 4
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intT Then tx1 = ""
-                                                Case 3
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intL Then tx1 = ""
                                                 Case 1
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intC Then tx1 = ""
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intT Then tx1 = ""
                                                 Case 2
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intL Then tx1 = ""
+                                                Case 3
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intC Then tx1 = ""
+                                                Case 4
                                                     If iCRLT = Sentaku(SS).CRLT(y).intR Then tx1 = ""
                                             End Select
                                         End If
@@ -197,13 +197,13 @@ Partial Module prin
                                     For y = 1 To x - 1
                                         If Sentaku(SS).CRLT(x).intR = Sentaku(SS).CRLT(y).intR Then
                                             Select Case iCRLTFlg
-                                                Case 4
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intT Then tx1 = ""
-                                                Case 3
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intL Then tx1 = ""
                                                 Case 1
-                                                    If iCRLT = Sentaku(SS).CRLT(y).intC Then tx1 = ""
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intT Then tx1 = ""
                                                 Case 2
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intL Then tx1 = ""
+                                                Case 3
+                                                    If iCRLT = Sentaku(SS).CRLT(y).intC Then tx1 = ""
+                                                Case 4
                                                     If iCRLT = Sentaku(SS).CRLT(y).intR Then tx1 = ""
                                             End Select
                                         End If
@@ -227,6 +227,7 @@ Partial Module prin
             px = PrintXY.X
             py = PrintXY.Y
             tsize = PFont.Size
+            Dim baseFont As Font = PFont
             If gintLetters * 2 > Len(sno) Then
                 PFont = New Font(PFont.FontFamily, tsize * gintLetters / Len(sno), PFont.Style)
             Else
@@ -240,8 +241,9 @@ Partial Module prin
                 PrintXY.Y = PrintXY.Y + PFont.Size * 1.333F
                 g.DrawString(fstrMoji(sno, gintLetters * 2, 2), PFont, PBrush, PrintXY.X, PrintXY.Y)
             End If
-            ' A new font is made at the saved size, so later cells print at full size again.
-            PFont = New Font(PFont.FontFamily, tsize, PFont.Style)
+            ' The saved font is put back, so later cells print at full size again.
+            PFont.Dispose()
+            PFont = baseFont
         Else
             g.DrawString(fstrMoji(sno, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
         End If
