@@ -693,9 +693,9 @@ Public Class PrnFrm1
             Else
                 J = fintCMPInHn(InTeach2020(WKintPrnOptTeach(I).iNum), HnTeach2020(WKintPrnOptTeach(I).iNum))
                 If J = 0 Then
-                    WKintPrnOptTeach(I).iNum = 0
                     gintPrnOptTeach(WKintPrnOptTeach(I).iNum).iJUN = 0
                     gintPrnOptTeach(WKintPrnOptTeach(I).iNum).FLG = 0
+                    WKintPrnOptTeach(I).iNum = 0
                 Else
                     If WKintPrnOptTeach(I).iNum = 0 Then
                         WKintPrnOptTeach(0).iJUN = 1
@@ -822,7 +822,7 @@ Public Class PrnFrm1
             ' e.g. teacher 1 sits in row 1, Top (280 + 500) / 15 = 52 at ratio 1. Teacher 21 with
             ' PagePer 40 sits in column 2, Left (2 * 1700 - 1000) / 15 = 160.
             chkSenPrn1(I).Top = 0.066666666666666666666666666666667 * (((I - 1) Mod PagePer Mod 20 + 1) * 280 + 500) / GSngSysFntHRatio
-            chkSenPrn1(I).Left = 0.066666666666666666666666666666667 * ((Int((I - 1) Mod PagePer / 20) + 1) * 1700.0# - 1000.0#) / GSngSysFntHRatio
+            chkSenPrn1(I).Left = 0.066666666666666666666666666666667 * ((Int(((I - 1) Mod PagePer) / 20) + 1) * 1700.0# - 1000.0#) / GSngSysFntHRatio
             chkSenPrn1(I).Text = Trim$(Teach(I).strName)
             chkSenPrn1(I).Visible = Int((I - 1) / PagePer) + 1 = PageNow
             chkSenPrn1(I).TabIndex = I
@@ -1037,6 +1037,7 @@ Public Class PrnFrm1
 
             ' Numbers above the current maximum are cut to it, so no gap appears. e.g. 9 typed
             ' while 5 teachers are numbered becomes 5.
+            If Val(txtSenPrin(Index).Text) < 1 Then txtSenPrin(Index).Text = gintPrnOptTeach(Index).iJUN
             If Val(txtSenPrin(Index).Text) > gintPrnTjunMax Then txtSenPrin(Index).Text = gintPrnTjunMax
 
             gintPrnOptTeachR(Index)
@@ -1172,6 +1173,7 @@ ERR_OPEN_HANDLER:
                 Application.DoEvents()
 
         End Select
+        FileClose(fn)
         S_flg = False
     End Function
 
@@ -1202,6 +1204,7 @@ ERR_OPEN_HANDLER:
 
         On Error GoTo ERR_OPEN_HANDLER
 
+OPEN_RETRY:
         fn = FreeFile()
         FileOpen(fn, sFilename, OpenMode.Input)
         Input(fn, S)
@@ -1265,8 +1268,9 @@ ERR_OPEN_HANDLER:
             Case 1099
                 gstrDESTPATH = gstrDataFileName
                 If MsgBox("ファイルが壊れているか、先生順テキストファイルではありません。", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "エラー") = MsgBoxResult.Retry Then
-
-                    Resume
+                    subSenseiJyunGet = 0
+                    FileClose(fn)
+                    Resume OPEN_RETRY
                 End If
                 Application.DoEvents()
             Case 68, 71
@@ -1286,6 +1290,7 @@ ERR_OPEN_HANDLER:
                 Application.DoEvents()
         End Select
 
+        FileClose(fn)
         S_flg = False
     End Function
 
