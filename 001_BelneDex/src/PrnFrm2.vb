@@ -282,9 +282,9 @@ err_rtn:
 				' treated as a gap.
 				j = fintCMPInHn(InClass2020(WKintPrnOptClass(i).iNum), HnClass2020(WKintPrnOptClass(i).iNum)) '塗り染め分けチェック
 				If j = 0 Then
-					WKintPrnOptClass(i).iNum = 0
 					gintPrnOptClass(WKintPrnOptClass(i).iNum).iJUN = 0
 					gintPrnOptClass(WKintPrnOptClass(i).iNum).FLG = 0
+					WKintPrnOptClass(i).iNum = 0
 				Else
 					If WKintPrnOptClass(i).iNum = 0 Then
 						WKintPrnOptClass(0).iJUN = 1
