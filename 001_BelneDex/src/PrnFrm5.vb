@@ -60,7 +60,7 @@ Partial Public Class PrnFrm5
         For ii = 1 To Define.gintRoom
             ' The removed room is already 0 here, so only rooms at or after its old position move
             ' down.
-            If Not (iOld > gintPrnOptRoom(ii).iJUN) Then
+            If iOld > 0 And Not (iOld > gintPrnOptRoom(ii).iJUN) Then
                 If gintPrnOptRoom(ii).iJUN > 0 Then
                     gintPrnOptRoom(ii).iJUN = gintPrnOptRoom(ii).iJUN - 1
                     txtSenPrin(ii).Text = CStr(gintPrnOptRoom(ii).iJUN)
@@ -180,6 +180,7 @@ Partial Public Class PrnFrm5
                 For ii = (PageNow - 1) * PagePer + 1 To PageNow * PagePer
                     If ii > Define.gintRoom Then Exit For
                     chkSenPrn2(ii).Visible = False
+                    txtSenPrin(ii).Visible = False
                 Next
 
                 PageNow = PageNow + 1
@@ -189,6 +190,7 @@ Partial Public Class PrnFrm5
                 For ii = (PageNow - 1) * PagePer + 1 To PageNow * PagePer
                     If ii > Define.gintRoom Then Exit For
                     chkSenPrn2(ii).Visible = True
+                    txtSenPrin(ii).Visible = True
                 Next
 
         End Select
@@ -257,9 +259,9 @@ Partial Public Class PrnFrm5
                 ' run.
                 intloop2 = fintCMPInHn(InRoom2020(WKintPrnOptRoom(intloop).iNum), HnRoom2020(WKintPrnOptRoom(intloop).iNum))
                 If intloop2 = 0 Then
-                    WKintPrnOptRoom(intloop).iNum = 0
                     gintPrnOptRoom(WKintPrnOptRoom(intloop).iNum).iJUN = 0
                     gintPrnOptRoom(WKintPrnOptRoom(intloop).iNum).FLG = 0
+                    WKintPrnOptRoom(intloop).iNum = 0
                 Else
                     If WKintPrnOptRoom(intloop).iNum = 0 Then WKintPrnOptRoom(0).iJUN = 1
                     If WKintPrnOptRoom(0).iJUN = 1 Then
@@ -360,7 +362,7 @@ Partial Public Class PrnFrm5
             ' Ten rooms go in a column. With PagePer 30 and ratio 1, room 13 is in row 3:
             ' (3*280+500)/15 ≈ 89.
             chkSenPrn2(x).Top = CInt(1 / 15 * ((((x - 1) Mod PagePer) Mod 10 + 1) * 280 + 500) / Define.GSngSysFntHRatio)
-            chkSenPrn2(x).Left = CInt(1 / 15 * ((Int((x - 1) Mod PagePer / 10) + 1) * 1700 - 1000) / Define.GSngSysFntHRatio)
+            chkSenPrn2(x).Left = CInt(1 / 15 * ((Int(((x - 1) Mod PagePer) / 10) + 1) * 1700 - 1000) / Define.GSngSysFntHRatio)
             chkSenPrn2(x).Text = Trim(Define.Room(x).strName)
 
             ' Room x is on page Int((x-1)/PagePer)+1, so with 30 per page room 31 is on page 2.
@@ -553,9 +555,11 @@ Partial Public Class PrnFrm5
             chkSenPrn2(Index).CheckState = 0
         Else
             ' Numbers above the current maximum are clamped to it. With a maximum of 5, typing 9
-            ' gives 5.
+            ' gives 5. Numbers below 1 put back the stored order.
             If Val(txtSenPrin(Index).Text) > gintPrnTjunMax Then
                 txtSenPrin(Index).Text = gintPrnTjunMax
+            ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+                txtSenPrin(Index).Text = gintPrnOptRoom(Index).iJUN
             End If
             gintPrnOptRoomR(Index)
         End If
