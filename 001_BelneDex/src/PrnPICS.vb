@@ -568,6 +568,7 @@ Public Class PrnPICS
                 maxsizeofXYCurrent = 222208 * pmem.RawValue / 1000
             End If
         End If
+        pmem.Dispose()
         ReDim vRoomNo(2, 1)
 
         ' 使用教室スキップ対応
@@ -658,8 +659,13 @@ Public Class PrnPICS
             Option5_1.Checked = True
         End If
 
-        Pic1.Height = Ydiff * (YMAX + 1)
-        Pic1.Width = Xdiff * (XMAX + 1)
+        If Option5_0.Checked Then
+            Call txtPicVert_TextChanged(txtPicVert, New EventArgs())
+            Call txtPicHoriz_TextChanged(txtPicHoriz, New EventArgs())
+        Else
+            Pic1.Height = Ydiff * (YMAX + 1)
+            Pic1.Width = Xdiff * (XMAX + 1)
+        End If
 
         Call XYDiffReSize(1, True)
 
@@ -702,6 +708,7 @@ Public Class PrnPICS
 
         If chkDPI.Checked AndAlso DPIXY > 0 Then
             P1FS = CSng(Ydiff / (0.3 * iLcnt - 0 - (iLcnt = 1) * 0.7 + iLcnt) * 12 / 13.33F)
+            g.Dispose()
             g = Graphics.FromImage(Publishimage)
             g.PageUnit = GraphicsUnit.Pixel
             Publishimage.SetResolution(DPIXY, DPIXY)
@@ -862,7 +869,7 @@ Public Class PrnPICS
     End Sub
 
     Private Sub PanelPic_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
-        Dim ScrollPixels As Integer
+        Dim ScrollPixels As Integer = CInt(Ydiff)
         If PanelPic.VerticalScroll.Visible Then
             If 0 - PanelPic.AutoScrollPosition.Y + e.Delta / -120 * ScrollPixels >= 0 _
                     AndAlso 0 - PanelPic.AutoScrollPosition.Y + PanelPic.VerticalScroll.LargeChange + e.Delta / -120 * ScrollPixels _
@@ -926,7 +933,10 @@ Public Class PrnPICS
                     Try
                         ' AutoScrollPosition is negative while scrolled, so negating it gives the
                         ' image offset. If Clone fails, the blank bmp is drawn.
-                        bmp = Publishimage.Clone(New Rectangle(New Point(0 - PanelPic.AutoScrollPosition.X, 0 - PanelPic.AutoScrollPosition.Y), New Size(wid, hei)), Publishimage.PixelFormat)
+                        Dim clip As Bitmap = Publishimage.Clone(New Rectangle(New Point(0 - PanelPic.AutoScrollPosition.X, 0 - PanelPic.AutoScrollPosition.Y), New Size(wid, hei)), Publishimage.PixelFormat)
+                        g2.Dispose()
+                        bmp.Dispose()
+                        bmp = clip
 
                     Catch ex As Exception
 
