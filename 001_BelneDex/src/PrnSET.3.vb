@@ -20,6 +20,7 @@ Partial Public Class PrnSet
                 mdi2020.Instance.CmnDialogPrint.PrinterSettings.Collate = True
                 ' Cancel returns here before the page buttons and label are updated.
                 If mdi2020.Instance.CmnDialogPrint.ShowDialog(mdi2020.Instance) = System.Windows.Forms.DialogResult.Cancel Then
+                    gintPrinter = bakgintPrinter
                     Exit Sub
                 End If
 
@@ -192,6 +193,8 @@ Partial Public Class PrnSet
         End If
 
         If mdi2020.Instance.CmnDialogPrint.ShowDialog(mdi2020.Instance) = Windows.Forms.DialogResult.Cancel Then
+            mdi2020.Instance.CmnDialogPrint.UseEXDialog = True
+            mdi2020.Instance.CmnDialogPrint.AllowSomePages = True
             gintDAME = 0
             Exit Sub
         Else
@@ -202,7 +205,8 @@ Partial Public Class PrnSet
             gintDAME = 0
         End If
 
-        ' Kind 0 is PaperKind.Custom. In that case the previous paper value is kept, or set to
+        ' Kind 0 is PaperKind.Custom. In that case the chosen paper is looked up in the paper
+        ' list by its raw kind; the previous value is kept if it is not found, or set to
         ' Custom if reading the paper list throws.
         If mdi2020.Instance.CmnDialogPrint.PrinterSettings.DefaultPageSettings.PaperSize.Kind <> 0 Then
             gintRPaperSize = mdi2020.Instance.CmnDialogPrint.PrinterSettings.DefaultPageSettings.PaperSize.Kind
@@ -210,7 +214,7 @@ Partial Public Class PrnSet
             'でも用紙サイズが０ならユーザー設定である可能性あり、
             Try
                 For Each ps As System.Drawing.Printing.PaperSize In mdi2020.Instance.CmnDialogPrint.PrinterSettings.PaperSizes
-                    If ps.RawKind = gintRPaperSize Then
+                    If ps.RawKind = mdi2020.Instance.CmnDialogPrint.PrinterSettings.DefaultPageSettings.PaperSize.RawKind Then
                         gintRPaperSize = ps.RawKind
                     End If
                 Next
@@ -532,6 +536,7 @@ Partial Public Class PrnSet
         ' Preserve keeps the existing selection flags when the lesson count changes. Slot 0
         ' holds how many flags are 1.
         ReDim Preserve gintPrnOptSentaku(gintSJyugyo + 1)
+        gintPrnOptSentaku(0) = 0
         For i = 1 To gintSJyugyo
             If gintPrnOptSentaku(i) = 1 Then
                 gintPrnOptSentaku(0) = gintPrnOptSentaku(0) + 1
