@@ -90,7 +90,7 @@ Partial Public Class PrnSet
 				PrnFrm6.Instance.Show()
 			Case 9
 				Close()
-				Me.Show()
+				PrnSet.Instance.Show()
 
 			Case 13
 				gintPrnBANGO = 13 'クラス先生授業設定印刷の設定
