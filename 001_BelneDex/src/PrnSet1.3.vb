@@ -440,6 +440,7 @@ Partial Public Class PrnSet1
 
 		'選択
 		ReDim Preserve gintPrnOptSentaku(gintSJyugyo + 1)
+		gintPrnOptSentaku(0) = 0
 		For I = 1 To gintSJyugyo
 			If gintPrnOptSentaku(I) = 1 Then
 				gintPrnOptSentaku(0) = gintPrnOptSentaku(0) + 1
