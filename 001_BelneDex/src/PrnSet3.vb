@@ -446,6 +446,9 @@ Partial Public Class PrnSet3
 			' 7.
 			If Val(txtSenPrin(y).Text) > prin.gintGakujiOpt(0).iNum Then
 				txtSenPrin(y).Text = CStr(prin.gintGakujiOpt(0).iNum)
+			ElseIf Val(txtSenPrin(y).Text) < 1 Then
+				' Zero or text that is not a number puts back the stored number, so nothing moves.
+				txtSenPrin(y).Text = CStr(prin.gintGakujiOpt(y).iJUN)
 			End If
 			Call gintGakujiOptR(y)
 		End If
