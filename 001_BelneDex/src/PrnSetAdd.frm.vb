@@ -96,7 +96,7 @@ Partial Public Class PrnSet
             OptsenM(0).Enabled = True
             OptsenM(1).Enabled = True
         Else
-            ChkScls.Enabled = True
+            ChkScls.Enabled = False
             OptsenM(0).Enabled = False
             OptsenM(1).Enabled = False
         End If
@@ -573,9 +573,9 @@ Partial Public Class PrnSet
 		' Narrow conversion turns full-width digits into half-width ones before IsNumeric and
 		' CShort see them.
 		TextKeiMulti.Text = Trim(StrConv(TextKeiMulti.Text, VbStrConv.Narrow))
-		' OrElse short-circuits, so CShort runs only on numeric text. When the check fails, the
+		' OrElse short-circuits, so the conversions run only on numeric text. When the check fails, the
 		' global keeps its old value but the preview is still repainted.
-		If Len(TextKeiMulti.Text) = 0 OrElse Not IsNumeric(TextKeiMulti.Text) OrElse CShort(TextKeiMulti.Text) < 1 OrElse CShort(TextKeiMulti.Text) > 99 Then
+		If Len(TextKeiMulti.Text) = 0 OrElse Not IsNumeric(TextKeiMulti.Text) OrElse Math.Round(CDbl(TextKeiMulti.Text)) < 1 OrElse Math.Round(CDbl(TextKeiMulti.Text)) > 99 Then
 			MsgBox("倍率は１～９９の範囲で指定してください", MsgBoxStyle.Exclamation, "入力エラー")
 			TextKeiMulti.Focus()
 		Else
@@ -613,7 +613,7 @@ Partial Public Class PrnSet
 		End If
 		
 		' Values outside 1 to 9 leave gintLetters unchanged and skip the repaint.
-		If TextLetter.Text = "" Or CShort("0" & TextLetter.Text) < 1 Or CShort("0" & TextLetter.Text) > 9 Then
+		If TextLetter.Text = "" Or Math.Round(CDbl(TextLetter.Text)) < 1 Or Math.Round(CDbl(TextLetter.Text)) > 9 Then
 			MsgBox("文字数は１～９の範囲で指定してください", MsgBoxStyle.Exclamation, "入力エラー")
             TextLetter.Focus()
             Exit Sub
