@@ -93,7 +93,7 @@ Partial Module TENAOSI
             For k = 1 To gintHour
                 ' At depth 2 the count wkTeianCNT restarts for every period.
                 If TenaLEVEL = 2 Then wkTeianCNT = 0
-                tnsCNT = 0
+                tnsCNT = 1
                 ' The aAri code picks the path. 0 places the lesson directly. 20 and 27 go to
                 ' L2, which moves the occupant of the class slot. 24 goes to L3, which works
                 ' through the room slot. 22 goes to L4, which works through the teacher slot.
@@ -206,7 +206,7 @@ Partial Module TENAOSI
                     ' in.
                     If FUCK <> 0 Then
                         TeNAMAX += -1
-                        TeAnnEDA = TeianSEL2 - 1
+                        TeAnnEDA += -1
                         ANN = 0
                         Exit Sub
                     End If
@@ -441,7 +441,9 @@ L2:
                                         End If
                                     Else
                                         ' Swaps the two groups' classes and teachers for the
-                                        ' tests that follow.
+                                        ' tests that follow. A class zeroed as shared is first
+                                        ' set back to the shared class.
+                                        If c1 = 0 Then c1 = c
                                         sw = c
                                         c = c1
                                         c1 = sw
@@ -473,7 +475,7 @@ L2:
                                                 TeNAMAX += -1
                                                 TeAnnEDA = TeianSEL2 - 1
                                             End If
-                                        ElseIf (InClass2020(c).DDHH(j)(k).intNum(0) = 1 OrElse (InClass2020(c).DDHH(j)(k).intNum(0) = 2 AndAlso InClass2020(c).DDHH(j)(k).intNum(1) = InClass2020(c).DDHH(j)(k).intNum(2))) AndAlso (InClass2020(c1).DDHH(j)(k).intNum(0) = 1 Or (InClass2020(c).DDHH(j)(k).intNum(0) = 2 AndAlso InClass2020(c1).DDHH(j)(k).intNum(1) = InClass2020(c1).DDHH(j)(k).intNum(2))) AndAlso aTeian.intLEN = 1 AndAlso fTKHantei(InClass2020(c).DDHH(j)(k).intHOPT(1)) <= 2 AndAlso InClass2020(c1).DDHH(j)(k).intHOPT(1) < 20 AndAlso InTeach2020(T).DDHH(j)(k).intNum(0) <= 1 AndAlso InTeach2020(t1).DDHH(j)(k).intNum(0) <= 1 AndAlso TENAOSINEXT.STKTEIAN(0).intNum = TENAOSINEXT.iSTKCNT AndAlso TENAOSINEXT.STKTEIAN(0).intNum = 0 Then
+                                        ElseIf (InClass2020(c).DDHH(j)(k).intNum(0) = 1 OrElse (InClass2020(c).DDHH(j)(k).intNum(0) = 2 AndAlso InClass2020(c).DDHH(j)(k).intNum(1) = InClass2020(c).DDHH(j)(k).intNum(2))) AndAlso (InClass2020(c1).DDHH(j)(k).intNum(0) = 1 Or (InClass2020(c1).DDHH(j)(k).intNum(0) = 2 AndAlso InClass2020(c1).DDHH(j)(k).intNum(1) = InClass2020(c1).DDHH(j)(k).intNum(2))) AndAlso aTeian.intLEN = 1 AndAlso fTKHantei(InClass2020(c).DDHH(j)(k).intHOPT(1)) <= 2 AndAlso InClass2020(c1).DDHH(j)(k).intHOPT(1) < 20 AndAlso InTeach2020(T).DDHH(j)(k).intNum(0) <= 1 AndAlso InTeach2020(t1).DDHH(j)(k).intNum(0) <= 1 AndAlso TENAOSINEXT.STKTEIAN(0).intNum = TENAOSINEXT.iSTKCNT AndAlso TENAOSINEXT.STKTEIAN(0).intNum = 0 Then
                                             TKNUM = InClass2020(c).DDHH(j)(k).intNum(1)
                                             Dim TKNUM2 As Integer = InClass2020(c1).DDHH(j)(k).intNum(1)
                                             ' TKNUM2 becomes 0 when c1 holds the same lesson as
@@ -859,6 +861,9 @@ L2:
                                                         sJSetTujyo2(cTeian2.intNum, cTeian2.intJnum, cTeian2.intLEN, j, iHH)
                                                     End If
                                                 End If
+                                                ' Both counters were 0 on entry to this branch.
+                                                TENAOSINEXT.iSTKCNT = 0
+                                                TENAOSINEXT.STKTEIAN(0).intNum = 0
                                             Else
                                                 TeNAMAX += -1
                                                 TeAnnEDA = TeianSEL2 - 1
