@@ -540,11 +540,11 @@ Partial Module TENAOSI
                     Next j '指定先生、授業が入って言ったら。
                 Next iT
 
-                If i1Min > A(1).iNM(iD, iH) Then
-                    i1Min = A(1).iNM(iD, iH)
+                If i1Min > A(0).iNM(iD, iH) Then
+                    i1Min = A(0).iNM(iD, iH)
                 End If
-                If i1Max < A(1).iNM(iD, iH) Then
-                    i1Max = A(1).iNM(iD, iH)
+                If i1Max < A(0).iNM(iD, iH) Then
+                    i1Max = A(0).iNM(iD, iH)
                 End If
             Next iH
         Next iD
@@ -559,7 +559,7 @@ Partial Module TENAOSI
         For iD = 1 To gintDay
             For iH = 1 To gintHour
                 If gintKihon.iNM(iD, iH) = 1 Or gintKihon.iNM(iD, iH) = 9 Then
-                    If i1Min + 3 > A(1).iNM(iD, iH) Then
+                    If i1Min + 3 > A(0).iNM(iD, iH) Then
                         k += 1
                         TenaTBL1(k).DDx = iD
                         TenaTBL1(k).HHx = iH
@@ -581,6 +581,7 @@ Partial Module TENAOSI
 
         TenaTBL1(0).DDx = k
         TenaTBL1(0).HHx = k
+        k = 0
 
         Randomize()
         For i = i1 To k
@@ -673,9 +674,9 @@ Partial Module TENAOSI
                 Next j
             Next i
             'ダブりとり、制限省き
-            k = 1
-            For i = 2 To TenatblVCnt
-                If TenatblV(i - 1).crltV <> TenatblV(i).crltV Or TenatblV(i - 1).crltNumV <> TenatblV(i).crltNumV Then
+            k = 0
+            For i = 1 To TenatblVCnt
+                If i = 1 OrElse (TenatblV(i - 1).crltV <> TenatblV(i).crltV Or TenatblV(i - 1).crltNumV <> TenatblV(i).crltNumV) Then
                     If TenatblV(i).crltV = 1 And TenaVFLGC = 0 Then
                     ElseIf TenatblV(i).crltV = 2 And TenaVFLGR = 0 Then
                     ElseIf TenatblV(i).crltV = 3 And TenaVFLGL = 0 Then
