@@ -259,12 +259,6 @@ Partial Module TENAOSI
 
                     ' Removal runs with the old CRLT restored. The new CRLT is put back right
                     ' after.
-                    Call sJOutTujyo(OneOsi.intNum, OneOsi.intJnum,
-                                            OneOsi.intLEN, x, i)
-
-                    JUGYO(JJ).CRLT(0) = Aro(2).CRLT(0).Clones
-                    JUGYO(JJ).intDnum(k) = 0
-                    JUGYO(JJ).intHnum(k) = 0
                     If JUGYO(JJ).intHOPT(k) < 19 Then
                         Call sJOutTujyo(OneOsi.intNum, OneOsi.intJnum,
                                             OneOsi.intLEN, x, i)
@@ -272,6 +266,10 @@ Partial Module TENAOSI
                         komaCHK.sOutKakutei(2, OneOsi.intNum, OneOsi.intJnum, OneOsi.intLEN, x, i)
 
                     End If
+
+                    JUGYO(JJ).CRLT(0) = Aro(2).CRLT(0).Clones
+                    JUGYO(JJ).intDnum(k) = 0
+                    JUGYO(JJ).intHnum(k) = 0
                     j = fChkJ2020Next(OneOsi, inm)
                     ' The period is re-placed only if its slot is free and not removable. Booleans
                     ' are -1 when True, so each flag equal to 5 adds 1. For example, iDe=0 with
