@@ -371,6 +371,7 @@ Module TENAOSINEXT
         '処理を終わります
         gintCheckCHK = wktstlim
         gintSIKO = wkSIKO
+        Dim bolTimer2On As Boolean = frmMsg.Instance.Timer2.Enabled
         frmMsg.Instance.Timer2.Enabled = False
         frmMsg.Instance.Timer1.Enabled = False
 
@@ -385,7 +386,7 @@ Module TENAOSINEXT
 
 
         '時間切れかどうかをチェックする
-        If frmMsg.Instance.Timer2.Enabled = False Then
+        If bolTimer2On = False Then
             'True : 時間切れ
             gTimeUp = 1
 
@@ -668,7 +669,7 @@ Module TENAOSINEXT
                         ' stepped back.
                         If TeNAMAX < 22000 Then
                             Teians = INMS(DD)(CC).Goteians
-                            JUGYOMAX = Teians.Length
+                            If Teians IsNot Nothing Then JUGYOMAX = Teians.Length Else JUGYOMAX = 0
                             'JUGYOMAXは１授業の候補のTEIANの数
                             If Teians IsNot Nothing AndAlso JUGYOMAX > 0 _
                                 AndAlso (PhaseOfTeian <= 0 _
@@ -1178,14 +1179,15 @@ Module TENAOSINEXT
                             ' has just emptied at or past the depth limit and gintSIKO still
                             ' equals giSikoBAK, the popped proposal gets three more levels, e.g. 8
                             ' becomes 11.
+                            Dim bolSikoUp As Boolean = iSTKCNT = 0 AndAlso TenaLEVEL >= gintSIKO AndAlso gintSIKO = giSikoBAK
                             If iSTKCNT = 0 AndAlso TenaLEVEL >= gintSIKO Then gintSIKO -= CShort(gintSIKO = giSikoBAK) * 3
 
                             STeianGoNext2(wkTeian0STK, Anns3, Iann3, 0, Automode, True)
 
-                            ' This undoes the raise above: while gintSIKO is above giSikoBAK the
-                            ' test is true, gives -3, and 11 goes back to 8. The two lines must
-                            ' stay paired, or the limit carries over to later cells.
-                            If iSTKCNT = 0 AndAlso giSikoBAK < gintSIKO Then gintSIKO += CShort(gintSIKO <> giSikoBAK) * 3
+                            ' This undoes the raise above, only when it was made: gintSIKO above
+                            ' giSikoBAK gives -3, and 11 goes back to 8. The two lines must stay
+                            ' paired, or the limit carries over to later cells.
+                            If bolSikoUp Then gintSIKO += CShort(gintSIKO <> giSikoBAK) * 3
                             iSTKCNT = A
                             TenaLEVEL -= 1
 
