@@ -214,7 +214,7 @@ Partial Public Class frmTenall2
         Dim X, loNo, lCNo As Integer
 
         ' uo blocks re-entry while windows are shown and painted. Both uo and Pic2.Enabled are
-        ' reset only at the end of the Try block.
+        ' reset when the Try block ends, whether or not an error occurs.
         If uo Then
             Exit Sub
         End If
@@ -348,6 +348,9 @@ Partial Public Class frmTenall2
                     System.Windows.Forms.Application.DoEvents()
 
             End Select
+        Finally
+            uo = False
+            Pic2.Enabled = True
         End Try
 
 
