@@ -37,10 +37,12 @@ Partial Module AIgogo
             GoTo EndFunction
         End If
 
-        wTE.myCC = Sentaku(wT).JCCdict(CShort(wTE.intSJnum))
-        myRR = Sentaku(wT).JRRdict(CShort(wTE.intSJnum))
-        wTE.myLL = Sentaku(wT).JLLdict(CShort(wTE.intSJnum))
-        myTT = Sentaku(wT).JTTdict(CShort(wTE.intSJnum))
+        If Sentaku(wT).JCCdict.ContainsKey(CShort(wTE.intSJnum)) Then
+            wTE.myCC = Sentaku(wT).JCCdict(CShort(wTE.intSJnum))
+            myRR = Sentaku(wT).JRRdict(CShort(wTE.intSJnum))
+            wTE.myLL = Sentaku(wT).JLLdict(CShort(wTE.intSJnum))
+            myTT = Sentaku(wT).JTTdict(CShort(wTE.intSJnum))
+        End If
 
         fWatchS = 99
         Hyouka.StatFLG = 0
@@ -155,6 +157,7 @@ Partial Module AIgogo
                                 If i_GD1 = 100 Then Exit For
                             End If
                         Next
+                        If i_GD1 = 100 Then Exit For
                     End If
                 Next wW3
             End If
