@@ -423,13 +423,13 @@ lbE2:
                                 If i >= 5 Then
 
                                     ' 部屋名から場所番号を割り当てる
-                                    If strB(5) <> "" And gintRoom > 0 Then
+                                    If Trim(strB(5)) <> "" And gintRoom > 0 Then
 
                                         ' The search runs from the highest index downward, so with
                                         ' duplicate room names the last one loaded wins.
                                         For iG = gintRoom To 1 Step -1
 
-                                            If strB(5) = Trim(Room(iG).strName) Then
+                                            If Trim(strB(5)) = Trim(Room(iG).strName) Then
 
                                                 Lesson(gintLesson).intRoom = iG
                                                 Exit For
