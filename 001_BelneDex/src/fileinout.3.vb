@@ -177,11 +177,11 @@ FINISH:
         iMAX = UBound(sData)
 
         Try
-            ' The lookup key is field 0 when the line has one or two fields, and field 1 when it
-            ' has three or more. If that field is blank the key stays "".
-            If sData(0) <> "" AndAlso iMAX <= 1 Then
+            ' The lookup key is field 0 when the line has one field, and field 1 when it
+            ' has two or more. If that field is blank the key stays "".
+            If sData(0) <> "" AndAlso iMAX < 1 Then
                 strdata = sData(0)
-            ElseIf iMAX > 1 AndAlso sData(1) <> "" Then
+            ElseIf iMAX >= 1 AndAlso sData(1) <> "" Then
                 strdata = sData(1)
             End If
         Catch ex As Exception
@@ -228,9 +228,9 @@ FINISH:
                                             ' non-numeric length keeps the default 1.
                                             If Integer.TryParse(sData(5), i) Then Room(gintRoom).intLEN = i
                                             If iMAX >= 6 Then
-                                                .strZoku4 = sData(6)
+                                                .strZoku3 = sData(6)
                                                 If iMAX >= 7 Then
-                                                    .strZoku3 = sData(7)
+                                                    .strZoku4 = sData(7)
                                                     If iMAX >= 8 Then
                                                         If Integer.TryParse(sData(8), i) Then Room(gintRoom).lngColor = i
                                                     End If
@@ -290,6 +290,7 @@ FINISH:
                 ' Replace is only ever set to True here, so its value when the answer is No comes
                 ' from the caller.
                 Replace = True
+                If lstRoom.Count > gintRoom + 1 Then lstRoom.RemoveRange(gintRoom + 1, lstRoom.Count - gintRoom - 1)
                 lstRoom.AddRange(lstAdd)
                 ' The count grows by the added classes only, so the blank record appended after
                 ' them lies past gintRoom.
@@ -587,8 +588,10 @@ FINISH:
                                                     If iMAX >= 10 Then
                                                         ' A field 10 that is not an integer replaces all
                                                         ' note text gathered from fields 7 to 9.
-                                                        If Integer.TryParse(Data(10), .lngColor) = False Then
+                                                        If Integer.TryParse(Data(10), iRET1) = False Then
                                                             .strZoku6 = Data(10)
+                                                        Else
+                                                            .lngColor = iRET1
                                                         End If
                                                     End If
                                                 End If
