@@ -887,6 +887,7 @@ ErrorHandler:
                 gstrDESTPATH = gstrDataFileName
         End Select
 
+        If fileP > 0 Then FileClose(fileP)
         fibusy = False
         Exit Function
 
