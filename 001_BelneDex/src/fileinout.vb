@@ -77,7 +77,7 @@ Partial Module fileinout
             If (iCount >= 0) Then
                 ' The limit is tested once per line before any row is added. The message is shown
                 ' only for the first line refused, and later lines are skipped silently.
-                If gintAtoBMAX >= 30 Then
+                If errflg = 1 OrElse gintAtoBMAX + Choose(iCount + 1, 1, 1, 2, 4, 7) > 30 Then
                     If errflg = 0 Then
                         MsgBox("読み込める上限は３０です。これ以降は無視されます", MsgBoxStyle.Information, "上限を超えました")
                         errflg = 1
