@@ -143,11 +143,13 @@ Partial Public Class frmAutoReport
         If gintClass = 0 Then
             Label2(1).ForeColor = ColorTranslator.FromOle(CInt(240))
             Label2(1).Text = "クラス設定：未設定 登録して下さい"
-            ' Unlike the checks below, this one overwrites unconditionally, so a missing class
-            ' replaces the basic-settings message. Room, subject and teacher only fill the message
+            ' Like the checks below, this one fills the message only when nothing earlier has set
+            ' it, so the basic-settings message stays. Room, subject and teacher only fill the message
             ' when nothing earlier has set it.
-            intNO = 1
-            strMSG = "クラス未登録。メニュー[設定と表示]-[クラス]か[設定と表示]-[名称の簡単設定]で登録"
+            If intNO = 0 Then
+                intNO = 1
+                strMSG = "クラス未登録。メニュー[設定と表示]-[クラス]か[設定と表示]-[名称の簡単設定]で登録"
+            End If
         Else
             Label2(1).ForeColor = ColorTranslator.FromOle(CInt(&H80000012))
             Label2(1).Text = "クラス設定：　" & String.Format("{0:##} クラス", gintClass)
