@@ -262,6 +262,7 @@ Public Class frmCSort
 
             ' Names of 6 or more characters get a font 2 points smaller, and 9 or more another 1.5
             ' points, to fit the 12 shown characters.
+            chkSenPrn3(iTD).ResetFont()
             If Len(Trim(Define.wkClass(iTD).strName)) >= 6 Then
                 chkSenPrn3(iTD).Font = FenteRio.NFontSize(chkSenPrn3(iTD).Font, chkSenPrn3(0).Font.SizeInPoints - 2)
                 If Len(Trim(Define.wkClass(iTD).strName)) >= 9 Then
