@@ -157,13 +157,13 @@ INIT_ERR:
         yy = Int((15 * Me.Height - (920 / GSngSysFntHRatio)) / (ViewYpC2 * 1.05))
         ' A window too small for one tile is enlarged to fit exactly one.
         If XX = 0 Then Me.Width = (1 / 15) * (ViewXpC2 * 1.05) : XX = 1
-        If yy = 0 Then Me.Height = (1 / 15) * ((ViewYpC2 * 1.05) + (822 / GSngSysFntHRatio)) : yy = 1
+        If yy = 0 Then Me.Height = (1 / 15) * ((ViewYpC2 * 1.05) + (920 / GSngSysFntHRatio)) : yy = 1
         Pcount = XX * yy
         fonSZ = ViewXpC2 / 155
         If fonSZ > ViewYpC2 / 50 Then fonSZ = ViewYpC2 / 50
         fonSZW = fonSZ + 1
         ' Moves CurPoint to the start of its page. With Pcount = 6 and CurPoint = 8, this gives 7.
-        If Pcount > 1 Then CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+        If Pcount > 1 Then CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         If CurPoint > gintClass Then CurPoint = 1
         If gintClass >= 0 Then
             ' Picture1 is sized so its upper bound equals gintClass. It is rebuilt whenever the
@@ -246,6 +246,7 @@ INIT_ERR:
         Picture1(Index).ForeColor = System.Drawing.ColorTranslator.FromOle(0)
         W1 = fonSZ * 1 : W2 = fonSZ * 1.333F * 1.2F
         PSTRMaker(W1, W2, Picture1(Index).Font, Picture1(Index).ForeColor, PG, "合計: " & WKiv & " 時間")
+        PG.Dispose()
     End Sub
 
     Private Sub frmClassJA_Resize(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Resize
