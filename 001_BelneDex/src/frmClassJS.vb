@@ -280,7 +280,11 @@ Partial Public Class frmClassJS
             KeyAscii = 0
             ComboL_Leave(comboL, New System.EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboL.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intL
+            If SNo = 0 Then
+                comboL.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intL
+            Else
+                comboL.SelectedIndex = Define.Sentaku(SNo).CRLT(JNO).intL
+            End If
             KeyAscii = 0
             ComboL_Leave(comboL, New System.EventArgs())
         End If
@@ -474,7 +478,11 @@ Partial Public Class frmClassJS
             KeyAscii = 0
             comboR_Leave(comboR, New System.EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboR.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intR
+            If SNo = 0 Then
+                comboR.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intR
+            Else
+                comboR.SelectedIndex = Define.Sentaku(SNo).CRLT(JNO).intR
+            End If
             KeyAscii = 0
             comboR_Leave(comboR, New System.EventArgs())
         End If
@@ -538,7 +546,11 @@ Partial Public Class frmClassJS
             KeyAscii = 0
             comboT_Leave(comboT, New System.EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboT.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intT
+            If SNo = 0 Then
+                comboT.SelectedIndex = Define.JUGYO(JNO).CRLT(0).intT
+            Else
+                comboT.SelectedIndex = Define.Sentaku(SNo).CRLT(JNO).intT
+            End If
             KeyAscii = 0
             comboT_Leave(comboT, New System.EventArgs())
         End If
@@ -564,7 +576,7 @@ Partial Public Class frmClassJS
                     sJchange(JNO, 4, Define.JUGYO(JNO).CRLT(0).intT, comboT.SelectedIndex)
                     If comboT.SelectedIndex > 0 Then
                         Define.JUGYO(JNO).CRLT(0).intT = comboT.SelectedIndex
-                        grdJyu(2, rNO).Value = Trim(CMBGetItemString(comboT, comboT.SelectedIndex))
+                        grdJyu(2, grdJyu.SelectedCells(0).RowIndex).Value = Trim(CMBGetItemString(comboT, comboT.SelectedIndex))
                     End If
                     sJSSETALL(False)
                     sfrmPaintALL()
@@ -962,8 +974,8 @@ Partial Public Class frmClassJS
                             ComboN.Left = grdJyu.Left + tGrdi.Left 'コンボボックスの位置をセル Colin,Rowin にあわせる
                             ComboN.Width = tGrdi.Width
                             ComboN.Visible = True
-                            ' With numMAX 0, the list keeps its previous selection.
-                            If Define.JUGYO(JNO).numMAX > 0 Then
+                            ' With numMAX 0, item 0 "未設定" is selected.
+                            If Define.JUGYO(JNO).numMAX >= 0 Then
                                 ComboN.SelectedIndex = Define.JUGYO(JNO).numMAX
                             End If
                             ComboN.Focus()
@@ -1073,7 +1085,7 @@ Partial Public Class frmClassJS
         Dim MGNO As Integer
         MGNO = grdJyu.FirstDisplayedScrollingRowIndex
         ' rNO receives the first displayed row index. comboT_Leave writes the teacher name into
-        ' column 2 of row rNO.
+        ' column 2 of the selected row.
         rNO = MGNO
         While SY > 0 And MGNO < grdJyu.RowCount
             SY = SY - grdJyu.Rows(e.RowIndex).Height
