@@ -596,7 +596,9 @@ Public Class frmClassT
                     strWB = (pXX * (DD - 1))
                     strHB = (pYY * (HH - 1)) + (pYY * 0.04)
                     ' NoClip with 1.3× the cell width lets a long name run past the cell edge.
-                    gg.DrawString(STRin, Picture1.Font, New SolidBrush(Picture1.ForeColor), New RectangleF(strWB, strHB, pX * 1.3!, fonSZW), New StringFormat(StringFormatFlags.NoClip))
+                    Using br As New SolidBrush(Picture1.ForeColor), sf As New StringFormat(StringFormatFlags.NoClip)
+                        gg.DrawString(STRin, Picture1.Font, br, New RectangleF(strWB, strHB, pX * 1.3!, fonSZW), sf)
+                    End Using
 
                     strWB = (pXX * (DD - 1))
                     strHB = (pYY * (HH - 1)) + (fonSZW) + (pYY * 0.05)
@@ -639,6 +641,7 @@ Public Class frmClassT
                 End If
             Next HH
         Next DD
+        gg.Dispose()
     End Sub
 
     Private Sub Picture2_Paint(eventSender As Object)
@@ -648,6 +651,7 @@ Public Class frmClassT
         Dim gg As Graphics = Graphics.FromImage(eventSender.Image)
 
         Call PRcaMaker(ClsO(TFG), gg, 0, 0, eventSender.ClientRectangle.Width, eventSender.ClientRectangle.Height)
+        gg.Dispose()
     End Sub
 
 
