@@ -449,6 +449,8 @@ Partial Public Class frmColor
 		If eventSender.Checked Then
 			buf = eventSender.Tag
 			gintJColorFlg = buf
+			' While the flags are being loaded, the checkboxes keep their saved states.
+			If Me.Enabled Then
 			Select Case buf
 				Case 1
 					' Choosing a source's colour for lesson IDs also switches on colour display
@@ -461,6 +463,7 @@ Partial Public Class frmColor
 				Case 4
 					If gintTColorFlg = 0 Then Check4.CheckState = 1
 			End Select
+			End If
 			sfrmPaintALL()
 		End If
 	End Sub
