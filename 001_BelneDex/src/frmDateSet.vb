@@ -152,10 +152,10 @@ Partial Public Class frmDateSet
 
 		Me.Height = CInt(409.8666666666667 / GSngSysFntHRatio)
 		Me.Width = CInt(400 / GSngSysFntHRatio)
-		If 15 * mdi2020.Instance.Width > 15 * Me.Left - 400 Then
+		If 15 * mdi2020.Instance.Width < 15 * Me.Left - 400 Then
 			Me.Left = 0
 		End If
-		If 15 * mdi2020.Instance.Height > 15 * Me.Top - 400 Then
+		If 15 * mdi2020.Instance.Height < 15 * Me.Top - 400 Then
 			Me.Top = 0
 		End If
 		' Index 0 carries the day count and is copied back with the dates.
@@ -323,6 +323,7 @@ EventExitSub:
         If e.RowIndex > 0 Then
 
             ActivRow = e.RowIndex
+            pstrDay(ActivRow) = GridJigen(e.ColumnIndex, e.RowIndex).Value.ToString
 
             If gintPCDateFlg = 0 Then
                 gstrPrintDATE(ActivRow) = GridJigen(e.ColumnIndex, e.RowIndex).Value.ToString
