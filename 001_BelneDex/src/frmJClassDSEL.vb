@@ -441,6 +441,7 @@ Public Class frmJClassDSEL
             Exit Sub
         ElseIf closetype = 3 Then
             eventArgs.Cancel = True
+            closetype = 2
             Exit Sub
         End If
 
@@ -601,6 +602,8 @@ Public Class frmJClassDSEL
             ' the top.
             If Val(txtSenPrin(Index).Text) > intTjunMax Then
                 txtSenPrin(Index).Text = intTjunMax
+            ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+                txtSenPrin(Index).Text = gintSenClass(Index).iJUN
             End If
             Call gintSenClassR(Index)
         End If
