@@ -99,12 +99,13 @@ Public Class frmJClassSEL
         ' which matches the 32-class limit on 完了.
         Dim i As Integer
         Dim J As Integer
+        Dim iMax As Integer = intTjunMax
         prin.WKintPrnOptClass = New prin.tprnTBL(gintClass + 1) {}
-        If intTjunMax > 32 Then
-            intTjunMax = 32
+        If iMax > 32 Then
+            iMax = 32
         End If
         For i = 1 To gintClass
-            If i <= intTjunMax Then
+            If i <= iMax Then
                 For J = 1 To gintClass
                     If prin.gintSenClass(J).iJUN = i Then
                         prin.WKintPrnOptClass(i) = prin.gintSenClass(J).Clones
@@ -118,10 +119,10 @@ Public Class frmJClassSEL
             End If
         Next
         ' intTjunMaxMAX only grows, so it keeps the largest count seen.
-        If intTjunMax > Define.intTjunMaxMAX Then
-            Define.intTjunMaxMAX = intTjunMax
+        If iMax > Define.intTjunMaxMAX Then
+            Define.intTjunMaxMAX = iMax
         End If
-        prin.WKintPrnOptClass(0).iNum = intTjunMax
+        prin.WKintPrnOptClass(0).iNum = iMax
     End Sub
     ''上
     Private Sub gintSenClassR(ByVal iTD As Integer)
@@ -501,6 +502,7 @@ Public Class frmJClassSEL
             Exit Sub
         ElseIf closetype = 3 Then
             eventArgs.Cancel = True
+            closetype = 2
             Exit Sub
         End If
         If cnt = 0 Then
@@ -784,6 +786,8 @@ Public Class frmJClassSEL
             '上限超え
             If (Val(txtSenPrin(index).Text) > intTjunMax) Then
                 txtSenPrin(index).Text = CStr(intTjunMax)
+            ElseIf (Val(txtSenPrin(index).Text) < 1) Then
+                txtSenPrin(index).Text = CStr(prin.gintSenClass(index).iJUN)
             End If
             gintSenClassR(index)
 
