@@ -170,7 +170,7 @@ Partial Public Class frmJDHDel
                             Next 
                             JUGYO(N1).numMAX = JUGYO(N1).numMAX - 1
                             
-                            Mid(JUGYO(N1).CRLT(0).jFlg, N, 1) = ""
+                            JUGYO(N1).CRLT(0).jFlg = VB.Left(JUGYO(N1).CRLT(0).jFlg, N - 1) & Mid(JUGYO(N1).CRLT(0).jFlg, N + 1)
                             JUGYO(N1).CRLT(0).jFlg = JUGYO(N1).CRLT(0).jFlg & "　"
                         End If
                     Next 
@@ -404,6 +404,7 @@ Partial Public Class frmJDHDel
             Call POLNMaker(G, XOsize * (M - 1) + XGsize, YOsize * (N - 1) + YGsize, XOsize * (M - 1) + XGsize + Xsize, YOsize * (N - 1) + YGsize + Ysize, RGB(255, 0, 0), kks)
             Call POLNMaker(G, XOsize * (M - 1) + XGsize + Xsize, YOsize * (N - 1) + YGsize, XOsize * (M - 1) + XGsize, YOsize * (N - 1) + YGsize + Ysize, RGB(255, 0, 0), kks)
 		End If
+		G.Dispose()
 		Call sfrmPaintALLnMe(Me)
 		Call Picture1_Paint(Picture1)
 		Call Picture1.Refresh()
@@ -442,6 +443,7 @@ Partial Public Class frmJDHDel
 				End If
 			Next 
 		Next 
+		G.Dispose()
 		System.Windows.Forms.Application.DoEvents()
 		Exit Sub
 		
