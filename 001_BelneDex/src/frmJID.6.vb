@@ -298,7 +298,7 @@ Partial Class frmJID
 		Dim i As Integer
 		Dim ii As Integer
 		ii = eventArgs.RowIndex
-		If ii < 0 Then Exit Sub
+		If ii < 1 Then Exit Sub
 		' The row index is used directly as the table index.
 		If ii > gintAtoBMAX Then Exit Sub
 		If ii < gintAtoBMAX Then
@@ -312,6 +312,7 @@ Partial Class frmJID
 		gstrAtoB(gintAtoBMAX, 2) = ""
 		' True is -1 in VB, so the count drops by one only while it is above zero, and 0 stays 0.
 		gintAtoBMAX = gintAtoBMAX + (gintAtoBMAX > 0)
+		sJIDSave()
 		subgrdAtoB_Paint()
 	End Sub
 
