@@ -159,9 +159,9 @@ Partial Public Class frmJID
             Exit Sub
         End If
 
-        ' The "0" prefix keeps the conversion on a string of digits, e.g. "5" becomes "05", which
-        ' is 5.
-        If TextLetter(Index).Text = "" Or CShort("0" & TextLetter(Index).Text) < 1 Or CShort("0" & TextLetter(Index).Text) > 9 Then
+        ' The range is checked on a Double, so large or negative entries reach the message, e.g.
+        ' "5" is 5.
+        If TextLetter(Index).Text = "" Or CDbl(TextLetter(Index).Text) < 1 Or CDbl(TextLetter(Index).Text) > 9 Then
             MsgBox("文字数は１～９の範囲で指定してください", MsgBoxStyle.Exclamation, "入力エラー")
             TextLetter(Index).Focus()
             Exit Sub
