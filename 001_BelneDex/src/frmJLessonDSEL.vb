@@ -581,6 +581,8 @@ Partial Public Class frmJLessonDSEL
             ' An order above the current highest is clamped to that highest.
             If Val(txtSenPrin(Index).Text) > intTjunMax Then
                 txtSenPrin(Index).Text = CStr(intTjunMax)
+            ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+                txtSenPrin(Index).Text = CStr(prin.gintSenLesson(Index).iJUN)
             End If
             gintSenlessonR(Index)
         End If
