@@ -98,14 +98,16 @@ Partial Public Class frmJLessonSEL
 
         Dim i As Integer
         Dim j As Integer
+        Dim iCap As Integer
 
         ReDim WKintPrnOptLesson(gintLesson + 1)
 
-        ' The cap is written back into intTjunMax, so at most 32 positions are copied. This is the
+        ' The cap is kept in iCap, so at most 32 positions are copied. This is the
         ' same limit the Next button checks.
-        If intTjunMax > 32 Then intTjunMax = 32
+        iCap = intTjunMax
+        If iCap > 32 Then iCap = 32
         For j = 1 To gintLesson
-            If j <= intTjunMax Then
+            If j <= iCap Then
                 For i = 1 To gintLesson
                     If gintSenLesson(i).iJUN = j Then
                         WKintPrnOptLesson(j) = gintSenLesson(i).Clones
@@ -119,11 +121,11 @@ Partial Public Class frmJLessonSEL
             End If
         Next j
 
-        If intTjunMax > intTjunMaxMAX Then
-            intTjunMaxMAX = intTjunMax
+        If iCap > intTjunMaxMAX Then
+            intTjunMaxMAX = iCap
         End If
 
-        WKintPrnOptLesson(0).iNum = intTjunMax
+        WKintPrnOptLesson(0).iNum = iCap
 
     End Sub
     ''' <summary>
@@ -545,6 +547,7 @@ Partial Public Class frmJLessonSEL
 
         ElseIf closetype = 3 Then
             eventArgs.Cancel = True
+            closetype = 2
         Else
 
             If iCount = 0 Then
@@ -669,6 +672,8 @@ Partial Public Class frmJLessonSEL
         Else
             If Val((Me.txtSenPrin(Index).Text)) > intTjunMax Then
                 Me.txtSenPrin(Index).Text = CStr(intTjunMax)
+            ElseIf Val((Me.txtSenPrin(Index).Text)) < 1 Then
+                Me.txtSenPrin(Index).Text = CStr(gintSenLesson(Index).iJUN)
             End If
             Call gintSenlessonR(Index)
         End If
