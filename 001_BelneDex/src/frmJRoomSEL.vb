@@ -111,19 +111,21 @@ Partial Public Class frmJRoomSEL
 	Private Sub sworkSet()
 		Dim s As Integer
 		Dim i As Integer
+		Dim n As Integer
 		
 		ReDim WKintPrnOptRoom(gintRoom + 1)
 		
 		' At most 32 rooms are passed on, the same limit the Next button checks.
-		If intTjunMax > 32 Then
-			intTjunMax = 32
+		n = intTjunMax
+		If n > 32 Then
+			n = 32
 		End If
 		
 		
 		' Slot s gets a copy of the room whose order number is s, with iNum set to that room's
-		' index. Positions above intTjunMax are cleared, and slot 0's iNum holds the count.
+		' index. Positions above the passed count are cleared, and slot 0's iNum holds the count.
 		For s = 1 To gintRoom
-			If s > intTjunMax Then
+			If s > n Then
 				WKintPrnOptRoom(s).FLG = 0
 				WKintPrnOptRoom(s).iNum = 0
 				GoTo NextS
@@ -137,11 +139,11 @@ Partial Public Class frmJRoomSEL
 			Next 
 NextS: 
 		Next 
-		If intTjunMax > intTjunMaxMAX Then
-			intTjunMaxMAX = intTjunMax
+		If n > intTjunMaxMAX Then
+			intTjunMaxMAX = n
 		End If
 		
-		WKintPrnOptRoom(0).iNum = intTjunMax
+		WKintPrnOptRoom(0).iNum = n
 	End Sub
 	
 	Private Sub lblPaint()
@@ -343,7 +345,7 @@ NextS:
 			' Positions are in twips divided by 15, with rows 1 to 20. Example: the first row at
 			' ratio 1 gives (250 + 800) / 15 = 70.
 			chkSenPrn1(i).Top = CInt(1 / 15 * (((i - 1) Mod PagePer Mod 20 + 1) * 250 + 800) / GSngSysFntHRatio)
-			chkSenPrn1(i).Left = CInt(1 / 15 * ((Int((i - 1) Mod PagePer / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio)
+			chkSenPrn1(i).Left = CInt(1 / 15 * ((Int(((i - 1) Mod PagePer) / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio)
 			chkSenPrn1(i).Text = Trim(Room(i).strName)
 			chkSenPrn1(i).Visible = Int((i - 1) / PagePer) + 1 = PageNow
 			chkSenPrn1(i).TabIndex = i
@@ -397,6 +399,7 @@ NextS:
 			mdi2020.Instance.Enabled = True
 		ElseIf closetype = 3 Then 
 			eventArgs.Cancel = True
+			closetype = 2
 		Else
 			If cnt = 0 Then
 				MsgBox("何も選択されていません。対象のチェックボックスをクリックして選択してください。", MsgBoxStyle.OkOnly, "対象を選択してください")
@@ -473,9 +476,11 @@ NextS:
 			chkSenPrn1(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
 			GoTo NextS
 		End If
-		' A position beyond the last one in use is clamped to it.
+		' A position outside 1 to the last one in use is clamped to the nearest end.
 		If Val(txtSenPrin(Index).Text) > intTjunMax Then
 			txtSenPrin(Index).Text = CStr(intTjunMax)
+		ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+			txtSenPrin(Index).Text = "1"
 		End If
 		Call gintSenRoomR(Index)
 		
