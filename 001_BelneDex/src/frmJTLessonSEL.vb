@@ -60,13 +60,14 @@ Partial Public Class frmJTLessonSEL
 	''' limit checked on Next.
 	''' </summary>
 	Private Sub sworkSet()
-		Dim Q, W As Integer
+		Dim Q, W, intN As Integer
 		ReDim WKintPrnOptLesson(gintLesson + 1)
-		If intTjunMax > 32 Then
-			intTjunMax = 32
+		intN = intTjunMax
+		If intN > 32 Then
+			intN = 32
 		End If
 		For Q = 1 To gintLesson
-			If Q <= intTjunMax Then
+			If Q <= intN Then
 				For W = 1 To gintLesson
 					If gintSenLesson(W).iJUN = Q Then
 						
@@ -82,10 +83,10 @@ Partial Public Class frmJTLessonSEL
 			End If
 		Next 
 		
-		If intTjunMax > intTjunMaxMAX Then
-			intTjunMaxMAX = intTjunMax
+		If intN > intTjunMaxMAX Then
+			intTjunMaxMAX = intN
 		End If
-		WKintPrnOptLesson(0).iNum = intTjunMax
+		WKintPrnOptLesson(0).iNum = intN
 	End Sub
 
 	Private Sub chkSenPrn1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
@@ -341,7 +342,7 @@ Partial Public Class frmJTLessonSEL
                 chkSenPrn1(Q).ForeColor = System.Drawing.ColorTranslator.FromOle(Lesson(Q).lngColor)
             End If
 
-            chkSenPrn1(Q).Top = 1 / 15 * (((Q - 1) Mod PagePer Mod LowPer * 280) / LowPer * 20 + 1000) / gsngSysFntHRatio
+            chkSenPrn1(Q).Top = 1 / 15 * (((Q - 1) Mod PagePer Mod LowPer) * 280 / LowPer * 20 + 1000) / gsngSysFntHRatio
 
             ' In VB a True comparison is -1, so the column width is divided by LowPer - 1 for the
             ' small size (26 becomes 25) and by LowPer otherwise.
@@ -391,6 +392,7 @@ Partial Public Class frmJTLessonSEL
 		
 		If closetype = 3 Then
             eventArgs.Cancel = True
+            closetype = 2
         Else
             intJyunbanSuu = 0
             For Q = 1 To gintLesson
