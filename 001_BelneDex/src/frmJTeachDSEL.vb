@@ -591,6 +591,8 @@ exit_command5:
         Else
             ' Ranks above the current maximum are clamped to it before reordering.
             If Val(txtSenPrin(Index).Text) > intTjunMax Then txtSenPrin(Index).Text = CStr(intTjunMax)
+            ' A value below 1, or one that is not a number, puts back the stored rank.
+            If Val(txtSenPrin(Index).Text) < 1 Then txtSenPrin(Index).Text = CStr(prin.gintSenTeach(Index).iJUN)
             gintSenTeachR(Index)
         End If
 
