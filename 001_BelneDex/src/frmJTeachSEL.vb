@@ -568,6 +568,7 @@ Partial Public Class frmJTeachSEL
         Else
             ' Orders above the highest one in use are clamped to it. This keeps gintSenTeachR's
             ' shifting inside 1 to intTjunMax.
+            If Val(txtSenPrin(Index).Text) < 1 Then txtSenPrin(Index).Text = gintSenTeach(Index).iJUN
             If Val(txtSenPrin(Index).Text) > intTjunMax Then txtSenPrin(Index).Text = intTjunMax
             gintSenTeachR(Index)
         End If
