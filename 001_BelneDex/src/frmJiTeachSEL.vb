@@ -110,7 +110,7 @@ EXIT_Function:
             ' match may be on a page not shown.
             If kn <> "" Then
                 For J = 1 To Define.gintTeach
-                    If InStr(Trim(Define.Teach(J).strName), Trim(kn)) Then
+                    If InStr(Trim(Define.Teach(J).strName), Trim(kn)) > 0 AndAlso Me.chkSenPrn1(J).Enabled Then
                         intFind = 1 : Me.chkSenPrn1(J).Checked = True : Exit For
                     End If
                 Next J
@@ -138,8 +138,8 @@ EXIT_Function:
                 closetype = 1
                 Me.Close()
             Case 1
-                ' Declining leaves closetype 3, and FormClosing then cancels any close that
-                ' follows.
+                ' Declining sets closetype 3, and FormClosing cancels the close that the
+                ' button's DialogResult starts, then falls back to 2.
                 Select Case MsgBox("自習監督の設定を取りやめます", MsgBoxStyle.YesNo, "キャンセル")
                     Case MsgBoxResult.Ok, MsgBoxResult.Yes
                         closetype = 2
@@ -274,7 +274,7 @@ EXIT_Function:
         If closetype = 2 Then
             Exit Sub
         ElseIf closetype = 3 Then
-            eventArgs.Cancel = True : Exit Sub
+            eventArgs.Cancel = True : closetype = 2 : Exit Sub
         End If
 
         If Define.JisyuTTH = 0 Then
