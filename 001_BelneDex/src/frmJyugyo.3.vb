@@ -371,7 +371,7 @@ Partial Public Class frmJyugyo
 
         On Error Resume Next
 
-        iJYUCount = Int(15 * grdJyu.Height / grdJyu.Rows(0).Height) - 1
+        iJYUCount = Int(grdJyu.Height / grdJyu.Rows(0).Height) - 1
         ' Stored in the same 15-per-pixel units that frmJyugyo_Load reads back.
         JyugyoYSize = 15 * Me.Height
         Picture3.Width = grdJyu.Width
@@ -571,7 +571,7 @@ Partial Public Class frmJyugyo
                     If JUGYO(JNO).numMAX > 0 Then ComboN.SelectedIndex = JUGYO(JNO).numMAX
                     ComboN.Focus()
                 End If
-            Case 7 To 32
+            Case 7 To 38
                 If JNO > 0 Then
                     ' j is the 1-based period of the column. For example, with numMAX 3,
                     ' column 10 gives j = 4, which triggers the warning.
