@@ -14,8 +14,7 @@ Partial Public Class frmJyugyo
         ' Moves the cell-relative point into grid coordinates so the popup opens at the pointer.
         pX = pX + grdJyu.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False).Left
         pY = pY + grdJyu.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, False).Top
-        ' A failing statement after this, such as SelectedCells(0) with nothing selected, is
-        ' skipped and the next one runs.
+        ' A failing statement after this is skipped and the next one runs.
         On Error Resume Next
         MouseFlg = 0
         If e.Button = MouseButtons.Right And e.RowIndex > 0 Then
@@ -23,7 +22,9 @@ Partial Public Class frmJyugyo
             GrdFlg = 11 : GrdFlg = 0
             ' SelectedCells is not ordered top to bottom, so the smaller of the first and last row
             ' becomes the start.
-            If grdJyu.SelectedCells(0).RowIndex > grdJyu.SelectedCells(grdJyu.SelectedCells.Count - 1).RowIndex Then
+            If grdJyu.SelectedCells.Count = 0 Then
+                popupDEF1.MultiJINDEXf = e.RowIndex : popupDEF1.MultiJINDEXt = e.RowIndex
+            ElseIf grdJyu.SelectedCells(0).RowIndex > grdJyu.SelectedCells(grdJyu.SelectedCells.Count - 1).RowIndex Then
                 popupDEF1.MultiJINDEXf = grdJyu.SelectedCells(grdJyu.SelectedCells.Count - 1).RowIndex
                 popupDEF1.MultiJINDEXt = grdJyu.SelectedCells(0).RowIndex
             Else
