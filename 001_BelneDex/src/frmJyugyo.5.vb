@@ -74,9 +74,11 @@ Partial Public Class frmJyugyo
         '@Up_XY:
         If XX <= gintDay And yy <= gintHour And XX > 0 Then
             If yy <= 0 Then
+                Picture1.ResumeLayout()
                 Exit Sub
             End If
         Else
+            Picture1.ResumeLayout()
             Exit Sub
         End If
 
@@ -86,6 +88,7 @@ Partial Public Class frmJyugyo
             ' Reached unless class and lesson are set, plus the room (not required when gSPFlg2 >=
             ' 5) and the teacher (not required when gSPFlg >= 5).
             MsgBox("授業を駒入れするために必要な設定項目が不足しています。設定を確認してください。", MsgBoxStyle.OkOnly, "イデアのＡＩ時間割 2021 Pro 体験版　")
+            Picture1.ResumeLayout()
             Return
         End If
 
@@ -145,6 +148,8 @@ Partial Public Class frmJyugyo
                     Select Case fschkCRLT(JUGYO(JNO).CRLT(0), TmpS, NumS, XX, yy)
                         Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 55, 56, 57, 58, 59
 
+                            TMPBNFO = ""
+                            TMPCNFO = ""
                             For BBB = yy To yy + NumS - 1
                                 If BBB <= gintHour Then
 
@@ -152,7 +157,6 @@ Partial Public Class frmJyugyo
                                     If InClass2020(JUGYO(JNO).CRLT(0).intC).DDHH(XX)(BBB).intNum(0) > 0 Then
                                         ' Only the first fixed conflict is named in full; each
                                         ' further one appends など.
-                                        TMPBNFO = ""
                                         For CCC = 1 To InClass2020(JUGYO(JNO).CRLT(0).intC).DDHH(XX)(BBB).intNum(0)
                                             TmpSNO = InClass2020(JUGYO(JNO).CRLT(0).intC).DDHH(XX)(BBB).intNum(CCC)
                                             Select Case InClass2020(JUGYO(JNO).CRLT(0).intC).DDHH(XX)(BBB).intHOPT(CCC)
@@ -183,7 +187,6 @@ Partial Public Class frmJyugyo
                                         Next CCC
                                     End If
                                     If InTeach2020(JUGYO(JNO).CRLT(0).intT).DDHH(XX)(BBB).intNum(0) > 0 Then
-                                        TMPCNFO = ""
                                         For CCC = 1 To InTeach2020(JUGYO(JNO).CRLT(0).intT).DDHH(XX)(BBB).intNum(0)
                                             TmpSNO = InTeach2020(JUGYO(JNO).CRLT(0).intT).DDHH(XX)(BBB).intNum(CCC)
                                             Select Case InTeach2020(JUGYO(JNO).CRLT(0).intT).DDHH(XX)(BBB).intHOPT(CCC)
@@ -553,9 +556,13 @@ Partial Public Class frmJyugyo
                 If S > 0 Then
                     xDX = X
                     yDY = Y
-                    g1.DrawString(CStr(S), Picture1.Font, New SolidBrush(Picture1.ForeColor), xDX, yDY)
+                    Using br As New SolidBrush(Picture1.ForeColor)
+                        g1.DrawString(CStr(S), Picture1.Font, br, xDX, yDY)
+                    End Using
                     If JCNO - 6 = S Then
-                        g1.DrawRectangle(New Pen(ColorTranslator.FromOle(RGB(0, 128, 255)), w), X, Y, PY, PX)
+                        Using pn As New Pen(ColorTranslator.FromOle(RGB(0, 128, 255)), w)
+                            g1.DrawRectangle(pn, X, Y, PY, PX)
+                        End Using
                     End If
 
                 End If
@@ -563,6 +570,7 @@ Partial Public Class frmJyugyo
             Next j
 
         Next k
+        g1.Dispose()
         Picture1.ResumeLayout(False)
 
     End Sub
@@ -644,6 +652,7 @@ Partial Public Class frmJyugyo
                 End If
             Next 'jj
         Next 'ii
+        g1.Dispose()
 
 
 
