@@ -98,6 +98,7 @@ Private Sub Picture3_Paint(ByVal eventSender As System.Object)
             End If
         Next X
     Next Y
+    G.Dispose()
 
 End Sub
 Private Sub TextName_KeyPress(ByVal sender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles TextName.KeyPress
@@ -255,9 +256,9 @@ Private Sub sGetRegJ()
     Dim iI As Integer
     For iI = 7 To 38
 
-        ' These columns are capped at 22/GSngSysFntHRatio. At ratio 1 the default 250 gives 3750,
-        ' which is capped to 22.
-        grdJyu.Columns(iI).Width = 15 * GetSetting("belneDexT", "JSIZE", "COLW" & (String.Format("{0:00}", (iI))), CStr(250)) / GSngSysFntHRatio
+        ' These columns are capped at 22/GSngSysFntHRatio. At ratio 1 the default 330 gives 22,
+        ' the width Command12 restores.
+        grdJyu.Columns(iI).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW" & (String.Format("{0:00}", (iI))), CStr(330)) / GSngSysFntHRatio
         If grdJyu.Columns(iI).Width > 22 / GSngSysFntHRatio Then grdJyu.Columns(iI).Width = CInt(22 / GSngSysFntHRatio)
     Next iI
 
