@@ -157,8 +157,8 @@ Public Class frmJyugyoBase
 			PagePer = PageLow * LowPer
 			Call ConsiderSize()
 			PageMax = Int(gintJyugyo / PagePer) + 1
-			If gintJyugyo = PagePer Then
-				PageMax = 1
+			If gintJyugyo > 0 AndAlso gintJyugyo Mod PagePer = 0 Then
+				PageMax = PageMax - 1
 			End If
 			'
 			PageNow = 1
@@ -208,6 +208,9 @@ Public Class frmJyugyoBase
 			Me.Enabled = True
 			Me.ResumeLayout(False) '外観が大幅に異なる場合に使用
 		Catch ex As Exception
+			Me.Enabled = True
+			Me.ResumeLayout(False)
+			MessageBox.Show(ex.Message)
 		End Try
 	End Sub
 
@@ -241,7 +244,7 @@ Public Class frmJyugyoBase
 		WidthMax = Me.Width * 15
 		PagePer = PageLow * LowPer
 		PageMax = Int(gintJyugyo / PagePer) + 1
-		If gintJyugyo = PagePer Then PageMax = 1
+		If gintJyugyo > 0 AndAlso gintJyugyo Mod PagePer = 0 Then PageMax = PageMax - 1
 	End Sub
 	Public Overridable Sub frmJyugyoBase_Paint(ByVal eventSender As Object)
 		Dim i As Integer
