@@ -531,7 +531,7 @@ Partial Public Class frmKClassSEL
                         If WSTCkei = WSTCunti(i) Then
                             WSTCkei = 0
                             i = i + 1
-                            If i > k Then Exit For
+                            If i > k Or i >= s1 Then Exit For
                         End If
                     Next
                 End If
@@ -754,7 +754,9 @@ Partial Public Class frmKClassSEL
             chkSenPrn1(index).CheckState = System.Windows.Forms.CheckState.Unchecked
 
         Else
-            If Val(txtSenPrin(index).Text) > intTjunMax Then
+            If Val(txtSenPrin(index).Text) < 1 Then
+                txtSenPrin(index).Text = CStr(prin.gintSenClass(index).iJUN)
+            ElseIf Val(txtSenPrin(index).Text) > intTjunMax Then
                 txtSenPrin(index).Text = CStr(intTjunMax)
             End If
             Call gintSenClassR(index)
