@@ -109,11 +109,12 @@ Public Class frmKLessonSEL
 	''' </summary>
 	Private Sub sworkSet()
 		
-		Dim ibusyomax, ibusyo As Integer
+		Dim ibusyomax, ibusyo, iJunMax As Integer
 		ReDim WKintPrnOptLesson(gintLesson + 1)
-		If intTjunMax > 32 Then intTjunMax = 32
+		iJunMax = intTjunMax
+		If iJunMax > 32 Then iJunMax = 32
 		For ibusyo = 1 To gintLesson
-			If ibusyo <= intTjunMax Then
+			If ibusyo <= iJunMax Then
 				For ibusyomax = 1 To gintLesson
 					If gintSenLesson(ibusyomax).iJUN = ibusyo Then
 						WKintPrnOptLesson(ibusyo) = gintSenLesson(ibusyomax).Clones
@@ -126,8 +127,8 @@ Public Class frmKLessonSEL
 				WKintPrnOptLesson(ibusyo).iNum = 0
 			End If
 		Next ibusyo
-		If intTjunMax > intTjunMaxMAX Then intTjunMaxMAX = intTjunMax
-		WKintPrnOptLesson(0).iNum = intTjunMax
+		If iJunMax > intTjunMaxMAX Then intTjunMaxMAX = iJunMax
+		WKintPrnOptLesson(0).iNum = iJunMax
 	End Sub
 	''' <summary>
 	''' Lists the teachers, pairing the k-th teacher with the subject ranked k in parentheses.
@@ -627,6 +628,8 @@ Public Class frmKLessonSEL
 			' A rank above the last one becomes the last; with four ranked subjects, 9 becomes 4.
 			If Val(txtSenPrin(Index).Text) > intTjunMax Then
 				txtSenPrin(Index).Text = CStr(intTjunMax)
+			ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+				txtSenPrin(Index).Text = CStr(gintSenLesson(Index).iJUN)
 			End If
 			gintSenlessonR((Index))
 		End If
