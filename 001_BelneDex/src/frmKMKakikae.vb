@@ -223,6 +223,7 @@ Friend Class frmKMKakikae
             End If
 
             ' Both counters and the update flag are raised before any branch runs.
+            Dim oldgintUpdateFlg As Integer = gintUpdateFlg
             TesuCNT = TesuCNT + 1   '手数カウント
             ItteCount = ItteCount + 1   '手数カウント
             gintUpdateFlg = 1
@@ -331,6 +332,10 @@ Friend Class frmKMKakikae
                     gintOPTMAX = oldgintOPTMAX
                     gintOPTREN = oldgintOPTREN
                     gintOPT1JKN = oldgintOPT1JKN
+
+                    TesuCNT = TesuCNT - 1
+                    ItteCount = ItteCount - 1
+                    gintUpdateFlg = oldgintUpdateFlg
 
                     Exit Sub
                 End If
