@@ -565,9 +565,12 @@ Public Class frmKTeachSEL
 		If txtSenPrin(Index).Text = "" Then
 			chkSenPrn1(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
 		Else
-			' Numbers above the current highest order are clamped to it.
+			' Numbers above the current highest order are clamped to it, and numbers below 1
+			' (including non-numeric text) are raised to 1.
 			If Val(txtSenPrin(Index).Text) > intTjunMax Then
 				txtSenPrin(Index).Text = CStr(intTjunMax)
+			ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+				txtSenPrin(Index).Text = "1"
 			End If
 			gintSenTeachR(Index)
 		End If
