@@ -42,6 +42,12 @@ Public Class frmKidou
 					Mid(gstrDataFileName, Len(gstrDataFileName), 1) = "e"
 					mdi2020.Instance.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & "　" & gstrDataFileName
 					MsgBox("このデータを新たに保存する際には、新しいファイル形式で保存されます。", MsgBoxStyle.OkOnly, "確認")
+				Else
+					mdi2020.Instance.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & "　" & gstrDataFileName & "（エラー）"
+					gstrDESTPATH = ""
+					gintModeFLG = 0
+					subMenuSET()
+					Exit Sub
 				End If
 				gintUpdateFlg = 1
 			End If
