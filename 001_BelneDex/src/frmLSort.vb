@@ -214,7 +214,7 @@ Public Class frmLSort
         AddHandler _Option4_7.CheckedChanged, AddressOf Option4_CheckedChanged
         AddHandler _Option4_10.CheckedChanged, AddressOf Option4_CheckedChanged
         AddHandler _Option4_13.CheckedChanged, AddressOf Option4_CheckedChanged
-        Define.gintFontRatioL = GetSetting("belneDexT", "SIZE", "FontRatioT", "10")
+        Define.gintFontRatioL = GetSetting("belneDexT", "SIZE", "FontRatioL", "10")
 
         ' Only 7, 10 and 13 have radio buttons. Any other stored ratio leaves none checked.
         If Define.gintFontRatioL = 13 Or Define.gintFontRatioL = 10 Or Define.gintFontRatioL = 7 Then Option4(Define.gintFontRatioL).Checked = True
