@@ -106,7 +106,7 @@ Public Class frmLessonA
                                     If MaxZ < 32 Then
                                         MaxZ = MaxZ + 1
                                     End If
-                                    gstrColor(MaxZ) = Lesson(i).strZoku2
+                                    gstrColor(MaxZ) = Trim(Lesson(i).strZoku2)
                                     Lesson(i).lngColor = glngColorTBL(MaxZ)
                                 End If
                             End If
@@ -349,6 +349,7 @@ Public Class frmLessonA
                             mesVB.Show()
                             mesVB.WindowState = 0
                             mesVB.BringToFront()
+                            If Not bufFRM.Visible Then bufFRM.Dispose()
                             nx = False
                             Exit Sub
                         End If
@@ -364,6 +365,7 @@ Public Class frmLessonA
         End If
 
 EXIT_Renamed:
+        If Not bufFRM.Visible Then bufFRM.Dispose()
         nx = False
 
         On Error GoTo 0
@@ -375,6 +377,7 @@ ERRORTAISYO:
 NEXT1: 
 
         MsgBox("メモリまたはディスク容量が不足してきました", , "システムリソース不足")
+        nx = False
 
     End Sub
 
@@ -550,10 +553,10 @@ ERRORTAISYO:
         pYY = (ViewYpL - fonSZW - 80) / gintHour / 17
 
         ' Snaps CurPoint to the start of a page for the current Pcount. For example, CurPoint 7
-        ' with Pcount 4 gives Int(1.75) * 4 + 1 = 5. With Pcount 1 every index already starts a
+        ' with Pcount 4 gives Int(1.5) * 4 + 1 = 5. With Pcount 1 every index already starts a
         ' page.
         If Pcount > 1 Then
-            CurPoint = Int((CurPoint / Pcount)) * Pcount + 1
+            CurPoint = Int(((CurPoint - 1) / Pcount)) * Pcount + 1
         End If
         ' After subjects are removed the page start can pass the end, so it returns to the first
         ' page.
@@ -1002,6 +1005,8 @@ ERRORTAISYO:
             Picture1(Index).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
 
         End If
+
+        gg.Dispose()
 
     End Sub
 
