@@ -117,7 +117,6 @@ Public Class frmLessonJA
         If nz = True Then Exit Sub
         nz = True
         On Error GoTo REPORT
-        xxfrom = New frmLessonJS
 
         If gintLesson > 0 Then
             iexist = 0
@@ -141,6 +140,7 @@ Public Class frmLessonJA
                                 End If
                             End If
                         Next
+                        xxfrom = New frmLessonJS
                         xxfrom.Show()
                         xxfrom.BringToFront()
                     End If
@@ -159,6 +159,7 @@ REPORT:
         ' Resume clears the error state before the message.
         Resume SHOWMES
 SHOWMES:
+        nz = False
         MsgBox("メモリまたはディスク容量が不足してきました", , "システムリソース不足")
     End Sub
 
@@ -264,7 +265,7 @@ REPORT:
         yy = Int((((15 * Me.Height) - (900 / GSngSysFntHRatio)) / (ViewYpL2 * 1.05)))
         If XX = 0 Then
             ' The window is widened to fit one tile when none would fit.
-            Me.Width = ViewXpL2 * 1.05 / 15
+            Me.Width = Math.Ceiling((ViewXpL2 * 1.05 + 100 / GSngSysFntHRatio) / 15) + Me.Width - Me.ClientSize.Width
             XX = 1
         End If
         If yy = 0 Then
@@ -285,7 +286,7 @@ REPORT:
         pYY = (ViewYpL2 - fonSZW - 20) / 6
         ' Example: with 12 tiles a page, CurPoint 15 becomes 13, the first index of that page;
         ' tile positions below rely on pages starting at a multiple of Pcount plus 1.
-        If Pcount > 1 Then CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+        If Pcount > 1 Then CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         If CurPoint > gintLesson Then CurPoint = 1
         If gintLesson >= 0 Then
             ' The tile array is rebuilt only when the subject count has changed.
@@ -482,6 +483,7 @@ REPORT:
         sx = fonSZ
         sy = fonSZ * 1.333F * 1.2
         PSTRMaker(sx, sy, Picture1(i).Font, Picture1(i).ForeColor, g, "合計: " + CStr(a6) + " 時間")
+        g.Dispose()
 
     End Sub
 
