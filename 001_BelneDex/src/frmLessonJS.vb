@@ -267,7 +267,7 @@ Partial Public Class frmLessonJS
                     Call TENAOSI.sJchange(JNO, 1, JUGYO(JNO).CRLT(0).intC, comboC.SelectedIndex)
                     If comboC.SelectedIndex > 0 Then
                         JUGYO(JNO).CRLT(0).intC = comboC.SelectedIndex
-                        grdJyu.Item(2, rNO).Value = Trim(FenteRio.CMBGetItemString(comboC, comboC.SelectedIndex))
+                        grdJyu.Item(3, rNO).Value = Trim(FenteRio.CMBGetItemString(comboC, comboC.SelectedIndex))
                     End If
                     Call MainAndSub.sJSSETALL(False)
                     Call MainAndSub.sfrmPaintALL()
@@ -972,13 +972,13 @@ Partial Public Class frmLessonJS
     End Sub
 
     Private Sub grdJyu_CellMouseUp(sender As Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdJyu.CellMouseUp
+        ' rNO takes the clicked row index. comboC_Leave writes into that row.
+        rNO = e.RowIndex
         Dim NY As Single = e.Y
         NY -= grdJyu.Rows(0).Height
         If NY <= 0 Or grdJyu.RowCount <= 1 Then Exit Sub
         Dim i As Integer
         i = grdJyu.FirstDisplayedScrollingRowIndex
-        ' rNO takes the first visible row index. comboC_Leave writes into that row.
-        rNO = i
         Do While NY > 0 And i < grdJyu.RowCount
             NY -= grdJyu.Rows(e.RowIndex).Height
             i = i + 1
