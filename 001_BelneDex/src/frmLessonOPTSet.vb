@@ -77,7 +77,7 @@ Partial Public Class frmLessonOPTSet
             Dim i As Short
             Ichitou = 0
             serstring = InhInputBox("検索する科目名称を入力してください" & vbCrLf & vbCrLf & "名称に検索文字列が含まれる科目にチェックをつけます", "科目名称の検索", "", -1, -1)
-            If serstring <> "" Then
+            If Trim(serstring) <> "" Then
                 For i = 1 To gintLesson
                     ' Both sides are trimmed and any substring matches. Disabled boxes are
                     ' skipped, so a dependent option stays off. An empty entry changes nothing.
@@ -288,7 +288,7 @@ Partial Public Class frmLessonOPTSet
         ' This cancels the close that follows a declined cancel, then resets closetype.
         If closetype = -1 Then
             eventArgs.Cancel = True
-            closetype = 2
+            closetype = 9
             Exit Sub
         End If
         ' Yes closes without writing the ticks into Lesson.
@@ -322,6 +322,7 @@ Partial Public Class frmLessonOPTSet
 
             PageMax =
                 CInt(Int((((Int(gintLesson / LowPer) + 1) * 1700 / LowPer * 20) + 1668) / (15 * Me.Width) + 1))
+            sSetOption()
             frmLessonOPTSet_Paint(Me)
         End If
     End Sub
