@@ -468,6 +468,7 @@ Partial Public Class frmLessonS
                     ' The cell is redrawn inset by 5% of its size. For example, with pXX 80 and
                     ' iDay 3, it is drawn at x = 160 + 4 = 164.
                     Call PRcaMaker(ClsO(iNMK), g23, pXX * (iDay - 1) + pXX * 0.05!, pYY * (iHour - 1) + pYY * 0.05!, pX, pY)
+                    g23.Dispose()
 
                     Picture1.Refresh()
                 End With
