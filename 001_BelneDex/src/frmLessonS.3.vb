@@ -217,6 +217,7 @@ Partial Public Class frmLessonS
 
             Next
         Next
+        GRAPHICS_1.Dispose()
     End Sub
     Private Sub Picture2_Paint(ByVal eventSender As Object)
         Dim IINDX As Integer
@@ -227,6 +228,7 @@ Partial Public Class frmLessonS
         Dim GRAPHICS_1 As System.Drawing.Graphics
         GRAPHICS_1 = Drawing.Graphics.FromImage(eventSender.Image)
         Call PRcaMaker(ClsO(IINDX), GRAPHICS_1, 0, 0, eventSender.ClientRectangle.Width, eventSender.ClientRectangle.Height)
+        GRAPHICS_1.Dispose()
 
     End Sub
 
@@ -402,9 +404,10 @@ Partial Public Class frmLessonS
                     ItteCount = ItteCount + 1
                     sItteL(lNO)
                     ' This maps a pixel row to a 1-based hour. With PicJ 300 high and 6 hours,
-                    ' each band is 50. Y = 50 gives Int(49 / 50) + 1 = 1 and Y = 51 gives 2, so
-                    ' the subtracted 1 keeps each band's last pixel in that band.
-                    H = Int((Y - 1) / (PicJ.Height / gintHour)) + 1
+                    ' each band is 50. Y = 0 to 49 gives 1 and Y = 50 gives 2, and a release on
+                    ' the bottom edge stays in the last hour.
+                    H = Int(Y / (PicJ.Height / gintHour)) + 1
+                    If H > gintHour Then H = gintHour
                     Call sKinseiCHGH(lNO, H)
                 End If
             End If
@@ -436,8 +439,9 @@ Partial Public Class frmLessonS
                     ' the layout from before the toggle.
                     sItteL(lNO)
                     ' This uses the same mapping across days. Width 600 over 6 days gives 100 per
-                    ' day, so X = 100 is day 1 and X = 101 is day 2.
-                    F = Int((X - 1) / (PicY.ClientRectangle.Width / gintDay)) + 1
+                    ' day, so X = 99 is day 1 and X = 100 is day 2.
+                    F = Int(X / (PicY.ClientRectangle.Width / gintDay)) + 1
+                    If F > gintDay Then F = gintDay
                     Call sKinseiCHGY(lNO, F)
                 End If
             End If
