@@ -338,6 +338,7 @@ Public Class frmMeisyoAdd
 				Exit Sub
 				
 			Else
+				Me.TextJikanFile.SelectionLength = 0
 				Call Me.TextJikanFile_Leave(Me.TextJikanFile, New System.EventArgs())
 			End If
 			' A selection left in the box after the Leave check is taken as a failed file check,
@@ -366,6 +367,7 @@ Public Class frmMeisyoAdd
 				Exit Sub
 				
 			Else
+				Me.TextCSVFile.SelectionLength = 0
 				Call Me.TextCSVFile_Leave(Me.TextCSVFile, New System.EventArgs())
 			End If
 			If Me.TextCSVFile.SelectionLength > 0 Then
