@@ -13,7 +13,7 @@ Partial Public Class frmMerDayHourSet
 	Private Sub ComboDD_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboDD.TextChanged
 		updateFLG = 1
 		' Index 0 is "no class", so choosing it on one list forces the other list to it as well.
-		If ComboDD.SelectedIndex = 0 And ComboHH.SelectedIndex <> 0 Then
+		If ComboDD.SelectedIndex = 0 And ComboHH.SelectedIndex <> 0 And ComboHH.Items.Count > 0 Then
 			ComboHH.SelectedIndex = 0
 		End If
 	End Sub
@@ -95,6 +95,7 @@ Partial Public Class frmMerDayHourSet
         ComboHH.Visible = True
 
 
+        updateFLG = 0
         CenterToParent()
 	End Sub
 	
