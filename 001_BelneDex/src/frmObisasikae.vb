@@ -583,7 +583,7 @@ Partial Public Class frmObisasikae
     Private Sub frmsasikae_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
         Me.Height = CInt(406.6666666666667 / Define.GSngSysFntHRatio)
         Me.Width = CInt(484 / Define.GSngSysFntHRatio)
-        ' Closing with the X button before any drag therefore changes nothing.
+        ' Closing with the X button before any edit therefore changes nothing.
         modeFLG = 2 ' キャンセル時にフラグが立つ
         updateFLG = 0 '自動保存ﾌﾗｸﾞ
         CatchFLG = 0 'キャッチフラグｵﾌ
@@ -897,6 +897,7 @@ Partial Public Class frmObisasikae
                 If J = 1 Then Exit For
             Next K
         End If
+        modeFLG = 1
         Call Picture1_Paint()
         If MsgBoxResult.Yes = MsgBox("帯の番号をスタート番号から振りなおしますか？", MsgBoxStyle.YesNo, "確認") Then
             ObiNum = ketugou.gintObiStart
@@ -904,8 +905,8 @@ Partial Public Class frmObisasikae
             For D = 1 To ketugou.gintObiDay
                 For H = 1 To ketugou.gintObiHour
                     Select Case pintKihon.iNM(D, H)
-                        ' Only codes 1, 9 and 57 are renumbered here; Load also numbers code 17.
-                        Case 1, 9, 57
+                        ' Codes 1, 9, 17 and 57 are renumbered here, as in Load.
+                        Case 1, 9, 17, 57
                             J = 0
                             For K = 1 To Define.gintDay
                                 For M = 1 To Define.gintHour
@@ -1074,6 +1075,7 @@ Partial Public Class frmObisasikae
                 Call PSTRMaker(wX, wY, Picture1.Font, Picture1.ForeColor, g, sTmp)
             Next HH
         Next DD
+        g.Dispose()
         Picture1.Refresh()
     End Sub
 
