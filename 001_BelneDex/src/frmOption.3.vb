@@ -21,13 +21,14 @@ Partial Public Class frmOption
             CheckRENBRK.Enabled = False
         Else
             ' Parsed as (gintOPTREN = Math.Abs(gintOPTREN)) = False, so a repaint is requested
-            ' only when the value was negative, meaning the rule was off. Rechecking an already
-            ' positive value saves without repainting.
+            ' when the value was negative, meaning the rule was off; the zero case below also
+            ' requests one. Rechecking an already positive value saves without repainting.
             If gintOPTREN = Math.Abs(gintOPTREN) = False Then e = 1
             gintOPTREN = Math.Abs(gintOPTREN)
             ' Zero has no sign to flip, so it falls back to 3. A stored -3, 0 or 3 all end up as 3
             ' when checked.
             If gintOPTREN = 0 Then
+                e = 1
                 gintOPTREN = 3
                 TextRen.Text = 3.ToString
             End If
