@@ -97,12 +97,12 @@ Partial Public Class frmPreView
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.FromPage = 0
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.ToPage = 0
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages
-                            If MsgBox("開始ページは終了ページより小さい値にしてください。", MsgBoxStyle.OkCancel, "ページ指定のエラー") = MsgBoxResult.Cancel Then GoTo L3
+                            If MsgBox("開始ページは終了ページより小さい値にしてください。", MsgBoxStyle.OkCancel, "ページ指定のエラー") = MsgBoxResult.Cancel Then GoTo L2
                         ElseIf (gintPrintFrPage <= 0) And (gintPrintToPage >= 0) Then
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.FromPage = 0
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.ToPage = 0
                             mdi2020.Instance.CmnDialogPrint.PrinterSettings.PrintRange = System.Drawing.Printing.PrintRange.AllPages
-                            If MsgBox("ページの指定範囲が無効です。", MsgBoxStyle.OkCancel, "ページ指定のエラー") = MsgBoxResult.Cancel Then GoTo L3
+                            If MsgBox("ページの指定範囲が無効です。", MsgBoxStyle.OkCancel, "ページ指定のエラー") = MsgBoxResult.Cancel Then GoTo L2
                         Else
                             Exit While
                         End If
@@ -267,7 +267,7 @@ L3:
         Call sINSATU(gintViewPage)
         gintPrinter = bakgintPrinter
         Command2(1).Enabled = False
-        Command2(2).Enabled = False
+        Command2(2).Enabled = (gintViewPage > 1)
         If gintViewPage = gintMAXPage Then
             Command2(1).Enabled = False
         Else
