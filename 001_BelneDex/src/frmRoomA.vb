@@ -330,7 +330,7 @@ LOADERR:
         pY = (15 / 225) * ((ViewYpR - fonSZW - 80) / gintHour) * 0.78
         pYY = (15 / 225) * ((ViewYpR - fonSZW - 80) / gintHour) * 0.86
         ' Snaps CurPoint to a page start. With Pcount 6, the starts 1 and 7 stay 1 and 7.
-        If Pcount > 1 Then CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+        If Pcount > 1 Then CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         ' A start past the last room, including when there are no rooms, falls back to the first
         ' page.
         If CurPoint > gintRoom Then CurPoint = 1
@@ -599,6 +599,7 @@ LOADERR:
 
             Picture1(Index).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
         End If
+        g.Dispose()
 
 	End Sub
 
