@@ -256,7 +256,7 @@ Load_Error:
         If Pcount > 1 Then
             ' Snaps CurPoint to a page start after a zoom changes Pcount. For example, 7 with
             ' Pcount 4 gives 5.
-            CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+            CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         End If
 
         If CurPoint > gintRoom Then
@@ -493,6 +493,7 @@ PaintERR:
         NY = (fonSZ)
         NX = fonSZ * 1.333F * 1.2
         PSTRMaker(NY, NX, Picture1(index).Font, Picture1(index).ForeColor, g, "合計: " & MT1 & " 時間")
+        g.Dispose()
 
     End Sub
 End Class
