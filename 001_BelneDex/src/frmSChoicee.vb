@@ -378,10 +378,9 @@ Partial Public Class frmSChoicee
                         closetype = 2
                     Else
                         eventArgs.Cancel = True
+                        closetype = 2
                     End If
-                End If
-
-                If MsgBoxResult.Cancel = MsgBox("指定の選択合同展開ＴＴ授業を処理します", MsgBoxStyle.OkCancel, "確認") Then
+                ElseIf MsgBoxResult.Cancel = MsgBox("指定の選択合同展開ＴＴ授業を処理します", MsgBoxStyle.OkCancel, "確認") Then
                     closetype = 2
                 End If
             End If
