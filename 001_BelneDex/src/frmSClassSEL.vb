@@ -401,7 +401,9 @@ Partial Public Class frmSClassSEL
 		If ComboZ.Items.Contains(Trim(Define.Sentaku(gintSNameSS).JName(0))) Then
 			ComboZ.SelectedIndex = ComboZ.Items.IndexOf(Trim(Define.Sentaku(gintSNameSS).JName(0)))
             If gintSNameSFlg = 0 Then
-                Select Case j
+                ' The cases count 同時展開 as 0, one below its index in ComboZ: 2 is ＴＴ and 3 is
+                ' 少人数指導.
+                Select Case ComboZ.SelectedIndex - 1
                     Case 0, 1, 4, 5, 6, 7, 8, 9, 10, 12
                         _Option1_0.Checked = True
                     Case 2
@@ -416,7 +418,7 @@ Partial Public Class frmSClassSEL
                 _Option1_0.Checked = True
             End If
 
-			If 13 = j Then
+			If 13 = ComboZ.SelectedIndex - 1 Then
                 _Option1_0.Checked = True
 			End If
 		End If
@@ -510,6 +512,7 @@ Partial Public Class frmSClassSEL
             mdi2020.Instance.Enabled = True
         ElseIf closetype = 3 Then '分割設定の場合はそのままにする
             eventArgs.Cancel = True
+            closetype = 2
             Exit Sub
         Else
             ' Builds the ordered class list: slot i holds the class whose order is i, and slot 0
@@ -943,9 +946,11 @@ Partial Public Class frmSClassSEL
             chkSenPrn3(index).CheckState = System.Windows.Forms.CheckState.Unchecked
         Else
             ' Numbers above the count are clamped to the last position. With 4 classes, typing 9
-            ' gives 4.
+            ' gives 4. Numbers below 1 keep the stored order.
             If Val(txtSenPrin(index).Text) > intTjunMax Then
                 txtSenPrin(index).Text = CStr(intTjunMax)
+            ElseIf Val(txtSenPrin(index).Text) < 1 Then
+                txtSenPrin(index).Text = CStr(gintSenClass(index).iJUN)
             End If
             Call gintSenClassR(index)
 		End If
