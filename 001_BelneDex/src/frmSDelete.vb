@@ -47,11 +47,11 @@ Public Class frmSDelete
 
             J = 0
             Strとく = FenteRio.InhInputBox("検索する選択授業名を入力してください" & vbCr & vbCr & "選択授業名に検索文字列が含まれている選択合同展開TT授業を選択します", "選択授業名の検索", "", -1, -1)
-            If Strとく = "" Then
+            If Trim(Strとく) = "" Then
             Else
                 For L = 1 To gintSJyugyo
-                    ' Search only ticks classes and never clears them. Input of only spaces trims
-                    ' to empty, which InStr matches everywhere.
+                    ' Search only ticks classes and never clears them. Input of only spaces is
+                    ' treated as empty above and searches nothing.
                     If (InStr(Trim(Sentaku(L).strName), Trim(Strとく)) <> 0) Then
                         J = 1
                         chkSenPrn3(L).CheckState = CheckState.Checked
@@ -196,6 +196,7 @@ Public Class frmSDelete
             ' nothing deleted.
             If (A = 0) Then
                 If MsgBox("選択授業が指定されていません。削除を継続しますか？", MsgBoxStyle.YesNo, "削除確認") = MsgBoxResult.Yes Then
+                    closetype = 2
                     eventArgs.Cancel = True
                     Exit Sub
                 Else
