@@ -320,7 +320,7 @@ Partial Public Class frmSJyugyo
             Next I
 
             '既定 SNo 未指定時は先頭項目（＝1）を選択
-            If SNo <= 0 AndAlso gintSJyugyo > 1 AndAlso Sentaku.Length > 1 AndAlso ComboS.Items.Count > 1 Then
+            If SNo <= 0 AndAlso gintSJyugyo > 0 AndAlso Sentaku.Length > 1 AndAlso ComboS.Items.Count > 1 Then
                 SNo = 1
             End If
 
