@@ -85,7 +85,7 @@ Partial Public Class frmSJyugyo
 			End If
 			comboC.Visible = False
 			'20082226
-			If JNO - grdSJyu.FirstDisplayedScrollingRowIndex > JNO - 3 And Me.WindowState = FormWindowState.Normal Then
+			If JNO - grdSJyu.FirstDisplayedScrollingRowIndex > grdSJyu.DisplayedRowCount(False) - 3 And Me.WindowState = FormWindowState.Normal Then
 				If grdSJyu.DisplayedRowCount(True) > 0 Then
 					grdSJyu.FirstDisplayedScrollingRowIndex = grdSJyu.FirstDisplayedScrollingRowIndex + 1
 				End If
@@ -160,6 +160,7 @@ Partial Public Class frmSJyugyo
 				
 				If Not comboL.SelectedIndex < 0 Then
 					Sentaku(SNo).CRLT(JNO).intL = comboL.SelectedIndex
+					iReF = JNO
 					' A teacher with a default room overrides the row's room.
 					If Lesson(comboL.SelectedIndex).intRoom > 0 Then '省略無の講師Mならば
 						Sentaku(SNo).CRLT(JNO).intR = Lesson(comboL.SelectedIndex).intRoom
@@ -329,7 +330,7 @@ Partial Public Class frmSJyugyo
 										Sentaku(SNo).intHOPT(i) = 30
 									Case 32
 										Sentaku(SNo).intHOPT(i) = 30
-										For Chgi As Integer = i To 1 Step -1
+										For Chgi As Integer = i - 1 To 1 Step -1
 											If Chgi > 0 Then
 												If Sentaku(SNo).intHOPT(Chgi) > 0 Then
 													Select Case Sentaku(SNo).intHOPT(Chgi)
