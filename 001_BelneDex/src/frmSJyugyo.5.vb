@@ -140,8 +140,8 @@ Partial Public Class frmSJyugyo
         Dim RowI, I, ST, ED, KAKU As Integer
         Dim CK, TK As Integer
         Dim CF, CE, TF, TE, CT, CR, RF, RE As Integer
-        ' Any exception is swallowed. If it happens before sFin is set again, sFin stays False and
-        ' Resize does nothing until a later paint completes.
+        ' Any exception is swallowed, after the layout is resumed and sFin is set again, so Resize
+        ' keeps working.
         Try
             sFin = False
             Me.SuspendLayout()
@@ -264,6 +264,9 @@ Partial Public Class frmSJyugyo
             Me.Refresh()
 
         Catch ex As Exception
+            System.Diagnostics.Debug.WriteLine(ex.ToString())
+            Me.ResumeLayout(True)
+            sFin = True
         End Try
     End Sub
 
@@ -418,6 +421,8 @@ Partial Public Class frmSJyugyo
                     grdSJyu.Item(3, I).Value = ""
                     grdSJyu.Item(4, I).Value = ""
                     grdSJyu.Item(5, I).Value = ""
+                    grdSJyu.Item(6, I).Value = ""
+                    grdSJyu.Item(7, I).Value = ""
                     For IJ = 1 To 32
                         grdSJyu(7 + IJ, I).Value = ""
                         If JCNO = 7 + IJ And I > 0 And (I < grdSJyu.RowCount - 1 Or I = Sentaku(SNo).intCRLTMAX) Then
