@@ -16,11 +16,6 @@ Partial Public Class frmSJyugyo
         If Rowin = 0 Then Exit Sub
 
         Try
-            If mono > Sentaku(SNo).numMAX Then
-                MsgBox("指定した単位数を超えています", MsgBoxStyle.Critical, "警告")
-                Exit Sub
-            End If
-
             GrdFlg = 1
             Jcnt = 0
             grdSJyu.CausedByMouse = True
@@ -41,6 +36,11 @@ Partial Public Class frmSJyugyo
             ' With SNo at 0 or below, nothing below may index Sentaku.
             If SNo <= 0 Then
                 MsgBox("[新規]ボタンをクリックして、選択科目を登録して下さい", MsgBoxStyle.OkOnly, "選択科目が存在しません")
+                Exit Sub
+            End If
+
+            If mono > Sentaku(SNo).numMAX Then
+                MsgBox("指定した単位数を超えています", MsgBoxStyle.Critical, "警告")
                 Exit Sub
             End If
 
@@ -84,8 +84,8 @@ Partial Public Class frmSJyugyo
                 KYC = Colin
                 grdSJyu(0, Rowin).Value = ""
                 ' This leaves room for the header row plus one blank row for appending. For
-                ' example, JNO 12 gives 14 rows, and JNO 40 gives one row fewer.
-                grdSJyu.RowCount = JNO + 2 - If(JNO = 40, 1, 0)
+                ' example, JNO 12 gives 14 rows.
+                grdSJyu.RowCount = JNO + 2
             Else
                 ' This branch runs only for an existing row. It flags any period up to numMAX
                 ' whose intHOPT is in the 40s, which are the fixed codes shown as 確 and its
@@ -196,11 +196,11 @@ Partial Public Class frmSJyugyo
                 Case 7
                     TxtintG.Top = grdSJyu.Top + grdSJyu.GetCellDisplayRectangle(Colin, Rowin, False).Top
                     TxtintG.Left = grdSJyu.Left + grdSJyu.GetCellDisplayRectangle(Colin, Rowin, False).Left
-                    If 15 * TxtintG.Width < grdSJyu.Columns(5).Width Then
-                        TxtintG.Width = grdSJyu.Columns(5).Width + 6
+                    If 15 * TxtintG.Width < grdSJyu.Columns(7).Width Then
+                        TxtintG.Width = grdSJyu.Columns(7).Width + 6
                     End If
                     TxtintG.Visible = True
-                    If Sentaku(SNo).CRLT(JNO).intR > 0 Then TxtintG.Text = Sentaku(SNo).CRLT(JNO).intG
+                    If Sentaku(SNo).CRLT(JNO).intG > 0 Then TxtintG.Text = Sentaku(SNo).CRLT(JNO).intG
                     TxtintG.Focus()
                 Case 6
                 Case 8 To 39
