@@ -210,7 +210,7 @@ Partial Public Class frmSJyugyo
                                                 ' Teacher occupancy only replaces a state of 1, 9,
                                                 ' 30 or 33. Combined restriction codes are never
                                                 ' overwritten.
-                                                If I = 1 Or I = 9 Or I = 33 Then
+                                                If I = 1 Or I = 9 Or I = 30 Or I = 33 Then
                                                     I = 26 '確定
 
                                                     mStr = "先生に確定授業が配置されています"
