@@ -265,6 +265,8 @@ Partial Public Class frmSJyugyo
                 Picture1.Refresh()
             End If
         Catch ex As Exception
+        Finally
+            If grPicS IsNot Nothing Then grPicS.Dispose()
         End Try
 	End Sub
 	
@@ -433,7 +435,7 @@ Partial Public Class frmSJyugyo
                 KeyAscii = 0
                 Call TextRY1_Leave(TextRY1, New System.EventArgs())
             Case 27
-                TextName.Text = Trim(Sentaku(SNo).JName(JNO))
+                TextRY1.Text = Sentaku(SNo).strName1
                 Call TextRY1_Leave(TextRY1, New System.EventArgs())
             ' A typed double quote is replaced by an apostrophe.
             Case 34
@@ -452,7 +454,7 @@ Partial Public Class frmSJyugyo
     ''' label.
     ''' </summary>
     Private Sub TextRY1_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextRY1.Leave
-        If Trim(TextRY1.Text) <> Sentaku(SNo).strName1 Then '新しい内容
+        If TextRY1.Text <> Sentaku(SNo).strName1 Then '新しい内容
             TesuCNT = TesuCNT + 1
             ItteCount = ItteCount + 1
             gintUpdateFlg = 1
@@ -469,7 +471,7 @@ Partial Public Class frmSJyugyo
                 KeyAscii = 0
                 Call TextRY2_Leave(TextRY2, New System.EventArgs())
             Case 27
-                TextName.Text = Trim(Sentaku(SNo).JName(JNO))
+                TextRY2.Text = Sentaku(SNo).strName2
                 Call TextRY2_Leave(TextRY2, New System.EventArgs())
             Case 34
                 KeyAscii = 39
