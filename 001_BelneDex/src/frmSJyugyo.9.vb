@@ -37,7 +37,7 @@ Partial Public Class frmSJyugyo
                 ' Rows from the old maximum to the new one get a circle in every position from 1
                 ' to numMAX. For example, with a maximum of 3 and a paste at row 5, rows 3, 4 and
                 ' 5 are marked.
-                If JNO > Sentaku(SNo).intCRLTMAX Then   'CL数が増えた場合
+                If JNO > Sentaku(SNo).intCRLTMAX AndAlso Sentaku(SNo).CRLT.Length > JNO Then   'CL数が増えた場合
                     R1 = Sentaku(SNo).intCRLTMAX
                     Sentaku(SNo).intCRLTMAX = JNO
                     For R2 = R1 To Sentaku(SNo).intCRLTMAX
@@ -112,13 +112,14 @@ Partial Public Class frmSJyugyo
             Next
             ' Categories appear in a fixed order. The last separator character is removed before
             ' the closing text is added.
-            If ErrComboC Or ErrComboR Or ErrComboL Or ErrComboT Or ErrTensuu Then
+            If ErrComboC Or ErrComboR Or ErrComboL Or ErrComboT Or ErrTensuu Or ErrTEXTG Then
                 ErrMsg = "クリップボードの中に、現在の設定にはない　"
                 If ErrComboC Then ErrMsg &= "クラス・"
                 If ErrComboR Then ErrMsg &= "教室・"
                 If ErrComboL Then ErrMsg &= "科目・"
                 If ErrComboT Then ErrMsg &= "先生・"
                 If ErrTensuu Then ErrMsg &= "単位数・"
+                If ErrTEXTG Then ErrMsg &= "グループ・"
                 ErrMsg = ErrMsg.Remove(ErrMsg.Length - 1, 1) & "　がありました。" & vbNewLine &
                     "一部の貼り付けが反映されませんでした。"
                 MsgBox(ErrMsg, MsgBoxStyle.OkOnly, "コピー＆ペーストの失敗")
@@ -453,10 +454,11 @@ Partial Public Class frmSJyugyo
     ''' </summary>
     Private Sub TxtintG_Leave(sender As Object, e As System.EventArgs) Handles TxtintG.Leave, TxtintG.LostFocus
         Dim str As String = TxtintG.Text
+        TxtintG.Text = ""
         Dim R1, R2 As Integer
         Dim hScount As Integer
         Dim intNameLimit As Integer     '数値化確認用
-        Dim MaxGroupNo As Short
+        Dim MaxGroupNo As Integer
 
         If str <> "" Then
             If Integer.TryParse(str, intNameLimit) Then
