@@ -544,6 +544,7 @@ Public Class frmSLessonSEL
 					mdi2020.Instance.Enabled = True
 				Case 3
 					eventArgs.Cancel = True
+					closetype = 2
 				Case Else
 					
 					'ワークの印刷オプション番号を科目配列番号に
@@ -702,6 +703,10 @@ Public Class frmSLessonSEL
             ' A number above the current count is clamped to the last position.
             If Val(txtSenPrin(Index).Text) > intTjunMax Then
                 txtSenPrin(Index).Text = CStr(intTjunMax)
+            End If
+            ' A number below 1 keeps the stored order number.
+            If Val(txtSenPrin(Index).Text) < 1 Then
+                txtSenPrin(Index).Text = CStr(prin.gintSenLesson(Index).iJUN)
             End If
 
             Call gintSenlessonR(Index)
