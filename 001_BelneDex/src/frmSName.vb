@@ -54,8 +54,10 @@ Partial Public Class frmSName
 		' gintSansyo and the class type unchanged.
 		If Me.ComboS.Enabled = True And Me.ComboS.SelectedIndex >= 0 Then
 			gintSansyo = Me.ComboS.SelectedIndex
-			If Me.ComboZ.Items.Contains(Trim(Sentaku(gintSNameSS).JName(0))) Then
-				Me.ComboZ.SelectedIndex = Me.ComboZ.Items.IndexOf(Trim(Sentaku(gintSNameSS).JName(0)))
+			' Item 0 "参照しない" shows the type of the class being edited.
+			Dim iRef As Integer = IIf(gintSansyo > 0, gintSansyo, gintSNameSS)
+			If Me.ComboZ.Items.Contains(Trim(Sentaku(iRef).JName(0))) Then
+				Me.ComboZ.SelectedIndex = Me.ComboZ.Items.IndexOf(Trim(Sentaku(iRef).JName(0)))
 			Else
 				' An unknown stored type falls back to item 1.
 				Me.ComboZ.SelectedIndex = 1
@@ -206,6 +208,7 @@ Partial Public Class frmSName
                 If K = MsgBoxResult.Cancel Then
                     eventArgs.Cancel = True
                     iMODE = 0
+                    Me.Visible = True
                     Exit Sub
                 End If
                 If K = MsgBoxResult.Yes Then
@@ -240,10 +243,11 @@ Partial Public Class frmSName
                 gstrSNAME2 = _TextName_2.Text
                 If Me.ComboN.SelectedIndex < 0 Then
                     If Me.ComboN.Text <> "" Then
-                        ' Non-numeric text makes CShort throw. The outer Catch absorbs it and the
-                        ' remaining save steps do not run.
-                        If CShort(Me.ComboN.Text) > 0 And CShort(Me.ComboN.Text) < 33 Then
-                            Me.ComboN.SelectedIndex = CShort(Me.ComboN.Text)
+                        ' Full-width digits are narrowed so Val reads them; non-numeric text reads
+                        ' as 0 and falls back to gintSTANI.
+                        Dim tSu As Double = Val(StrConv(Me.ComboN.Text, VbStrConv.Narrow))
+                        If tSu > 0 And tSu < 33 Then
+                            Me.ComboN.SelectedIndex = CShort(Fix(tSu))
                         Else
                             Me.ComboN.SelectedIndex = gintSTANI
                         End If
