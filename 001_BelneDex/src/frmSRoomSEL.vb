@@ -387,7 +387,7 @@ Partial Public Class frmSRoomSEL
 			' Twenty rows per column. Room 1 and room 21 both land on row 0: (280+900)/15 is about
 			' 78.7, before dividing by GSngSysFntHRatio.
 			chkSenPrn3(i).Top = 1 / 15 * (((i - 1) Mod PagePer Mod 20 + 1) * 280 + 900) / GSngSysFntHRatio
-			chkSenPrn3(i).Left = 1 / 15 * ((Int((i - 1) Mod PagePer / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio
+			chkSenPrn3(i).Left = 1 / 15 * ((Int(((i - 1) Mod PagePer) / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio
 			chkSenPrn3(i).Text = Trim(Room(i).strName)
 			chkSenPrn3(i).Visible = Int((i - 1) / PagePer) + 1 = PageNow
 			chkSenPrn3(i).TabIndex = i
@@ -452,6 +452,7 @@ Partial Public Class frmSRoomSEL
 				mdi2020.Instance.Enabled = True
 			ElseIf closetype = 3 Then 
 				eventArgs.Cancel = True
+				closetype = 2
 			Else
 
 				ReDim WKintPrnOptRoom(gintRoom + 1)
@@ -575,6 +576,9 @@ Partial Public Class frmSRoomSEL
 			'上限をオーバーしようとしたらオーバー分を表示
 			If Val(txtSenPrin(Index).Text) > intTjunMax Then
 				txtSenPrin(Index).Text = CStr(intTjunMax)
+			End If
+			If Val(txtSenPrin(Index).Text) < 1 Then
+				txtSenPrin(Index).Text = CStr(gintSenRoom(Index).iJUN)
 			End If
 			'//iJUNをセットしなおす//
 			gintSenRoomR(Index)
