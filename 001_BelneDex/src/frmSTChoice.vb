@@ -331,6 +331,7 @@ Partial Public Class frmSTChoice
                     If iRtn = vbCancel Then
                         closetype = 2
                     Else
+                        closetype = 2
                         eventArgs.Cancel = True
                     End If
                 Else
