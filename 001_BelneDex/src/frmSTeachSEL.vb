@@ -482,6 +482,7 @@ Partial Public Class frmSTeachSEL
 				mdi2020.Instance.Enabled = True
 			ElseIf closetype = 3 Then
 				eventArgs.Cancel = True
+				closetype = 2
 			Else
 
 				ReDim WKintPrnOptTeach(gintTeach + 1)
@@ -546,7 +547,7 @@ Partial Public Class frmSTeachSEL
 			End If
 
 		Catch ex As Exception
-
+			MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text)
 		End Try
 	End Sub
 
@@ -624,9 +625,12 @@ Partial Public Class frmSTeachSEL
 		If txtSenPrin(Index).Text = "" Then
 			chkSenPrn3(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
 		Else
-			' A number past the last place is clamped to the last place.
+			' A number past the last place is clamped to the last place, and one below 1 to the first.
 			If Val(txtSenPrin(Index).Text) > intTjunMax Then
 				txtSenPrin(Index).Text = CStr(intTjunMax)
+			End If
+			If Val(txtSenPrin(Index).Text) < 1 Then
+				txtSenPrin(Index).Text = "1"
 			End If
 			'順番にセット
 			gintSenTeachR(Index)
