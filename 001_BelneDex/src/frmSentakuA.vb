@@ -307,7 +307,7 @@ Public Class frmSentakuA
 			' Finds the open entry by intNum and points SNo at its new position. This relies on
 			' intNum still holding the pre-sort numbers, so it has to run before ReNumSJyugyo.
 			For kw As Integer = 1 To gintSJyugyo
-				If Sentaku(kw).intNum = frmSJyugyo.Instance.SNo Then frmSJyugyo.Instance.SNo = kw
+				If Sentaku(kw).intNum = frmSJyugyo.Instance.SNo Then frmSJyugyo.Instance.SNo = kw : Exit For
 			Next 
 		End If
 		ReNumSJyugyo(gintSJyugyo)
@@ -414,7 +414,7 @@ Public Class frmSentakuA
 			Frame1.Visible = False
 		End If
 		'授業情報のＣＯカラーフラグをonにする
-		Check2.CheckState = CType(gintCColorFlg, CheckState)
+		Check2.CheckState = CType(gintSColorFlg, CheckState)
 		'表示項目の表示非表示設定
 		For i = 1 To 5
 			Check3(i).CheckState = CType(SAViewFLG(i), CheckState)
@@ -520,8 +520,8 @@ BBB:
 		pYY = 0.06666667F * (ViewYpS - (fonSZW * 2) - (80 / GSngSysFntHRatio)) / gintHour * 0.88F
 		If Pcount > 1 Then
 			' Snaps CurPoint to the start of its page for the current Pcount. Example: CurPoint 7
-			' with Pcount 4 gives Int(1.75)*4+1 = 5.
-			CurPoint = CInt(Int(CurPoint / Pcount) * Pcount + 1)
+			' with Pcount 4 gives Int(1.5)*4+1 = 5.
+			CurPoint = CInt(Int((CurPoint - 1) / Pcount) * Pcount + 1)
 		End If
 		If CurPoint > gintSJyugyo Then
 			CurPoint = 1
@@ -843,5 +843,6 @@ NEXT200:
 				End If
 			Next 
 		End If
+		g.Dispose()
 	End Sub
 End Class
