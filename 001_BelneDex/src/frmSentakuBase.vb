@@ -216,7 +216,7 @@ Partial Public Class frmSentakuBase
         WidthMax = Me.Width * 15    'ウィンドウの幅の計算()
         PagePer = PageLow * LowPer  'ウィンドウの幅の計算()
         ' For example, 45 electives at 20 per page give 3 pages.
-        PageMax = Int(gintSJyugyo / PagePer) + 1
+        PageMax = (gintSJyugyo - 1) \ PagePer + 1
     End Sub
     Public Overridable Sub frmSentakuBase_Paint(ByVal eventSender As System.Object)
         If Not Me.Enabled Then Exit Sub
@@ -287,7 +287,7 @@ Partial Public Class frmSentakuBase
             ' and LowPer 20 it gives 15 columns, so 300 per page.
             PageLow = Int((LowPer - 10) * GSngSysFntHRatio / 2 + 10 * GSngSysFntHRatio)
             PagePer = PageLow * LowPer
-            PageMax = Int(gintSJyugyo / PagePer) + 1
+            PageMax = (gintSJyugyo - 1) \ PagePer + 1
             frmSentakuBase_Paint(Me)
         End If
     End Sub
