@@ -602,6 +602,8 @@ Partial Public Class frmSetteiWZ
             If modeFLG = MsgBoxResult.Cancel Then
                 'キャンセル
                 eventArgs.Cancel = True
+                modeFLG = 1
+                Me.Visible = True
                 Exit Sub
             End If
         End If
@@ -899,8 +901,15 @@ Partial Public Class frmSetteiWZ
             Case 0
                 ' The file check runs only when the matching text-file option is chosen and focus
                 ' is on a Next button, so moving to another field on the page raises no message.
-                ' Indices 2 and 3 pass through with no check here.
+                ' Index 3 passes through with no check here.
                 If OptClass(2).Checked = True And Me.ActiveControl.Name Like "_ComTUGI_*" Then
+                    If Not basCommon.FileExists((TextCSVFile(Index).Text)) Then
+                        MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
+                        MainAndSub.Text_Sel(TextCSVFile(Index))
+                    End If
+                End If
+            Case 2
+                If OptTeach(2).Checked = True And Me.ActiveControl.Name Like "_ComTUGI_*" Then
                     If Not basCommon.FileExists((TextCSVFile(Index).Text)) Then
                         MsgBox("指定されたテキストデータファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
                         MainAndSub.Text_Sel(TextCSVFile(Index))
