@@ -243,6 +243,10 @@ Public Class frmSetteiWZ3
         ' GYOJIFLG is reset before the dialog and read after it. Any result but OK leaves without
         ' unscheduling or marking cells.
         If frmSName.Instance.ShowDialog(mdi2020.Instance) <> System.Windows.Forms.DialogResult.OK Then
+            sJSSETALL(False)
+            TesuCNT = GTh
+            ItteCount = KTh
+            ItteCountMAX = GKM
             Exit Sub
         End If
 
@@ -343,8 +347,8 @@ Public Class frmSetteiWZ3
                     End If
                 Next J
             End If
-            ' On the new-entry path this is the entry appended above.
-            J = gintSJyugyo
+            ' On the new-entry path this is the entry appended above, otherwise the chosen entry.
+            If Option1(0).Checked = True Then J = gintSJyugyo Else J = iGYFlg
             Sentaku(J).JName(0) = "行事"
             Sentaku(J).JName1(0) = "行事"
             Sentaku(J).JName2(0) = "行事"
@@ -574,6 +578,7 @@ Public Class frmSetteiWZ3
                               XOsize * (iD - 1) + XGsize + Xsize, YOsize * (iH - 1) + YGsize, _
                               XOsize * (iD - 1) + XGsize, YOsize * (iH - 1) + YGsize + Ysize)
                 End If
+                .Dispose()
             End With
             sfrmPaintALLnMe(Me)
             Picture1.Refresh()
@@ -691,7 +696,7 @@ Public Class frmSetteiWZ3
                 PicJ.Font = CFontSize(PicJ.Font, (Ysizet * 20) / 1.333!)
                 For iH = 1 To gintHour
                     wstart = (Ysizeg * 20) * (iH - 1) + (Ysizeg - Ysizet) * 10
-                    If Len(gstrHour(iH)) > 1 And Y0 > 10 Then
+                    If Len(gstrHour(iH)) > 1 And PicJ.Width - (32 * Ysizet) > 10 Then
                         Y0 = PicJ.Width - (32 * Ysizet)
                         .DrawString(VB.Left(gstrHour(iH), 1), PicJ.Font, System.Drawing.Brushes.Black, Y0, wstart)
                         Y0 = PicJ.Width - (19 * Ysizet)
@@ -811,6 +816,7 @@ LENext2:
         If Picture1.Image Is Nothing = True Then
             ClsP(Picture1)
         End If
+        Dim gr As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Picture1.Image)
 
         For iH = 1 To gintHour
             Select Case wF
@@ -829,19 +835,20 @@ LENext2:
                 No = 24
             End If
 
-            System.Drawing.Graphics.FromImage(Picture1.Image).DrawImage(ClsO(No), _
+            gr.DrawImage(ClsO(No), _
                     XOsize * (iD - 1) + XGsize, YOsize * (iH - 1) + YGsize, Xsize, Ysize)
             ' This cross is inset by about 10 pixels, unlike the full-cell cross drawn by a single
             ' click.
             If No = 24 Then
-                System.Drawing.Graphics.FromImage(Picture1.Image).DrawLine(System.Drawing.Pens.Red, _
+                gr.DrawLine(System.Drawing.Pens.Red, _
                 XOsize * (iD - 1) + XGsize + 10, YOsize * (iH - 1) + YGsize + 11, _
                 XOsize * (iD - 1) + XGsize + Xsize - 10, YOsize * (iH - 1) + YGsize + Ysize - 10)
-                System.Drawing.Graphics.FromImage(Picture1.Image).DrawLine(System.Drawing.Pens.Red, _
+                gr.DrawLine(System.Drawing.Pens.Red, _
                 XOsize * (iD - 1) + XGsize + Xsize - 10, YOsize * (iH - 1) + YGsize + 11, _
                 XOsize * (iD - 1) + XGsize + 10, YOsize * (iH - 1) + YGsize + Ysize - 10)
             End If
         Next iH
+        gr.Dispose()
 
     End Sub
     ''' <summary>
