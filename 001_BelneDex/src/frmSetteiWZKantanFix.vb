@@ -70,6 +70,7 @@ Public Class frmSetteiWZKantanFix
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         '未入力はないか？
         Dim flgEmptyExists As Boolean = False
+        dicReplaceGakunens.Clear()
         For iCount As Integer = 0 To Me.GridFix.RowCount - 1
             ' An empty or unset choice leaves that grade out of dicReplaceGakunens, so its rows
             ' keep their grade and are not rebuilt.
@@ -82,8 +83,8 @@ Public Class frmSetteiWZKantanFix
             For i As Integer = 1 To GintNEN_MAX
                 ' The chosen text is matched back to its grade number through gstrNEN.
                 If gstrNEN(i) = Me.GridFix(1, iCount).Value Then
-                    ' The first mapping stored for a grade is kept; the dictionary is not cleared,
-                    ' so entries from an earlier click stay after Cancel.
+                    ' The first mapping stored for a grade is kept; the dictionary is cleared at
+                    ' the start of each click, so entries from an earlier click do not stay after Cancel.
                     If Not dicReplaceGakunens.ContainsKey(Me.listNotUsedGakunens(iCount)) Then
                         dicReplaceGakunens.Add(Me.listNotUsedGakunens(iCount), i)
                     End If
