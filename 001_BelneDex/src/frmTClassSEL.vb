@@ -356,7 +356,7 @@ Public Class frmTClassSEL
 			End If
 
 			''クラス設定履歴があればチェックとテキストボックスに設置
-			txtSenPrin(I).Text = gintSenClass(I).iJUN
+			If gintSenClass(I).iJUN > 0 Then txtSenPrin(I).Text = gintSenClass(I).iJUN
 			' FLG 0 or 1 maps to Unchecked or Checked.
 			chkSenPrn3(I).CheckState = gintSenClass(I).FLG
 
@@ -472,12 +472,14 @@ Public Class frmTClassSEL
 			Call subUNLoadAllWithOutAI()
 			sinkiMODE = 0
 			Me.Visible = False
-			Dim strMessage As String = "試験時間割のデータを登録しました。作成をおこなって時間割を完成させてください"
-			MsgBox(strMessage, MsgBoxStyle.OkOnly, "登録終了")
+			If closetype <> 2 Then
+				Dim strMessage As String = "試験時間割のデータを登録しました。作成をおこなって時間割を完成させてください"
+				MsgBox(strMessage, MsgBoxStyle.OkOnly, "登録終了")
+			End If
 
 
 		Catch ex As Exception
-
+			MsgBox(ex.Message, MsgBoxStyle.Critical, "エラー")
 		End Try
 	End Sub
 
@@ -555,6 +557,8 @@ Public Class frmTClassSEL
 			' E.g. typing 9 becomes 5 when five classes are ordered.
 			If Val(txtSenPrin(Index).Text) > intTjunMax Then
 				txtSenPrin(Index).Text = intTjunMax
+			ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+				txtSenPrin(Index).Text = 1
 			End If
 			gintSenClassR(Index)
 		End If
