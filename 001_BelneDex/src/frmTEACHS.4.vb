@@ -181,6 +181,7 @@ Partial Public Class frmTeachS
                 Me.Combo1.SelectedIndex = Teach(tNO).intRoom
                 Me.Combo1.Enabled = True
             Else
+                Me.Combo1.Items.Clear()
                 Me.Combo1.Items.Add("＊")
                 Me.Combo1.Enabled = False
             End If
