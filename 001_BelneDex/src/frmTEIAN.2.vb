@@ -38,6 +38,7 @@ Partial Public Class frmTEIAN
         ' OLE colour 0 is black.
         Picture2.ForeColor = ColorTranslator.FromOle(0)
         FenteRio.PSTRMaker(x, y, Picture2.Font, Picture2.ForeColor, g, sMes)
+        g.Dispose()
     End Sub
 
     Private Sub sSrtTeNA()
