@@ -182,7 +182,7 @@ Partial Public Class frmTEIAN
                             ' intNum(0) holds how many entries the cell has, stored at 1 to
                             ' intNum(0). An empty cell is skipped.
                             If Define2.InClass2020(SYo).DDHH(bB)(j).intNum(0) > 0 Then
-                                If j < bF Or j > bF + bE - 1 Then
+                                If j < selHH Or j > selHH + bE - 1 Then
                                     For kk = 1 To Define2.InClass2020(SYo).DDHH(bB)(j).intNum(0)
                                         H0 = Define2.InClass2020(SYo).DDHH(bB)(j).intNum(kk)
 
@@ -531,6 +531,9 @@ Partial Public Class frmTEIAN
                                                                                 blnGOKAI = 1
 
                                                                             End If
+                                                                            If blnGOKAI = 1 Then
+                                                                                Exit For
+                                                                            End If
                                                                         Next kC
 
                                                                 End Select
@@ -632,7 +635,11 @@ Partial Public Class frmTEIAN
                     Picture2.Image = New System.Drawing.Bitmap(Picture2.Width, Picture2.Height)
                     ' What was drawn so far is copied into the new image before drawing continues
                     ' on a fresh copy, so earlier rows are kept.
-                    Call System.Drawing.Graphics.FromImage(Picture2.Image).DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+                    Using grTmp As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Picture2.Image)
+                        Call grTmp.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+                    End Using
+                    gr.Dispose()
+                    bmp.Dispose()
                     bmp = CType(Picture2.Image.Clone, System.Drawing.Bitmap)
                     gr = System.Drawing.Graphics.FromImage(bmp)
                 End If
@@ -789,7 +796,7 @@ Partial Public Class frmTEIAN
                 pX = 0
                 For II = 1 To TENAOSI.TeOSI(DD).intLEN
                     ' kJ is the character position in jFlg for period II of the entry.
-                    kJ = TENAOSI.TeOSI(DD).intJnum + II - 1
+                    kJ = TENAOSI.TeOSI(DD).intKnum + II - 1
                     ' The day and period columns are drawn only on the first matching row of each
                     ' period. Later rows of that period show only teacher, subject, class and
                     ' room.
@@ -806,7 +813,11 @@ Partial Public Class frmTEIAN
                                 sShori = Me.Height + bM * (j + 1) - Picture2.ClientSize.Height
                                 Picture2.Height = Me.Height - 208 / Define.GSngSysFntHRatio
                                 Picture2.Image = New System.Drawing.Bitmap(Picture2.Width, Picture2.Height)
-                                Call System.Drawing.Graphics.FromImage(Picture2.Image).DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+                                Using grTmp As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Picture2.Image)
+                                    Call grTmp.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+                                End Using
+                                gr.Dispose()
+                                bmp.Dispose()
                                 bmp = CType(Picture2.Image.Clone, System.Drawing.Bitmap)
                                 gr = System.Drawing.Graphics.FromImage(bmp)
                             End If
@@ -979,7 +990,9 @@ Partial Public Class frmTEIAN
         TENAOSI.TeOSIMAX = 0
 
         ' A copy is shown, so bmp and the displayed image are separate objects.
+        gr.Dispose()
         Picture2.Image = bmp.Clone
+        bmp.Dispose()
 
         Picture2.Refresh()
 
