@@ -203,6 +203,7 @@ Partial Public Class frmTEIAN
             PSTRMaker(0, 0, Picture2.Font, Picture2.ForeColor, gx, "青色の部分が提案された候補です")
             PSTRMaker(0, Picture2.Font.Size * 1.3 / GSngSysFntHRatio, Picture2.Font, Picture2.ForeColor, gx, "クリックして選択して下さい")
         End If
+        gx.Dispose()
         If gintTEIANV = 1 Then
             Me.Top = 0
             ' The form goes to the right half only if the screen is more than twice as wide as the
