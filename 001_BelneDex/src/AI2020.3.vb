@@ -74,7 +74,7 @@ Partial Module AI2020
                 End If
 
                 '教師の１時間目は授業可能か？
-                If Define.Lesson(LL).iOPT.iNM(iDD, HH) > 89 Then
+                If Define.Lesson(LL).iOPT.iNM(iDD, HRL) > 89 Then
                     inm2(HH).RType = -1
                 ElseIf Define.Teach(TT).iOPT.iNM(iDD, HRL) > 89 Then
                     inm2(HH).RType = -1 : GoTo NxtHH
