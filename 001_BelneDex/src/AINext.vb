@@ -249,10 +249,10 @@ Module AINext
                 ' grid holds as 0, makes the whole start 99 and ends the inner loop.
                 If gintKihon.iNM(iDD, INTG) = 0 OrElse gintKihon.iNM(iDD, INTG) = 17 OrElse gintKihon.iNM(iDD, INTG) = 57 OrElse Class_Renamed(CC).iOPT.iNM(iDD, INTG) = 0 Then INM(iDD, hh) = 99 : Exit For
                 If INTG > gintHour Then INM(iDD, hh) = 99 : Exit For
-                ' The lesson option is read at the start hh only, and it sets 11 without leaving
-                ' the loop, so a later period can still replace it. The teacher option is read at
-                ' each covered period, and it ends the loop with 10.
-                If Lesson(LL).iOPT.iNM(iDD, hh) > 89 Then
+                ' The lesson option sets 11 without leaving the loop, so a later period can still
+                ' replace it. The teacher option ends the loop with 10. Both are read at each
+                ' covered period.
+                If Lesson(LL).iOPT.iNM(iDD, INTG) > 89 Then
                     INM(iDD, hh) = 11
                 ElseIf Teach(TT).iOPT.iNM(iDD, INTG) > 89 Then
                     INM(iDD, hh) = 10 : Exit For
@@ -1255,7 +1255,7 @@ EXITRC:
                         INM(iDD, hh) = 99
                     ElseIf INTG > gintHour Then
                         INM(iDD, hh) = 99
-                    ElseIf Lesson(LL).iOPT.iNM(iDD, hh) > 89 Then
+                    ElseIf Lesson(LL).iOPT.iNM(iDD, INTG) > 89 Then
                         INM(iDD, hh) = 11
                     ElseIf Teach(TT).iOPT.iNM(iDD, INTG) > 89 Then
                         INM(iDD, hh) = 10
