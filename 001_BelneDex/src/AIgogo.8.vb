@@ -112,9 +112,8 @@ Partial Module AIgogo
             If gintKihon.iNM(DDD, y) = 0 OrElse gintKihon.iNM(DDD, y) = 17 OrElse gintKihon.iNM(DDD, y) = 57 OrElse Class_Renamed(cls).iOPT.iNM(DDD, y) = 0 Then
                 Exit For
             End If
-            ' The lesson option is read at DHH on every pass, while the teacher option is read at
-            ' each period y.
-            If Lesson(iXLL).iOPT.iNM(DDD, DHH) > 89 Then
+            ' The lesson and teacher options are both read at each period y.
+            If Lesson(iXLL).iOPT.iNM(DDD, y) > 89 Then
                 i = 11
                 Exit For
             End If
