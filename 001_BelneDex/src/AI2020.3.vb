@@ -537,7 +537,7 @@ Partial Module AI2020
                                     KK = HH + jLen - Define.gintHiruyasumi - 1
                                 End If
                             End If
-                            If HH + jLen <= Define.gintHour Then
+                            If HH + jLen <= Define.gintHour AndAlso (HH + jLen <> Define.gintHiruyasumi + 1 OrElse bolRENbrk <> 0) Then
                                 For JC = HH + jLen To Define.gintHour
                                     If DDZT(JC).intNum(0) > 0 Then
                                         If DDZT(JC).intHOPT(1) < 29 Then
