@@ -451,6 +451,34 @@ Public Class MakeTests
     End Sub
 
     ''' <summary>
+    ''' The self-study teacher check (fChkTeacher, behind 自習's teacher list) with 午前中に空き時間
+    ''' (OPTGOZEN) on top of 空き時間 (OPT1JKN): a teacher whose morning periods are all blocked
+    ''' (and so not free, with OPT1JKI off) is refused with 35; one free morning period lets him
+    ''' pass, and OPTGOZEN alone, without OPT1JKN, refuses nobody.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSelfStudyCheckKeepsAFreeMorningPeriod()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim etou = Timetable.Index(Teach, gintTeach, "江藤")
+                   Dim d = 1, h = gintHour
+                   gintOPT1JKI = 0
+                   gintOPT1JKN = 1
+                   gintOPTGOZEN = 1
+                   ' The morning: up to gintHiruyasumi, or periods 1 to 4 without it.
+                   For p = 1 To If(gintHiruyasumi > 0, gintHiruyasumi, 4)
+                       Teach(etou).iOPT.iNM(d, p) = 90
+                   Next
+                   Assert.Equal(STATE_NTEACH_JIKATSUKIN, AIgogo.fChkTeacher(etou, d, h))
+                   Teach(etou).iOPT.iNM(d, 1) = gintKihon.iNM(d, 1)
+                   Assert.Equal(0, AIgogo.fChkTeacher(etou, d, h))
+                   gintOPT1JKN = 0
+                   Assert.Equal(0, AIgogo.fChkTeacher(etou, d, h))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The windows that show the made timetable: the tile views (先生/クラス/教室/科目) open in the
     ''' fixing mode with one tile per entry side by side; dragging a piece in the AI overview to a
     ''' period free for its class, teacher and room moves it there; the related-info list in its
