@@ -1066,7 +1066,7 @@ Module Define2
                                 Return True
                             End If
                         Case MultiJyugyo
-                            For i = 1 To intCRLTMAX
+                            For i = 1 To tbAll.intCRLTMAX
                                 If tbAll.CRLT(i).intC = CRLT(0).intC AndAlso tbAll.CRLT(i).intL = CRLT(0).intL Then
                                     Return True
                                 End If
@@ -1080,7 +1080,7 @@ Module Define2
                                     Return True
                                 End If
                             Case MultiJyugyo
-                                For i = 1 To intCRLTMAX
+                                For i = 1 To tbAll.intCRLTMAX
                                     If tbAll.CRLT(i).intC = CRLT(ii).intC AndAlso tbAll.CRLT(i).intL = CRLT(ii).intL Then
                                         Return True
                                     End If
