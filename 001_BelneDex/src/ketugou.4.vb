@@ -57,10 +57,7 @@ Partial Module ketugou
         '２行目
         streamSAVE.WriteLine("")
         '３行目
-        streamSAVE.WriteLine("2000,0,0,""" & String.Format("{0:yyyy/MM/dd}", Today) & """,""" & String.Format("{0:hh:mm:ss}", Now) & """," & 0) '2014-09-20
-        '内部専用 
-        gSavedDate = Today
-        gSavedTime = Now
+        streamSAVE.WriteLine("2000,0,0,""" & String.Format("{0:yyyy/MM/dd}", Today) & """,""" & String.Format("{0:HH:mm:ss}", Now) & """," & 0) '2014-09-20
 
         ' The section tags, their order and the number of lines per record form the file layout.
         ' Adding, dropping or reordering a line changes the format.
@@ -341,6 +338,9 @@ Partial Module ketugou
 
         '後始末
         streamSAVE.Close()
+        '内部専用 
+        gSavedDate = Today
+        gSavedTime = Now
         ' A save to gstrSavePath leaves gintUpdateFlg unchanged.
         If FileName <> gstrSavePath Then
             gintUpdateFlg = 0
@@ -424,6 +424,7 @@ PROC_ERR:
                 gstrDESTPATH = gstrDataFileName
                 If Not streamSAVE Is Nothing Then streamSAVE.Close()
         End Select
+        If Not streamSAVE Is Nothing Then streamSAVE.Close()
         ' This is the shared exit for every reported error, so it must clear the busy flag.
         jd = False
         Exit Function
