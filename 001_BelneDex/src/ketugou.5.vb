@@ -44,14 +44,8 @@ Partial Module ketugou
         stw.NewLine = vbCrLf
         '出力モード、カンマ、ダブルコーテーションで上書き
         funBunIdeFile = 0
-        ' "hh" is the 12-hour clock, so 13:05:09 is written as "01:05:09".
         stw.WriteLine("2000,0,0,""" & Format(Today, "yyyy/MM/dd") & _
-                     """,""" & Format(TimeOfDay, "hh:mm:ss") & """,0")
-        '日付け記録
-        gSavedDate = Today
-        ' The saved date and time are set before any section is written, so they change even when
-        ' the save then fails.
-        gSavedTime = TimeOfDay
+                     """,""" & Format(TimeOfDay, "HH:mm:ss") & """,0")
 
         stw.WriteLine("""HEAD:"",0")
         stw.WriteLine("" & gintGakko(1) & "," & gintGakko(2) & "," & gintGakko(3) & "," & gintGakko(4) & _
@@ -333,6 +327,9 @@ Partial Module ketugou
 
         stw.Close()
         stw.Dispose()
+        '日付け記録
+        gSavedDate = Today
+        gSavedTime = TimeOfDay
         GC.Collect()
 
         je = False
@@ -443,6 +440,7 @@ ErrHandler:
                 System.Windows.Forms.Application.DoEvents()
                 Err.Clear()
         End Select
+        If stw IsNot Nothing Then stw.Close()
         je = False
     End Function
 	
