@@ -51,10 +51,11 @@ ReLoadID:
             Try
                 ' The file is decoded as Shift_JIS; byte-order marks are not used to pick another
                 ' encoding.
-                Dim objReader As New System.IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
-                st = objReader.ReadToEnd()
-                objReader.Close()
-                objReader.Dispose()
+                Using objReader As New System.IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
+                    st = objReader.ReadToEnd()
+                    objReader.Close()
+                    objReader.Dispose()
+                End Using
                 ' Every double quote is dropped, so quoted fields become bare text and a comma
                 ' inside one splits it into two fields.
                 st = Replace(st, """", "")
@@ -69,8 +70,9 @@ ReLoadID:
                     Exit Function
                 ElseIf TypeOf Exp Is System.IO.DirectoryNotFoundException Then
                     If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
-                        ' Both outcomes jump back to the read; only the busy flag differs.
+                        ' Both outcomes jump back to the read with the busy flag set again.
                         If TryNETDrive(FileName) Then
+                            bolERR = True
                             GoTo ReLoadID
                         Else
                             bolERR = True
@@ -90,11 +92,10 @@ ReLoadID:
                         Exit Function
                     End If
                 ElseIf TypeOf Exp Is System.UnauthorizedAccessException Then
-
+                    MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                 Else
 
-                    ' Branches here that neither retry nor exit fall through to the parsing block,
-                    ' whose own handler then reports the failure.
+                    ' Branches here that neither retry nor exit return the error number below.
                     Select Case Err.Number
                         Case 61
                             MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation, "エラー")
@@ -121,6 +122,8 @@ ReLoadID:
                             MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                     End Select
                 End If
+                funGetIdexFileM = Err.Number
+                Exit Function
             End Try
 
             ' A running row index walks the file in a fixed order. Rows 0 and 1 are skipped. Row 2
