@@ -40,10 +40,11 @@ Partial Module ketugou
                     ' The file is decoded as Shift_JIS with byte-order-mark detection off, so a
                     ' file in another encoding is not rejected here. Only the format checks below
                     ' can reject it.
-                    Dim sr As System.IO.StreamReader = New System.IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
-                    TBLs = sr.ReadToEnd
-                    sr.Close()
-                    sr.Dispose()
+                    Using sr As System.IO.StreamReader = New System.IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
+                        TBLs = sr.ReadToEnd
+                        sr.Close()
+                        sr.Dispose()
+                    End Using
                     ' All double quotes are dropped, so no field can carry a quote. A comma inside
                     ' a quoted field still splits it.
                     TBLs = TBLs.Replace("""", "")
@@ -73,6 +74,7 @@ Partial Module ketugou
                             ' on the next pass. Only answering No leaves, with 55.
                             If TryNETDrive(FileName) Then
                                 '再接続成功時
+                                jg = True
                                 Continue While
                             Else
                                 '再接続失敗時
@@ -98,11 +100,12 @@ Partial Module ketugou
                         End If
                     ElseIf TypeOf ex Is System.UnauthorizedAccessException Then
                         'アクセス権違反
+                        MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                         '　　"ファイルアクセスが認められていません。ファイルへの権限があるアカウントで実行してください。"
                     Else
 
                         ' In a Catch block, Err holds the number mapped from the exception. Retry
-                        ' re-reads the file; the other cases show a message and leave the loop.
+                        ' re-reads the file; the other cases show a message and return the error number.
                         Select Case Err.Number
                             Case 61         ' ディスクがいっぱいです。
                                 MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation, "エラー")
@@ -133,6 +136,8 @@ Partial Module ketugou
                         End Select
 
                     End If
+                    funGetIdeFileM = Err.Number
+                    Exit Function
                 End Try
                 Exit While
             End While
