@@ -1267,6 +1267,7 @@ L0:
                 Err.Clear()
         End Select
 
+        If fFile <> 0 Then FileClose(fFile)
         blnThreadRunning = False
 
         Exit Function
