@@ -308,6 +308,31 @@ Public Class OptionTests
     End Sub
 
     ''' <summary>
+    ''' Before any timetable is opened or made (no days and periods, no classes yet), the info
+    ''' window's 状況１ asks for a timetable file to be opened or made first.
+    ''' </summary>
+    <Fact>
+    Public Sub InfoWindowBeforeAnyTimetableAsksToOpenOrMakeOne()
+        UI.Run(Sub()
+                   Timetable.NewEmpty()
+                   Dim main = mdi2020.Instance
+                   CloseIfOpen(frmAutoReport.Instance)
+                   gintDay = 0 : gintHour = 0
+                   Try
+                       main.menuView_Click(main.menuView, EventArgs.Empty)
+                       Settle()
+                       Dim report = frmAutoReport.Instance
+                       Assert.True(report.Visible)
+                       Assert.Contains("クラス設定：未設定", report._Label2_1.Text)
+                       Assert.Equal("状況１：時間割ファイルを開いて読み込むか新規に設定して下さい", report._Label3_1.Text)
+                   Finally
+                       CloseIfOpen(frmAutoReport.Instance)
+                       gintDay = 5 : gintHour = 6
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 情報表示 opens the info window with the timetable's counts and ticks the item; the item
     ''' again closes it. マークヘルプ shows the mark legend, and again brings the same window.
     ''' </summary>
