@@ -649,7 +649,7 @@ Partial Public Class frmsinki
                     If gintGakko(1) = 1 Then Mid(gstrGakkoFLG, 1, 1) = "小"
                     If gintGakko(2) = 1 Then Mid(gstrGakkoFLG, 2, 1) = "中"
                     If gintGakko(3) = 1 Then Mid(gstrGakkoFLG, 3, 1) = "高"
-                    If gintGakko(4) = 1 Then Mid(gstrGakkoFLG, 4, 1) = "高専"
+                    If gintGakko(4) = 1 Then Mid(gstrGakkoFLG, 4, 2) = "高専"
                     If gintGakko(5) = 1 Then Mid(gstrGakkoFLG, 5, 1) = "大"
 
 
