@@ -162,7 +162,7 @@ Public Class frmSetteiWZ1a
 					' colMax stops at 32, so the 33rd and later distinct values all reuse slot 32,
 					' each overwriting gstrColor(32).
 					If colMax < 32 Then colMax = colMax + 1
-					Define.gstrColor(colMax) = Define.Lesson(i).strZoku2
+					Define.gstrColor(colMax) = Trim(Define.Lesson(i).strZoku2)
 					Define.Lesson(i).lngColor = Define.glngColorTBL(colMax)
 				End If
 			End If
@@ -204,7 +204,7 @@ Public Class frmSetteiWZ1a
 				Next 
 				If Define.Teach(i).lngColor = 0 Then
 					If colMax < 32 Then colMax = colMax + 1
-					Define.gstrColor(colMax) = Define.Teach(i).strZoku2
+					Define.gstrColor(colMax) = Trim(Define.Teach(i).strZoku2)
 					Define.Teach(i).lngColor = Define.glngColorTBL(colMax)
 				End If
 			End If
