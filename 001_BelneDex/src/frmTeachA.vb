@@ -113,7 +113,7 @@ Partial Public Class frmTeachA
                                     If bflg < 32 Then
                                         bflg = bflg + 1
                                     End If
-                                    gstrColor(bflg) = Teach(I).strZoku2
+                                    gstrColor(bflg) = Trim(Teach(I).strZoku2)
                                     Teach(I).lngColor = glngColorTBL(bflg)
                                 End If
                             End If
