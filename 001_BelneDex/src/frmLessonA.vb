@@ -316,8 +316,8 @@ Public Class frmLessonA
 
         Dim mesVB As Object
 
-        ' One detail form is created up front and is reused for every match without an open
-        ' window.
+        ' One detail form is created up front for the first match without an open window; each
+        ' later such match gets a new one, which its Load fills for gintLNO.
         bufFRM = New frmLessonS
 
         If gintLesson = 0 Then
@@ -355,6 +355,7 @@ Public Class frmLessonA
                         End If
                     End If
                 Next mesVB
+                If bufFRM.Visible Then bufFRM = New frmLessonS
                 bufFRM.Show()
                 bufFRM.BringToFront()
             End If
