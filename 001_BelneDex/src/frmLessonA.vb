@@ -329,7 +329,7 @@ Public Class frmLessonA
 
         mstr = FenteRio.InhInputBox("検索する科目名称を入力してください" & vbCrLf & vbCrLf & "名称に検索文字列が含まれる科目の詳細設定ウインドウを開きます", "科目名称の検索", "", -1, -1)
 
-        If mstr = "" Then
+        If Trim(mstr) = "" Then
             GoTo EXIT_Renamed
         End If
 
