@@ -121,7 +121,7 @@ Public Class frmLessonJA
         If gintLesson > 0 Then
             iexist = 0
             iname = FenteRio.InhInputBox("検索する科目名称を入力してください" + vbCr + vbCr + "名称に検索文字列が含まれる科目の詳細ウインドウを開きます", "科目名称の検索", "", -1, -1)
-            If iname <> "" Then
+            If Trim(iname) <> "" Then
                 For ii = 1 To gintLesson
                     If InStr(Trim(Lesson(ii).strName), Trim(iname)) Then
                         iexist = 1
