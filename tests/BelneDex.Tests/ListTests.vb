@@ -159,6 +159,28 @@ Public Class ListTests
     End Sub
 
     ''' <summary>
+    ''' 削除 of the first class keeps a teacher's homeroom on its class: 江藤's 1-3, the last class,
+    ''' becomes class 2.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingAClassKeepsTheHomeroomOfTheLastClass()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim eto = Timetable.Index(Teach, gintTeach, "江藤")
+                   Teach(eto).intRoom = Timetable.Index(Class_Renamed, gintClass, "1-3")
+                   UI.AnsweringOK(Sub()
+                                      mdi2020.Instance.menuClass.PerformClick()
+                                      Timetable.Settle()
+                                  End Sub)
+                   RightClick(frmClassA.Instance.Picture1(1))
+                   mdi2020.Instance.popCDEL.PerformClick()
+                   Assert.Equal("1-2,1-3", Names(Class_Renamed, gintClass))
+                   Assert.Equal(2, Teach(eto).intRoom)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The room, subject and teacher popups: a copied room 挿入 as a second room (複写) without
     ''' lessons, a cut subject 挿入 elsewhere and a copied one as (複写), a teacher 削除 (its lessons
     ''' lose their teacher), a new teacher 挿入 and a copied one 貼り付け over it as (複写); the lessons
