@@ -484,7 +484,7 @@ Partial Public Class frmSJyugyo
         End If
     End Sub
     Private Sub TextRY2_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles TextRY2.Leave
-        If Trim(TextRY2.Text) <> Sentaku(SNo).strName2 Then '新しい内容
+        If TextRY2.Text <> Sentaku(SNo).strName2 Then '新しい内容
             TesuCNT = TesuCNT + 1
             ItteCount = ItteCount + 1
             gintUpdateFlg = 1
