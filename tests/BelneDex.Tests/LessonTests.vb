@@ -229,6 +229,22 @@ Public Class LessonTests
     End Function
 
     ''' <summary>
+    ''' A period column's width set in 授業の設定 is saved when the window closes and comes back when it
+    ''' opens again (sSaveRegJ stores 15 × width, sGetRegJ reads it back).
+    ''' </summary>
+    <Fact>
+    Public Sub LessonWindowKeepsThePeriodColumnWidths()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   frmJyugyo.Instance.grdJyu.Columns(10).Width = 15
+                   Assert.Empty(Through(Sub() frmJyugyo.Instance.Close()))
+                   Assert.Empty(Through(Sub() mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)))
+                   Assert.Equal(15, frmJyugyo.Instance.grdJyu.Columns(10).Width)
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 追加登録 and 授業削除 through their dialog chains (teacher → subject with its units → classes):
     ''' two lessons of 江藤's 国語 (3 a week, each class in its own room) come and go; 次へ with no
     ''' teacher ticked is refused, and キャンセル then ends the chain with nothing added.
@@ -621,6 +637,23 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' 選択授業一覧 opens with its カラー box from the elective colour setting: a class colour setting
+    ''' that differs leaves the elective one as it was, and nothing is asked.
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveListKeepsTheElectiveColourSetting()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   gintCColorFlg = 1
+                   gintSColorFlg = 0
+                   Dim seen = Through(Sub() mdi2020.Instance.menuSjyugyoA_Click(mdi2020.Instance.menuSjyugyoA, EventArgs.Empty))
+                   Assert.Empty(seen)
+                   Assert.Equal(0, gintSColorFlg)
+                   Assert.Equal(CheckState.Unchecked, frmSentakuA.Instance.Check2.CheckState)
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 登録済み授業の削除, all six: by grade (the lessons and elective rows of ２年's 1-3), by day and
     ''' period (the piece placed at Monday 1 goes, so its lesson has a unit less), the remaining
     ''' (unplaced) pieces (only the lesson with a placed piece is left, with that piece), the
@@ -810,6 +843,48 @@ Public Class LessonTests
                    Assert.Equal(3, gintSJyugyo)
                    Assert.Equal("選択2", Trim(Sentaku(1).strName))
                    Assert.Equal(lessons0.Skip(2).Concat({"上田/理科/1-2/理科室/2", "江藤/体育/1-3/1-3/2"}), Lessons())
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The lesson choice (frmJyuSen, through 通常→選択) with exactly two pages of lessons: its page button
+    ''' goes to the second page and then back to the first, with no empty page between.
+    ''' </summary>
+    <Fact>
+    Public Sub LessonChoiceWithTwoFullPagesHasTwoPages()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim lessons0 = gintJyugyo
+                   Dim many = Sub(count As Integer)
+                                  ReDim Preserve JUGYO(count + 1)
+                                  For j = lessons0 + 1 To count + 1
+                                      JUGYO(j) = JUGYO(1 + (j - 1) Mod lessons0)
+                                  Next
+                                  gintJyugyo = count
+                              End Sub
+                   Dim perPage = 0
+                   Dim firstShown As Boolean() = Nothing
+                   Dim choose = Function(f As Form)
+                                    If TypeOf f Is frmJyuSen Then
+                                        Dim d = CType(f, frmJyuSen)
+                                        perPage = d.PagePer
+                                        If gintJyugyo = 2 * perPage Then
+                                            d._comSenPrn3_4.PerformClick()
+                                            d._comSenPrn3_4.PerformClick()
+                                            firstShown = {d.chkSenPrn3(1).Visible, d.chkSenPrn3(perPage + 1).Visible}
+                                        End If
+                                        f.DialogResult = DialogResult.Cancel
+                                        f.Close()
+                                        Return True
+                                    End If
+                                    Return False
+                                End Function
+                   many(400)
+                   Through(Sub() mdi2020.Instance.MenuJSJconvertJtoS.PerformClick(), choose)
+                   Assert.True(perPage > 0 AndAlso 2 * perPage < 400)
+                   many(2 * perPage)
+                   Through(Sub() mdi2020.Instance.MenuJSJconvertJtoS.PerformClick(), choose)
+                   Assert.Equal({True, False}, firstShown)
                End Sub)
     End Sub
 End Class
