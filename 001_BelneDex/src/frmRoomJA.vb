@@ -234,7 +234,7 @@ Load_Error:
         End If
 
         If yy = 0 Then
-            Me.Height = 1 / 15 * (ViewYpR2 * 1.05 + 822)
+            Me.Height = 1 / 15 * (ViewYpR2 * 1.05 + 900 / GSngSysFntHRatio)
             yy = 1
         End If
 
