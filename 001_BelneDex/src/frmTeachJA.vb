@@ -271,7 +271,7 @@ ERR_Renamed:
         ' If not even one tile fits, the window is widened or heightened to hold one tile and the
         ' count is forced to 1.
         If XX = 0 Then Me.Width = 0.06666666666666667 * (ViewXpT2 * 1.05) : XX = 1
-        If yy = 0 Then Me.Height = 0.06666666666666667 * (ViewYpT2 * 1.05 + 822) : yy = 1
+        If yy = 0 Then Me.Height = 0.06666666666666667 * (ViewYpT2 * 1.05 + 900 / GSngSysFntHRatio) : yy = 1
         Pcount = XX * yy
         ' The font size follows the smaller tile dimension. With 1100 x 380, 1100/155 = 7.1 beats
         ' 380/50 = 7.6.
@@ -285,8 +285,8 @@ ERR_Renamed:
 
         If Pcount > 1 Then
             ' Snaps CurPoint to the start of its page. With Pcount 35, CurPoint 36 stays 36; if
-            ' zooming changes Pcount to 20, CurPoint 36 becomes Int(1.8)*20+1 = 21.
-            CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+            ' zooming changes Pcount to 20, CurPoint 36 becomes Int(1.75)*20+1 = 21.
+            CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
 
         End If
 
