@@ -329,7 +329,7 @@ LOADERR:
         pY = (15 / 225) * ((ViewYpC - fonSZW - 80) / gintHour) * 0.78
         pYY = (15 / 225) * ((ViewYpC - fonSZW - 80) / gintHour) * 0.86
         ' Snaps CurPoint to a page start. With Pcount 6, the starts 1 and 7 stay 1 and 7.
-        If Pcount > 1 Then CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+        If Pcount > 1 Then CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         ' A start past the last class, including when there are no classes, falls back to the first
         ' page.
         If CurPoint > gintClass Then CurPoint = 1
