@@ -489,9 +489,9 @@ FORM_LOAD_ERR:
         pY = ((ViewYpT - fonSZW - 80) / gintHour * 0.8) / 18
         pYY = (ViewYpT - fonSZW - 80) / gintHour / 17
         ' Snap CurPoint to the first tile of its page, because Pcount changes when the window is
-        ' resized or zoomed. For example, CurPoint 7 with Pcount now 4 gives Int(7/4)*4+1 = 5, the
+        ' resized or zoomed. For example, CurPoint 7 with Pcount now 4 gives Int(6/4)*4+1 = 5, the
         ' page holding teacher 7.
-        If Pcount > 1 Then CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+        If Pcount > 1 Then CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
 
         If CurPoint > gintTeach Then CurPoint = 1
         If gintTeach >= 0 Then
