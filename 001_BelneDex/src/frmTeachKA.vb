@@ -291,8 +291,8 @@ Load1:
         Pcount = XX * yy
         If Pcount > 1 Then
             ' Snaps CurPoint to the first tile of its page after Pcount changes. With Pcount = 4,
-            ' CurPoint 7 becomes Int(7/4)*4+1 = 5.
-            CurPoint = (Int(CurPoint / Pcount) * Pcount) + 1
+            ' CurPoint 7 becomes Int(6/4)*4+1 = 5.
+            CurPoint = (Int((CurPoint - 1) / Pcount) * Pcount) + 1
         End If
         ' If CurPoint is past the last teacher, for example after the grid grew, paging restarts
         ' at 1.
@@ -361,7 +361,7 @@ Frm_Paint_Error:
         End If
         Pcount = XX * yy
         If Pcount > 1 Then
-            CurPoint = (Int(CurPoint / Pcount) * Pcount) + 1
+            CurPoint = (Int((CurPoint - 1) / Pcount) * Pcount) + 1
         End If
         If CurPoint > gintTeach Then
             CurPoint = 1
