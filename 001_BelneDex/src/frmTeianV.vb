@@ -284,8 +284,8 @@ Partial Public Class frmTeianV
         If Pcount > 1 Then
             ' Snaps CurPoint to the first slot of its page, so values of the form k*Pcount+1 stay
             ' as they are. After a resize changes Pcount, e.g. CurPoint 7 with Pcount 4,
-            ' Int(7/4)*4+1 gives 5. With Pcount 1 it is left alone.
-            CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+            ' Int(6/4)*4+1 gives 5. With Pcount 1 it is left alone.
+            CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         End If
         ' Wraps back to the first page when the page start lies beyond gintTeach.
         If CurPoint > gintTeach Then CurPoint = 1
