@@ -194,9 +194,9 @@ Public Class frmJohoV
         pY = ((ViewYpV - 20) / 15 - fonSZW * 1.333) / gintHour * 0.8
         pYY = ((ViewYpV - 20) / 15 - fonSZW * 1.333) / gintHour
         ' CurPoint is snapped onto a page start so a resize that changes Pcount keeps whole pages.
-        ' For example, Pcount = 6 and CurPoint = 7 gives Int(7 / 6) * 6 + 1 = 7.
+        ' For example, Pcount = 6 and CurPoint = 7 gives Int(6 / 6) * 6 + 1 = 7.
         If Pcount > 1 Then
-            CurPoint = Int(CurPoint / Pcount) * Pcount + 1
+            CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         End If
         If CurPoint > gintTeach Then
             CurPoint = 1
