@@ -188,8 +188,8 @@ lll10:
         pYY = (ViewYpVT - fonSZW - 80) / gintHour / 17
         If Pcount > 1 Then
             ' Snaps CurPoint to the first slot of its page. With Pcount = 6, CurPoint 8 gives
-            ' Int(8 / 6) * 6 + 1 = 7; CurPoint 1 stays 1.
-            CurPoint = VB.Int((CurPoint / Pcount)) * Pcount + 1
+            ' Int(7 / 6) * 6 + 1 = 7; CurPoint 1 stays 1.
+            CurPoint = VB.Int(((CurPoint - 1) / Pcount)) * Pcount + 1
         End If
         If CurPoint > gintTeach Then CurPoint = 1
         ll = 1
