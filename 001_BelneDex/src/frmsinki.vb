@@ -222,8 +222,8 @@ Partial Public Class frmsinki
 
         Me.Height = 410
         Me.Width = 384
-        If 15 * mdi2020.Instance.Width > 15 * Me.Left - 400 Then Me.Left = 0
-        If 15 * mdi2020.Instance.Height > 15 * Me.Top - 400 Then Me.Top = 0
+        If 15 * mdi2020.Instance.Width < 15 * Me.Left - 400 Then Me.Left = 0
+        If 15 * mdi2020.Instance.Height < 15 * Me.Top - 400 Then Me.Top = 0
 
         CheckObi.CheckState = System.Windows.Forms.CheckState.Unchecked
         CheckObi.Enabled = False
