@@ -321,6 +321,37 @@ Public Class ToolTests
     End Sub
 
     ''' <summary>
+    ''' frmMerDayHourSet, as 一括入替え opens it on a double-clicked cell (gintSelDD/gintSelHH hold the
+    ''' cell's day and period, 0 for 授業無し), shows them on both lists; closed untouched, it asks
+    ''' nothing and keeps them.
+    ''' </summary>
+    <Fact>
+    Public Sub DayHourDialogShowsTheCellAndClosesUntouched()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim shown As New List(Of String)
+                   Dim seen As New List(Of String)
+                   For Each cell In {({3, 1}), ({0, 0})}
+                       gintSelDD = cell(0) : gintSelHH = cell(1)
+                       seen.AddRange(UI.Answering(Sub() Call New frmMerDayHourSet().ShowDialog(mdi2020.Instance),
+                                                  Function(d)
+                                                      If TypeOf d Is frmMerDayHourSet Then
+                                                          Dim pick = CType(d, frmMerDayHourSet)
+                                                          shown.Add(pick.ComboDD.SelectedIndex & "-" & pick.ComboHH.SelectedIndex)
+                                                          d.BeginInvoke(Sub() pick.Close())
+                                                          Return DialogResult.None
+                                                      End If
+                                                      Return DialogResult.No
+                                                  End Function))
+                       Assert.Equal(cell, {gintSelDD, gintSelHH})
+                   Next
+                   Assert.Equal({"3-1", "0-0"}, shown)
+                   Assert.DoesNotContain(seen, Function(s) s.Contains("曜日と時限の指定を変更しますか"))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 帯の設定 (frmObiOption) keeps the band frame, start number and fixed periods; 帯スライドの実行
     ''' (frmObisasikae) numbers the band periods from the start number on and moves every piece to
     ''' the period that now carries its band, past a fixed period, which becomes a lesson of its own
