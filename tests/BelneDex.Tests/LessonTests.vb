@@ -496,6 +496,34 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' 選択授業の設定's 変更 (frmSName) with the units typed as text, 「３コマ」: they are read as 3
+    ''' and the new name is kept.
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveUnitsTypedAsTextAreRead()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+                   Through(Sub() frmSJyugyo.Instance._Command3_0.PerformClick(),
+                           Function(f)
+                               If TypeOf f Is frmSName Then
+                                   Dim d = CType(f, frmSName)
+                                   d._TextName_0.Text = "選択B"
+                                   ' Typed over the list, as a user does: no item selected.
+                                   d.ComboN.SelectedIndex = -1
+                                   d.ComboN.Text = "３コマ"
+                                   d._Command1_1.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal("選択B", Trim(Sentaku(1).strName))
+                   Assert.Equal(3, Sentaku(1).numMAX)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The elective grid's popup (right click on its rows): a row copied and pasted over another,
     ''' inserted, a blank row inserted, rows cut and deleted, 行編集 of a row's teacher; the selected
     ''' cells copied and pasted onto another row; delete and edit are off on the blank row.
