@@ -20,10 +20,10 @@ Public Class FrmSDelNew
             Dim CNT4 As Integer
             List = FenteRio.InhInputBox("検索する選択授業名を入力してください" & vbCr & vbCr & _
                 "選択授業名に検索文字列が含まれている選択合同展開TT授業を選択します", "選択授業名の検索", "", -1, -1)
-            If List <> "" Then
+            If Trim(List) <> "" Then
                 For CNT4 = 1 To gintSJyugyo
                     ' Matches add to the existing checks and never clear any. A query of only
-                    ' spaces trims to empty and matches every non-blank name.
+                    ' spaces is treated as empty above and searches nothing.
                     If InStr(Trim(Sentaku(CNT4).strName), Trim(List)) > 0 Then
                         Flg = 1
                         chkSenPrn3(CNT4).CheckState = System.Windows.Forms.CheckState.Checked
@@ -60,6 +60,7 @@ Public Class FrmSDelNew
         ' With nothing checked, Yes keeps the dialog open and No closes it without deleting.
         If intLOG_CNT = 0 Then
             If MsgBox("選択授業が指定されていません。削除を継続しますか？", MsgBoxStyle.YesNo, "削除確認") = MsgBoxResult.Yes Then
+                closetype = 2
                 e.Cancel = True
             End If
             Exit Sub
