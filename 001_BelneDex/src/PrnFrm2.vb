@@ -363,7 +363,7 @@ err_rtn:
             ' by 15 to get pixels. With a ratio of 1 and i=13, the box sits at row 3 and column 2:
             ' Top (3*285+510)/15=91, Left (2*1700-1000)/15=160.
             chkSenPrn2(i).Top = CInt(1 / 15 * (((i - 1) Mod 10 Mod PagePer + 1) * 285 + 510) / GSngSysFntHRatio)
-            chkSenPrn2(i).Left = CInt(1 / 15 * ((VB.Int((i - 1) Mod PagePer / 10) + 1) * 1700 - 1000) / GSngSysFntHRatio)
+            chkSenPrn2(i).Left = CInt(1 / 15 * ((VB.Int(((i - 1) Mod PagePer) / 10) + 1) * 1700 - 1000) / GSngSysFntHRatio)
             chkSenPrn2(i).Text = VB.Trim(Class_Renamed(i).strName) 'クラス名セットできない
             chkSenPrn2(i).Visible = (VB.Int((i - 1) / PagePer) + 1 = PageNow)
             chkSenPrn2(i).TabIndex = i
@@ -378,7 +378,7 @@ err_rtn:
             End If
             txtSenPrin(i).Top = CInt(1 / 15 * (((i - 1) Mod PagePer Mod 10 + 1) * 285 + 500) / GSngSysFntHRatio)
             ' The number box sits 400 twips left of its checkbox and 10 twips higher.
-            txtSenPrin(i).Left = CInt(1 / 15 * ((VB.Int((i - 1) Mod PagePer / 10) + 1) * 1700 - 1400) / GSngSysFntHRatio)
+            txtSenPrin(i).Left = CInt(1 / 15 * ((VB.Int(((i - 1) Mod PagePer) / 10) + 1) * 1700 - 1400) / GSngSysFntHRatio)
             txtSenPrin(i).Visible = (VB.Int((i - 1) / PagePer) + 1 = PageNow)
             txtSenPrin(i).TabIndex = i
             txtSenPrin(i).Height = 13
