@@ -523,6 +523,8 @@ err:
             ' A typed number above the current highest is clamped to it.
             If (Val(txtSenPrin(Index).Text) > gintPrnTjunMax) Then
                 txtSenPrin(Index).Text = gintPrnTjunMax
+            ElseIf (Val(txtSenPrin(Index).Text) < 1) Then
+                txtSenPrin(Index).Text = gintPrnOptClass(Index).iJUN
             End If
             '2003/9/9 番号変更処理
             Call gintPrnOptClassR(Index)
