@@ -140,7 +140,7 @@ Public Class PrnFrm1
         On Error Resume Next
 
         For i = 1 To gintTeach
-            If j <= prin.gintPrnOptTeach(i).iJUN Then
+            If j > 0 And j <= prin.gintPrnOptTeach(i).iJUN Then
                 If prin.gintPrnOptTeach(i).iJUN > 0 Then
 
                     prin.gintPrnOptTeach(i).iJUN = prin.gintPrnOptTeach(i).iJUN - 1
