@@ -100,7 +100,7 @@ End Property
         ' If the loop raises an error, the highest number found so far is still stored.
         On Error GoTo err_rtn
         For i = 1 To gintClass
-            If (j <= gintPrnOptClass(i).iJUN) Then
+            If (j > 0 And j <= gintPrnOptClass(i).iJUN) Then
                 If (gintPrnOptClass(i).iJUN > 0) Then
                     gintPrnOptClass(i).iJUN = gintPrnOptClass(i).iJUN - 1
                     txtSenPrin(i).Text = gintPrnOptClass(i).iJUN
