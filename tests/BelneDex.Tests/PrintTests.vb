@@ -300,6 +300,57 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' PrnFrm1's order boxes: three teachers ticked get 1, 2, 3; 0 typed into the second's box
+    ''' (Enter) is no order, and the three keep 1, 2, 3.
+    ''' </summary>
+    <Fact>
+    Public Sub ZeroTypedIntoAnOrderBoxKeepsTheOrder()
+        Dim ticking As List(Of String) = Nothing, before As String() = Nothing, after As String() = Nothing
+        UI.Run(Sub()
+                   NewPlaced()
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   PrnSet.Instance.optSenakuPrn1(4).Checked = True
+                   PrnSet.Instance._comPrnSetOK_1.PerformClick()
+                   Dim choose = PrnFrm1.Instance
+                   choose._comSenPrn1_3.PerformClick()
+                   ticking = Tick(choose.chkSenPrn1, Teach, gintTeach, "青木", "井上", "上田")
+                   Dim boxes = {"青木", "井上", "上田"}.Select(Function(n) choose.txtSenPrin(Timetable.Index(Teach, gintTeach, n))).ToArray()
+                   before = boxes.Select(Function(b) b.Text).ToArray()
+                   boxes(1).Text = "0"
+                   CallPrivate(choose, "txtSenPrin_KeyPress", boxes(1), New KeyPressEventArgs(ChrW(13)))
+                   after = boxes.Select(Function(b) b.Text).ToArray()
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Empty(ticking)
+        Assert.Equal({"1", "2", "3"}, before)
+        Assert.Equal({"1", "2", "3"}, after)
+    End Sub
+
+    ''' <summary>
+    ''' 印刷設定's multiplier box (倍率): 40000, a number past the 16-bit range, gets the range
+    ''' message and leaves the multiplier as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub MultiplierPastTheRangeIsRefusedWithItsMessage()
+        Dim refused As List(Of String) = Nothing
+        Dim kept As Integer, was As Integer
+        UI.Run(Sub()
+                   NewPlaced()
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   Dim settings = PrnSet.Instance
+                   was = gintPrintKeiMulti
+                   settings.TextKeiMulti.Text = "40000"
+                   refused = UI.AnsweringOK(Sub() CallPrivate(settings, "TextKeiMulti_Leave", settings.TextKeiMulti, EventArgs.Empty))
+                   kept = gintPrintKeiMulti
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Contains(refused, Function(m) m.Contains("倍率は１～９９の範囲で指定してください"))
+        Assert.Equal(was, kept)
+    End Sub
+
+    ''' <summary>
     ''' The fixture's timetable with three lessons placed: 国語 1-1 (青木) on 月1, 数学 1-1 (井上) on
     ''' 火2, 体育 1-3 (江藤) on 水3.
     ''' </summary>
