@@ -212,7 +212,7 @@ Public Class frmMASKClassSEL
             ' Rows wrap every 20 boxes and are spaced 280 units apart, divided by 15 and the font
             ' ratio. At ratio 1, i=21 gives row 1 and Top (280+500)/15 = 52.
             chkSenPrn3(i).Top = 1 / 15 * (((i - 1) Mod PagePer Mod 20 + 1) * 280 + 500) / GSngSysFntHRatio
-            chkSenPrn3(i).Left = 1 / 15 * ((Int((i - 1) Mod PagePer / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio
+            chkSenPrn3(i).Left = 1 / 15 * ((Int(((i - 1) Mod PagePer) / 20) + 1) * 1700 - 1000) / GSngSysFntHRatio
             chkSenPrn3(i).Text = Trim(Class_Renamed(i).strName)
             ' Shows only boxes on the current page. With PagePer 20, i=21 falls on page 2.
             chkSenPrn3(i).Visible = Int((i - 1) / PagePer) + 1 = PageNow
