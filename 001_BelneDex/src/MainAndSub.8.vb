@@ -225,7 +225,7 @@ Partial Module MainAndSub
         ' 特科目番号の 最大=gintSJyugyo  ＊パラメータ値ではない
 
         For x = 1 To BintSjyugyo                                        ' 登録件数
-            If Sentaku(x).intNum > (gintSJyugyo + 1) Then               '最大発見?
+            If Sentaku(x).intNum > UBound(TranTBL) Then               '最大発見?
                 ReDim Preserve TranTBL(Sentaku(x).intNum + 1)           '拡張
             End If
             TranTBL(Sentaku(x).intNum) = x                       ' 変換元を記録
