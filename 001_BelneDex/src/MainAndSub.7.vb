@@ -251,8 +251,8 @@ Partial Module MainAndSub
         ' numbers with no class also map to 0.
         ReDim TranTBL(gintClass + 1)
         For SS = 1 To gintClass
-            ' The table grows when an old number is past gintClass + 1, so that the index fits.
-            If Class_Renamed(SS).intNum > gintClass + 1 Then
+            ' The table grows when an old number is past its bound, so that the index fits.
+            If Class_Renamed(SS).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Class_Renamed(SS).intNum + 1)
             End If
             TranTBL(Class_Renamed(SS).intNum) = SS
@@ -323,7 +323,7 @@ Partial Module MainAndSub
         ' This works like the class table, keyed by room number.
         ReDim TranTBL(gintRoom + 1)
         For SS = 1 To gintRoom
-            If Room(SS).intNum > gintRoom + 1 Then
+            If Room(SS).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Room(SS).intNum + 1)
             End If
             TranTBL(Room(SS).intNum) = SS
@@ -395,7 +395,7 @@ Partial Module MainAndSub
         ReDim TranTBL(gintTeach + 1)
 
         For SS = 1 To gintTeach
-            If Teach(SS).intNum > gintTeach + 1 Then
+            If Teach(SS).intNum > UBound(TranTBL) Then
                 ReDim Preserve TranTBL(Teach(SS).intNum + 1)
             End If
             TranTBL(Teach(SS).intNum) = SS
