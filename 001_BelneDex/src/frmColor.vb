@@ -219,7 +219,7 @@ Partial Public Class frmColor
 							' Once 32 groups exist, every further group overwrites slot 32 and
 							' shares its colour.
 							If J1 < 32 Then J1 = J1 + 1
-							gstrColor(J1) = Lesson(k).strZoku2
+							gstrColor(J1) = Trim(Lesson(k).strZoku2)
 							Lesson(k).lngColor = glngColorTBL(J1)
 						End If
 					End If
@@ -281,7 +281,7 @@ Partial Public Class frmColor
 						Next 
 						If Teach(k).lngColor = 0 Then
 							If J1 < 32 Then J1 = J1 + 1
-							gstrColor(J1) = Teach(k).strZoku2
+							gstrColor(J1) = Trim(Teach(k).strZoku2)
 							Teach(k).lngColor = glngColorTBL(J1)
 						End If
 					End If
