@@ -214,7 +214,7 @@ Public Class frmMeisyoAdd
 					If intColorCNT < 32 Then
 						intColorCNT = intColorCNT + 1
 					End If
-					gstrColor(intColorCNT) = Lesson(i).strZoku2
+					gstrColor(intColorCNT) = Trim(Lesson(i).strZoku2)
 					Lesson(i).lngColor = glngColorTBL(intColorCNT)
 				End If
 			End If
@@ -262,7 +262,7 @@ Public Class frmMeisyoAdd
 					If intColorCNT < 32 Then
 						intColorCNT = intColorCNT + 1
 					End If
-					gstrColor(intColorCNT) = Teach(i).strZoku2
+					gstrColor(intColorCNT) = Trim(Teach(i).strZoku2)
 					Teach(i).lngColor = glngColorTBL(intColorCNT)
 				End If
 			End If
