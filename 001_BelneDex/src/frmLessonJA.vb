@@ -269,7 +269,7 @@ REPORT:
             XX = 1
         End If
         If yy = 0 Then
-            Me.Height = (ViewYpL2 * 1.05 + 822 / GSngSysFntHRatio) / 15
+            Me.Height = (ViewYpL2 * 1.05 + 900 / GSngSysFntHRatio) / 15
             yy = 1
         End If
         Pcount = XX * yy
