@@ -237,7 +237,11 @@ Partial Public Class frmLessonJS
             KeyAscii = 0
             Call comboC_Leave(comboC, New EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboC.SelectedIndex = JUGYO(JNO).CRLT(0).intC
+            If SNo = 0 Then
+                comboC.SelectedIndex = JUGYO(JNO).CRLT(0).intC
+            Else
+                comboC.SelectedIndex = Sentaku(SNo).CRLT(JNO).intC
+            End If
             KeyAscii = 0
             Call comboC_Leave(comboC, New EventArgs())
         End If
@@ -398,7 +402,11 @@ Partial Public Class frmLessonJS
             KeyAscii = 0
             Call comboR_Leave(comboR, New EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboR.SelectedIndex = JUGYO(JNO).CRLT(0).intR
+            If SNo = 0 Then
+                comboR.SelectedIndex = JUGYO(JNO).CRLT(0).intR
+            Else
+                comboR.SelectedIndex = Sentaku(SNo).CRLT(JNO).intR
+            End If
             KeyAscii = 0
             Call comboR_Leave(comboR, New EventArgs())
         End If
@@ -463,7 +471,11 @@ Partial Public Class frmLessonJS
             KeyAscii = 0
             Call comboT_Leave(comboT, New EventArgs())
         ElseIf KeyAscii = 27 Then
-            comboT.SelectedIndex = JUGYO(JNO).CRLT(0).intT
+            If SNo = 0 Then
+                comboT.SelectedIndex = JUGYO(JNO).CRLT(0).intT
+            Else
+                comboT.SelectedIndex = Sentaku(SNo).CRLT(JNO).intT
+            End If
             KeyAscii = 0
             Call comboT_Leave(comboT, New EventArgs())
         End If
