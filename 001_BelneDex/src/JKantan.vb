@@ -1436,7 +1436,7 @@ SubErr:
         Exit Function
 
 SubErr:
-        FileClose(errnumber)
+        If Err.Number <> 70 And Err.Number <> 68 And Err.Number <> 71 Then FileClose(errnumber)
         Select Case Err.Number
             Case 53
                 gstrDESTPATH = gstrDataFileName
@@ -1456,12 +1456,14 @@ SubErr:
                     subJyugyoPut2 = 0
                     Resume
                 End If
+                FileClose(errnumber)
             Case 68, 71 'ディスクの準備ができていません。
                 gstrDESTPATH = gstrDataFileName
                 If MsgBoxResult.Retry = MsgBox("ディスクの準備ができていません。", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "エラー") Then
                     subJyugyoPut2 = 0
                     Resume
                 End If
+                FileClose(errnumber)
             Case 75, 76
                 gstrDESTPATH = gstrDataFileName
                 MsgBox("パスまたはフォルダが無効です。ディスクに書き込みできません。保存をやり直してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "エラー")
@@ -1644,7 +1646,7 @@ SubErr:
         On Error GoTo 0
         Exit Function
 SubErr:
-        FileClose(errnumber)
+        If Err.Number <> 70 And Err.Number <> 68 And Err.Number <> 71 Then FileClose(errnumber)
         ' Unlike subJyugyoPut and subJyugyoPut2, this function returns the error number. After a
         ' successful Retry it returns 0.
         subJyugyoPutG = Err.Number
@@ -1667,12 +1669,14 @@ SubErr:
                     subJyugyoPutG = 0
                     Resume
                 End If
+                FileClose(errnumber)
             Case 68, 71 'ディスクの準備ができていません。
                 gstrDESTPATH = gstrDataFileName
                 If MsgBoxResult.Retry = MsgBox("ディスクの準備ができていません。", MsgBoxStyle.RetryCancel + MsgBoxStyle.Exclamation, "エラー") Then
                     subJyugyoPutG = 0
                     Resume
                 End If
+                FileClose(errnumber)
             Case 75, 76
                 gstrDESTPATH = gstrDataFileName
                 MsgBox("パスまたはフォルダが無効です。ディスクに書き込みできません。保存をやり直してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "エラー")
