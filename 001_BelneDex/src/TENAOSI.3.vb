@@ -150,6 +150,7 @@ Partial Module TENAOSI
                     TENAOSINEXT.iSTKCNT += -1
                     ' The raise happens only when this pop empties the stack at or beyond the
                     ' depth limit, which gives the last moved lesson room to be placed.
+                    Dim bolSikoUp As Boolean = TENAOSINEXT.iSTKCNT = 0 AndAlso TenaLEVEL >= gintSIKO AndAlso gintSIKO = giSikoBAK
                     If TENAOSINEXT.iSTKCNT = 0 AndAlso TenaLEVEL >= gintSIKO Then
                         ' -(True) * 3 is +3. gintSIKO is raised by 3 only while it still
                         ' equals giSikoBAK, so a nested pop cannot raise it a second time.
@@ -159,10 +160,10 @@ Partial Module TENAOSI
                     ' Tteian is ByRef, so on a normal return the callee replaces bTeian with
                     ' its own copy. The callee's results land in TenaRET and cAri.
                     sTeianGO2(bTeian, cAri, TenaRET, 0)
-                    If TENAOSINEXT.iSTKCNT = 0 AndAlso giSikoBAK < gintSIKO Then
-                        ' (True) * 3 is -3. When the nested call returns and the stack is
-                        ' still empty, a gintSIKO above giSikoBAK drops by 3, which takes 8
-                        ' back to 5 when giSikoBAK is 5.
+                    If bolSikoUp Then
+                        ' (True) * 3 is -3. When the nested call returns after the raise
+                        ' above, a gintSIKO above giSikoBAK drops by 3, which takes 8 back to
+                        ' 5 when giSikoBAK is 5.
                         gintSIKO += (gintSIKO <> giSikoBAK) * 3
                     End If
                     ' The entry is pushed back before TenaLEVEL is restored, so it sits at the
