@@ -944,6 +944,13 @@ Partial Public Class frmSetteiWZ
                         MainAndSub.Text_Sel(TextJikanFile(Index))
                     End If
                 End If
+            Case 2
+                If OptTeach(1).Checked = True And Me.ActiveControl.Name Like "_ComTUGI_*" Then
+                    If Not basCommon.FileExists(TextJikanFile(Index).Text) Then
+                        MsgBox("指定された時間割データファイルは、存在しないか現在使用できません。参照ボタンを使って、別のファイルを指定してください。", MsgBoxStyle.OkOnly, "ファイルのエラー")
+                        MainAndSub.Text_Sel(TextJikanFile(Index))
+                    End If
+                End If
         End Select
         System.Windows.Forms.Application.DoEvents()
 
