@@ -623,6 +623,7 @@ Public Class frmSetteiWZ3
                     End If
                 Next
             Next
+            .Dispose()
         End With
     End Sub
 
