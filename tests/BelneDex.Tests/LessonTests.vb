@@ -915,4 +915,63 @@ Public Class LessonTests
                    Assert.Equal({True, False}, firstShown)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' 時間指定による授業削除 takes a placed unit out: the lesson keeps one flag per unit left, in a
+    ''' flag row of the same length.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingAUnitByTimeTakesItsFlagOut()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Timetable.Place(1, 1, 1)
+                   Dim before = New String(JUGYO(1).CRLT(0).jFlg)
+                   Through(Sub() main.menuJugyoDel3_Click(main.menuJugyoDel3, EventArgs.Empty),
+                           Function(f)
+                               If TypeOf f Is frmJDHDel Then
+                                   Dim w As Single = Field(f, "XOsize"), h As Single = Field(f, "YOsize")
+                                   CallPrivate(CObj(f).Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(w / 2), CInt(h / 2), 0))
+                                   CObj(f).Command4.PerformClick()
+                                   Return True
+                               End If
+                               Return False
+                           End Function)
+                   Assert.Equal(3, JUGYO(1).numMAX)
+                   Dim after = New String(JUGYO(1).CRLT(0).jFlg)
+                   Assert.Equal(before.Length, after.Length)
+                   Assert.Equal(3, after.Count(Function(c) c = "○"c))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' 授業ＩＤ設定: a letter count outside 1 to 9, however large, gets the range message.
+    ''' </summary>
+    <Fact>
+    Public Sub IdLetterCountOutOfRangeGetsTheRangeMessage()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim failure As Exception = Nothing
+                   Dim seen = Through(Sub() frmJyugyo.Instance.Command11.PerformClick(),
+                                      Function(f)
+                                          If TypeOf f Is frmJID Then
+                                              Dim id = CType(f, frmJID)
+                                              ' A typed count is checked as the box's text changes.
+                                              Try
+                                                  id._TextLetter_0.Text = "99999"
+                                              Catch ex As Exception
+                                                  failure = ex
+                                              End Try
+                                              id._TextLetter_0.Text = "3"
+                                              id._comSenPrn3_1.PerformClick()
+                                              Return True
+                                          End If
+                                          Return False
+                                      End Function)
+                   Assert.Null(failure)
+                   Assert.Contains(seen, Function(m) m.Contains("文字数は１～９の範囲で指定してください"))
+                   frmJyugyo.Instance.Close()
+               End Sub)
+    End Sub
 End Class
