@@ -675,4 +675,20 @@ Partial Public Class WizardTests
                    End Try
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' 年度変更 asking for one new first-grade class names it as the other classes are named.
+    ''' </summary>
+    <Fact>
+    Public Sub YearRolloverWithOneNewClassNamesItLikeTheOthers()
+        UI.Run(Sub()
+                   GradedTimetable(3, 2, {"山田,山田,山", "佐藤,佐藤,佐"})
+                   Answer(Sub() mdi2020.Instance.menuKantanN_Click(Nothing, EventArgs.Empty), Nothing,
+                          Sub(f)
+                              f.Controls.OfType(Of TextBox)().Single().Text = "1"
+                              f.AcceptButton.PerformClick()
+                          End Sub)
+                   Assert.Equal({"１－１", "２－１", "２－２", "３－１", "３－２"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+               End Sub)
+    End Sub
 End Class
