@@ -727,4 +727,30 @@ Public Class OptionTests
                    End Using
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The AI overview's 一手戻し and 一手戻しUndo buttons: once every step is undone the undo menu
+    ''' goes off, and the step applied again can be undone from the menu (and its shortcut) at once.
+    ''' </summary>
+    <Fact>
+    Public Sub RedoAfterUndoingEveryStepEnablesUndoAgain()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   gintItteFLG = 1
+                   subMenuSET()
+                   main.menuIttecls_Click(main.menuIttecls, EventArgs.Empty)
+                   Timetable.Place(1, 2, 3)
+                   UI.AnsweringOK(Sub() main.menuITIRAN.PerformClick())
+                   Dim overview = frmTenall2.Instance
+                   Timetable.Settle()
+                   overview.Command6.PerformClick()
+                   Assert.Equal(0, JUGYO(1).intDnum(1))
+                   Assert.False(main.menuItteModosi.Enabled)
+                   overview.Command8.PerformClick()
+                   Assert.Equal(2, JUGYO(1).intDnum(1))
+                   Assert.True(main.menuItteModosi.Enabled)
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
 End Class
