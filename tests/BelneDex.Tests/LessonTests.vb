@@ -927,9 +927,13 @@ Public Class LessonTests
                    Dim main = mdi2020.Instance
                    Timetable.Place(1, 1, 1)
                    Dim before = New String(JUGYO(1).CRLT(0).jFlg)
+                   Dim marks As Object = Nothing
                    Through(Sub() main.menuJugyoDel3_Click(main.menuJugyoDel3, EventArgs.Empty),
                            Function(f)
                                If TypeOf f Is frmJDHDel Then
+                                   ' The window keeps its marks from an earlier use: Monday 1 starts unmarked.
+                                   marks = Field(f, "gintJDEL")
+                                   marks.iNM(1, 1) = 0
                                    Dim w As Single = Field(f, "XOsize"), h As Single = Field(f, "YOsize")
                                    CallPrivate(CObj(f).Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(w / 2), CInt(h / 2), 0))
                                    CObj(f).Command4.PerformClick()
@@ -941,6 +945,7 @@ Public Class LessonTests
                    Dim after = New String(JUGYO(1).CRLT(0).jFlg)
                    Assert.Equal(before.Length, after.Length)
                    Assert.Equal(3, after.Count(Function(c) c = "○"c))
+                   marks.iNM(1, 1) = 0
                End Sub)
     End Sub
 
