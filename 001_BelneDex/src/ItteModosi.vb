@@ -2384,6 +2384,10 @@ fError:
                         Room(classMax + 1).Initialize()
                         ReDim Preserve InRoom2020(classMax + 1)
                         InRoom2020(gintRoom + 1).Initialize()
+                        For ci As Integer = gintRoom + 1 To classMax + 1
+                            If Room(ci).iOPT.iNM Is Nothing Then Room(ci).Initialize()
+                            If InRoom2020(ci).DDHH Is Nothing Then InRoom2020(ci).Initialize()
+                        Next
                     Else
                         wgintRoom = gintRoom
                         classMax = ItteR(ItteRNUM).gintRoom
@@ -2437,6 +2441,10 @@ fError:
                         Lesson(classMax + 1).Initialize()
                         ReDim Preserve InLesson2020(classMax + 1)
                         InLesson2020(classMax + 1).Initialize()
+                        For ci As Integer = gintLesson + 1 To classMax + 1
+                            If Lesson(ci).iOPT.iNM Is Nothing Then Lesson(ci).Initialize()
+                            If InLesson2020(ci).DDHH Is Nothing Then InLesson2020(ci).Initialize()
+                        Next
                     Else
                         wgintLesson = gintLesson
                         classMax = ItteL(ItteLNUM).gintLesson
@@ -2490,6 +2498,10 @@ fError:
                         Teach(classMax + 1).Initialize()
                         ReDim Preserve InTeach2020(classMax + 1)
                         InTeach2020(classMax + 1).Initialize()
+                        For ci As Integer = gintTeach + 1 To classMax + 1
+                            If Teach(ci).iOPT.iNM Is Nothing Then Teach(ci).Initialize()
+                            If InTeach2020(ci).DDHH Is Nothing Then InTeach2020(ci).Initialize()
+                        Next
                     Else
                         wgintTeach = gintTeach
                         classMax = ItteT(ItteTNUM).gintTeach
