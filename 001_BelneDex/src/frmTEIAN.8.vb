@@ -103,7 +103,7 @@ Partial Public Class frmTEIAN
                     ' Each row of the selection marked "○" for this slot gets its own line.
                     For i = 1 To Define.Sentaku(wk.intNum).intCRLTMAX
                         With Define.Sentaku(wk.intNum).CRLT(i)
-                            e = wk.intJnum + II - 1
+                            e = wk.intKnum + II - 1
                             If .jFlg IsNot Nothing AndAlso e >= 1 AndAlso .jFlg.Length >= e AndAlso .jFlg(e - 1) = "○"c Then
                                 sMesRow(j, bM, bmp, gr, sShori)
                                 ' The number and name go on the entry's first row, "(選択)" on its second.
