@@ -186,8 +186,8 @@ Partial Public Class frmJLessonDSEL
                         closetype = 2 'OK
                         Me.Close()
                     Case MsgBoxResult.No, MsgBoxResult.Cancel
-                        ' Stays open. The value is kept, so a later title-bar close is cancelled
-                        ' until another button sets closetype.
+                        ' Stays open: FormClosing cancels the close that the button's
+                        ' DialogResult starts, then falls back to 2.
                         closetype = 3 'cancel
                 End Select
             Case 2 '全選択
@@ -464,6 +464,7 @@ Partial Public Class frmJLessonDSEL
             mdi2020.Instance.Enabled = True
         ElseIf closetype = 3 Then
             eventArgs.Cancel = True
+            closetype = 2
         ElseIf WKG = 0 Then   '確認』  何も選択されていない
             MsgBox("何も選択されていません。対象のチェックボックスをクリックして選択してください。", MsgBoxStyle.OkOnly, "対象を選択してください")
             eventArgs.Cancel = True
