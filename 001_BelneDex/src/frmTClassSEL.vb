@@ -188,8 +188,8 @@ Public Class frmTClassSEL
 						closetype = 2
 						Me.Close()
 					Case vbNo
-						' Nothing closes here. closetype 3 makes FormClosing cancel any close
-						' until Done or a Yes answer sets another value.
+						' The button's DialogResult still starts a close. closetype 3 makes
+						' FormClosing cancel that close, then fall back to 2.
 						closetype = 3
 				End Select
 
@@ -408,6 +408,7 @@ Public Class frmTClassSEL
 
 				If closetype = 3 Then
 					eventArgs.Cancel = True
+					closetype = 2
 					Exit Sub
 				End If
 				''プリント順序（クラス）情報更新
