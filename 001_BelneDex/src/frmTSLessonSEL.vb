@@ -202,8 +202,8 @@ Partial Public Class frmTSLessonSEL
                         closetype = 2
                         Me.Close()
                     Case MsgBoxResult.No
-                        ' While closetype stays 3, every close attempt is cancelled until Next or
-                        ' a confirmed Cancel sets it again.
+                        ' closetype 3 makes FormClosing cancel the close that the button's
+                        ' DialogResult starts, then fall back to 2.
                         closetype = 3
                         Exit Sub  'mod 2007/06/13 Return→Exit Sub 再表示する際CHK押下を無効とする
                 End Select
@@ -465,6 +465,7 @@ End Sub
             If closetype = 3 Then
                 'フォーム閉じるイベントをキャンセル
                 eventArgs.Cancel = True
+                closetype = 2
                 Exit Sub
             End If
 
