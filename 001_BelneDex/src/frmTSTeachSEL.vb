@@ -510,8 +510,9 @@ Public Class frmTSTeachSEL
 			If closetype = 3 Then
 				' Keeps the dialog open after No in the cancel prompt. When the form is shown
 				' modally, the Cancel button's DialogResult.Cancel would close it after the click.
-				' closetype stays 3 until another button sets it, so the close box is refused too.
+				' That one close is cancelled and closetype falls back to 2.
 				eventArgs.Cancel = True
+				closetype = 2
 				Exit Sub
 			End If
 			Dim i As Integer
