@@ -699,9 +699,12 @@ End Sub
         If txtSenPrin(Index).Text = "" Then
             chkSenPrn1(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
         Else
-            ' Numbers past the highest order are clamped. With 5 checked, typing 9 gives 5.
+            ' Numbers past the highest order are clamped. With 5 checked, typing 9 gives 5, and
+            ' 0 or text that is not a number gives 1, as in frmTSTeachSEL.
             If Val(txtSenPrin(Index).Text) > intTjunMax Then
                 txtSenPrin(Index).Text = CStr(intTjunMax)
+            ElseIf Val(txtSenPrin(Index).Text) < 1 Then
+                txtSenPrin(Index).Text = CStr(1)
             End If
             Call gintSenlessonR(Index)
         End If
