@@ -682,6 +682,43 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' A new elective typed ＴＴ or 少人数指導 in its name dialog comes to its class dialog with
+    ''' that type's option chosen (１クラス単位のＴＴ, １クラスを展開しての少人数制授業).
+    ''' </summary>
+    <Fact>
+    Public Sub NewElectiveClassDialogStartsOnItsType()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   main.menuSjyugyoA_Click(main.menuSjyugyoA, EventArgs.Empty)
+                   Dim chosen As New List(Of String)
+                   For Each kind In {"ＴＴ(ﾁｰﾑﾃｨｰﾁﾝｸﾞ)", "少人数指導"}
+                       Through(Sub() frmSentakuA.Instance.Command2.PerformClick(),
+                               Function(f)
+                                   If TypeOf f Is frmSName Then
+                                       Dim d = CType(f, frmSName)
+                                       d._TextName_0.Text = "選択T"
+                                       d.ComboZ.SelectedIndex = d.ComboZ.Items.IndexOf(kind)
+                                       d._Command1_1.PerformClick()
+                                   ElseIf TypeOf f Is frmSTeachSEL OrElse TypeOf f Is frmSLessonSEL OrElse TypeOf f Is frmSClassSEL Then
+                                       If TypeOf f Is frmSClassSEL Then
+                                           Dim c = CType(f, frmSClassSEL)
+                                           chosen.Add(String.Join(",", {c._Option1_0, c._Option1_3, c._Option1_6}.Where(Function(o) o.Checked).Select(Function(o) o.Text)))
+                                       End If
+                                       CObj(f)._comSenPrn1_3.PerformClick()
+                                       Tick(CObj(f).chkSenPrn3, If(TypeOf f Is frmSTeachSEL, T("青木"), If(TypeOf f Is frmSLessonSEL, L("国語"), C("1-1"))))
+                                       CObj(f)._comSenPrn1_0.PerformClick()
+                                   Else
+                                       Return False
+                                   End If
+                                   Return True
+                               End Function)
+                   Next
+                   Assert.Equal({"１クラス単位のＴＴ", "１クラスを展開しての少人数制授業"}, chosen)
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 登録済み授業の削除, all six: by grade (the lessons and elective rows of ２年's 1-3), by day and
     ''' period (the piece placed at Monday 1 goes, so its lesson has a unit less), the remaining
     ''' (unplaced) pieces (only the lesson with a placed piece is left, with that piece), the
