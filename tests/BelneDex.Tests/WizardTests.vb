@@ -388,6 +388,61 @@ Partial Public Class WizardTests
                    Assert.Equal({11, 13}, {JUGYO(3).intHOPT(1), JUGYO(3).intHOPT(2)})
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' The lesson wizard's 追加 (teacher, subject and class choice): two teachers share one subject
+    ''' over four classes, and the shares asked for are given one a class, more than there are
+    ''' teachers. The class choice closes and the wizard gets a row for each teacher, the first
+    ''' teacher with the first class.
+    ''' </summary>
+    <Fact>
+    Public Sub LessonWizardAddTakesMoreSharesThanTeachers()
+        UI.Run(Sub()
+                   Dim teachers = TextFile("teachers-graded.txt", "山田,山田,山", "佐藤,佐藤,佐")
+                   Dim w = NewTimetable()
+                   ClassPage(w, 1, 4)
+                   w.OptLesson(0).Checked = True
+                   For i = 0 To 15 : Tick(w.CheckKamoku(i), i = 1) : Next
+                   Click(w._ComTUGI_1)
+                   w._OptTeach_2.Checked = True
+                   w.TextCSVFile(2).Text = teachers
+                   Dim rows As String() = Nothing
+                   Dim pick = Sub(d As Form, names As String())
+                                  Dim boxes As CheckBox() = CObj(d).chkSenPrn1
+                                  For Each box In boxes.Skip(1)
+                                      Tick(box, names.Contains(box.Text))
+                                  Next
+                                  CObj(d)._comSenPrn1_0.PerformClick()
+                              End Sub
+                   Answer(Sub() Click(w._ComTUGI_2),
+                          Function(text)
+                              ' An exception in the dialogs makes the program offer to save and start
+                              ' over (behind the trial check, which ends it).
+                              If text.Contains("保存しますか") Then Return "No"
+                              Return If(text.Contains("引き続き"), "Yes", Nothing)
+                          End Function,
+                          Sub(f)
+                              If TypeOf f Is frmSetteiWZ2 Then
+                                  Dim d = CType(f, frmSetteiWZ2)
+                                  d.ComAdd.PerformClick()
+                                  rows = Enumerable.Range(0, d.grdJyu.RowCount - 1).Select(Function(r) String.Join("/", {2, 0, 7}.Select(Function(col) Convert.ToString(d.grdJyu(col, r).Value)))).ToArray()
+                                  f.Close()
+                              ElseIf TypeOf f Is frmKTeachSEL Then
+                                  pick(f, {"山田", "佐藤"})
+                              ElseIf TypeOf f Is frmKLessonSEL Then
+                                  pick(f, {"国語"})
+                              ElseIf TypeOf f Is frmKClassSEL Then
+                                  pick(f, {"１－１", "１－２", "１－３", "１－４"})
+                              Else
+                                  Dim box = f.Controls.OfType(Of TextBox)().First()
+                                  box.Text = If(String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)).Contains("分担"), "1,1,1,1", "3")
+                                  f.AcceptButton.PerformClick()
+                              End If
+                          End Sub)
+                   Dim cls = Function(name As String) CStr(Timetable.Index(Class_Renamed, gintClass, name))
+                   Assert.Equal({"山田/国語/" & cls("１－１"), "佐藤/国語/" & cls("１－２")}, rows)
+               End Sub)
+    End Sub
 End Class
 
 Partial Public Class WizardTests
