@@ -204,6 +204,8 @@ Public Class PrintTests
         Dim backAfterCancel As Boolean, ticking As New List(Of String)
         UI.Run(Sub()
                    NewPlaced()
+                   ' Teacher names plain, whatever colour setting an earlier test left on.
+                   gintTColorFlg = 0
                    mdi2020.Instance.menuhtmlS_Click(mdi2020.Instance.menuhtmlS, EventArgs.Empty)
                    PrnSet2.Instance.CheckFRAME.CheckState = CheckState.Unchecked
                    PrnSet2.Instance._comHTML_15.PerformClick()
