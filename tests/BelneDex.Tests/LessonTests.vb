@@ -752,6 +752,7 @@ Public Class LessonTests
                    Timetable.Place(1, 1, 1)
                    Timetable.Place(3, 2, 2)
                    Assert.Equal(1, JUGYO(1).intDnum(1))
+                   Dim flags = New String(JUGYO(1).CRLT(0).jFlg)
                    Through(Sub() main.menuJugyoDel3_Click(main.menuJugyoDel3, EventArgs.Empty),
                            Function(f)
                                If TypeOf f Is frmJDHDel Then
@@ -763,6 +764,9 @@ Public Class LessonTests
                                Return False
                            End Function)
                    Assert.Equal(3, JUGYO(1).numMAX)
+                   ' One flag a unit left, in a flag row of the same length.
+                   Assert.Equal(flags.Length, JUGYO(1).CRLT(0).jFlg.Length)
+                   Assert.Equal(3, JUGYO(1).CRLT(0).jFlg.Count(Function(c) c = "○"c))
                    Assert.Equal(4, JUGYO(3).numMAX)
                    Assert.Equal(2, JUGYO(3).intDnum(1))
 
@@ -950,39 +954,6 @@ Public Class LessonTests
                    many(2 * perPage)
                    Through(Sub() mdi2020.Instance.MenuJSJconvertJtoS.PerformClick(), choose)
                    Assert.Equal({True, False}, firstShown)
-               End Sub)
-    End Sub
-
-    ''' <summary>
-    ''' 時間指定による授業削除 takes a placed unit out: the lesson keeps one flag per unit left, in a
-    ''' flag row of the same length.
-    ''' </summary>
-    <Fact>
-    Public Sub DeletingAUnitByTimeTakesItsFlagOut()
-        UI.Run(Sub()
-                   Timetable.NewSmall()
-                   Dim main = mdi2020.Instance
-                   Timetable.Place(1, 1, 1)
-                   Dim before = New String(JUGYO(1).CRLT(0).jFlg)
-                   Dim marks As Object = Nothing
-                   Through(Sub() main.menuJugyoDel3_Click(main.menuJugyoDel3, EventArgs.Empty),
-                           Function(f)
-                               If TypeOf f Is frmJDHDel Then
-                                   ' The window keeps its marks from an earlier use: Monday 1 starts unmarked.
-                                   marks = Field(f, "gintJDEL")
-                                   marks.iNM(1, 1) = 0
-                                   Dim w As Single = Field(f, "XOsize"), h As Single = Field(f, "YOsize")
-                                   CallPrivate(CObj(f).Picture1, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, CInt(w / 2), CInt(h / 2), 0))
-                                   CObj(f).Command4.PerformClick()
-                                   Return True
-                               End If
-                               Return False
-                           End Function)
-                   Assert.Equal(3, JUGYO(1).numMAX)
-                   Dim after = New String(JUGYO(1).CRLT(0).jFlg)
-                   Assert.Equal(before.Length, after.Length)
-                   Assert.Equal(3, after.Count(Function(c) c = "○"c))
-                   marks.iNM(1, 1) = 0
                End Sub)
     End Sub
 
