@@ -17,6 +17,7 @@ Partial Public Class frmTEIAN
 
         ' Cleared at once, so a second release without a new press does nothing.
         DwnFlg = 0
+        If x >= pXX * gintDay Or y >= pYY * gintHour Then Exit Sub
         busy = True
 
         ' From here on, a runtime error continues at the next statement instead of leaving the
@@ -511,6 +512,7 @@ Private Sub Picture1_Paint(ByVal eventSender As System.Object)
         y0 = pYY * (selHH - 1) + pYY * 0.05
         Call FenteRio.PRLNMaker(g, x0 - 1, y0 - 1, x0 + pX + 1, y0 + pY + 1, RGB(0, 5, 255), penSize)
     End If
+    g.Dispose()
 End Sub
 
 End Class
