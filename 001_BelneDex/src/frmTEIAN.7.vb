@@ -248,6 +248,8 @@ Partial Public Class frmTEIAN
 ' Every code that does not jump to 選択最大, including any code not listed above, ends here without
 ' drawing a list.
 OUT_abc:
+        g.Dispose()
+        busy = False
         Exit Sub
 選択最大:
         ' selMO = 0 lists proposal selNO from TENA; otherwise the push-out list in TeOSI is shown.
@@ -917,6 +919,7 @@ OUT_abc:
             Me.Height = Non_BUSY_J
             CallFromP2 = False
         End If
+        g.Dispose()
 
 
         busy = False
