@@ -352,6 +352,12 @@ Public Class frmTSTeachSEL
 		chkSenPrn1(0) = _chkSenPrn1_0
 		' Keeps the existing orders and makes indices up to gintTeach valid.
 		ReDim Preserve prin.gintSenTeach(Define.gintTeach + 1)
+		' Teachers checked during setup without an order are placed after the highest stored one.
+		For i = 1 To Define.gintTeach
+			If prin.gintSenTeach(i).FLG = 1 And prin.gintSenTeach(i).iJUN <= Define.gintTeach And prin.gintSenTeach(i).iJUN > intTjunMax Then
+				intTjunMax = prin.gintSenTeach(i).iJUN
+			End If
+		Next 
 		
 		_comSenPrn1_5.Visible = False
 		
