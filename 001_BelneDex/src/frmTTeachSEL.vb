@@ -383,7 +383,8 @@ Partial Public Class frmTTeachSEL
 
             ' These two names start unchecked at position 0. Every other teacher is numbered 1, 2,
             ' 3… in list order, so the checked positions start without gaps.
-            If (Trim(Define.Teach(i).strName) = "担任") Or (Trim(Define.Teach(i).strName) = "ダミー") Then
+            If Not firsttime Then
+            ElseIf (Trim(Define.Teach(i).strName) = "担任") Or (Trim(Define.Teach(i).strName) = "ダミー") Then
                 prin.gintSenTeach(i).iJUN = 0
                 prin.gintSenTeach(i).FLG = 0
             Else
