@@ -46,10 +46,10 @@ Partial Public Class frmTeachOPTSet
         If gintTeaOptsel = 3 Then
             If (chkSenPrn1(Index).CheckState = CheckState.Checked) Then
                 txtSenPrin(Index).Enabled = True
-                If ((txtSenPrin(Index).Text = "") And txtSenPrin(Index).Visible = True) Then
+                If (txtSenPrin(Index).Text = "") Then
                     txtSenPrin(Index).Text = CStr(Math.Abs(gintOPTMAX))
                     txtSenPrin(Index).Focus()
-                ElseIf ((Val(txtSenPrin(Index).Text) = 0) And txtSenPrin(Index).Visible = True) Then
+                ElseIf (Val(txtSenPrin(Index).Text) = 0) Then
                     txtSenPrin(Index).Text = CStr(Math.Abs(gintOPTMAX))
                     txtSenPrin(Index).Focus()
                 End If
@@ -59,10 +59,10 @@ Partial Public Class frmTeachOPTSet
         ElseIf gintTeaOptsel = 4 Then
             If (chkSenPrn1(Index).CheckState = CheckState.Checked) Then
                 txtSenPrin(Index).Enabled = True
-                If ((txtSenPrin(Index).Text = "") And txtSenPrin(Index).Visible = True) Then
+                If (txtSenPrin(Index).Text = "") Then
                     txtSenPrin(Index).Text = CStr(Math.Abs(gintOPTREN))
                     txtSenPrin(Index).Focus()
-                ElseIf ((Val(txtSenPrin(Index).Text) = 0) And txtSenPrin(Index).Visible = True) Then
+                ElseIf (Val(txtSenPrin(Index).Text) = 0) Then
                     txtSenPrin(Index).Text = CStr(Math.Abs(gintOPTREN))
                     txtSenPrin(Index).Focus()
                 End If
@@ -72,10 +72,10 @@ Partial Public Class frmTeachOPTSet
         ElseIf gintTeaOptsel = 6 Then
             If (chkSenPrn1(Index).CheckState = CheckState.Checked) Then
                 txtSenPrin(Index).Enabled = True
-                If ((txtSenPrin(Index).Text = "") And txtSenPrin(Index).Visible = True) Then
+                If (txtSenPrin(Index).Text = "") Then
                     txtSenPrin(Index).Text = "1"
                     txtSenPrin(Index).Focus()
-                ElseIf ((Val(txtSenPrin(Index).Text) = 0) And txtSenPrin(Index).Visible = True) Then
+                ElseIf (Val(txtSenPrin(Index).Text) = 0) Then
                     txtSenPrin(Index).Text = "1"
                     txtSenPrin(Index).Focus()
                 End If
@@ -188,12 +188,14 @@ Partial Public Class frmTeachOPTSet
                 For Index2 = (PageNow - 1) * PagePer + 1 To PageNow * PagePer
                     If Index2 > gintTeach Then Exit For
                     chkSenPrn1(Index2).Visible = False
+                    txtSenPrin(Index2).Visible = False
                 Next Index2
                 PageNow += 1
                 If PageMax < PageNow Then PageNow = 1
                 For Index2 = (PageNow - 1) * PagePer + 1 To PageNow * PagePer
                     If Index2 > gintTeach Then Exit For
                     chkSenPrn1(Index2).Visible = True
+                    txtSenPrin(Index2).Visible = (gintTeaOptsel = 3 Or gintTeaOptsel = 4 Or gintTeaOptsel = 6)
                 Next Index2
         End Select
     End Sub
@@ -308,7 +310,7 @@ Partial Public Class frmTeachOPTSet
                 If firsttime Then
                     txtSenPrin(Index).Text = ""
                 End If
-                txtSenPrin(Index).Visible = True
+                txtSenPrin(Index).Visible = CBool(Int((Index - 1) / PagePer) + 1 = PageNow)
             Else
                 txtSenPrin(Index).Visible = False
             End If
@@ -322,7 +324,7 @@ Partial Public Class frmTeachOPTSet
     Private Sub frmTeachOPTSet_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If closetype = -1 Then
             eventArgs.Cancel = True
-            closetype = 2
+            closetype = 9
             Exit Sub
         End If
         Try
@@ -386,6 +388,7 @@ Partial Public Class frmTeachOPTSet
         Dim Index As Short = eventSender.Tag
         ' Unchecked rows keep disabled boxes and are not validated.
         If Not txtSenPrin(Index).Enabled Then Exit Sub
+        iCHGFLG = 1
         System.Windows.Forms.Application.DoEvents()
         ' Full-width digits are made narrow so that IsNumeric and Val can read them.
         txtSenPrin(Index).Text = StrConv(txtSenPrin(Index).Text, VbStrConv.Narrow)
@@ -404,7 +407,7 @@ Partial Public Class frmTeachOPTSet
     End Sub
 
     Private Sub sSetOption()
-        ' Nothing is written back unless a checkbox changed after the last load or save.
+        ' Nothing is written back unless a checkbox or a number changed after the last load or save.
         If iCHGFLG = 0 Then Exit Sub
         Dim Index As Short
 
@@ -451,12 +454,12 @@ Partial Public Class frmTeachOPTSet
                 ' A VB True converts to -1, so -CShort(x > 0) gives 1 (Checked) for a positive
                 ' value and 0 otherwise. The text box shows the size whether the option is on or
                 ' off.
-                Case 3 : txtSenPrin(Index).Visible = True : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optMAX > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optMAX)) : txtSenPrin(Index).Enabled = Teach(Index).optMAX > 0
-                Case 4 : txtSenPrin(Index).Visible = True : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optRENs > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optRENs)) : txtSenPrin(Index).Enabled = Teach(Index).optRENs > 0
+                Case 3 : txtSenPrin(Index).Visible = CBool(Int((Index - 1) / PagePer) + 1 = PageNow) : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optMAX > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optMAX)) : txtSenPrin(Index).Enabled = Teach(Index).optMAX > 0
+                Case 4 : txtSenPrin(Index).Visible = CBool(Int((Index - 1) / PagePer) + 1 = PageNow) : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optRENs > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optRENs)) : txtSenPrin(Index).Enabled = Teach(Index).optRENs > 0
                 Case 5 : txtSenPrin(Index).Visible = False
                     ' This reverses the inverted mapping used for option 5 in sSetOption.
                     If Teach(Index).optRENBRK = 0 Then chkSenPrn1(Index).CheckState = CheckState.Checked Else chkSenPrn1(Index).CheckState = CheckState.Unchecked
-                Case 6 : txtSenPrin(Index).Visible = True : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optNJKN > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optNJKN)) : txtSenPrin(Index).Enabled = Teach(Index).optNJKN > 0
+                Case 6 : txtSenPrin(Index).Visible = CBool(Int((Index - 1) / PagePer) + 1 = PageNow) : chkSenPrn1(Index).CheckState = -CShort(Teach(Index).optNJKN > 0) : txtSenPrin(Index).Text = CStr(Math.Abs(Teach(Index).optNJKN)) : txtSenPrin(Index).Enabled = Teach(Index).optNJKN > 0
                 Case 7 : txtSenPrin(Index).Visible = False : chkSenPrn1(Index).CheckState = Teach(Index).opt1JKin
                 Case 8 : txtSenPrin(Index).Visible = False : chkSenPrn1(Index).CheckState = Teach(Index).optGOZEN
                 Case 9 : txtSenPrin(Index).Visible = False : chkSenPrn1(Index).CheckState = Teach(Index).optONAJ
