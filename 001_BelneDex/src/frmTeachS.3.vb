@@ -192,13 +192,13 @@ Partial Public Class frmTeachS
 	Private Sub CheckNJKN_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CheckNJKN.Leave
 		'UPGRADE_WARNING: オブジェクト Text1JKN.Text の既定プロパティを解決できませんでした。 ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
 		Text1JKN.Text = StrConv(Text1JKN.Text, VbStrConv.Narrow)
-		' Input is checked only while the rule is on (positive). Here 0 through gintHour - 1 is
-		' accepted, so with 6 periods the range is 0 to 5.
+		' Input is checked only while the rule is on (positive). Here 1 through gintHour - 1 is
+		' accepted, so with 6 periods the range is 1 to 5.
 		If Teach(tNO).optNJKN > 0 Then
 			'UPGRADE_WARNING: オブジェクト Text1JKN.Text の既定プロパティを解決できませんでした。 ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
 			If IsNumeric(Text1JKN.Text) = True Then
                 'UPGRADE_WARNING: オブジェクト Text1JKN.Text の既定プロパティを解決できませんでした。 ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
-                If Val(Text1JKN.Text) >= 0 And Val(Text1JKN.Text) < gintHour Then
+                If Val(Text1JKN.Text) > 0 And Val(Text1JKN.Text) < gintHour Then
                     'UPGRADE_WARNING: オブジェクト Text1JKN.Text の既定プロパティを解決できませんでした。 ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"' をクリックしてください。
                     Teach(tNO).optNJKN = CInt(Val(Text1JKN.Text))
                 Else
