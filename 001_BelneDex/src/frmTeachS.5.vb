@@ -448,6 +448,7 @@ Partial Public Class frmTeachS
                 End If
             Next HH
         Next DD
+        G.Dispose()
         Picture1.Refresh()
     End Sub
     Private Sub Picture2_Paint(ByVal eventSender As Object)
@@ -457,6 +458,7 @@ Partial Public Class frmTeachS
         Call ClsP(eventSender)
         Dim G As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(eventSender.Image)
         Call PRcaMaker(ClsO(I), G, 0, 0, eventSender.ClientRectangle.Width, eventSender.ClientRectangle.Height)
+        G.Dispose()
     End Sub
 
     Private Sub Text1_KeyPress(ByVal eventSender As Object, ByVal eventArgs As KeyPressEventArgs)
