@@ -503,7 +503,7 @@ ZZ000:
 
     Private Sub CheckGakunen_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckGakunen.CheckStateChanged
         If sFin = False Then Exit Sub
-        If CheckREN.Enabled = False Then Exit Sub
+        If CheckGakunen.Enabled = False Then Exit Sub
 
         Try
             ItteModosi.TesuCNT = ItteModosi.TesuCNT + 1
