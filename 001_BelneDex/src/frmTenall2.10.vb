@@ -208,6 +208,7 @@ Partial Public Class frmTenall2
                         ' Same mapping as for columns: row 2 with Ystart 4 gives 5.
                         i1 = (1 - bet.curOptLesyM - bet.Ystart) * CInt(bet.curOptLesyM <> 0)
                         i2 = i1
+                        If bet._Option1_2.Checked AndAlso i1 >= 1 AndAlso i1 <= bet.vRoomNo(0, 0) Then i3 = bet.vRoomNo(1, i1)
                         ' PictIcnDrg2 is shown when the hovered row is not the dragged lesson's
                         ' own row for its sTC kind and the selected view. PictIcnDrg is shown
                         ' otherwise.
