@@ -285,6 +285,7 @@ Partial Public Class frmTenall2
 				Disp1(yy, xx, fRGuide(yy, xx, TeDDS.sSJ, TeDDS.sJJ), g)
 			Next 
 		Next 
+		g.Dispose()
 	End Sub
 
 	Private Sub subYDisp()
