@@ -152,7 +152,7 @@ Partial Public Class frmTenall2
 		' This relies on Narabi having been set by sNarabiSET above.
 		If XMAX > Narabi Then XMAX = Narabi
 		
-		If 15 * Me.Height - 2380 - Ydiff <= 0 Or Ydiff <= 2 Or Ydiff * 4 > Me.Height Then Ydiff = (Me.ClientRectangle.Height - 159) / (YMAX + 1.0F) / 15
+		If 15 * Me.Height - 2380 - Ydiff <= 0 Or Ydiff <= 2 Or Ydiff * 4 > Me.Height Then Ydiff = (Me.ClientRectangle.Height - 159) / (YMAX + 1.0F)
 		
 		aida = Ydiff * (1 / 25)
 		' Column width is the form width less 650/15 px, split over XMAX + 1 columns. For example,
@@ -424,6 +424,7 @@ Partial Public Class frmTenall2
 				Disp1(l1, l2, 0, g)
 			Next 
 		Next 
+		g.Dispose()
 		Disp0(0)
 		subSDisp(0)
 		
@@ -511,6 +512,7 @@ Partial Public Class frmTenall2
 			Next 
 		Next 
 		
+		g.Dispose()
 		' If the remaining list has shrunk below the current position, the value is pulled back so
 		' the last page is full, or to 1 when everything fits.
 		If NOKORI(0).intNum < Hbar2.Value Then
