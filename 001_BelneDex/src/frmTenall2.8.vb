@@ -353,6 +353,7 @@ Partial Public Class frmTenall2
                 Next
                 ' One refresh after all highlights are drawn into Pic1.Image.
                 Pic1.Refresh()
+                If Not Gra Is Nothing Then Gra.Dispose()
                 ' While dragging, the hover tooltip is skipped.
                 IsMoving = False : Exit Sub
 
@@ -362,6 +363,7 @@ Partial Public Class frmTenall2
                 TeDDS.sCC = 0 : TeDDS.sTT = 0 : TeDDS.sTC = 0
             End If
         End If
+        If Not Gra Is Nothing Then Gra.Dispose()
         '---------------------------------------
         '----それ以外は通常のマウス移動検知
         '---------------------------------------
