@@ -63,10 +63,10 @@ Partial Public Class frmTenall2
         ' must do the same. The exit above comes before disabling and needs nothing.
         Pic1.Enabled = False
 
-        ' A column of -1 is clamped to 0, which the index formula below maps to 0. The row is left
-        ' as is and goes through each view's own range check.
+        ' A column of -1 is clamped to 0, which the index formula below maps to 0. A row of -1 is
+        ' clamped to 0 in the same way and then goes through each view's own range check.
         curOptLesxM = CInt(Int(X / Xdiff)) : If curOptLesxM < 0 Then curOptLesxM = 0
-        curOptLesyM = CInt(Int(Y / Ydiff))
+        curOptLesyM = CInt(Int(Y / Ydiff)) : If curOptLesyM < 0 Then curOptLesyM = 0
         ' CShort(True) is -1, so for a nonzero column this is curOptLesxM + Xstart - 1, and column
         ' 0 gives 0. Example: column 3 with Xstart 2 reads intNarabiD(4) and intNarabiH(4).
         NH = intNarabiD((1 - curOptLesxM - Xstart) * CShort(curOptLesxM <> 0))
@@ -142,7 +142,7 @@ Partial Public Class frmTenall2
                     ' Looks for the Sentaku entry that has this teacher and a "○" at the period
                     ' position in its jFlg string.
                     For NC = 1 To Sentaku(TeDDD.sJJ).intCRLTMAX
-                        If TeDDD.sTT = Sentaku(TeDDD.sJJ).CRLT(NC).intT AndAlso Mid(Sentaku(TeDDD.sJJ).CRLT(NC).jFlg, TeDDS.sKnum, 1) = "○" Then
+                        If TeDDD.sTT = Sentaku(TeDDD.sJJ).CRLT(NC).intT AndAlso Mid(Sentaku(TeDDD.sJJ).CRLT(NC).jFlg, TeDDD.sKnum, 1) = "○" Then
                             Exit For
                         End If
                     Next
