@@ -233,6 +233,7 @@ End Sub
 				Call Disp1(i, j, fRGuide(i, j, TeDDS.sSJ, TeDDS.sJJ), myGraphics)
 			Next
 		Next
+		myGraphics.Dispose()
 		Pic1.Visible = True
 	End Sub
 	Private Sub subYDisp(ByVal istart As Integer)
@@ -247,6 +248,7 @@ End Sub
 				Call Disp1(i, j, fRGuide(i, j, TeDDS.sSJ, TeDDS.sJJ), myGraphics)
 			Next
 		Next
+		myGraphics.Dispose()
 
 	End Sub
 	Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Check1_0.CheckStateChanged, _Check1_1.CheckStateChanged, _Check1_2.CheckStateChanged, _Check1_3.CheckStateChanged
@@ -383,7 +385,7 @@ End Sub
 
 				' Keeps stepping while the column count would stay at its old value, so each click
 				' changes what is shown.
-				Do While iBEFO2 = Int((15 * Me.Width - 650) / sY1 - 1) / 15
+				Do While iBEFO2 = Int((15 * Me.Width - 650) / sY1 / 15 - 1)
 					Hiritu = Hiritu + 1
 					sY1 = CInt(XX * Hiritu / 5)
 				Loop
@@ -399,7 +401,7 @@ End Sub
 			Case 0
 				Hiritu = Hiritu - 1
 				sY1 = CInt(XX * Hiritu / 5)
-				Do While iBEFO2 = Int((15 * Me.Width - 650) / sY1 - 1)
+				Do While iBEFO2 = Int((15 * Me.Width - 650) / sY1 / 15 - 1)
 					Hiritu = Hiritu - 1
 					sY1 = CInt(XX * Hiritu / 5)
 				Loop
