@@ -315,6 +315,7 @@ Partial Public Class frmTenav2
 
             Next Y
         Next X
+        g.Dispose()
 
         vg = False
 
@@ -438,6 +439,7 @@ Partial Public Class frmTenav2
 
                 Next Y
             Next X
+            g.Dispose()
             For X = 0 To 8
                 iCTN(X) = 0
             Next X
