@@ -190,7 +190,7 @@ Partial Public Class frmTenav2
 		sAA = Trim(CStr(Index))
 		Dim RtStr As String
 		RtStr = FenteRio.InhInputBox("四文字以下で「ｸﾗｽ用」や「教師用」など分かり易い表示設定名を入力してください", "表示設定名変更", gstrItiranSetteiv2(Index), -1, -1)
-		If RtStr <> "" Then
+		If Trim(RtStr) <> "" Then
 			Option2(Index).Text = Trim(RtStr)
 			Option2(Index).Font = FenteRio.NFontSize(Option2(Index).Font, 8 + CShort(Len(Trim(RtStr)) > 3) + CShort(Len(Trim(RtStr)) > 4) + CShort(Len(Trim(RtStr)) > 5) * 0)
 			gstrItiranSetteiv2(Index) = Option2(Index).Text
