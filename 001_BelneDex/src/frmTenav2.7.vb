@@ -212,6 +212,7 @@ Partial Public Class frmTenav2
                 '１行ドラッグし 時の前の行の対策
                 Dim iiTT = (1 - curOptLesyM - Ystart) * CInt(curOptLesyM <> 0)
                 Dim iiCC = iiTT
+                If _Option1_2.Checked AndAlso iiTT >= 1 AndAlso iiTT <= vRoomNo(0, 0) Then ii = vRoomNo(1, iiTT)
                 If (TeDDS.sTC = 0 And TeDDS.sTT <> iiTT) Or (TeDDS.sTC = 1 And TeDDS.sCC <> iiCC) Or (TeDDS.sTC = 2 And TeDDS.sRR <> ii) Then
                     ' PictIcnDrg2 is chosen when the hovered row does not match the dragged
                     ' lesson's row; PictIcnDrg is chosen otherwise.
@@ -243,12 +244,14 @@ Partial Public Class frmTenav2
 
 
                 ' The drag branch returns before the tooltip code and must clear vj itself.
+                bol.Dispose()
                 vj = False : Exit Sub
             End If
         Else
             If TeDDS.sCC = 0 And TeDDS.sTT = 0 Or TeDDS.sTC = 2 Then
             End If
         End If
+        bol.Dispose()
 
         ' Same screen-to-index conversion for columns, looked up through intNarabiD and
         ' intNarabiH. The header column maps to index 0.
