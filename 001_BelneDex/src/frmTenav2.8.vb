@@ -132,10 +132,10 @@ Partial Class frmTenav2
                         TeDDD.sjNUM = InTeach2020(TeDDD.sTT).DDHH(TeDDD.sDD)(TeDDD.sHH).intJnum(1)
                         TeDDD.sKnum = InTeach2020(TeDDD.sTT).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(1)
                         ' This looks for the Sentaku row with this teacher whose jFlg has ○ at the
-                        ' picked lesson's sKnum position. jFlg holds one mark per slot and is read
+                        ' destination cell's sKnum position. jFlg holds one mark per slot and is read
                         ' 1-based with Mid.
                         For TiX = 1 To Sentaku(TeDDD.sJJ).intCRLTMAX
-                            If TeDDD.sTT = Sentaku(TeDDD.sJJ).CRLT(TiX).intT And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), TeDDS.sKnum, 1) = "○" Then
+                            If TeDDD.sTT = Sentaku(TeDDD.sJJ).CRLT(TiX).intT And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), TeDDD.sKnum, 1) = "○" Then
                                 Exit For
                             End If
                         Next
@@ -170,7 +170,7 @@ Partial Class frmTenav2
                 TeDDD.sTC = TeDDS.sTC
                 intY3 = (1 - curOptLesyM - Ystart) * (curOptLesyM <> 0)
 
-                If intY3 > gintRoom Then
+                If intY3 < 0 Or intY3 > gintRoom Then
                     sTeTCRTClear(TeDDD)
                     Pic1.Enabled = True
 
@@ -182,7 +182,7 @@ Partial Class frmTenav2
                 TeDDD.sRR = vRoomNo(1, intY3)
                 TiXY = vRoomNo(2, intY3)
                 ' This range check is on the looked-up room number. The row itself was only
-                ' compared with gintRoom above.
+                ' range-checked above.
                 If TeDDD.sRR < 1 Or TeDDD.sRR > gintRoom Then
                     sTeTCRTClear(TeDDD)
                     Pic1.Enabled = True
