@@ -138,6 +138,7 @@ Partial Public Class frmTenav3
 				Call Disp1(i, j, fRGuide(i, j, TENAOSI.TeDDS.sSJ, TENAOSI.TeDDS.sJJ), newGraph)
 			Next 
 		Next 
+		newGraph.Dispose()
 		Pic1.Visible = True
 		Me.Enabled = True
 		
@@ -161,6 +162,7 @@ Partial Public Class frmTenav3
 				Call Disp1(i, j, fRGuide(i, j, TENAOSI.TeDDS.sSJ, TENAOSI.TeDDS.sJJ), newGraph)
 			Next 
 		Next 
+		newGraph.Dispose()
 		Me.Enabled = True
 		Pic1.Visible = True
 		
@@ -547,7 +549,7 @@ Partial Public Class frmTenav3
 					Hiritu = 1
 				End If
 				' Zooming out is stopped once more than gintDay * 8 columns would fit.
-				If Int((15 * Me.Width - 650) / iPO - 1) > gintDay * 8 Then
+				If Int((15 * Me.Width - 650) / iPO / 15 - 1) > gintDay * 8 Then
 					Command2(0).Enabled = False
 				End If
 				Command2(1).Enabled = True
@@ -715,6 +717,7 @@ Partial Public Class frmTenav3
 			Command8.Enabled = True
 		End If
 		
+		Graph.Dispose()
 		vw = False
 		
 	End Sub
