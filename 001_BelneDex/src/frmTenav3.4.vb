@@ -33,15 +33,20 @@ Partial Public Class frmTenav3
             iLcnt = Check1(0).CheckState + Check1(1).CheckState + Check1(2).CheckState + Check1(3).CheckState
 
 
-            If iLcnt = 0 Then Exit Sub
+            If iLcnt = 0 Then
+                Vbar.Enabled = True
+                Hbar.Enabled = True
+                vx = False
+                Exit Sub
+            End If
 
             YMAX = TENAOSI.TenatblVICnt        'ＹＭＡＸを再設定
 
-            'フォントサイズ再設定
-            Pic1.Font = FenteRio.CFontSize(Pic1.Font, Ydiff / (0.5F + iLcnt) * Define.gintFontRatiov2 / 10.0F / 1.3F)
-
             'Ｙ方向単位再設定
             Ydiff = Pic1.ClientRectangle.Height / (YMAX + 1.0F)
+
+            'フォントサイズ再設定
+            Pic1.Font = FenteRio.CFontSize(Pic1.Font, Ydiff / (0.5F + iLcnt) * Define.gintFontRatiov2 / 10.0F / 1.3F)
 
 
             'Ｘ方向単位再設定
@@ -135,6 +140,7 @@ Partial Public Class frmTenav3
                     Call Disp1(i, j, 0, s)
                 Next
             Next
+            s.Dispose()
 
             ' iCTN needs at least nine entries.
             For i As Integer = 0 To 8
