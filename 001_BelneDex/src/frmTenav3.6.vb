@@ -983,14 +983,14 @@ Partial Public Class frmTenav3
                                 End If
                             End If
                             If gSPFlgS = 0 Or (TeDDS.Shift = 0) Or (TeDDS.sLL = TeDDD.sLL) Or (add = 0) Then
-                                Call sJchange(CShort(TeDDS.sJJ), 2, CShort(TeDDS.sLL), CShort(TeDDD.sLL))
+                                Call sJchange(CShort(TeDDS.sJJ), 3, CShort(TeDDS.sLL), CShort(TeDDD.sLL))
                             Else
                                 If TeDDS.Shift = 1 Then
                                     Call fJSplit(TeDDS.sJJ, TeDDS.sjNUM)
                                 Else
                                     Call fJSplit2(TeDDS.sJJ, TeDDS.sKnum)
                                 End If
-                                Call sJchange(CShort(TeDDS.sJJ), 2, CShort(TeDDS.sLL), CShort(TeDDD.sLL))
+                                Call sJchange(CShort(TeDDS.sJJ), 3, CShort(TeDDS.sLL), CShort(TeDDD.sLL))
                             End If
                         Else
                             TesuCNT = TesuCNT + 1
@@ -1024,15 +1024,15 @@ Partial Public Class frmTenav3
                                     End If
                                 End If
                             End If
-                            If gSPFlgS = 0 Or (TeDDS.Shift = 0) Or (TeDDS.sRR = TeDDD.sRR) Or (add = 0) Then
+                            If gSPFlgS = 0 Or (TeDDS.Shift = 0) Or (TeDDS.sLL = TeDDD.sLL) Or (add = 0) Then
                                 If add = 0 And TeDDS.Shift <> 0 And gSPFlgS <> 0 Then
                                     If TeDDS.sLL = Sentaku(TeDDS.sJJ).CRLT(wz).intL Then
-                                        Call sSchange(TeDDS.sJJ, 2, TeDDS.sLL, TeDDD.sLL, wz)
+                                        Call sSchange(TeDDS.sJJ, 3, TeDDS.sLL, TeDDD.sLL, wz)
                                     End If
                                 Else
                                     For wz = 1 To Sentaku(TeDDS.sJJ).intCRLTMAX
                                         If TeDDS.sLL = Sentaku(TeDDS.sJJ).CRLT(wz).intL Then
-                                            Call sSchange(TeDDS.sJJ, 2, TeDDS.sLL, TeDDD.sLL, wz)
+                                            Call sSchange(TeDDS.sJJ, 3, TeDDS.sLL, TeDDD.sLL, wz)
                                         End If
                                     Next
                                 End If
@@ -1062,7 +1062,7 @@ Partial Public Class frmTenav3
                                                 End If
                                             End If
                                         Next x1
-                                        Call sSchange(TeDDS.sJJ, 2, TeDDS.sLL, TeDDD.sLL, Sentaku(TeDDS.sJJ).intCRLTMAX)
+                                        Call sSchange(TeDDS.sJJ, 3, TeDDS.sLL, TeDDD.sLL, Sentaku(TeDDS.sJJ).intCRLTMAX)
                                     Else
                                         MsgBox("これ以上分割できません。処理を中断します", vbExclamation, "分割可能数を超過しました")
                                         Sentaku(TeDDS.sJJ).intCRLTMAX = 50
