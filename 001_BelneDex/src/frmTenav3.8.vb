@@ -93,7 +93,9 @@ Partial Public Class frmTenav3
             cMy = Ydiff - LW
 
             If i = 0 Or j = 0 Then
-                GRP.FillRectangle(New SolidBrush(ColorTranslator.FromOle(RGB(240, 240, 240))), iXdiff, jYdiff, cMx, cMy)
+                Dim hdrBrush As SolidBrush = New SolidBrush(ColorTranslator.FromOle(RGB(240, 240, 240)))
+                GRP.FillRectangle(hdrBrush, iXdiff, jYdiff, cMx, cMy)
+                hdrBrush.Dispose()
 
                 ' Draws the LimeGreen frame on the header cell at HeaderOFGy or HeaderOfGx. The
                 ' inset by the pen width keeps the wide border inside the cell.
@@ -128,6 +130,7 @@ Partial Public Class frmTenav3
             ' TenatblVI is valid from 0 to TenatblVICnt inclusive. Rows outside that range stop
             ' here, before any body drawing.
             If iHH < 0 Or iHH > TENAOSI.TenatblVICnt Then
+                slnCol.Dispose()
                 Exit Sub
             End If
 
@@ -139,25 +142,25 @@ Partial Public Class frmTenav3
             If TENAOSI.TenatblVI(iHH).crltV = 4 Then
                 iTeach = TENAOSI.TenatblVI(iHH).crltNumV
                 If iTeach > gintTeach Or iRgmo > 224 Then
-
+                    slnCol.Dispose()
                     Exit Sub
                 End If
             ElseIf TENAOSI.TenatblVI(iHH).crltV = 1 Then
                 iClass = TENAOSI.TenatblVI(iHH).crltNumV
                 If iTeach > gintClass Or iRgmo > 224 Then
-
+                    slnCol.Dispose()
                     Exit Sub
                 End If
             ElseIf TENAOSI.TenatblVI(iHH).crltV = 2 Then
                 iRoom = TENAOSI.TenatblVI(iHH).crltNumV
                 If iTeach > gintRoom Or iRgmo > 224 Then
-
+                    slnCol.Dispose()
                     Exit Sub
                 End If
             ElseIf TENAOSI.TenatblVI(iHH).crltV = 3 Then
                 iLesson = TENAOSI.TenatblVI(iHH).crltNumV
                 If iTeach > gintLesson Or iRgmo > 224 Then
-
+                    slnCol.Dispose()
                     Exit Sub
                 End If
             End If
@@ -180,8 +183,9 @@ Partial Public Class frmTenav3
                 GRP.DrawRectangle(slnCol, iXdiff, jYdiff, Xdiff, cMy)
             End If
 
+            slnCol.Dispose()
             ' This check comes after the grid lines, so the cell's frame is still drawn.
-            If j > TENAOSI.TenatblVICnt Then
+            If iHH > TENAOSI.TenatblVICnt Then
                 Exit Sub
             End If
 
@@ -269,6 +273,9 @@ Partial Public Class frmTenav3
 
 
                                     Next k
+                                    If k > Sentaku(iSS).intCRLTMAX Then
+                                        k = Sentaku(iSS).intCRLTMAX
+                                    End If
 
                                     iCC = Sentaku(iSS).CRLT(k).intC
                                     iRR_Renamed = Sentaku(iSS).CRLT(k).intR
@@ -365,6 +372,9 @@ Partial Public Class frmTenav3
                                         End If
 
                                     Next k
+                                    If k > Sentaku(iSS).intCRLTMAX Then
+                                        k = Sentaku(iSS).intCRLTMAX
+                                    End If
 
                                     iCC = Sentaku(iSS).CRLT(k).intC
                                     iRR_Renamed = Sentaku(iSS).CRLT(k).intR
@@ -576,7 +586,9 @@ Partial Public Class frmTenav3
                                         End If
 
                                     Next k
-
+                                    If k > Sentaku(iSS).intCRLTMAX Then
+                                        k = Sentaku(iSS).intCRLTMAX
+                                    End If
 
                                     iCC = Sentaku(iSS).CRLT(k).intC
                                     iRR_Renamed = Sentaku(iSS).CRLT(k).intR
