@@ -68,6 +68,7 @@ Partial Public Class frmTenav3
         If (Pic1.Image Is Nothing) Then
             ClsP(Pic1)
             Application.DoEvents()
+            FROMSTART = False
         Else
             Dim g As Graphics = Graphics.FromImage(Pic1.Image)
             Dim GxChange As Boolean
@@ -109,7 +110,7 @@ Partial Public Class frmTenav3
                 ' The drag starts once the pointer leaves the cell held in
                 ' curOptLesxMS/curOptLesyMS, nears the right or bottom edge, or moves more than 10
                 ' pixels summed over X and Y from Xon/Yon. Moving 6 right and 5 down counts as 11.
-                If (curOptLesxM <> curOptLesxMS) Or (curOptLesyM <> curOptLesyMS) Or (X > 15 * Pic1.Width - Xdiff / 1.2) Or (Y > 15 * Pic1.Height - Ydiff / 1.2) Or (Math.Abs(Xon - X) + Math.Abs(Yon - Y) > (10)) Then
+                If (curOptLesxM <> curOptLesxMS) Or (curOptLesyM <> curOptLesyMS) Or (X > Pic1.Width - Xdiff / 1.2) Or (Y > Pic1.Height - Ydiff / 1.2) Or (Math.Abs(Xon - X) + Math.Abs(Yon - Y) > (10)) Then
                     Cursor.Current = PictIcnDrg
                     TeachTeNaMode = 2
                     TEACHTeNA.intSJ = TeDDS.sSJ
@@ -192,6 +193,7 @@ Partial Public Class frmTenav3
                         End If
                     End If
                     ' A drag pass ends here, so no tooltip is set while dragging.
+                    g.Dispose()
                     FROMSTART = False
                     Exit Sub
                 End If
@@ -397,6 +399,7 @@ Partial Public Class frmTenav3
                     Application.DoEvents()
                 End If
             End If
+            g.Dispose()
             FROMSTART = False
         End If
     End Sub
