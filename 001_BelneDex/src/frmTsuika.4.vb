@@ -77,6 +77,7 @@ Partial Public Class frmTsuika
             Call sfrmPaintALL()
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, gconstProgramName)
             Return -1
         End Try
 
@@ -171,7 +172,7 @@ Partial Public Class frmTsuika
         Complete = True
 
         ' For a new timetable, a successful apply always closes the form. On 0 or -1 the form
-        ' stays open and shows no message.
+        ' stays open; only -1 has shown an error message from EditStruct.
         If Sinki = True AndAlso retEditStruct = 1 Then
             If MsgBox("正しく適用されました。引き続き、授業の設定を行いますか？", MsgBoxStyle.YesNo, "問い合わせ") = MsgBoxResult.Yes Then
                 frmJyugyo.Instance.Show()
@@ -583,7 +584,7 @@ Partial Public Class frmTsuika
             tabBrush = Brushes.DarkCyan
         Else
             textBrush = Brushes.Black
-            tabBrush = New SolidBrush(SystemColors.Control)
+            tabBrush = SystemBrushes.Control
         End If
 
         g.FillRectangle(tabBrush, e.Bounds)
