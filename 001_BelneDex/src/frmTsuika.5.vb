@@ -645,7 +645,6 @@ Partial Public Class frmTsuika
 
             ' With no subject set checked there is nothing to generate, so the click stops here.
             If ixSRC = 0 Then
-                _CheckCLS_0.CheckState = CheckState.Checked
                 MsgBox("読み込む科目名セットをクリックして、チェックをつけてください。", MsgBoxStyle.OkOnly, "ファイル名が未入力")
                 CheckKamoku(0).Focus()
                 Exit Sub
