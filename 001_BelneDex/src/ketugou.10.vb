@@ -39,6 +39,7 @@ Partial Module ketugou
 
         Else
             jh = True
+            Try
 
 
             'データ連結を行うためのDictionary
@@ -477,7 +478,7 @@ Partial Module ketugou
                 ' index. After any addition the ReDim below leaves a slot at gintSJyugyo + 1. If
                 ' the combined count would pass 32, the entry is added as a new one instead of
                 ' joined.
-                If d_CMax > gintSJyugyo Or Sentaku(d_CMax).numMAX + Sentaku(I_JC).numMAX > 32 Then
+                If d_CMax > gintSJyugyo Or Sentaku(d_CMax).numMAX + MSentaku(I_JC).numMAX > 32 Then
                     '新規追加、または見つかったけど連結すると規定を超えるなら、ここに追加
                     With MSentaku(I_JC)
                         ' Only a new entry has its class, room, subject and teacher IDs rewritten
@@ -557,7 +558,7 @@ Partial Module ketugou
                     ' The Mid statement overwrites jFlg in place from position numMAX + 1 and
                     ' never lengthens it, so jFlg must already be long enough to hold the combined
                     ' flags.
-                    Mid(Sentaku(d_CMax).CRLT(i).jFlg, Sentaku(d_CMax).numMAX + 1, MintDay) = Left(MSentaku(I_JC).CRLT(i).jFlg, MSentaku(I_JC).numMAX)
+                    Mid(Sentaku(d_CMax).CRLT(i).jFlg, Sentaku(d_CMax).numMAX + 1, MSentaku(I_JC).numMAX) = Left(MSentaku(I_JC).CRLT(i).jFlg, MSentaku(I_JC).numMAX)
                 Next i
 
                 ' This must stay after the copy loops, which use the old numMAX as their offset.
@@ -572,12 +573,12 @@ Partial Module ketugou
                 Teach_cc = 0
                 If I_JC <= gintJyugyo And gintOPTMAdd = 1 Then
                     '同じ科目クラス先生内にある授業なら連結
-                    If JUGYO(I_JC).strName = MJUGYO(I_JC).strName And JUGYO(I_JC).CRLT(0).intC = MJUGYO(I_JC).CRLT(0).intC And JUGYO(I_JC).CRLT(0).intR = MJUGYO(I_JC).CRLT(0).intR And JUGYO(I_JC).CRLT(0).intL = MJUGYO(I_JC).CRLT(0).intL And JUGYO(I_JC).CRLT(0).intT = MJUGYO(I_JC).CRLT(0).intT Then
+                    If JUGYO(I_JC).strName = MJUGYO(I_JC).strName And JUGYO(I_JC).CRLT(0).intC = MerId(DicMerClass, MJUGYO(I_JC).CRLT(0).intC) And JUGYO(I_JC).CRLT(0).intR = MerId(DicMerRoom, MJUGYO(I_JC).CRLT(0).intR) And JUGYO(I_JC).CRLT(0).intL = MerId(DicMerLesson, MJUGYO(I_JC).CRLT(0).intL) And JUGYO(I_JC).CRLT(0).intT = MerId(DicMerTeach, MJUGYO(I_JC).CRLT(0).intT) Then
                         Teach_cc = I_JC
                     Else
                         '同じ授業を探す
                         For I_JT = 1 To gintJyugyo
-                            If JUGYO(I_JT).strName = MJUGYO(I_JC).strName And JUGYO(I_JT).CRLT(0).intC = MJUGYO(I_JC).CRLT(0).intC And JUGYO(I_JT).CRLT(0).intR = MJUGYO(I_JC).CRLT(0).intR And JUGYO(I_JT).CRLT(0).intL = MJUGYO(I_JC).CRLT(0).intL And JUGYO(I_JT).CRLT(0).intT = MJUGYO(I_JC).CRLT(0).intT Then
+                            If JUGYO(I_JT).strName = MJUGYO(I_JC).strName And JUGYO(I_JT).CRLT(0).intC = MerId(DicMerClass, MJUGYO(I_JC).CRLT(0).intC) And JUGYO(I_JT).CRLT(0).intR = MerId(DicMerRoom, MJUGYO(I_JC).CRLT(0).intR) And JUGYO(I_JT).CRLT(0).intL = MerId(DicMerLesson, MJUGYO(I_JC).CRLT(0).intL) And JUGYO(I_JT).CRLT(0).intT = MerId(DicMerTeach, MJUGYO(I_JC).CRLT(0).intT) Then
                                 Teach_cc = I_JT
                                 Exit For
                             End If
@@ -592,7 +593,7 @@ Partial Module ketugou
                 End If
 
 
-                ' Source IDs are kept before the remap below and are used for the log lines.
+                ' Source IDs are kept before the remap below.
                 id_c = MJUGYO(I_JC).CRLT(0).intC
                 id_R = MJUGYO(I_JC).CRLT(0).intR
                 id_L = MJUGYO(I_JC).CRLT(0).intL
@@ -627,7 +628,7 @@ Partial Module ketugou
                     JUGYO(Teach_cc) = MJUGYO(I_JC).Clones
                     JUGYO(Teach_cc).intNum = gintJyugyo
 
-                    kyouto = kyouto & "授業 " & Trim(Teach(id_T).strName) & "先生の" & Trim(Class_Renamed(id_c).strName) & "クラスの" & Trim(JUGYO(Teach_cc).strName) & "を追加しました" & vbCrLf
+                    kyouto = kyouto & "授業 " & Trim(Teach(JUGYO(Teach_cc).CRLT(0).intT).strName) & "先生の" & Trim(Class_Renamed(JUGYO(Teach_cc).CRLT(0).intC).strName) & "クラスの" & Trim(JUGYO(Teach_cc).strName) & "を追加しました" & vbCrLf
                     ' Zeroed for the same reason as the elective clone, so the slots are appended
                     ' once from position 1.
                     JUGYO(Teach_cc).numMAX = 0
@@ -638,7 +639,7 @@ Partial Module ketugou
                         Next y
                     Next x
                 Else
-                    kyouto = kyouto & "授業 " & Trim(Teach(id_T).strName) & "先生の" & Trim(Class_Renamed(id_c).strName) & "クラスの" & Trim(JUGYO(Teach_cc).strName) & "を見つけて授業を連結しました" & vbCrLf
+                    kyouto = kyouto & "授業 " & Trim(Teach(JUGYO(Teach_cc).CRLT(0).intT).strName) & "先生の" & Trim(Class_Renamed(JUGYO(Teach_cc).CRLT(0).intC).strName) & "クラスの" & Trim(JUGYO(Teach_cc).strName) & "を見つけて授業を連結しました" & vbCrLf
 
                 End If
 
@@ -663,7 +664,7 @@ Partial Module ketugou
 
                 ' Only CRLT(0) carries flags for ordinary lessons. The incoming flags go after the
                 ' target's existing numMAX characters.
-                Mid(JUGYO(Teach_cc).CRLT(0).jFlg, JUGYO(Teach_cc).numMAX + 1, MintDay) = Left(MJUGYO(I_JC).CRLT(0).jFlg, MJUGYO(I_JC).numMAX)
+                Mid(JUGYO(Teach_cc).CRLT(0).jFlg, JUGYO(Teach_cc).numMAX + 1, MJUGYO(I_JC).numMAX) = Left(MJUGYO(I_JC).CRLT(0).jFlg, MJUGYO(I_JC).numMAX)
                 ' Updated only after the slot copy and the jFlg write, because both use the old
                 ' count as their base.
                 JUGYO(Teach_cc).numMAX = JUGYO(Teach_cc).numMAX + MJUGYO(I_JC).numMAX
@@ -680,8 +681,17 @@ Partial Module ketugou
 
             ' Functionに対する返戻値を設定
             myFunReturn = 0
-            jh = False
+            Finally
+                jh = False
+            End Try
         End If
         Return myFunReturn
+    End Function
+
+    Private Function MerId(ByVal dic As Dictionary(Of Integer, Integer), ByVal id As Integer) As Integer
+        If dic IsNot Nothing AndAlso dic.ContainsKey(id) Then
+            Return dic.Item(id)
+        End If
+        Return id
     End Function
 End Module
