@@ -61,7 +61,12 @@ StartHere_FUNMERGEFILE:
             ' The whole file is read at once as Shift_JIS, with byte order mark detection off.
             objStreamReader = New StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
 
-            buf = objStreamReader.ReadToEnd()
+            Try
+                buf = objStreamReader.ReadToEnd()
+            Catch
+                objStreamReader.Dispose()
+                Throw
+            End Try
 
             objStreamReader.Close()
 
@@ -115,6 +120,8 @@ StartHere_FUNMERGEFILE:
                 End If
 
             ElseIf TypeOf ex Is UnauthorizedAccessException Then
+                gstrDESTPATH = gstrDataFileName
+                MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                 GoTo HERE3
 
             End If
@@ -170,6 +177,7 @@ StartHere_FUNMERGEFILE:
             End Select
 
 HERE3:
+            Return E
 
         End Try
         E = 0
@@ -260,7 +268,7 @@ HERE3:
 
             ' Arrays keep one spare slot past the count, and entries are used from index 1.
             ReDim Preserve MClass(MintClass + 1)
-            ReDim Preserve InClass2020(MintClass + 1)
+            ReDim Preserve InClass2020(Math.Max(MintClass, gintClass) + 1)
 
             Call FixClass(MClass)
             ' Three lines after each section header are skipped. The increment inside the loop
@@ -350,6 +358,9 @@ HERE3:
 
                 End If
 
+                ' intNum now holds the merged class index.
+                MClass(i).intNum = cc
+
             Next
 
             strRead = strRead & vbCrLf
@@ -374,7 +385,7 @@ HERE3:
             End If
 
             ReDim Preserve MRoom(MintRoom + 1)
-            ReDim Preserve InRoom2020(MintRoom + 1)
+            ReDim Preserve InRoom2020(Math.Max(MintRoom, gintRoom) + 1)
 
             Call FixClass(MRoom)
             intX = intX + 3
@@ -469,7 +480,7 @@ HERE3:
             End If
 
             ReDim MLesson(MintLesson + 1)
-            ReDim InLesson2020(MintLesson + 1)
+            ReDim Preserve InLesson2020(Math.Max(MintLesson, gintLesson) + 1)
 
             Call FixLesson(MLesson)
 
@@ -526,7 +537,7 @@ HERE3:
                     ' out-of-range values were already set to 0.
                     MLesson(i).intRoom = MRoom(MLesson(i).intRoom).intNum
                 End If
-                MLesson(i).iOPT.iNM = CType(fstrMiNMExpand(idx).iNM.Clone(), Integer(,))
+                MLesson(i).iOPT.iNM = CType(fstrMiNMExpand(StBufXX(1)).iNM.Clone(), Integer(,))
                 ilColorJunCONV(MLesson(i).iOPT, MLesson(i).lngColor, MLesson(i).intPRTJun)
                 MLesson(i).intNOCount = MLesson(i).iOPT.iNM(0, 8)
 
@@ -592,7 +603,7 @@ HERE3:
             End If
 
             ReDim Preserve MTeach(MintTeach + 1)
-            ReDim Preserve InTeach2020(MintTeach + 1)
+            ReDim Preserve InTeach2020(Math.Max(MintTeach, gintTeach) + 1)
 
             Call FixTeach(MTeach)
 
@@ -976,8 +987,7 @@ HERE3:
                                                     MsgBox(Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複して配置されます", MsgBoxStyle.Exclamation, "授業の重複配置")
                                                     strRead = strRead & Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複しています" & vbCrLf
                                                 End If
-                                            End If
-                                            If gintOPTDbl = 1 Then
+                                            ElseIf gintOPTDbl = 1 Then
                                                 strRead = strRead & Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複するので残り駒としました" & vbCrLf
                                                 MSentaku(i).intDnum(j) = 0
                                                 MSentaku(i).intHnum(j) = 0
@@ -1176,6 +1186,8 @@ HERE3:
                         End If
                     Else
                         ca = gintJyugyo + 1
+                        ' Entry 0 is a placeholder and is never added.
+                        If i = 0 Then ca = 0
                     End If
                 Else
                     ca = gintJyugyo + 1
@@ -1194,6 +1206,15 @@ HERE3:
                     pR = MJUGYO(i).CRLT(0).intR
                     pL = MJUGYO(i).CRLT(0).intL
                     pT = MJUGYO(i).CRLT(0).intT
+                    ' File indices are moved to the merged indices. 0 stays 0.
+                    If pC > 0 Then pC = MClass(pC).intNum
+                    If pR > 0 Then pR = MRoom(pR).intNum
+                    If pL > 0 Then pL = MLesson(pL).intNum
+                    If pT > 0 Then pT = MTeach(pT).intNum
+                    JUGYO(ca).CRLT(0).intC = pC
+                    JUGYO(ca).CRLT(0).intR = pR
+                    JUGYO(ca).CRLT(0).intL = pL
+                    JUGYO(ca).CRLT(0).intT = pT
 
                     strRead = strRead & "授業 " & Trim(Teach(pT).strName) & "先生の" & Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(JUGYO(ca).strName) & "を追加しました" & vbCrLf
 
@@ -1242,8 +1263,7 @@ HERE3:
                                             MsgBox(Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複して配置されます", MsgBoxStyle.Exclamation, "授業の重複配置")
                                             strRead = strRead & Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複しています" & vbCrLf
                                         End If
-                                    End If
-                                    If gintOPTDbl = 1 Then
+                                    ElseIf gintOPTDbl = 1 Then
                                         strRead = strRead & Trim(Class_Renamed(pC).strName) & "クラスの" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複するので残り駒としました" & vbCrLf
                                         MJUGYO(i).intDnum(j) = 0
                                         MJUGYO(i).intHnum(j) = 0
