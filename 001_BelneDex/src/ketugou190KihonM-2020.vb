@@ -314,9 +314,9 @@ Partial Module ketugou
                     ' so j > 0 means every entry agreed; three entries leave j at 4. With
                     ' intCRLTMAX of 0 the loop does not run and the record counts as matching.
                     For j = 1 To Sentaku(i).intCRLTMAX
-                        If Not (Sentaku(i).CRLT(j).intC = MSentaku(i).CRLT(j).intC AndAlso
-                                Sentaku(i).CRLT(j).intR = MSentaku(i).CRLT(j).intR AndAlso
-                                Sentaku(i).CRLT(j).intL = MSentaku(i).CRLT(j).intL) OrElse Not (Sentaku(i).CRLT(j).intT = MSentaku(i).CRLT(j).intT) Then
+                        If Not (Sentaku(i).CRLT(j).intC = MapMerIdx(DicMerClass, MSentaku(i).CRLT(j).intC) AndAlso
+                                Sentaku(i).CRLT(j).intR = MapMerIdx(DicMerRoom, MSentaku(i).CRLT(j).intR) AndAlso
+                                Sentaku(i).CRLT(j).intL = MapMerIdx(DicMerLesson, MSentaku(i).CRLT(j).intL)) OrElse Not (Sentaku(i).CRLT(j).intT = MapMerIdx(DicMerTeach, MSentaku(i).CRLT(j).intT)) Then
                             j = -1
                             Exit For
                         End If
@@ -338,9 +338,9 @@ Partial Module ketugou
                             Sentaku(j).numMAX = MSentaku(i).numMAX Then
 
                             For k = 1 To Sentaku(j).intCRLTMAX
-                                If Not (Sentaku(j).CRLT(k).intC = MSentaku(i).CRLT(k).intC AndAlso
-                                        Sentaku(j).CRLT(k).intR = MSentaku(i).CRLT(k).intR AndAlso
-                                        Sentaku(j).CRLT(k).intL = MSentaku(i).CRLT(k).intL) OrElse Not (Sentaku(j).CRLT(k).intT = MSentaku(i).CRLT(k).intT) Then
+                                If Not (Sentaku(j).CRLT(k).intC = MapMerIdx(DicMerClass, MSentaku(i).CRLT(k).intC) AndAlso
+                                        Sentaku(j).CRLT(k).intR = MapMerIdx(DicMerRoom, MSentaku(i).CRLT(k).intR) AndAlso
+                                        Sentaku(j).CRLT(k).intL = MapMerIdx(DicMerLesson, MSentaku(i).CRLT(k).intL)) OrElse Not (Sentaku(j).CRLT(k).intT = MapMerIdx(DicMerTeach, MSentaku(i).CRLT(k).intT)) Then
                                     k = -1
                                     Exit For
                                 End If
@@ -362,9 +362,9 @@ Partial Module ketugou
             If oc > gintSJyugyo Then
                 gintSJyugyo = gintSJyugyo + 1
                 ReDim Preserve Sentaku(gintSJyugyo + 1)
-                ' This starts at the old spare slot, so that slot, the new one and the new spare
-                ' are all cleared.
-                For o = gintSJyugyo - 1 To gintSJyugyo + 1
+                ' This starts at the new slot, which was the old spare, so it and the new spare
+                ' are cleared.
+                For o = gintSJyugyo To gintSJyugyo + 1
                     Sentaku(o).Initialize()
                 Next
                 oc = CShort(gintSJyugyo)
@@ -450,10 +450,10 @@ Partial Module ketugou
                                             End If
                                         End If
 
-                                        ' This block runs whatever gintOPTMdbl is. With gintOPTDbl
-                                        ' set, the placement is cleared here as well; otherwise
+                                        ' This block acts only when gintOPTMdbl is off. With
+                                        ' gintOPTDbl set, the placement is cleared here; otherwise
                                         ' the overlap is logged here.
-                                        If gintOPTDbl = 1 Then
+                                        If gintOPTDbl = 1 AndAlso gintOPTMdbl <> 1 Then
                                             str = str & Trim(Class_Renamed(nc).strName) & "クラスの"
                                             str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                             str = str & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複するので残り駒としました" & vbCrLf
@@ -469,7 +469,7 @@ Partial Module ketugou
                                             End If
 
                                             'メッセージ追加せず追加制限オプション使用
-                                        Else
+                                        ElseIf gintOPTMdbl <> 1 Then
                                             str = str & Trim(Class_Renamed(nc).strName) & "クラスの"
                                             str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                             str = str & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複しています" & vbCrLf
@@ -559,19 +559,19 @@ Partial Module ketugou
             ' gintOPTMAdd off, every lesson is appended.
             If i <= gintJyugyo AndAlso gintOPTMAdd = 1 Then '0325 DべつＯＮでなければＭＡＴＣＨ処理しない'
                 If JUGYO(i).strName = MJUGYO(i).strName AndAlso
-                            JUGYO(i).CRLT(0).intC = MJUGYO(i).CRLT(0).intC AndAlso
-                            JUGYO(i).CRLT(0).intR = MJUGYO(i).CRLT(0).intR AndAlso
-                            JUGYO(i).CRLT(0).intL = MJUGYO(i).CRLT(0).intL AndAlso
-                            JUGYO(i).CRLT(0).intT = MJUGYO(i).CRLT(0).intT AndAlso
+                            JUGYO(i).CRLT(0).intC = MapMerIdx(DicMerClass, MJUGYO(i).CRLT(0).intC) AndAlso
+                            JUGYO(i).CRLT(0).intR = MapMerIdx(DicMerRoom, MJUGYO(i).CRLT(0).intR) AndAlso
+                            JUGYO(i).CRLT(0).intL = MapMerIdx(DicMerLesson, MJUGYO(i).CRLT(0).intL) AndAlso
+                            JUGYO(i).CRLT(0).intT = MapMerIdx(DicMerTeach, MJUGYO(i).CRLT(0).intT) AndAlso
                             JUGYO(i).numMAX = MJUGYO(i).numMAX Then
                     bk = CShort(i)
                 Else
                     For j = 1 To gintJyugyo
                         If JUGYO(j).strName = MJUGYO(i).strName AndAlso
-                            JUGYO(j).CRLT(0).intC = MJUGYO(i).CRLT(0).intC AndAlso
-                            JUGYO(j).CRLT(0).intR = MJUGYO(i).CRLT(0).intR AndAlso
-                            JUGYO(j).CRLT(0).intL = MJUGYO(i).CRLT(0).intL AndAlso
-                            JUGYO(j).CRLT(0).intT = MJUGYO(i).CRLT(0).intT AndAlso
+                            JUGYO(j).CRLT(0).intC = MapMerIdx(DicMerClass, MJUGYO(i).CRLT(0).intC) AndAlso
+                            JUGYO(j).CRLT(0).intR = MapMerIdx(DicMerRoom, MJUGYO(i).CRLT(0).intR) AndAlso
+                            JUGYO(j).CRLT(0).intL = MapMerIdx(DicMerLesson, MJUGYO(i).CRLT(0).intL) AndAlso
+                            JUGYO(j).CRLT(0).intT = MapMerIdx(DicMerTeach, MJUGYO(i).CRLT(0).intT) AndAlso
                             JUGYO(j).numMAX = MJUGYO(i).numMAX Then
                             bk = CShort(j)
                             Exit For
@@ -602,7 +602,7 @@ Partial Module ketugou
 
                 gintJyugyo = gintJyugyo + 1
                 ReDim Preserve JUGYO(gintJyugyo + 1)
-                For o = gintJyugyo - 1 To gintJyugyo + 1
+                For o = gintJyugyo To gintJyugyo + 1
 
                     JUGYO(o).Initialize()
                 Next
@@ -788,5 +788,13 @@ Partial Module ketugou
 
         Exit Function
 
+    End Function
+
+    ' Returns the loaded index for an incoming index, or the index itself when it has no entry.
+    Private Function MapMerIdx(ByVal dic As Dictionary(Of Integer, Integer), ByVal idx As Integer) As Integer
+        If Not dic Is Nothing AndAlso dic.ContainsKey(idx) Then
+            Return dic(idx)
+        End If
+        Return idx
     End Function
 End Module
