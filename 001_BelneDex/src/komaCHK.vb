@@ -393,7 +393,7 @@ Module komaCHK
                                             Next
                                             If jok1 = 1 Then
                                                 For ih2 = 1 To Sentaku(id).intCRLTMAX                   ''対象の科目があれば
-                                                    If Sentaku(id).CRLT(ih2).intL = kamide1 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih).intC > 0 And Sentaku(id).CRLT(ih).intR > 0 And Sentaku(id).CRLT(ih).intT > 0 Then
+                                                    If Sentaku(id).CRLT(ih2).intL = kamide1 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih2).intC > 0 And Sentaku(id).CRLT(ih2).intR > 0 And Sentaku(id).CRLT(ih2).intT > 0 Then
                                                         jok2 = 1
                                                         Exit For
                                                     End If
@@ -436,7 +436,7 @@ Module komaCHK
                                             Next
                                             If jok1 = 1 Then
                                                 For ih2 = 1 To Sentaku(id).intCRLTMAX                         ''対象の科目があれば
-                                                    If Sentaku(id).CRLT(ih2).intL = kamide2 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih).intC > 0 And Sentaku(id).CRLT(ih).intR > 0 And Sentaku(id).CRLT(ih).intT > 0 Then
+                                                    If Sentaku(id).CRLT(ih2).intL = kamide2 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih2).intC > 0 And Sentaku(id).CRLT(ih2).intR > 0 And Sentaku(id).CRLT(ih2).intT > 0 Then
                                                         jok2 = 1
                                                         Exit For
                                                     End If
@@ -479,7 +479,7 @@ Module komaCHK
                                             Next
                                             If jok1 = 1 Then
                                                 For ih2 = 1 To Sentaku(id).intCRLTMAX                         ''対象の科目があれば
-                                                    If Sentaku(id).CRLT(ih2).intL = kamide3 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih).intC > 0 And Sentaku(id).CRLT(ih).intR > 0 And Sentaku(id).CRLT(ih).intT > 0 Then
+                                                    If Sentaku(id).CRLT(ih2).intL = kamide3 And Mid(Sentaku(id).CRLT(ih2).jFlg, ll, 1) = "○" And Sentaku(id).CRLT(ih2).intC > 0 And Sentaku(id).CRLT(ih2).intR > 0 And Sentaku(id).CRLT(ih2).intT > 0 Then
                                                         jok2 = 1
                                                         Exit For
                                                     End If
@@ -508,7 +508,6 @@ Module komaCHK
                             End If
                         End If
                     End If
-                Next
 
                 If gintONAJIJS > 0 Then
                     If SSjCNT > gintDay Then
@@ -531,6 +530,8 @@ Module komaCHK
                         End If
                     End If
                 End If
+
+                Next
 
                 ' DoEvents once per class lets the window repaint during a long check.
                 System.Windows.Forms.Application.DoEvents()
@@ -589,6 +590,7 @@ Module komaCHK
             Next
             ' The lambda appends to strbck rather than to the text box.
             Dim strbck As String = fmLOG.Instance.Text1.Text
+            Dim strbckLock As New Object
             ' The upper bound of Parallel.For is exclusive, hence gintLesson + 1. Lessons run in
             ' no fixed order, so the order of messages between lessons can vary.
             Parallel.For(1, gintLesson + 1, Sub(LL)
@@ -596,7 +598,7 @@ Module komaCHK
                                                 Dim KamCNT As Integer
                                                 Dim strSjKamoku, strSGyoushi As String
                                                 Dim flgC, flgL, flgT As Integer
-                                                Dim jjLL, ihLL As Integer
+                                                Dim jjLL, ihLL, iiLL As Integer
                                                 For idLL As Integer = 1 To gintClass
                                                     jyugyosu = 0
                                                     KamCNT = 0
@@ -629,8 +631,8 @@ Module komaCHK
                                                         ' class, some the teacher and some the lesson; these
                                                         ' can be different members.
                                                         If flgC = 1 AndAlso flgT = 1 AndAlso flgL = 1 Then
-                                                            For ii = 1 To Sentaku(yyy).numMAX
-                                                                If Sentaku(yyy).intJnum(ii) = Sentaku(yyy).intKnum(ii) Then KamCNT += 1
+                                                            For iiLL = 1 To Sentaku(yyy).numMAX
+                                                                If Sentaku(yyy).intJnum(iiLL) = Sentaku(yyy).intKnum(iiLL) Then KamCNT += 1
                                                             Next
                                                             If strSjKamoku = "" Then
                                                                 strSjKamoku = strSjKamoku & Trim(Sentaku(yyy).strName)
@@ -640,6 +642,7 @@ Module komaCHK
                                                         End If
                                                     Next
 
+                                                    SyncLock strbckLock
                                                     If gintONAJIJS > 0 Then
                                                         ' gintDay > PerDayCnt keeps teachers who have a
                                                         ' matching period on every day out of this report.
@@ -662,6 +665,7 @@ Module komaCHK
                                                             End If
                                                         End If
                                                     End If
+                                                    End SyncLock
 
                                                 Next
                                             End Sub)
@@ -751,14 +755,14 @@ Module komaCHK
         Next
 
         ' slen starts at the block length and grows by one for each teacher period with a 10s,
-        ' 20s, 30s or 40s code. The walk goes back from iH and forward from iH + jLen, and stops
+        ' 20s, 30s or 40s code. The walk goes back from iH - 1 and forward from iH + jLen, and stops
         ' at a 0, 1, 90, 91 or 99 code. Any other code neither stops the walk nor adds to slen.
         ' retstrS and retstrE end at the first and last period reached.
         slen = jLen
         retstrS = iH
         retstrE = iH + jLen - 1
         If iH > 1 Then
-            For i = iH To 1 Step -1
+            For i = iH - 1 To 1 Step -1
                 Select Case Teach(t).iOPT.iNM(iD, i)
                     Case 20, 21, 22, 23, 40, 41, 42, 43
                         slen += 1
@@ -2187,12 +2191,12 @@ Module komaCHK
                                     End If
                                 End If                                   ''-12.11- _14.1.20_
                                 If InClass2020(c).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11---_14.1.20_
-                                    ' While the survivor count is below 10, Math.Sign(ya_(0) - 10)
-                                    ' is -1, so this adds one. At 10 the sign is 0 and the count
-                                    ' stays there. Example: 3 becomes 4, and 10 stays 10. At most
-                                    ' ten survivor positions are recorded, so ya_(ya_(0)) stays
-                                    ' inside ya_, which is sized 20.
-                                    ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11---_14.1.20_
+                                    ' While the survivor count is below 20, Math.Sign(ya_(0) - 20)
+                                    ' is -1, so this adds one. At 20 the sign is 0 and the count
+                                    ' stays there. Example: 3 becomes 4, and 20 stays 20. At most
+                                    ' twenty survivor positions are recorded, as many as a cell
+                                    ' holds, so ya_(ya_(0)) stays inside ya_, which is sized 20.
+                                    ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11---_14.1.20_
                                     ya_(ya_(0)) = y2 ''2013/01/16 ''-12.11---_14.1.20_
                                 End If  ''-12.11---_14.1.20_
                             Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2208,6 +2212,7 @@ Module komaCHK
                                     InClass2020(c).DDHH(i)(j).intHOPT(y2) = InClass2020(c).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- ''-13.11- _14.1.20_
                                 Next  ''-13.11--_14.1.20_
                             End If ''-13.11--_14.1.20_
+                            InClass2020(c).DDHH(i)(j).intNum(0) = ya_(0)
                         End If  ''-9.12- ''-12.11- _14.1.20_
                     End If
                     If r > 0 Then   ''-11.11--
@@ -2221,7 +2226,7 @@ Module komaCHK
                                     End If
                                 End If  ''-12.11---_14.1.20_
                                 If InRoom2020(r).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                    ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                    ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                     ya_(ya_(0)) = y2 ''2013/01/16 ''-12.11- _14.1.20_
                                 End If  ''-12.11- _14.1.20_
                             Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2233,6 +2238,7 @@ Module komaCHK
                                     InRoom2020(r).DDHH(i)(j).intHOPT(y2) = InRoom2020(r).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11---_14.1.20_
                                 Next  ''-13.11- _14.1.20_
                             End If  ''-13.11- _14.1.20_
+                            InRoom2020(r).DDHH(i)(j).intNum(0) = ya_(0)
                         End If  ''-12.11- ''-12.11- _14.1.20_
                     End If
                     If l > 0 Then   ''-11.11--
@@ -2246,7 +2252,7 @@ Module komaCHK
                                     End If
                                 End If  '' _14.1.20_
                                 If InLesson2020(l).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                    ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                    ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                     ya_(ya_(0)) = y2 ''2013/01/16 ''-13.11- _14.1.20_
                                 End If  ''-12.11- _14.1.20_
                             Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2258,6 +2264,7 @@ Module komaCHK
                                     InLesson2020(l).DDHH(i)(j).intHOPT(y2) = InLesson2020(l).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- _14.1.20_
                                 Next  ''-13.11- _14.1.20_
                             End If  ''-13.11- _14.1.20_
+                            InLesson2020(l).DDHH(i)(j).intNum(0) = ya_(0)
                         End If  ''-12.11- _14.1.20_
                     End If
                     If t > 0 Then   ''-11.11--
@@ -2271,7 +2278,7 @@ Module komaCHK
                                     End If
                                 End If  '' _14.1.20_
                                 If InTeach2020(t).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11---_14.1.20_
-                                    ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                    ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                     ya_(ya_(0)) = y2 ''2013/01/16 ''-13.11- _14.1.20_
                                 End If  ''-12.11- _14.1.20_
                             Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2283,6 +2290,7 @@ Module komaCHK
                                     InTeach2020(t).DDHH(i)(j).intHOPT(y2) = InTeach2020(t).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- _14.1.20_
                                 Next  ''-13.11- _14.1.20_
                             End If  ''-13.11- _14.1.20_
+                            InTeach2020(t).DDHH(i)(j).intNum(0) = ya_(0)
                         End If  ''-12.11- _14.1.20_
                     End If
                 End If
@@ -2350,7 +2358,7 @@ Module komaCHK
                                         End If
                                     End If  '' _14.1.20_
                                     If InClass2020(c).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                        ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                        ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                         ya_(ya_(0)) = y2 ''2013/01/16 ''-13.11- _14.1.20_
                                     End If  ''-12.11- _14.1.20_
                                 Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2362,6 +2370,7 @@ Module komaCHK
                                         InClass2020(c).DDHH(i)(j).intHOPT(y2) = InClass2020(c).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- ''-13.11- _14.1.20_
                                     Next  ''-13.11--_14.1.20_
                                 End If  ''-13.11- _14.1.20_
+                                InClass2020(c).DDHH(i)(j).intNum(0) = ya_(0)
                             End If  ''-9.12- ''-12.11- _14.1.20_
                         End If
                         If r > 0 Then   ''-11.11--
@@ -2375,7 +2384,7 @@ Module komaCHK
                                         End If
                                     End If  ''-12.11---_14.1.20_
                                     If InRoom2020(r).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                        ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                        ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                         ya_(ya_(0)) = y2 ''2013/01/16 ''-12.11- _14.1.20_
                                     End If  ''-12.11- _14.1.20_
                                 Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2387,6 +2396,7 @@ Module komaCHK
                                         InRoom2020(r).DDHH(i)(j).intHOPT(y2) = InRoom2020(r).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11---_14.1.20_
                                     Next  ''-13.11- _14.1.20_
                                 End If  ''-13.11- _14.1.20_
+                                InRoom2020(r).DDHH(i)(j).intNum(0) = ya_(0)
                             End If  ''-12.11- ''-12.11- _14.1.20_
                         End If
                         If l > 0 Then   ''-11.11--
@@ -2400,7 +2410,7 @@ Module komaCHK
                                         End If
                                     End If  '' _14.1.20_
                                     If InLesson2020(l).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                        ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                        ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                         ya_(ya_(0)) = y2 ''2013/01/16 ''-13.11- _14.1.20_
                                     End If  ''-12.11- _14.1.20_
                                 Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2412,6 +2422,7 @@ Module komaCHK
                                         InLesson2020(l).DDHH(i)(j).intHOPT(y2) = InLesson2020(l).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- _14.1.20_
                                     Next  ''-13.11- _14.1.20_
                                 End If  ''-13.11- _14.1.20_
+                                InLesson2020(l).DDHH(i)(j).intNum(0) = ya_(0)
                             End If  ''-12.11- _14.1.20_
                         End If
                         If t > 0 Then   ''-11.11--
@@ -2425,7 +2436,7 @@ Module komaCHK
                                         End If
                                     End If  '' _14.1.20_
                                     If InTeach2020(t).DDHH(i)(j).intNum(y2) > 0 Then ''-12.11- _14.1.20_
-                                        ya_(0) -= Math.Sign(ya_(0) - 10) ''-9.12- ''-12.11- _14.1.20_
+                                        ya_(0) -= Math.Sign(ya_(0) - 20) ''-9.12- ''-12.11- _14.1.20_
                                         ya_(ya_(0)) = y2 ''2013/01/16 ''-13.11- _14.1.20_
                                     End If  ''-12.11- _14.1.20_
                                 Next  ''-9.12- ''-12.11- _14.1.20_
@@ -2437,6 +2448,7 @@ Module komaCHK
                                         InTeach2020(t).DDHH(i)(j).intHOPT(y2) = InTeach2020(t).DDHH(i)(j).intHOPT(ya_(y2)) ''-13.11- _14.1.20_
                                     Next  ''-13.11- _14.1.20_
                                 End If  ''-13.11- _14.1.20_
+                                InTeach2020(t).DDHH(i)(j).intNum(0) = ya_(0)
                             End If  ''-12.11- _14.1.20_
                         End If
                     End If
