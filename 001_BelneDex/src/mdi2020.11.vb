@@ -295,13 +295,14 @@ Partial Public Class mdi2020
             MainAndSub.sJSSETALL(False)
             MainAndSub.sfrmPaintALL()
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly, "通常授業の選択授業への変換")
+            MainAndSub.sfrmPaintALL()
         End Try
     End Sub
 #Region "TRYUPDATE"
     ''' <summary>
     ''' CallUpdater runs only when gstrAplPath names an existing folder. Any exception it raises is
-    ''' discarded without a message.
+    ''' shown in a message.
     ''' </summary>
     Private Sub menuTryUpdate_Click(sender As Object, e As EventArgs) Handles menuTryUpdate.Click
         Dim r As ProcessStartInfo = New ProcessStartInfo()
@@ -310,7 +311,7 @@ Partial Public Class mdi2020
                 Try
                     CallUpdater()
                 Catch ex As Exception
-
+                    MsgBox(ex.Message, MsgBoxStyle.OkOnly, "確認")
                 End Try
             End If
         End If
