@@ -483,7 +483,9 @@ Partial Public Class mdi2020
 
         popLINS.Text = "新規挿入"
         popupDEF1.cutLFLG = 0
-        InLesson2020(popupDEF1.popLesson.intNum) = New TblIN2020(True)
+        If Lesson(popupDEF1.popLINDEX).intNum <> saveINUM Then
+            InLesson2020(popupDEF1.popLesson.intNum) = New TblIN2020(True)
+        End If
         ReNumLesson()
         sfrmPaintALL()
     End Sub
