@@ -109,9 +109,6 @@ Partial Public Class mdi2020
         popTINS.Text = "新規挿入"
         cutTFLG = 0
 
-        ' Resets the slot addressed by the source record's intNum. When that equals popTINDEX, it
-        ' discards the InTeach2020 set just above.
-        InTeach2020(popTeach.intNum) = New TblIN2020(True)
         ReNumTeach()
         ' ''教師画面のフォーム更新
         sfrmPaintALL()
