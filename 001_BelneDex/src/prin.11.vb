@@ -57,9 +57,9 @@ Partial Module prin
         '//ヨコの大きさをフォントサイズにする。横の大きさが先に決まる
         gintIFontSize = ((PPEV.PageBounds.Width - gintRPriterYokoyo * 56.7 / (gintDay + 2 - (gintPrintNPP = 4) - (gintPrintNPP = 6) - (gintPrintNPP = 8)) - 60) / gintLetters - 0.5) / 21 '//とりうるフォントの大きさを計算することもできる
         If gintPageSizeFlg = 1 And (gintPrintNPP = 4 Or gintPrintNPP = 6 Or gintPrintNPP = 8) Then gintIFontSize = gintIFontSize / 2.2
-        ' Abs keeps the height limit positive even when the fixed deductions exceed the page
-        ' height.
-        Letters = Math.Abs((PPEV.PageBounds.Height - gintRPriterTateyo * 86.7 - (gintHour + 1) * 37.8 * lcnt2 / (gintHour + 2 - (gintPrintNPP = 4) - (gintPrintNPP = 6) - (gintPrintNPP = 8)) - 2) / lcnt2 - 1) / 21
+        ' When the fixed deductions exceed the page height the limit goes negative and the
+        ' 0.6 floor below applies.
+        Letters = ((PPEV.PageBounds.Height - gintRPriterTateyo * 86.7 - (gintHour + 1) * 37.8 * lcnt2 / (gintHour + 2 - (gintPrintNPP = 4) - (gintPrintNPP = 6) - (gintPrintNPP = 8)) - 2) / lcnt2 - 1) / 21
         If gintPageSizeFlg = 1 And gintPrintNPP = 6 Then Letters = Letters / 3.3
         If gintPageSizeFlg = 1 And gintPrintNPP = 8 Then Letters = Letters / 4.5
 
@@ -159,6 +159,7 @@ Partial Module prin
         '//        UPGRADE_WARNING: オブジェクト PPEV.Margins の構成を Single から Int に変更する必要があります。 詳細は 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm' をクリックしてください。
         PPEV.PageSettings.Margins.Left = gintRPriterYokoyo / 0.254
 
+        PPen.Dispose()
         PPen = New Pen(Color.Black, PFont.Size / 33 + AddWidth)
         gintzahyoY = gintIFontSize * 1.333 '//フォントサイズセット後の１行のサイズ
         gintzahyoX = gintIFontSize * 1.333 '//フォントサイズセット後の１行のサイズ
@@ -266,6 +267,7 @@ L0:
         Next I
 
         WKintPrnTBL(0).iJUN = 0
+        gintPrnTjunMax = 0
 
         ' This walks print orders 1 upward. The first order with no item sets the stop flag in
         ' slot 0, and every later order is cleared. With 4 items ordered 1, 2, 4 and 5, the 5 is
@@ -286,9 +288,9 @@ L0:
                 ' setting the stop flag.
                 FLG = FResintCMPInHn(KindsofType, WKintPrnTBL(I).iNum)
                 If FLG = 0 Then
-                    WKintPrnTBL(I).iNum = 0
                     GintPrnTBL(WKintPrnTBL(I).iNum).iJUN = 0
                     GintPrnTBL(WKintPrnTBL(I).iNum).FLG = 0
+                    WKintPrnTBL(I).iNum = 0
                 Else
                     If WKintPrnTBL(I).iNum = 0 Then
                         WKintPrnTBL(0).iJUN = 1
@@ -432,12 +434,12 @@ L0:
                     Exit Sub
                 End Try
 
-                ' The line width is recalculated from the resolution Kind of a fresh
-                ' PrinterSettings. Kind values of 600 and 1200 or more give heavier rules.
+                ' The line width is recalculated from the horizontal dpi of a fresh
+                ' PrinterSettings. Resolutions of 600 and 1200 dpi or more give heavier rules.
                 AddWidth = 0 + gintPrintKei * 3 * gintPrintKeiMulti
                 If gintPrinter Then
-                    If GBolPrinterSet AndAlso BWKPrinterSet.DefaultPageSettings.PrinterResolution.Kind >= 600 Then
-                        If BWKPrinterSet.DefaultPageSettings.PrinterResolution.Kind >= 1200 Then
+                    If GBolPrinterSet AndAlso BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 600 Then
+                        If BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 1200 Then
                             AddWidth = 3 + gintPrintKei * 10 * gintPrintKeiMulti
                         Else
                             AddWidth = 1 + gintPrintKei * 4 * gintPrintKeiMulti
@@ -468,6 +470,7 @@ L0:
                         gintSenClsflg = gintCSVSenClsflg
                         gintSenMeiflg = gintCSVSenMeiflg
                         gintTateFlg = gintCSVTateFlg
+                        Try
                         Select Case gintPrnBANGO
                             Case 1
                                 prnTeaOptF()
@@ -551,6 +554,7 @@ L0:
                             Case 9
                                 '// 時間割表ファイル出力
                         End Select
+                        Finally
                         gintprnRYAKU = CShort(BWKRYAKU)
                         gintLetters = BWKLetter
                         intLetters = BWKintLetter
@@ -558,6 +562,7 @@ L0:
                         gintSenClsflg = BWKSenClsflg
                         gintSenMeiflg = BWKSenMeiFlg
                         gintTateFlg = BWKTateFlg
+                        End Try
                     Else
                         Dim BWKint As Integer
                         BWKint = 0
@@ -590,10 +595,10 @@ L0:
         If gintPrinter Then
             'デフォルトのプリンタを取得
             BWKPrinterSet = mdi2020.Instance.pdPrinter.PrinterSettings
-            ' PrinterResolutions(0) is the first listed resolution and must exist. Preview uses
+            ' The printer's current resolution in dpi is used. Preview uses
             ' the same printer's value so that preview line weights match print.
-            If BWKPrinterSet.PrinterResolutions(0).Kind >= 600 Then
-                If BWKPrinterSet.PrinterResolutions(0).Kind >= 1200 Then
+            If BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 600 Then
+                If BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 1200 Then
                     AddWidth = 3 + gintPrintKei * 10 * gintPrintKeiMulti
                 Else
                     AddWidth = 1 + gintPrintKei * 4 * gintPrintKeiMulti
@@ -608,8 +613,8 @@ L0:
 
         Else
             BWKPrinterSet = mdi2020.Instance.pdPrinter.PrinterSettings
-            If BWKPrinterSet.PrinterResolutions(0).Kind >= 600 Then
-                If BWKPrinterSet.PrinterResolutions(0).Kind >= 1200 Then
+            If BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 600 Then
+                If BWKPrinterSet.DefaultPageSettings.PrinterResolution.X >= 1200 Then
                     AddWidth = 3 + gintPrintKei * 10 * gintPrintKeiMulti
                 Else
                     AddWidth = 1 + gintPrintKei * 4 * gintPrintKeiMulti
