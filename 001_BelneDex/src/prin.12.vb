@@ -111,7 +111,7 @@ Partial Module prin
                 PrintXY.Y = gintzahyoY * i
                 PrintXY = PrintXY + kaishiSNG
                 X.DrawString("先生名　　　", PFont, PBrush, PrintXY.X, PrintXY.Y)
-                PrintXY.X = gintzahyoX * 1
+                PrintXY.X = gintzahyoX * 20
                 PrintXY.Y = gintzahyoY * i
                 PrintXY = PrintXY + kaishiSNG
                 X.DrawString("科目名　", PFont, PBrush, PrintXY.X, PrintXY.Y)
@@ -216,7 +216,7 @@ Partial Module prin
                         PrintXY.Y = gintzahyoY * i
                         PrintXY = PrintXY + kaishiSNG
                         X.DrawString("先生名　　　", PFont, PBrush, PrintXY.X, PrintXY.Y)
-                        PrintXY.X = gintzahyoX * 1
+                        PrintXY.X = gintzahyoX * 20
                         PrintXY.Y = gintzahyoY * i
                         PrintXY = PrintXY + kaishiSNG
                         X.DrawString("科目名　", PFont, PBrush, PrintXY.X, PrintXY.Y)
@@ -313,7 +313,7 @@ Partial Module prin
                         prnTColorSet(X, NOKORI(s).intT)
                         X.DrawString(Trim(Teach(NOKORI(s).intT).strName2), PFont, PBrush, PrintXY.X, PrintXY.Y)
 
-                        PrintXY.X = gintzahyoX * 1
+                        PrintXY.X = gintzahyoX * 20
                         PrintXY.Y = gintzahyoY * i
                         PrintXY = PrintXY + kaishiSNG
                         prnLColorSet(X, NOKORI(s).intL)
@@ -398,7 +398,7 @@ Partial Module prin
                         prnTColorSet(X, NOKORI(s).intT)
                         X.DrawString(Trim(Teach(NOKORI(s).intT).strName2), PFont, PBrush, PrintXY.X, PrintXY.Y)
 
-                        PrintXY.X = gintzahyoX * 1
+                        PrintXY.X = gintzahyoX * 20
                         PrintXY.Y = gintzahyoY * i
                         PrintXY = PrintXY + kaishiSNG
                         prnLColorSet(X, NOKORI(s).intL)
