@@ -374,7 +374,9 @@ Partial Module prin
                             End If
                         Next
                         ' Resets the style set by FontBI before the next slot.
-                        PFont = New Font(PFont.FontFamily, PFont.Size, FontStyle.Regular)
+                        Dim oldSlotFont As Font = PFont
+                        PFont = New Font(oldSlotFont.FontFamily, oldSlotFont.Size, FontStyle.Regular)
+                        oldSlotFont.Dispose()
                     Next
                 Next
 
