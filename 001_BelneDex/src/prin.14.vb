@@ -23,12 +23,12 @@ Partial Module prin
         If gintLetters = 6 Then intLetters = 99      '[intLeter]99で帳票１の名前と曜日を出力するため
         shoriNAME = strFile15
         iFileNo = FreeFile()
-        ' Only FileOpen is covered. Retry in the handler resumes at FileOpen, and the prompt
-        ' repeats for as long as the user picks Retry. Errors raised while writing go to the
-        ' caller.
+        ' FileOpen goes to ErrHandler. Retry in the handler resumes at FileOpen, and the prompt
+        ' repeats for as long as the user picks Retry. Errors raised while writing close the
+        ' file and go to the caller.
         On Error GoTo ErrHandler
         FileOpen(iFileNo, shoriNAME, OpenMode.Output)
-        On Error GoTo 0
+        On Error GoTo WriteErr
 
         sFNAME = "＜先生の授業時間割＞"
         WriteLine(iFileNo, sFNAME)
@@ -151,11 +151,18 @@ Partial Module prin
         End If
 
         FileClose(iFileNo)
+        On Error GoTo 0
         If GBolTextFile Then
             MsgBox(printEnd, MsgBoxStyle.OkOnly, "終了")
         End If
 
         Exit Sub
+
+WriteErr:
+
+        Dim exWrite As Exception = Err.GetException()
+        FileClose(iFileNo)
+        Throw exWrite
 
 ErrHandler:
 
