@@ -11,7 +11,6 @@ Partial Module prin
     'クラス選択時のクラス別授業計画を出力 *****************
     Public Sub prnClsKekaDisp(ByRef PPEV As System.Drawing.Printing.PrintPageEventArgs, ByRef ViewPage As Integer)
         On Error GoTo Label_Err1
-        On Error GoTo 0
         '------------------------------------------------------------------------------------------
         'クラスを選択した場合のクラス別に計画を印刷する
         '------------------------------------------------------------------------------------------
@@ -40,6 +39,7 @@ Partial Module prin
         Dim strSTR As String
         Dim itot As Integer
         Dim bCMT As Boolean
+        Dim MadeFont As Font = Nothing
 
         gintPrintPage = 1
         RypF = PFont.Size
@@ -73,12 +73,12 @@ Partial Module prin
                     ' give (827 - 25.4) / 6 + 25.4 = 159.0.
                     PrintXY.X = ((PPEV.PageBounds.Width - (PPEV.PageSettings.Margins.Left * 0.254)) / 6) + (PPEV.PageSettings.Margins.Left * 0.254)
                     PrintXY.Y = PTOP
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style), MadeFont)
                     ' Each character is counted as one font size wide. The size drops by 20% until
                     ' the title fits in 80% of the page width. A 50-character title at size 20 on
                     ' a width of 827 goes 20, 16, 12.8. An empty title never shrinks.
                     While PFont.Size * Len(gstrTitles) * 1 > PPEV.PageBounds.Width * 0.8
-                        PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+                        sPFontSet(New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style), MadeFont)
                     End While
 
                     ' Kept for the total and comment lines. It is only updated when this header
@@ -96,7 +96,7 @@ Partial Module prin
                     Else
 
                     End If
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style), MadeFont)
                     ' Same scaling, placed at four fifths of the remaining width: 641.28 + 25.4 =
                     ' 666.68 with the numbers above.
                     PrintXY.X = ((PPEV.PageBounds.Width - (PPEV.PageSettings.Margins.Left * 0.254)) / 5 * 4) + (PPEV.PageSettings.Margins.Left * 0.254)
@@ -121,7 +121,7 @@ Partial Module prin
                     Else
                         PTOP = PTOP + (gintzahyoY / 2)
                     End If
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style), MadeFont)
                 End If
                 ' Cells are gintzahyoX*gintLetters+2 wide and gintzahyoY*intZZ+2 high, which is 42
                 ' by 38 with the numbers used below. The grid starts one row below PTOP.
@@ -384,7 +384,7 @@ Partial Module prin
                 ' The body size is saved so the footer can use the title size. It is restored
                 ' after the footer.
                 gBakFontSize = PFont.Size
-                PFont = New Font(PFont.FontFamily, gHEADFontSize, PFont.Style)
+                sPFontSet(New Font(PFont.FontFamily, gHEADFontSize, PFont.Style), MadeFont)
                 PrintXY.X = PrintX + (gintzahyoX)
                 ' The footer sits one row below the last period. With gintPrnHmax 6, Y is 7*38 +
                 ' 12 + 100 + 1 = 379.
@@ -447,7 +447,7 @@ Partial Module prin
 
                 End If
                 ' Restores the saved body size so the next class's cells are drawn with it.
-                PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+                sPFontSet(New Font(PFont.FontFamily, gBakFontSize, PFont.Style), MadeFont)
                 itot = 0   '1時間の合計を求めるに０セット
             Next
         Else
@@ -473,6 +473,14 @@ Label_End:
         Else
         End If
 
+    End Sub
+
+    'このプロシージャで作成したフォントのみ、置き換え時に破棄する
+    Private Sub sPFontSet(ByVal NewFont As Font, ByRef MadeFont As Font)
+        Dim OldFont As Font = PFont
+        PFont = NewFont
+        If Not MadeFont Is Nothing AndAlso OldFont Is MadeFont Then OldFont.Dispose()
+        MadeFont = NewFont
     End Sub
 
 End Module
