@@ -213,10 +213,11 @@ L0:
         Print(intFileNo, "<p>＜クラスの授業時間割＞　<A href=""" & Define.gstrHTMLHome & """>戻る</A><br>")
         intLinkCnt = 0
         strZoku = ""
-        ' The top index lists every selected class, whatever its FLG value.
+        ' The top index lists only the selected classes whose FLG is 1, as only those get a table.
         For intIdx = 1 To WKintPrnOptClass(0).iNum
             intClass = WKintPrnOptClass(intIdx).iNum
             intClsCount = intClsCount + 1
+            If gintPrnOptClass(intClass).FLG = 1 Then
             ' A new paragraph starts after every 10 links and whenever strZoku1 changes from the
             ' previous class, so classes are grouped by that field; 25 classes with the same
             ' strZoku1 give breaks before the 11th and 21st.
@@ -229,6 +230,7 @@ L0:
             ' Links target anchors named by the trimmed class name, matching the NAME written for
             ' each table.
             Print(intFileNo, "<A href=""#" & Trim(Define.Class_Renamed(intClass).strName) & """>" & Trim(Define.Class_Renamed(intClass).strName) & "</A>　")
+            End If
         Next intIdx
         PrintLine(intFileNo, "<br>")
         strDay = New String() {"", "", "", "", "", "", "", "", "", "", "", "", "", "", ""}
