@@ -78,10 +78,12 @@ Partial Module prin
         str = ""
         For ii = 1 To WKintPrnOptClass(0).iNum
             i2 = WKintPrnOptClass(ii).iNum
-            cnt = cnt + 1
-            ' Right keeps three digits: cnt 7 gives "007", and cnt 1000 would give "000", the
-            ' menu's own name.
-            PrintLine(f, "<A href=" & VB.Chr(34) & nam & Right("000" & Trim(cnt), 3) & "." & ext & VB.Chr(34) & " target=" & VB.Chr(34) & "mainA" & VB.Chr(34) & ">" & Trim(Class_Renamed(i2).strName) & "</A><br>")
+            If gintPrnOptClass(i2).FLG = 1 Then
+                cnt = cnt + 1
+                ' Right keeps three digits: cnt 7 gives "007", and cnt 1000 would give "000", the
+                ' menu's own name.
+                PrintLine(f, "<A href=" & VB.Chr(34) & nam & Right("000" & Trim(cnt), 3) & "." & ext & VB.Chr(34) & " target=" & VB.Chr(34) & "mainA" & VB.Chr(34) & ">" & Trim(Class_Renamed(i2).strName) & "</A><br>")
+            End If
         Next ii
         PrintLine(f, "<br>")
         Print(f, "　" & "<A href=" & VB.Chr(34) & gstrHTMLHome & VB.Chr(34) & "target=" & VB.Chr(34) & "_top" & VB.Chr(34) & ">戻る</A><br><p>")
@@ -229,6 +231,7 @@ NoPrint: 'エラー処理開始（Err.Numberの値で条件分岐）
             Case Else
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation, "エラー")
         End Select 'エラー処理終了
+        FileClose(f)
     End Sub
 
 End Module
