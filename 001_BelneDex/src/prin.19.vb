@@ -49,10 +49,11 @@ Partial Module prin
         intCount = 0
         strZoku = ""
         ' Entry 0 holds the count of listed rooms, and entries 1 to that count hold indexes into
-        ' Room. This top list links every listed room, whatever its FLG.
+        ' Room. This top list links only listed rooms with FLG 1, the same ones that get a table.
         For intIdx = 1 To WKintPrnOptRoom(0).iNum
             intRoom = WKintPrnOptRoom(intIdx).iNum
             intRoomCnt = intRoomCnt + 1
+            If gintPrnOptRoom(intRoom).FLG = 1 Then
             ' A new paragraph starts after every 10 links, or when the room's category changes
             ' from the previous one.
             If intCount >= 10 Or strZoku <> Room(intRoom).strZoku1 Then
@@ -62,6 +63,7 @@ Partial Module prin
             intCount = intCount + 1
             strZoku = Room(intRoom).strZoku1
             Print(intFileNo, "<A href=""#" & Trim(Room(intRoom).strName) & """>" & Trim(Room(intRoom).strName) & "</A>　")
+            End If
         Next intIdx
         PrintLine(intFileNo, "<br>")
 
