@@ -44,12 +44,12 @@ Partial Module prin
         strFILH = strPathName
         FileNum = FreeFile()
 
-        ' The handler covers only FileOpen. It is switched off again right after, so errors while
-        ' writing are not routed to ErrHandler.
+        ' The handler covers FileOpen and stays on while this file is written, so errors while
+        ' writing are routed to ErrHandler.
         On Error GoTo ErrHandler
         FileOpen(FileNum, strFILH, OpenMode.Output)
 
-        On Error GoTo 0
+        On Error GoTo ErrHandler
         PrintLine(FileNum, "<html>")
         PrintLine(FileNum, "<head>")
         PrintLine(FileNum, "<Title>＜教室の授業時間割＞</Title>")
@@ -72,7 +72,7 @@ Partial Module prin
         On Error GoTo ErrHandler
         FileOpen(FileNum, strFILH, OpenMode.Output)
 
-        On Error GoTo 0
+        On Error GoTo ErrHandler
         PrintLine(FileNum, "<html>")
         PrintLine(FileNum, "<head>")
         PrintLine(FileNum, "<Title>＜教室の授業時間割＞</Title>")
@@ -87,11 +87,12 @@ Partial Module prin
         For II = 1 To WKintPrnOptRoom(0).iNum
 
             KS = WKintPrnOptRoom(II).iNum
-            N = N + 1
-            ' A link's number is the room's position in WKintPrnOptRoom. The page loop below
-            ' numbers only rooms with FLG = 1, so the two match only when every listed room has
-            ' that flag.
-            PrintLine(FileNum, "<A href=""" & sday & Microsoft.VisualBasic.Right("000" & Trim(N), 3) & "." & cday & """ target=""mainA"">" & Trim(Room(KS).strName) & "</A><br>")
+            ' A link's number counts only rooms with FLG = 1, the same way the page loop below
+            ' numbers its pages.
+            If gintPrnOptRoom(KS).FLG = 1 Then
+                N = N + 1
+                PrintLine(FileNum, "<A href=""" & sday & Microsoft.VisualBasic.Right("000" & Trim(N), 3) & "." & cday & """ target=""mainA"">" & Trim(Room(KS).strName) & "</A><br>")
+            End If
         Next II
 
         PrintLine(FileNum, "<br>")
@@ -140,7 +141,7 @@ Partial Module prin
                 On Error GoTo ErrHandler
                 FileOpen(FileNum, strFILH, OpenMode.Output)
 
-                On Error GoTo 0
+                On Error GoTo ErrHandler
                 PrintLine(FileNum, "<html>")
                 PrintLine(FileNum, "<head>")
                 PrintLine(FileNum, "<Title>＜教室の授業時間割＞</Title>")
@@ -225,7 +226,7 @@ ErrHandler:
                 MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "エラー")
             Case 70   '書き込み禁止ドライブ内のファイルを書き込もうとした時や、PC上のファイルが読み込み禁止の場合に発生する
                 If MsgBox("ディスクに書き込みできません。", MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then
-                    ' Resume runs the failed FileOpen again. Any other way out of the handler ends
+                    ' Resume runs the failed statement again. Any other way out of the handler ends
                     ' the Sub, so files already written stay and later rooms get no page.
                     Resume
                 End If
@@ -241,6 +242,7 @@ ErrHandler:
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "エラー")
 
         End Select
+        FileClose(FileNum)
 
     End Sub
 
