@@ -225,6 +225,7 @@ ErrorHandler:
             Case Else
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "エラー")
         End Select
+        FileClose(fNo)
     End Sub
 
     ''' <summary>
