@@ -14,8 +14,8 @@ Partial Module prin
 
         gPrint = PPEV.Graphics
 
-        On Error GoTo ErrHandler
         On Error GoTo 0
+        On Error GoTo ErrHandler
 
         Dim myFontSize1 As Single
         myFontSize1 = PFont.Size
