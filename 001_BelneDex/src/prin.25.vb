@@ -371,7 +371,11 @@ FileErr:
 
 
         ' Restores the saved size, so only the title and page number use the shrunk font.
-        PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        If PFont.Size <> gBakFontSize Then
+            Dim shrunkFont As Font = PFont
+            PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            shrunkFont.Dispose()
+        End If
 
         M = 0
         If gintOBIFLG <= 0 Then
