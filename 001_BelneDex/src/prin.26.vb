@@ -313,7 +313,9 @@ Partial Module prin
                             Next ECS
                             ' Rebuilds the font with the configured style after FontBI may have
                             ' changed it; True And 1 = 1 (bold) and True And 2 = 2 (italic).
+                            Dim oldCellFont As System.Drawing.Font = PFont
                             PFont = New System.Drawing.Font(PFont.FontFamily, PFont.SizeInPoints, CType(Math.Abs(1 And gstrRFontBold) Or Math.Abs(2 And gstrRFontItalic), System.Drawing.FontStyle))
+                            oldCellFont.Dispose()
                             ' gintPrintNaname = 1 turns off the diagonal line across empty cells.
                             If gintPrintNaname = 0 Then
                                 If Class_Renamed(icol).iOPT.iNM(n, i) = 0 Or Class_Renamed(icol).iOPT.iNM(n, i) >= 90 Then
