@@ -57,7 +57,7 @@ Partial Module prin
         Dim intPage As Integer
         Dim intNinzu As Integer
         gr = PPEV.Graphics
-        On Error GoTo 0
+        On Error GoTo ErrorProc
         ' The current size is saved so the font can be restored if prnInit fails.
         str = PFont.Size
         gintPrintPage = 1
