@@ -64,7 +64,7 @@ Partial Module prin
         FileOpen(FNum, strFile, OpenMode.Output)
 
         ' Only FileOpen is trapped; errors while writing are not routed to errHand.
-        On Error GoTo 0
+        On Error GoTo errWrite
 
         'CSV形式でファイルに書き込み
         WriteLine(FNum, "＜先生の授業時間割一覧＞")        'タイトル
@@ -267,6 +267,10 @@ Partial Module prin
             MsgBox(printEnd, , "終了")
         End If
         Exit Sub
+errWrite:
+        Dim exWrite As Exception = Err.GetException()
+        FileClose(FNum)
+        Throw exWrite
 errHand:
 
         Select Case Err.Number
@@ -346,7 +350,7 @@ errHand:
 
         ' フォントサイズを自動調整する
         Do While (PFont.Size * ((Len(gstrTitles) + 12)) * 1) > (PPEV.PageBounds.Width * 0.8)
-            PFont = New System.Drawing.Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+            SetPFontSize(PFont.Size * 0.8F)
         Loop
         gHEADFontSize = PFont.Size
 
@@ -370,7 +374,7 @@ errHand:
                 g.DrawString(gintPrintPage & "ページ", PFont, PBrush, PrintXY.X, PrintXY.Y)    'タイトル
             End If
         End If
-        PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        SetPFontSize(gBakFontSize)
         '科目名称
         PrintXY.X = 1
         ' With more than one line per period the header is a line taller, so the caption moves
@@ -384,13 +388,13 @@ errHand:
         ' The teacher caption is drawn only when the label column is wider than two letters. When
         ' it is hidden, ideographic spaces are drawn in its place.
         If gintLetters > 2 Then
-            PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            SetPFontSize(gBakFontSize)
             If (gintNNoPage = 0) Or ((gintNNoPage <> 0) And gintNNoPageT <> 0) Then    '「画面表示」・「１ページ目に印字」・「ページをクリックしたモニタ」
                 g.DrawString("先生名", PFont, PBrush, PrintXY.X, PrintXY.Y)
             Else
                 g.DrawString("　　　", PFont, PBrush, PrintXY.X, PrintXY.Y)
             End If
-            PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            SetPFontSize(gBakFontSize)
         End If
         If i1 > 1 Then
             ' The total row sits one row below the last period row. For i1 > 2 the Boolean
@@ -445,5 +449,11 @@ errHand:
             Next
 
         Next
+    End Sub
+
+    Private Sub SetPFontSize(ByVal sngSize As Single)
+        Dim oldFont As System.Drawing.Font = PFont
+        PFont = New System.Drawing.Font(oldFont.FontFamily, sngSize, oldFont.Style)
+        oldFont.Dispose()
     End Sub
 End Module
