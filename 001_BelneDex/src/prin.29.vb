@@ -234,6 +234,12 @@ Partial Module prin
                         ' elective can give several rows for the same teacher.
                         If Sentaku(ix).CRLT(iy).intT = c Then
                             k = k + 1
+                            If k >= gintprnRowALL Then
+                                If prnTeaOptNextPage(PPEV, Px) Then
+                                    Exit Sub
+                                End If
+                                k = 2
+                            End If
 
                             PrintXY.X = gintzahyoX * 0
                             PrintXY.Y = gintzahyoY * k
@@ -323,6 +329,12 @@ Partial Module prin
                     ' left blank.
                     If JUGYO(ie).CRLT(0).intT = c Then
                         k = k + 1
+                        If k >= gintprnRowALL Then
+                            If prnTeaOptNextPage(PPEV, Px) Then
+                                Exit Sub
+                            End If
+                            k = 2
+                        End If
 
                         PrintXY.X = gintzahyoX * 0
                         PrintXY.Y = gintzahyoY * k
@@ -690,6 +702,34 @@ subTeaJyuPRNFin:
 
 subTeaJyuPRNFin2:
 
+    End Function
+
+    ''' <summary>
+    ''' Starts a new page inside a teacher block and draws the title line. Returns True when
+    ''' printing should end.
+    ''' </summary>
+    Private Function prnTeaOptNextPage(ByRef PPEV As System.Drawing.Printing.PrintPageEventArgs, ByRef Px As Graphics) As Boolean
+        NewP = NewPage(PPEV, Px)
+        If NewP = False And gintPrinter = True And gintPrintRange = PrintRange.SomePages Then
+            If gintPrintPage > gintPrintToPage Then
+                Return True
+            End If
+        ElseIf NewP = False And gintPrinter = False Then
+            Return True
+        End If
+        If prnInit(PPEV) Then
+            Return True
+        End If
+        PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+        PrintXY.X = gintzahyoX
+        PrintXY.Y = 0
+        PrintXY = PrintXY + kaishiSNG
+        Px.DrawString("＜先生の授業設定＞", PFont, PBrush, PrintXY.X, PrintXY.Y)
+        PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 0.254) / 3 * 2 + PPEV.PageSettings.Margins.Left * 0.254
+        PrintXY.Y = 0
+        PrintXY = PrintXY + kaishiSNG
+        Px.DrawString(gintPrintPage & "ページ", PFont, PBrush, PrintXY.X, PrintXY.Y)
+        Return False
     End Function
 
 End Module
