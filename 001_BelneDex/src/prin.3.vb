@@ -87,8 +87,8 @@ Partial Module prin
 
                                     For z = 1 To Define.Sentaku(DH2).intCRLTMAX
 
-                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName) _
-                        Or DY = 2 Then
+                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And (v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName) _
+                        Or DY = 2) Then
 
                                             ' Mojiretsu0 is set once, from the first two names
                                             ' that reach here, and is never reset. Every later
@@ -184,7 +184,7 @@ Partial Module prin
 
                                     For z = 1 To Define.Sentaku(DH2).intCRLTMAX
 
-                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName) Or DY = 2 Then
+                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And (v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName1) Or DY = 2) Then
 
                                             If Mojiretsu0 = "" And v4 <> "" Then
                                                 Mojiretsu0 = fstrSepa(v4, Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName1)
@@ -247,8 +247,8 @@ Partial Module prin
 
                                     For z = 1 To Define.Sentaku(DH2).intCRLTMAX
 
-                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName) _
-                        Or DY = 2 Then
+                                        If Mid(Define.Sentaku(DH2).CRLT(z).jFlg, DH8, 1) = "○" And (v4 <> Trim(Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName2) _
+                        Or DY = 2) Then
 
                                             If Mojiretsu0 = "" And v4 <> "" Then
                                                 Mojiretsu0 = fstrSepa(v4, Define.Class_Renamed(Define.Sentaku(DH2).CRLT(z).intC).strName2)
@@ -452,7 +452,9 @@ Partial Module prin
                 ' fstrJSCH.
                 If DH2 <> DX Then
                     DX = DH2
-                    vv = vv & fstrSenCSV(DH2, 3, DH8, cntFLG, cntT)
+                    x = fstrSenCSV(DH2, 3, DH8, cntFLG, cntT)
+                    vv = vv & x
+                    If Trim(x) <> "" Then DY = 1
                 End If
             Else
 
