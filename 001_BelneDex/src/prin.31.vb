@@ -262,11 +262,11 @@ L_Exit:
         Else
             PN = FreeFile()
 
-            ' Only FileOpen is covered by this handler. Errors while writing are not caught here.
+            ' Only FileOpen is covered by this handler. Errors while writing close the file and are passed on.
             On Error GoTo L_ERR
             ' Output mode replaces any existing file.
             FileOpen(PN, pstrPN, OpenMode.Output, OpenAccess.Default, OpenShare.Default, -1)
-            On Error GoTo 0
+            On Error GoTo L_WERR
 
             WriteLine(PN, "＜選択授業毎の授業設定＞")
             For SenC = 1 To gintSJyugyo
@@ -309,6 +309,7 @@ L_Exit:
             Next SenC
             
             FileClose(PN)
+            On Error GoTo 0
             
             ' The end message is shown only when GBolTextFile is True.
             If GBolTextFile = True Then
@@ -317,6 +318,10 @@ L_Exit:
         End If
 
         Exit Sub
+
+L_WERR:
+        FileClose(PN)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
 L_ERR:
         Select Case Err().Number
