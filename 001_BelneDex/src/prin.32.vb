@@ -7,6 +7,7 @@ Partial Module prin
     Public Sub prnRomKekaDisp(ByRef PPEV As System.Drawing.Printing.PrintPageEventArgs, ByRef ViewPage As Integer)
         Dim j As Integer
         Dim BKPgSize As Single
+        Dim myFont As Font = Nothing
         On Error GoTo Err
         BKPgSize = PFont.Size
         ' The page counter restarts at 1 on every call.
@@ -51,13 +52,13 @@ Partial Module prin
                 PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left) / 6 + PPEV.PageSettings.Margins.Left
                 PrintXY.Y = tofy
 TITLE1:         '先頭　題名１
-                PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                prnRomSetFont(myFont, gintIFontSize * PMRacio)
 Titless1:
                 ' Shrinks the title by 20% per pass until its size times character count fits in
                 ' 80% of the page width. For example, width 850, 20 characters and size 40 gives
                 ' 800 > 680, so the size becomes 32 and 640 fits.
                 If PFont.Size * Microsoft.VisualBasic.Len(gstrTitles) * 1 > PPEV.PageBounds.Width * 0.8 Then
-                    PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+                    prnRomSetFont(myFont, PFont.Size * 0.8F)
                     GoTo Titless1
                 End If
                 gHEADFontSize = PFont.Size
@@ -67,7 +68,7 @@ Titless1:
                         g.DrawString(gstrTitles, PFont, PBrush, PrintXY.X, PrintXY.Y)
                     End If
                 End If
-                PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
+                prnRomSetFont(myFont, gintIFontSize * PMRacio * 0.5F)
                 ' The page number sits four fifths of the way across that width, in a half-size
                 ' font.
                 PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left) / 5 * 4 + tofX
@@ -90,7 +91,7 @@ PRINT_PAGE:
                 Else
                     tofy += gintzahyoY / 2
                 End If
-                PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                prnRomSetFont(myFont, gintIFontSize * PMRacio)
             End If
 
             ' Cell width is gintzahyoX * gintLetters + 2 and cell height is gintzahyoY * lineCnt +
@@ -349,7 +350,7 @@ PRINT_PAGE:
             gBakFontSize = PFont.Size
             ' Totals and remarks use the title font size, and the cell font size is restored
             ' afterwards.
-            PFont = New Font(PFont.FontFamily, gHEADFontSize, PFont.Style)
+            prnRomSetFont(myFont, gHEADFontSize)
             PrintXY.X = tofX + gintzahyoX
             PrintXY.Y = (gintPrnHmax + 1) * (gintzahyoY * lineCnt + 2) + gintzahyoY + tofy + 1
             If gintNNoPage = 0 Then
@@ -376,7 +377,7 @@ PRINT_PAGE:
             Else
                 PrEndXY = New System.Drawing.PointF(kaishiSNG.Width + gintzahyoX, (gintPrnHmax + 1) * (gintzahyoY * lineCnt + 2) + gintzahyoY * 2 + tofy + 1)
             End If
-            PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            prnRomSetFont(myFont, gBakFontSize)
             tt = 0
         Next
 
@@ -405,5 +406,12 @@ Err:
                 Resume
         End Select
         Exit Sub
+    End Sub
+
+    Private Sub prnRomSetFont(ByRef mine As Font, ByVal size As Single)
+        Dim old As Font = PFont
+        PFont = New Font(old.FontFamily, size, old.Style)
+        If old Is mine Then old.Dispose()
+        mine = PFont
     End Sub
 End Module
