@@ -466,7 +466,9 @@ Partial Module prin
 
                         'フォントの種類を決める（小：固定、大：選択）
 
+                        Dim OldFont As Font = PFont
                         PFont = New Font(PFont.FontFamily, PFont.SizeInPoints, CType(CInt(IIf(gstrRFontBold = False, 0, 1)) Or CInt(IIf(gstrRFontItalic = False, 0, 2)), FontStyle))
+                        OldFont.Dispose()
 
                         If gintPrintNaname = 0 Then
                             ' The diagonal is drawn across the cell from its top-left corner to
