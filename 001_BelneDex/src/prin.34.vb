@@ -281,7 +281,7 @@ Err_Catch:
         While (PFont.Size * (Len(gstrTitles) + 12) * 1) > ((PPEV.PageBounds.Width) * 0.8)
             '2バイト文字の数で計算するので、冒頭「（「（」空白）」講師名」時限授業の文字分を足して
             'プリントエリアの８割に入るかどうかの計算式？
-            PFont = New System.Drawing.Font(PFont.FontFamily, CSng(PFont.Size * 0.8), PFont.Style)
+            sReplacePFont(CSng(PFont.Size * 0.8))
         End While
         gHEADFontSize = PFont.Size
 
@@ -318,7 +318,7 @@ Err_Catch:
 
         ' Restores the original size; the later day and period labels must not use the shrunken
         ' heading font.
-        PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        sReplacePFont(gBakFontSize)
 
         '曜日抽出開始
         Dim W As Integer = 0
@@ -352,7 +352,7 @@ Err_Catch:
         ' The room-name heading is drawn only when the column is wider than two letters.
         If gintLetters > 2 Then
             '次のフォントを保存
-            PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            sReplacePFont(gBakFontSize)
 
             '教室名見出し
             If gintNNoPage = 0 Or (gintNNoPage <> 0 And gintNNoPageT <> 0) Then
@@ -362,7 +362,7 @@ Err_Catch:
             End If
 
             '次のフォントを保存
-            PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            sReplacePFont(gBakFontSize)
         End If
 
 
@@ -392,6 +392,12 @@ Err_Catch:
             Next H
         Next W
 
+    End Sub
+
+    Private Sub sReplacePFont(ByVal size As Single)
+        Dim oldFont As Font = PFont
+        PFont = New Font(oldFont.FontFamily, size, oldFont.Style)
+        oldFont.Dispose()
     End Sub
 
 End Module
