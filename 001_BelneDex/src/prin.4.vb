@@ -68,7 +68,7 @@ Partial Module prin
 								' The separator comes from the first two different names and is
 								' then kept for the rest of the loop.
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName) '**分割文字 1:、 2: ・
-								If strRSV = "" Then
+								If strRSV = " " Then
 									strRN = fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName, gintLetters, 1)
 								Else
 									'**一致しているか確認
