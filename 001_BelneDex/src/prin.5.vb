@@ -72,7 +72,7 @@ Partial Module prin
                                 Else
                                     '選択情報を表示する  分割学級を一緒に表示する
                                     For CCR = 1 To Sentaku(nSen).intCRLTMAX
-                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName) Or intKyoCnt = 2 Then
+                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And (strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName) Or intKyoCnt = 2) Then
                                             ' The separator is worked out once per call, from the
                                             ' first two names, and reused for every later head.
                                             If strSepa = "" And strKyo <> "" Then strSepa = fstrSepa(strKyo, Room(Sentaku(nSen).CRLT(CCR).intR).strName)
@@ -131,9 +131,9 @@ Partial Module prin
                                 Else
                                     '選択情報を表示する  分割学級を一緒に表示する
                                     For CCR = 1 To Sentaku(nSen).intCRLTMAX
-                                        ' Cases 1 and 2 compare against strName even though strKyo
-                                        ' stores strName1 or strName2.
-                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName) Or intKyoCnt = 2 Then
+                                        ' Cases 1 and 2 compare against strName1 or strName2, the
+                                        ' name strKyo stores.
+                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And (strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName1) Or intKyoCnt = 2) Then
                                             If strSepa = "" And strKyo <> "" Then strSepa = fstrSepa(strKyo, Room(Sentaku(nSen).CRLT(CCR).intR).strName1)
                                             If strWork = "" Then
                                                 strKyo1 = fstrMoji(Room(Sentaku(nSen).CRLT(CCR).intR).strName1, gintLetters, 1)
@@ -180,7 +180,7 @@ Partial Module prin
                                 Else
                                     '選択情報を表示する  分割学級を一緒に表示する
                                     For CCR = 1 To Sentaku(nSen).intCRLTMAX
-                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName) Or intKyoCnt = 2 Then
+                                        If Mid(Sentaku(nSen).CRLT(CCR).jFlg, nKnum, 1) = "○" And (strKyo <> Trim(Room(Sentaku(nSen).CRLT(CCR).intR).strName2) Or intKyoCnt = 2) Then
                                             If strSepa = "" And strKyo <> "" Then strSepa = fstrSepa(strKyo, Room(Sentaku(nSen).CRLT(CCR).intR).strName2)
                                             If strWork = "" Then
                                                 strKyo1 = fstrMoji(Room(Sentaku(nSen).CRLT(CCR).intR).strName2, gintLetters, 1)
