@@ -209,7 +209,9 @@ Partial Module prin
             If InNK.intHOPT(j) > 29 Then
                 If cnt <> intSENFLG Then
                     intSENFLG = cnt
-                    strRet = strRet & fstrSenCSV(cnt, 1, k, cntFLG, cntT)
+                    Dim strSen As String = fstrSenCSV(cnt, 1, k, cntFLG, cntT)
+                    strRet = strRet & strSen
+                    If Trim(strSen) <> "" Then intprint = 1
                 End If
             Else
                 Select Case gintprnRYAKU
