@@ -311,7 +311,7 @@ Partial Module prin
             For Each iPaperSource In mdi2020.Instance.CmnDialogPrint.Document.PrinterSettings.PaperSources
                 If iPaperSource.RawKind = gintRPaperBin Then
                     lPaperSource = True
-                    mdi2020.Instance.CmnDialogPrint.Document.DefaultPageSettings.PaperSource.RawKind = gintRPaperBin
+                    mdi2020.Instance.CmnDialogPrint.Document.DefaultPageSettings.PaperSource = iPaperSource
                     Exit For
                 Else
                     lenetPaperSource = iPaperSource
@@ -327,7 +327,9 @@ Partial Module prin
 
             ' This is applied before the isPrintSet check, so the saved paper kind is set on every
             ' call that gets this far.
-            mdi2020.Instance.CmnDialogPrint.Document.DefaultPageSettings.PaperSize.RawKind = gintRPaperSize
+            Dim lPaperSize As System.Drawing.Printing.PaperSize = mdi2020.Instance.CmnDialogPrint.Document.DefaultPageSettings.PaperSize
+            lPaperSize.RawKind = gintRPaperSize
+            mdi2020.Instance.CmnDialogPrint.Document.DefaultPageSettings.PaperSize = lPaperSize
 
 
             ' When isPrintSet is nonzero, the saved kind is checked against the sizes the printer
