@@ -269,9 +269,6 @@ Partial Module prin2
         Exit Sub
 
 PSaveErrProc270:
-        ' Resume Next stops FileClose from raising again when the file never opened.
-        On Error Resume Next
-        FileClose(FIC270)
         'エラーの内容によって処理を分岐する
         Select Case Err.Number
             Case 53               'ファイルが見つからない
@@ -306,6 +303,9 @@ PSaveErrProc270:
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation, "エラー")
 
         End Select
+        ' Resume Next stops FileClose from raising again when the file never opened.
+        On Error Resume Next
+        FileClose(FIC270)
 
         Exit Sub
 
