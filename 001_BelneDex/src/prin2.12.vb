@@ -126,6 +126,7 @@ Module prin2
                     ' Codes without a fixed label fall back to the PaperKind member name, which is
                     ' in English.
                     c = System.Enum.GetName(GetType(PaperKind), psize)
+                    If c Is Nothing Then c = "ユーザー定義のサイズ"
 
                 Catch ex As Exception
                     c = "ユーザー定義のサイズ"
