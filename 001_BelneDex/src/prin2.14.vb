@@ -107,6 +107,7 @@ Partial Module prin2
                                 End If
                             End If
                             yobi = prnInit(PPEV)
+                            If yobi Then Exit Sub
                             PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
                             PrintXY.X = 0
                             PrintXY.Y = 0
@@ -348,7 +349,7 @@ Partial Module prin2
                         pb += 1
                         For b = 1 To gintHour
                             Koma = (Day - 1) * 8 + b
-                            Call sPTEAJCRLT(Day, b, WKPrnTable(Kaisu), tcr)
+                            Call sPTEAJCRLT(Day, b, WKPrnTableT(Kaisu), tcr)
                             Str_Renamed = tcr.KakuFLG
                             Call FontBI(sItteModosiTZN(gintWKm + 1, gintWKyy, 0, Day, b, False, 0))
                             For row = 1 To fh
