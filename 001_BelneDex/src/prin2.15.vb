@@ -56,8 +56,11 @@ Partial Module prin2
 
         ' Shrinks the font by 20% per step until the estimated title width fits within 80% of the
         ' page width. The size is restored afterwards.
+        Dim shrunkFont As System.Drawing.Font = Nothing
         Do While PFont.Size * (Len(gstrTitles) + 12) * 1 > PPEV.PageBounds.Width * 0.8
             PFont = New System.Drawing.Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+            If shrunkFont IsNot Nothing Then shrunkFont.Dispose()
+            shrunkFont = PFont
         Loop
 
         gHEADFontSize = PFont.Size
@@ -83,6 +86,7 @@ Partial Module prin2
             End If
         End If
         PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        If shrunkFont IsNot Nothing Then shrunkFont.Dispose()
         Dim LL As Integer = 0
         ' Day labels are skipped when band numbers are printed.
         If Not (gintOBIFLG > 0) Then
