@@ -594,11 +594,13 @@ Partial Module prin2
                                     If ZCNT = 1 Then
                                         For k = 1 To Sentaku(NxClass).intCRLTMAX
                                             If Sentaku(NxClass).CRLT(k).intT = x And Mid(Sentaku(NxClass).CRLT(k).jFlg, BKKnum, 1) = "○" Then
+                                                Call prnJColorSet(g, Sentaku(NxClass).CRLT(k).intC, Sentaku(NxClass).CRLT(k).intR, Sentaku(NxClass).CRLT(k).intL, Sentaku(NxClass).CRLT(k).intT)
                                                 g.DrawString(fstrMoji(Sentaku(NxClass).JName(k), gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                                 Exit For
                                             End If
                                         Next
                                     Else
+                                        Call prnJColorSet(g, JUGYO(NxClass).CRLT(0).intC, JUGYO(NxClass).CRLT(0).intR, JUGYO(NxClass).CRLT(0).intL, JUGYO(NxClass).CRLT(0).intT)
                                         g.DrawString(fstrMoji(JUGYO(NxClass).strName, gintLetters, 1), PFont, PBrush, PrintXY.X, PrintXY.Y)
                                     End If
                                 End If
