@@ -485,8 +485,10 @@ Retry1:
 
                             ' Whatever style was applied for this cell is dropped here, keeping
                             ' the size, so the next cell starts out regular.
+                            Dim prevFont As Font = PFont
                             PFont = New Font(PFont.FontFamily, PFont.SizeInPoints,
                                                              FontStyle.Regular)
+                            prevFont.Dispose()
                         End If
                     Next Hn
                 Next Dn
