@@ -24,8 +24,10 @@ Partial Module prin2
 
         '統合用　時間割3326↓************************************************************
         ReDim basLogging.WKPrnTable(1)
+        ReDim basLogging.WKPrnTableT(1)
         ' Element 0 holds the number of rows; rows start at index 1.
         basLogging.WKPrnTable(0).iNum = 0
+        basLogging.WKPrnTableT(0).iNum = 0
         Dim intOLD As Integer
 		intOLD = 0
 
