@@ -273,8 +273,6 @@ Partial Module prin2
 L0:
         con("error")
         '   エラーであればエラーメッセージ出力して終了
-        On Error Resume Next
-        FileClose(intFileNum)
         Select Case Err.Number
             Case 53
                 MsgBox("指定されたファイルが見つかりません。", 48, "エラー")
@@ -299,6 +297,8 @@ L0:
             Case Else
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", 48, "エラー")
         End Select
+        On Error Resume Next
+        FileClose(intFileNum)
 
     End Sub
 
