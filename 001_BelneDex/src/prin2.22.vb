@@ -25,6 +25,7 @@ Partial Module prin2
         Dim strw2 As String
         Dim strw3 As String
         Dim strw4 As String
+        Dim intErrNo As Integer
 
         typCOM = New tblCRLTStar
 
@@ -45,11 +46,12 @@ Partial Module prin2
         End If
 
         strw = SaveFileName
+SaveRetry:
         fnum = FreeFile
         ' The handler is armed only after a path has been chosen, so it covers opening and writing
         ' the file but not the dialog or the count routine.
         On Error GoTo SaveErrHandler
-        FileOpen(fnum, strw, OpenMode.Output)
+        FileOpen(fnum, SaveFileName, OpenMode.Output)
 
 
         Dim intII As Integer
@@ -275,9 +277,10 @@ Partial Module prin2
         ' This keeps the normal path from falling into the error handler.
         Exit Sub
 SaveErrHandler:
+        intErrNo = Err.Number
         On Error Resume Next
         FileClose(fnum)
-        Select Case Err.Number
+        Select Case intErrNo
             Case 53
                 strw = "指定されたファイルが見つかりません。"
                 MsgBox(strw, 48, "エラー")
@@ -294,10 +297,10 @@ SaveErrHandler:
                 strw = "ディスクに書き込みできません。"
                 ' Style 53 is a Retry/Cancel box with the exclamation icon, and 4 is the Retry
                 ' answer.
-                If MsgBox(strw, 53, "エラー") = 4 Then Resume
+                If MsgBox(strw, 53, "エラー") = 4 Then Resume SaveRetry
             Case 68, 71
                 strw = "ディスクの準備ができていません。"
-                If MsgBox(strw, 53, "エラー") = 4 Then Resume
+                If MsgBox(strw, 53, "エラー") = 4 Then Resume SaveRetry
             Case 75, 76
                 strw = "パスまたはフォルダが無効です。ディスクに書き込みできません。"
                 MsgBox(strw, 48, "エラー")
