@@ -278,8 +278,6 @@ Exit_Renamed:
         ' =================================================================================
 
 Err_Renamed:
-        On Error Resume Next
-        FileClose(intFile)
         ' Codes 70, 68 and 71 offer Retry, which runs Resume and re-executes the statement that
         ' raised the error. All other codes only report the problem and end the routine.
         Select Case Err.Number
@@ -320,6 +318,8 @@ Err_Renamed:
             Case Else
                 Call MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", vbExclamation, "エラー")
         End Select
+        On Error Resume Next
+        FileClose(intFile)
 
     End Sub
 
