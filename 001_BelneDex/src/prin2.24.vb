@@ -288,9 +288,6 @@ cFinish:
         End If
         Exit Sub
 cErr:
-        On Error Resume Next
-        ' Resume Next keeps a failure while closing from re-entering this handler.
-        FileClose(iFileNo)
         Select Case Err.Number
 
             Case 53    'ファイルが見つからない。 
@@ -326,6 +323,9 @@ cErr:
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.ApplicationModal + MsgBoxStyle.Exclamation, "エラー")
 
         End Select
+        On Error Resume Next
+        ' Resume Next keeps a failure while closing from re-entering this handler.
+        FileClose(iFileNo)
 cFinishCR:
     End Sub
 
