@@ -106,7 +106,7 @@ Partial Module prin2
                         End If
                         Init = prnInit(PPEV)
 
-                        PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                        SetPFont(New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style))
 
                         PrintXY.X = 0
                         PrintXY.Y = 0
@@ -138,14 +138,14 @@ Partial Module prin2
                     If gintLetters < Len(strZokusei) Then
                         ' Scales the font so the name fits gintLetters characters. For example, 4
                         ' letters for a 6-character name turns 9pt into 6pt.
-                        PFont = New Font(PFont.FontFamily, PFont.Size * gintLetters / Len(strZokusei), PFont.Style)
+                        SetPFont(New Font(PFont.FontFamily, PFont.Size * gintLetters / Len(strZokusei), PFont.Style))
                     End If
                     ' Subtracting the size change moves a shrunken name down. For example, 10pt
                     ' shrunk to 5pt moves it down by 5.
                     PrintXY.Y = (iCls1) * (gintzahyoY * fsizeD + 2) + (gintzahyoY * 2) + 1 - (PFont.Size - sFontSize) * 1
                     PrintXY = PrintXY + kaishiSNG
                 g.DrawString(strZokusei, PFont, PBrush, PrintXY.X, PrintXY.Y)
-                    PFont = New Font(PFont.FontFamily, sFontSize, PFont.Style)
+                    SetPFont(New Font(PFont.FontFamily, sFontSize, PFont.Style))
 
                     '時間数の印刷
                     If fsizeD > 1 Then
@@ -153,11 +153,11 @@ Partial Module prin2
                         PrintXY.Y = (iCls1) * (gintzahyoY * fsizeD + 2) + (gintzahyoY * 3) + 1 - (PFont.Size - sFontSize) * 1
                         PrintXY = PrintXY + kaishiSNG
                         If gintLetters < Len(Trim(Class_Renamed(i).strZoku3)) Then
-                            PFont = New Font(PFont.FontFamily, sFontSize * gintLetters / Len(Trim(Class_Renamed(i).strZoku3)), PFont.Style)
+                            SetPFont(New Font(PFont.FontFamily, sFontSize * gintLetters / Len(Trim(Class_Renamed(i).strZoku3)), PFont.Style))
                         End If
                     g.DrawString(Trim(Class_Renamed(i).strZoku3), PFont, PBrush, PrintXY.X, PrintXY.Y)
                     End If
-                    PFont = New Font(PFont.FontFamily, sFontSize, PFont.Style)
+                    SetPFont(New Font(PFont.FontFamily, sFontSize, PFont.Style))
                 End If
 
 
@@ -250,8 +250,8 @@ Partial Module prin2
                         Next j
                         ' Rebuilds the style from the settings, Bold as 1 and Italic as 2, so the
                         ' style set by FontBI does not carry into the next cell.
-                        PFont = New Font(PFont.FontFamily, PFont.SizeInPoints _
-                              , CType(Abs(1 And gstrRFontBold) Or Abs(2 And gstrRFontItalic), FontStyle))
+                        SetPFont(New Font(PFont.FontFamily, PFont.SizeInPoints _
+                              , CType(Abs(1 And gstrRFontBold) Or Abs(2 And gstrRFontItalic), FontStyle)))
                         If gintPrintNaname = 0 Then
                             ' A diagonal line crosses cells whose iNM is 0 or above 89, only when
                             ' gintPrintNaname is 0.
@@ -299,6 +299,12 @@ exitPrn:
 
         End If
         Exit Sub
+    End Sub
+
+    Private Sub SetPFont(ByVal newFont As Font)
+        Dim oldFont As Font = PFont
+        PFont = newFont
+        If oldFont IsNot Nothing AndAlso oldFont IsNot newFont Then oldFont.Dispose()
     End Sub
 
 End Module
