@@ -30,7 +30,7 @@ Partial Module prin2
 		Dim intLine As Integer
 		Dim intKoma As Integer
 		
-		On Error GoTo 0
+		On Error GoTo prnLsnKekaRanAerr
 		
 		Dim prnGAISEN As System.Drawing.Graphics
 		prnGAISEN = PPEV.Graphics
@@ -251,7 +251,7 @@ Partial Module prin2
 									PrintXY.Y = intKeka * ((gintzahyoY * Line) + 2) + (gintzahyoY * (intLine - 1)) + (PPen.Width / 1.333F) + (gintzahyoY * 2)
 									PrintXY = PrintXY + kaishiSNG
 									Call subPrnStar(prnGAISEN, tmpCLRSTR)
-									Call prnRColorSet(prnGAISEN, JUGYO(pb).CRLT(0).intR)
+									Call prnRColorSet(prnGAISEN, tblCRLT.intR)
 									
 									Select Case gintprnRYAKU
 										
