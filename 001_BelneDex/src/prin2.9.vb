@@ -306,7 +306,7 @@ Partial Module prin2
                                     PrintXY += kaishiSNG
                                     Call subPrnStar(gh, strStar)  ' 個別選択科目の特記記号の印刷
                                     If intPrintX = 1 And gintSenflg = 1 Then
-                                        Call subSenPRN(PPEV, gintzahyoY + 2, C, 3, KLsn, 2, wkJName)
+                                        Call subSenPRN(PPEV, gintzahyoY + 2, C, 4, KLsn, 2, wkJName)
                                     ElseIf intPrintX = 1 Then        'Ｓ選択
                                         For n = 1 To Sentaku(C).intCRLTMAX
                                             If Sentaku(C).CRLT(n).intL = wkJName And Mid(Sentaku(C).CRLT(n).jFlg, KLsn, 1) = "○" Then
