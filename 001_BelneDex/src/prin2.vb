@@ -241,7 +241,7 @@ Partial Module prin2
 
                             ' Quarter slots step through 1/4, 2/4 and 3/4 of the width, chosen by
                             ' where kaishiX already stands.
-                            If kaishiX >= PPEV.PageBounds.Width / 4 Then
+                            If kaishiX > PPEV.PageBounds.Width / 4 Then
                                 kaishiX = PPEV.PageBounds.Width / 4 * 3
 
                             ElseIf kaishiX > 0 Then
@@ -367,6 +367,7 @@ Partial Module prin2
         If gintPrintDATE = 1 Then
             strMoji = gstrPrintDATE(yobi)
             mojiTALL = PFont.Size
+            Dim orgFont As Font = PFont
             ' Shrinks the font for text longer than the column: 7-character date text with
             ' gintLetters 3 prints at 3/5 size.
             If Len(strMoji) > 5 And gintLetters < 5 Then
@@ -376,7 +377,10 @@ Partial Module prin2
             End If
             prnOBJ.DrawString(strMoji, PFont, PBrush, PrintXY.X, PrintXY.Y)
             ' Restores the saved size so later drawing does not keep the reduced font.
-            PFont = New Font(PFont.FontFamily, mojiTALL, PFont.Style)
+            If PFont IsNot orgFont Then
+                PFont.Dispose()
+                PFont = orgFont
+            End If
         Else
             If gintLetters - 1 > Len(Trim(gstrDay(yobi))) Then
                 ' Centres the day name with full-width spaces: gintLetters 5 and a one-character
