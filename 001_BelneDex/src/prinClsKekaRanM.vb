@@ -278,11 +278,15 @@ PROC_ERR:
 
 
         gBakFontSize = PFont.Size
+        Dim origFont As Font = PFont
+        Dim oldFont As Font
 
         ' Shrinks the header font by 0.8 steps until the estimated title width fits in 80% of the
         ' page width.
         Do While PFont.Size * ((Len(gstrTitles)) + 12) * 1 > ((PPEV.PageBounds.Width * 0.8))
+            oldFont = PFont
             PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+            If oldFont IsNot origFont Then oldFont.Dispose()
         Loop
 
         gHEADFontSize = PFont.Size
@@ -315,7 +319,10 @@ PROC_ERR:
 
 
         ' Restores the pre-shrink size so labels below use the normal font.
-        PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        If PFont IsNot origFont Then
+            PFont.Dispose()
+            PFont = origFont
+        End If
 
 
         Dim a1 As Integer
