@@ -135,7 +135,7 @@ Partial Public Class PrnFrm12
 		' Subtracting the class count turns the displayed number back into a teacher-relative one
 		' before comparing.
 		If prin.gintPrnOptTeach2(iTD).iJUN > Val(txtSenPrin1(iTD).Text) - prin.gintPrnCjunMax Then
-			iPOsROut = CInt(Val(txtSenPrin1(iTD).Text))
+			iPOsROut = CInt(Val(txtSenPrin1(iTD).Text)) - prin.gintPrnCjunMax
 			iPOeROut = prin.gintPrnOptTeach2(iTD).iJUN
 			For i = 1 To Define.gintTeach
 				If prin.gintPrnOptTeach2(i).FLG = 1 Then
@@ -148,7 +148,7 @@ Partial Public Class PrnFrm12
 			prin.gintPrnOptTeach2(iTD).iJUN = iPOsROut
 		ElseIf prin.gintPrnOptTeach2(iTD).iJUN < Val(txtSenPrin1(iTD).Text) - prin.gintPrnCjunMax Then 
 			iPOsROut = prin.gintPrnOptTeach2(iTD).iJUN
-			iPOeROut = CInt(Val(txtSenPrin1(iTD).Text))
+			iPOeROut = CInt(Val(txtSenPrin1(iTD).Text)) - prin.gintPrnCjunMax
 			For i = 1 To Define.gintTeach
                 If prin.gintPrnOptTeach2(i).FLG = 1 Then
                     If prin.gintPrnOptTeach2(i).iJUN > iPOsROut And prin.gintPrnOptTeach2(i).iJUN <= iPOeROut Then
@@ -544,6 +544,7 @@ Partial Public Class PrnFrm12
             End If
         Next i
         prin.WKintPrnOptClass(0).iJUN = 0
+        prin.gintPrnCjunMax = 0
         ' Only the gapless run from 1 is kept. From the first number with no class onward, every
         ' class is cleared. Example: saved numbers 1, 2 and 4 keep 1 and 2 and drop 4.
         For i = 1 To Define.gintClass
@@ -554,7 +555,7 @@ Partial Public Class PrnFrm12
                 prin.gintPrnOptClass2(prin.WKintPrnOptClass(i).iNum).iJUN = 0
                 prin.gintPrnOptClass2(prin.WKintPrnOptClass(i).iNum).FLG = 0
             Else
-                prin.gintPrnTjunMax = i
+                prin.gintPrnCjunMax = i
             End If
         Next i
         For i = 1 To Define.gintTeach
@@ -747,7 +748,7 @@ Partial Public Class PrnFrm12
             txtSenPrin1(X).Width = 24 / Define.GSngSysFntHRatio
             txtSenPrin1(X).Left = chkSenPrn1(X).Left - txtSenPrin1(X).Width
             If (prin.gintPrnOptTeach2(X).iJUN > 0) And (prin.gintPrnOptTeach2(X).iJUN <= Define.gintTeach) Then
-                txtSenPrin1(X).Text = CStr(prin.gintPrnOptTeach2(X).iJUN)
+                txtSenPrin1(X).Text = CStr(prin.gintPrnOptTeach2(X).iJUN + prin.gintPrnCjunMax)
                 prin.gintPrnOptTeach2(X).FLG = 1
             Else
                 prin.gintPrnOptTeach2(X).iJUN = 0
@@ -914,7 +915,7 @@ Partial Public Class PrnFrm12
 			txtSenPrin1_Leave(txtSenPrin1(Index), New System.EventArgs())
 			comSenPrn1(0).Focus()
 		ElseIf KeyAscii = 27 Then 
-			txtSenPrin1(Index).Text = CStr(prin.gintPrnOptTeach2(Index).iJUN)
+			txtSenPrin1(Index).Text = CStr(prin.gintPrnOptTeach2(Index).iJUN + prin.gintPrnCjunMax)
 			KeyAscii = 0
 			txtSenPrin1_Leave(txtSenPrin1(Index), New System.EventArgs())
             comSenPrn1(0).Focus()
@@ -941,10 +942,10 @@ Partial Public Class PrnFrm12
         If txtSenPrin1(Index).Text = "" Then
             chkSenPrn1(Index).CheckState = System.Windows.Forms.CheckState.Unchecked
         Else
-            ' Numbers above gintPrnTjunMax are lowered to it. Numbers within the class range
+            ' Numbers above gintPrnTjunMax + gintPrnCjunMax are lowered to it. Numbers within the class range
             ' become gintPrnCjunMax + 1, so no teacher is placed ahead of the classes.
-            If Val(txtSenPrin1(Index).Text) > prin.gintPrnTjunMax Then
-                txtSenPrin1(Index).Text = CStr(prin.gintPrnTjunMax)
+            If Val(txtSenPrin1(Index).Text) > prin.gintPrnTjunMax + prin.gintPrnCjunMax Then
+                txtSenPrin1(Index).Text = CStr(prin.gintPrnTjunMax + prin.gintPrnCjunMax)
             ElseIf Val(txtSenPrin1(Index).Text) <= prin.gintPrnCjunMax Then
                 txtSenPrin1(Index).Text = CStr(prin.gintPrnCjunMax + 1)
             End If
@@ -1006,6 +1007,8 @@ Partial Public Class PrnFrm12
             ' Numbers above the last class number are lowered to it before the move.
             If Val(txtSenPrin2(Index).Text) > prin.gintPrnCjunMax Then
                 txtSenPrin2(Index).Text = CStr(prin.gintPrnCjunMax)
+            ElseIf Val(txtSenPrin2(Index).Text) < 1 Then
+                txtSenPrin2(Index).Text = CStr(prin.gintPrnOptClass2(Index).iJUN)
             End If
             gintPrnOptClass2R(Index)
         End If
