@@ -82,6 +82,10 @@ Public Module FileInOut2
                     funGetIdexFile = 55
                     Exit Function
                 ElseIf TypeOf (h) Is UnauthorizedAccessException Then
+                    fileout.gstrDESTPATH = fileout.gstrDataFileName
+                    MsgBox(h.Message.ToString, MsgBoxStyle.Exclamation, "ファイルアクセスエラー")
+                    funGetIdexFile = 55
+                    Exit Function
                 ElseIf (Err.Number = 61) Then
                     fileout.gstrDESTPATH = fileout.gstrDataFileName
                     MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation, "エラー")
@@ -107,6 +111,7 @@ Public Module FileInOut2
                     MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                     fileout.gstrDESTPATH = fileout.gstrDataFileName
                 End If
+                Exit Function
             End Try
             Exit Do
         Loop
@@ -890,6 +895,7 @@ Public Module FileInOut2
                 Try
                     Dim aname As Integer = FreeFile()
                     FileOpen(aname, FileName, OpenMode.Input)
+                    FileClose(aname)
                 Catch ex2 As Exception
                 End Try
             End If
