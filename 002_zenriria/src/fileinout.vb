@@ -50,9 +50,10 @@ Module fileinout
             Try
                 ' The reader always uses Shift-JIS, and byte-order marks are not used to detect
                 ' the encoding.
-                Dim sr As New IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
-                strBuf = sr.ReadToEnd
-                sr.Close()
+                Using sr As New IO.StreamReader(FileName, System.Text.Encoding.GetEncoding("shift_jis"), False, 1)
+                    strBuf = sr.ReadToEnd
+                    sr.Close()
+                End Using
                 ' All double quotes are removed, so fields cannot carry quoted commas.
                 strBuf = Replace(strBuf, """", "")
                 ' Lines must end in CR LF. A file with bare LF line endings becomes one line and
@@ -72,7 +73,7 @@ Module fileinout
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then 'Path/File access error
                     ' フォルダが見つかりません。
                     If MsgBox("フォルダが見つかりません。" + vbCrLf + "再試行しますか？", _
-                    MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, _
+                    MsgBoxStyle.Critical + MsgBoxStyle.YesNo, _
                     "ファイルアクセスエラー") = MsgBoxResult.Yes Then
 
                         ' The flag is set again because the Catch cleared it before the retry.
@@ -91,7 +92,7 @@ Module fileinout
 
                 ElseIf TypeOf ex Is IOException Then
                     If MsgBox(ex.Message.ToString + vbCrLf + "再試行しますか？", _
-             MsgBoxStyle.Critical + MsgBoxStyle.YesNo + MsgBoxStyle.Question, _
+             MsgBoxStyle.Critical + MsgBoxStyle.YesNo, _
              "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         FileInUse = True
                         Continue Do
@@ -101,7 +102,10 @@ Module fileinout
                     End If
 
                 ElseIf TypeOf ex Is UnauthorizedAccessException Then
-
+                    gstrDESTPATH = gstrDataFileName
+                    MsgBox(ex.Message, MsgBoxStyle.Exclamation, "エラー")
+                    Err().Clear()
+                    Exit Function
                 Else
 
                     Select Case Err().Number
@@ -872,10 +876,10 @@ Module fileinout
                         InTeach2020(h).DDHH(s)(x).iBadFLG4 = wkf(4)
                         InTeach2020(h).DDHH(s)(x).iBadFLG5 = wkf(5)
                     Next x, s, h
-            FileInUse = False
 
             GC.Collect()
             sJSSETALL()
+            FileInUse = False
 
             j = 0
             ' The 96 slots form 12 days by 8 hours, both 1-based, so day 0 and hour 0 are never
