@@ -214,7 +214,6 @@ Partial Public Class frmSetteiWZ
                     Next
 
                     If intCount = 0 Then
-                        CheckCLS(0).CheckState = System.Windows.Forms.CheckState.Checked
                         MsgBox("読み込む科目名セットをクリックして、チェックをつけてください。", MsgBoxStyle.OkOnly, "ファイル名が未入力")
                         CheckKamoku(0).Focus()
                         Exit Sub
