@@ -599,6 +599,39 @@ Partial Public Class WizardTests
     End Sub
 
     ''' <summary>
+    ''' The exam's teacher choice (frmTTeachSEL): a teacher unticked stays unticked when the text
+    ''' size is changed, and 完了 passes on only the ticked teacher (the layout once ticked every
+    ''' teacher again and passed on the unticked one in place of the other).
+    ''' </summary>
+    <Fact>
+    Public Sub ExamTeacherChoiceKeepsItsTicksOverATextSizeChange()
+        UI.Run(Sub()
+                   GradedTimetable(2, 2, {"山田,山田,山", "佐藤,佐藤,佐"}, {"国語", "山田", "3", "", "1,2", "１年"}, {"数学", "佐藤", "4", "", "1,2", "２年"})
+                   Boxes(Sub() mdi2020.Instance.menuKantanT_Click(Nothing, EventArgs.Empty))
+                   Dim s = frmsinki.Instance
+                   s._Text2_0.Text = "3" : CallPrivate(s, "Text2_Leave", s._Text2_0, EventArgs.Empty)
+                   s._Text2_1.Text = "4" : CallPrivate(s, "Text2_Leave", s._Text2_1, EventArgs.Empty)
+                   Boxes(Sub() s._Command1_0.PerformClick())
+                   Dim yamada = Enumerable.Range(1, gintTeach).First(Function(i) Trim(Teach(i).strName) = "山田")
+                   Dim sato = Enumerable.Range(1, gintTeach).First(Function(i) Trim(Teach(i).strName) = "佐藤")
+                   Answer(Sub() frmTestV.Instance.Close(), Nothing, Sub(f)
+                                                                      If TypeOf f Is frmTTeachSEL Then
+                                                                          Dim t = CType(f, frmTTeachSEL)
+                                                                          Tick(t.chkSenPrn1(yamada), False)
+                                                                          t._Option4_7.Checked = True
+                                                                          t._Option4_10.Checked = True
+                                                                          Assert.Equal(CheckState.Unchecked, t.chkSenPrn1(yamada).CheckState)
+                                                                          t._comSenPrn1_0.PerformClick()
+                                                                      Else
+                                                                          CObj(f)._comSenPrn1_1.PerformClick()
+                                                                      End If
+                                                                  End Sub)
+                   Assert.Equal({1, sato}, {prin.WKintPrnOptTeach(0).iNum, prin.WKintPrnOptTeach(1).iNum})
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 年度変更（持ち上がり）: the top grade leaves, every other class and home room moves up a
     ''' grade (１－２ → ２－２), the new first grade gets the class count asked for, teachers move
     ''' up with their homerooms (a top-grade teacher to the first grade, without a homeroom), the
