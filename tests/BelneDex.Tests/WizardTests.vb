@@ -279,6 +279,10 @@ Partial Public Class WizardTests
 
                    direct.setTabs.SelectedTab = direct.TabPage3
                    direct._OptLesson_0.Checked = True
+                   ' Next with no subject set ticked says so and leaves the class page's boxes alone.
+                   For i = 0 To 15 : Tick(direct.CheckKamoku(i), False) : Next
+                   Said(Boxes(Sub() direct._ComTUGI_1.PerformClick()), "読み込む科目名セットをクリックして")
+                   Assert.Equal({False, False, True}, {direct._CheckCLS_0.Checked, direct._CheckCLS_1.Checked, direct._CheckCLS_2.Checked})
                    For i = 0 To 15 : Tick(direct.CheckKamoku(i), i = 2 Or i = 4) : Next
                    Boxes(Sub() direct._ComTUGI_1.PerformClick())
                    Dim lessons = Names(gintLesson, Function(i) Lesson(i).strName)
