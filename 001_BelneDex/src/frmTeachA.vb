@@ -287,7 +287,7 @@ Partial Public Class frmTeachA
         Dim Target As String
         Dim fflg As Integer
         Dim ITEM As Integer
-        Dim Frm As New frmTeachS
+        Dim Frm As frmTeachS
         If gintTeach > 0 Then
             fflg = 0
             Target = InhInputBox("検索する先生名称を入力してください" & vbCr & vbCr & "名称に検索文字列が含まれる先生の詳細設定ウインドウを開きます", "先生名称の検索", "", -1, -1)
@@ -316,6 +316,7 @@ Partial Public Class frmTeachA
                                 End If
                             End If
                         Next
+                        Frm = New frmTeachS
                         Frm.Show()
                         Frm.BringToFront()
                     End If
@@ -333,6 +334,7 @@ ROUTINE_ERR:
         Application.DoEvents()
         Resume ROUTINE_EXIT
 ROUTINE_EXIT:
+        sp = False
         MsgBox("メモリまたはディスク容量が不足してきました", MsgBoxStyle.OkOnly, "システムリソース不足")
         Application.DoEvents()
     End Sub
@@ -456,12 +458,13 @@ FORM_LOAD_ERR:
 
         Me.Text = "先生：　" & CStr(gintTeach) & "人"
 
+        If XX = 0 Or Me.WindowState = FormWindowState.Minimized Then
+            Me.ResumeLayout(False)
+            Exit Sub
+        End If
         ' sFin stays False while painting. Setting Check2.CheckState below would otherwise fire
         ' Check2_CheckStateChanged and start another paint.
         sFin = False
-        If XX = 0 Or Me.WindowState = FormWindowState.Minimized Then
-            Exit Sub
-        End If
 
         Check2.CheckState = gintTColorFlg
         If gintDAME = 0 Then gintDAME = 2
@@ -624,6 +627,7 @@ PIC1DB_EDIT_ERR:
         Application.DoEvents()
         Resume PIC1DB_RESUME
 PIC1DB_RESUME:
+        busy = False
         MsgBox("メモリまたはディスク容量が不足してきました", MsgBoxStyle.OkOnly, "システムリソース不足")
         Application.DoEvents()
     End Sub
@@ -915,6 +919,7 @@ PIC1DB_RESUME:
             ' from a known colour.
             Picture1(ITEM).ForeColor = ColorTranslator.FromOle(&H80000012)
         End If
+        g.Dispose()
         busy = False
         Application.DoEvents()
 
