@@ -101,7 +101,7 @@ Public Class frmTeachJA
 
     Private Sub Command6_Click(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
         ' Blocks re-entry while the input box or a detail window is opening; st is cleared on the
-        ' normal exits.
+        ' normal exits and after an error.
         Static st As Boolean
         If st = True Then Exit Sub
         st = True
@@ -111,8 +111,6 @@ Public Class frmTeachJA
         Dim flg, i As Integer
         Dim frm As Object
         Dim ff As frmTeachJS
-
-        ff = New frmTeachJS
 
         If gintTeach <= 0 Then GoTo EXIT_Renamed
 
@@ -142,8 +140,9 @@ Public Class frmTeachJA
                         End If
                     End If
                 Next frm
-                ' The same ff instance is shown for each match, with gintTNO set just before each
+                ' A new ff instance is shown for each match, with gintTNO set just before each
                 ' Show.
+                ff = New frmTeachJS
                 ff.Show()
                 ff.BringToFront()
             End If
@@ -160,6 +159,7 @@ ErorrHND:
         Resume ERRMSG
 ERRMSG:
         MsgBox("メモリまたはディスク容量が不足してきました", MsgBoxStyle.OkOnly, "システムリソース不足")
+        st = False
     End Sub
 
     Private Sub frmTeachJA_Load(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
@@ -520,6 +520,7 @@ ErrorHandler:
         PWD = fonSZ * 20 * 0.8 / 15
         PHD = fonSZ * 1.333F * 1.2
         Call PSTRMaker(PWD, PHD, Picture1(Index).Font, Picture1(Index).ForeColor, objGT, "合計: " & sCE & " 時間")
+        objGT.Dispose()
 
         Exit Sub
 
