@@ -119,7 +119,7 @@ Partial Public Class frmTeachKA
                         For Each PAa In Picture1
                         Next
                     End If
-                    fonSZ = fonSZ + 2
+                    fonSZ = fonSZ + 1
                     ViewXpTK = gintDay * 20 * fonSZ
                     ViewYpTK = 40 * fonSZ + 20 * fonSZ
                     Call frmTeachKA_Paint(Me)
@@ -443,6 +443,7 @@ Frm_Paint_Error:
         Call PRcaMaker(ClsO(42), g, (4 + 1 / 3) / GSngSysFntHRatio + hh * 17, hh * 1.1, hh, hh)
         Call PRcaMaker(ClsO(46), g, 5.866666666666666 / GSngSysFntHRatio + hh * 18, hh * 1.1, hh, hh)
         Call PRcaMaker(ClsO(4), g, (11 + 1 / 3) / GSngSysFntHRatio + hh * 24, hh * 1.1, hh, hh)
+        g.Dispose()
     End Sub
 
     Public Sub Picture1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
@@ -678,6 +679,7 @@ LBL1:
             End If
             Call PRcaMaker(ClsO(tt), g, x, y, pX, pY)
         Next
+        g.Dispose()
         pSem = False
 
     End Sub
