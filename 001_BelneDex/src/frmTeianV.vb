@@ -52,8 +52,8 @@ Partial Public Class frmTeianV
         With Me
             Select Case Index
                 Case 0
-                    ' Paging stops once the next page start would pass gintTeach.
-                    If CurPoint + Pcount <= gintTeach Then
+                    ' Paging stops once the next page start would pass TenatblVCnt.
+                    If CurPoint + Pcount <= TenatblVCnt Then
                         CurPoint = CurPoint + Pcount
                         Call frmTeianV_Paint(Me)
                     End If
@@ -129,6 +129,7 @@ Partial Public Class frmTeianV
         ' The header states the marker rule the tiles must keep: small circle (hSize) is the
         ' source, large circle (cSize) the destination.
         FF.DrawString("表示サイズは先生のタイル表示に連動します" & vbCrLf & "小丸が異動元、大丸が移動先を示します", PictureBox1.Font, Brushes.Black, 0, 0)
+        FF.Dispose()
 
         Dim i As Integer '表示ファイルNO
         i = 0 '初期化
@@ -193,8 +194,8 @@ Partial Public Class frmTeianV
     End Sub
     Public Sub frmTeianV_Paint(ByVal eventSender As System.Object)
         Static tv As Boolean
+        If RedPen IsNot Nothing Then RedPen.Dispose()
         RedPen = New Pen(Color.Red, PenWid)
-        Me.SuspendLayout()
         ' XX is 0 before Load sizes the grid and after FormClosing, so stray Resize calls do
         ' nothing then. A minimized window is not laid out.
         If XX = 0 Or Me.WindowState = FormWindowState.Minimized Then Exit Sub
@@ -203,12 +204,15 @@ Partial Public Class frmTeianV
         ' static flag drops that nested call until the end clears it.
         If tv = True Then Exit Sub
         tv = True
+        Err.Clear()
         XX = Int((15 * Me.Width - 60 / GSngSysFntHRatio) / (ViewXpT3V * 1.05))   'Picbox数横
         yy = Int((15 * Me.Height - 820 / GSngSysFntHRatio) / (ViewYpT3V * 1.05)) 'Picbox数横纵
         If Err.Number > 0 Then
             tv = False
             Me.Close()
+            Exit Sub
         End If
+        Me.SuspendLayout()
         ' These counts, with 920 twips reserved vertically, are the ones the layout below uses.
         XX = Int((15 * Me.Width - 60 / GSngSysFntHRatio) / (ViewXpT3V * 1.05))   'Picbox数横
         yy = Int((15 * Me.Height - 920 / GSngSysFntHRatio) / (ViewYpT3V * 1.05)) 'Picbox数横纵
@@ -287,8 +291,8 @@ Partial Public Class frmTeianV
             ' Int(6/4)*4+1 gives 5. With Pcount 1 it is left alone.
             CurPoint = Int((CurPoint - 1) / Pcount) * Pcount + 1
         End If
-        ' Wraps back to the first page when the page start lies beyond gintTeach.
-        If CurPoint > gintTeach Then CurPoint = 1
+        ' Wraps back to the first page when the page start lies beyond TenatblVCnt.
+        If CurPoint > TenatblVCnt Then CurPoint = 1
 
         ' Disposing each old tile takes it off the form; every repaint rebuilds all tiles, so
         ' nothing set on a tile survives a repaint.
@@ -603,6 +607,7 @@ Partial Public Class frmTeianV
                 Next
             End If
         Next PH
+        FF.Dispose()
         tw = False
 
     End Sub
@@ -750,6 +755,7 @@ Partial Public Class frmTeianV
 
             End If
         Next PH
+        FF.Dispose()
         tx = False
     End Sub
     ''' <summary>
@@ -904,6 +910,7 @@ Partial Public Class frmTeianV
                 Next
             End If
         Next PH
+        FF.Dispose()
         ty = False
     End Sub
     ''' <summary>
@@ -1058,6 +1065,7 @@ Partial Public Class frmTeianV
                 Next
             End If
         Next PH
+        FF.Dispose()
         tz = False
     End Sub
 
