@@ -222,6 +222,7 @@ lll10:
                     Picture1(x).Visible = False
                 End If
             Else
+                If VB.Right(VB.Trim(Class_Renamed(x).strName), 5) = "試験時間割" Then ll = ll + 1
                 Picture1(x).Visible = False
             End If
         Next
@@ -406,6 +407,7 @@ frmTestV_Paint_Err:
                 End If
             Next
         Next
+        g.Dispose()
         wf = False
         System.Windows.Forms.Application.DoEvents()
 
