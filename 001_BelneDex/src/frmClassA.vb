@@ -604,6 +604,7 @@ LOADERR:
 
             Picture1(Index).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
         End If
+        g.Dispose()
 
 	End Sub
 
