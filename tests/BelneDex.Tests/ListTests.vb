@@ -323,6 +323,40 @@ Public Class ListTests
     End Sub
 
     ''' <summary>
+    ''' 検索 of the teacher list and of 先生別の授業 opens a detail window for each teacher whose name
+    ''' holds the text typed: "上" finds 井上 and 上田.
+    ''' </summary>
+    <Fact>
+    Public Sub TeacherSearchOpensADetailWindowForEachMatch()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   UI.AnsweringOK(Sub()
+                                      mdi2020.Instance.menuTeach.PerformClick()
+                                      mdi2020.Instance.menuTJyugyo.PerformClick()
+                                      Timetable.Settle()
+                                  End Sub)
+                   Dim search = Sub(button As Button)
+                                    UI.Answering(Sub()
+                                                     button.PerformClick()
+                                                     Timetable.Settle()
+                                                 End Sub,
+                                                 Function(f)
+                                                     Dim box = f.Controls.OfType(Of TextBox)().FirstOrDefault()
+                                                     If box IsNot Nothing Then box.Text = "上"
+                                                     If f.AcceptButton Is Nothing Then Return DialogResult.OK
+                                                     f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                                                     Return DialogResult.None
+                                                 End Function)
+                                End Sub
+                   search(frmTeachA.Instance.Command6)
+                   Assert.Equal({"2", "3"}, Open(Of frmTeachS)().Select(Function(f) f.LblTeach.Text).OrderBy(Function(t) t))
+                   search(frmTeachJA.Instance.Command6)
+                   Assert.Equal({"2", "3"}, Open(Of frmTeachJS)().Select(Function(f) f.LblTeach.Text).OrderBy(Function(t) t))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 授業の確認: the per-class, room, subject and teacher views show a tile for each entry, marked
     ''' when a class, room or teacher has more lessons than periods (1-1, its room and 井上 after a
     ''' 24-a-week 数学 is added to 1-1) or, for a class, fewer; the all-class view a row of hours per
