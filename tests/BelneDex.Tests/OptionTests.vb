@@ -199,6 +199,31 @@ Public Class OptionTests
     End Sub
 
     ''' <summary>
+    ''' A teacher's own 一日に最低何時間空ける, once ticked, keeps a count of 1 or more: a 0 typed into it
+    ''' is refused again when the tick box is left, and the count stays.
+    ''' </summary>
+    <Fact>
+    Public Sub TeacherFreePeriodsCountRefusesZero()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   frmShows.TeaShow("1")
+                   Settle()
+                   Dim t = mdi2020.Instance.MdiChildren.OfType(Of frmTeachS)().Single()
+                   Try
+                       t.CheckNJKN.CheckState = CheckState.Checked
+                       Assert.Equal(1, Teach(1).optNJKN)
+                       UI.AnsweringOK(Sub() t.Text1JKN.Text = "0")
+                       Dim refused = UI.AnsweringOK(Sub() CallPrivate(t, "CheckNJKN_Leave", t.CheckNJKN, EventArgs.Empty))
+                       Assert.Contains(refused, Function(s) s.Contains("時限数は１日の時限数より少ない範囲で"))
+                       Assert.Equal(1, Teach(1).optNJKN)
+                       Assert.Equal(CheckState.Checked, t.CheckNJKN.CheckState)
+                   Finally
+                       CloseIfOpen(t)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' オプション設定の切り替え: leaving a set keeps its values in its own section, choosing a set
     ''' brings its values back (and remembers it for the next start), 全解除 switches the options
     ''' off and remembers the set it came from; a double-click renames a set (an empty name keeps
