@@ -145,7 +145,7 @@ Partial Public Class frmTenav2
             ' The move starts once the cell changes or the pointer has travelled more than 10 px
             ' (sum of x and y distance) from Xon/Yon: 6 right and 5 down gives 11.
             If curOptLesxM <> curOptLesxMS Or curOptLesyM <> curOptLesyMS Or _
-                X > Pic1.Width * 15 - Xdiff / 1.2 Or Y > Pic1.Height * 15 - Ydiff / 1.2 Or _
+                X > Pic1.Width - Xdiff / 1.2 Or Y > Pic1.Height - Ydiff / 1.2 Or _
                 Math.Abs(Me.Xon - X) + Math.Abs(Me.Yon - Y) > 10 Then
                 TeachTeNaMode = 2
                 TEACHTeNA.intSJ = CShort(TeDDS.sSJ)
