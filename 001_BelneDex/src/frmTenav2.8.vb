@@ -37,13 +37,16 @@ Partial Class frmTenav2
 			Pic1.Enabled = False
 			
 			curOptLesxM = Int(X / Xdiff)
-			' Only the column is clamped at 0. Under mouse capture, a mouse-up released past the
-			' left edge reports a negative X.
+			' The column and the row are clamped at 0. Under mouse capture, a mouse-up released past
+			' the left or top edge reports a negative X or Y.
 			If curOptLesxM < 0 Then
 				curOptLesxM = 0
 			End If
 			
 			curOptLesyM = Int(Y / Ydiff)
+			If curOptLesyM < 0 Then
+				curOptLesyM = 0
+			End If
 
 			Dim sDD As Integer
 			Dim sHH As Integer
