@@ -88,6 +88,9 @@ Partial Public Class frmTenav3
             End If
 
             curOptLesyM = Int(Y / Ydiff)
+            If curOptLesyM < 0 Then
+                curOptLesyM = 0
+            End If
             ' The column becomes day and period through intNarabiD and intNarabiH. For example,
             ' column 4 with Xstart 1 gives index (1 - 4 - 1) * -1 = 4, and column 0 gives index 0.
             x5 = intNarabiD(((1 - curOptLesxM - Xstart) * (curOptLesxM <> 0)))
