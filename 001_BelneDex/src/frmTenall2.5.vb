@@ -297,7 +297,7 @@ Partial Public Class frmTenall2
         ' section.
         sAA = Index.ToString
         Dim sAA_I As String = InhInputBox("四文字以下で「ｸﾗｽ用」や「教師用」など分かり易い表示設定名を入力してください", "表示設定名変更", gstrItiranSettei(Index), -1, -1)
-        If sAA_I <> "" Then
+        If Trim(sAA_I) <> "" Then
             Option2(Index).Text = Trim(sAA_I)
             Option2(Index).Font = NFontSize(Option2(Index).Font, 8 + ((Len(Trim(sAA_I)) > 4) + (Len(Trim(sAA_I)) > 6) + (Len(Trim(sAA_I)) > 7)) * 0)
             gstrItiranSettei(Index) = Option2(Index).Text
@@ -309,7 +309,7 @@ Partial Public Class frmTenall2
         Dim Index As Integer = sender.tag
         sAA = Index.ToString
         Dim sAA_I As String = InhInputBox("四文字以下で「ｸﾗｽ用」や「教師用」など分かり易い表示設定名を入力してください", "表示設定名変更", gstrItiranSettei(Index), -1, -1)
-        If sAA_I <> "" Then
+        If Trim(sAA_I) <> "" Then
             Option2(Index).Text = Trim(sAA_I)
             Option2(Index).Font = NFontSize(Option2(Index).Font, 8 + ((Len(Trim(sAA_I)) > 4) + (Len(Trim(sAA_I)) > 6) + (Len(Trim(sAA_I)) > 7)) * 0)
             gstrItiranSettei(Index) = Option2(Index).Text
