@@ -558,6 +558,42 @@ Public Class MakeTests
                End Sub)
     End Sub
 
+    ''' <summary>
+    ''' In the related-info tile form (frmTenav3), dropping an elective's member onto another
+    ''' subject's row and answering はい changes that member's subject; its room stays.
+    ''' </summary>
+    <Fact>
+    Public Sub DroppingOnASubjectRowChangesTheSubject()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim m = mdi2020.Instance
+                   Run(Sub() m.menuSMake.PerformClick())
+                   Dim ai = Overview(teachers:=False)
+                   Dim s = Sentaku(1)
+                   Dim rika = Enumerable.Range(1, s.intCRLTMAX).First(Function(j) Trim(Lesson(s.CRLT(j).intL).strName) = "理科")
+                   Dim taiiku = Enumerable.Range(1, s.intCRLTMAX).First(Function(j) Trim(Lesson(s.CRLT(j).intL).strName) = "体育")
+                   Dim lRika = s.CRLT(rika).intL, lTaiiku = s.CRLT(taiiku).intL, room = s.CRLT(rika).intR
+                   gintSPv3 = 1
+                   TenaVFLGC = 0 : TenaVFLGR = 0 : TenaVFLGL = 1 : TenaVFLGT = 0
+                   RightClick(ai, s.CRLT(rika).intC, s.intDnum(1), s.intHnum(1))
+                   Choose(m.pop1Kanren)
+                   Dim v3 = frmTenav3.Instance
+                   Timetable.Settle()
+                   Dim at = Function(l As Integer, d As Integer, h As Integer)
+                                Dim row = Enumerable.Range(1, TenatblVICnt).First(Function(i) TenatblVI(i).crltV = 3 AndAlso TenatblVI(i).crltNumV = l)
+                                Dim col = Enumerable.Range(1, 200).First(Function(x) intNarabiD(x + v3.Xstart - 1) = d AndAlso intNarabiH(x + v3.Xstart - 1) = h)
+                                Return New MouseEventArgs(MouseButtons.Left, 1, CInt((col + 0.5) * v3.Xdiff), CInt((row - v3.Ystart + 1.5) * v3.Ydiff), 0)
+                            End Function
+                   CallPrivate(v3.Pic1, "OnMouseDown", at(lRika, s.intDnum(1), s.intHnum(1)))
+                   Assert.Equal(lRika, TeDDS.sLL)
+                   UI.AnsweringOK(Sub() CallPrivate(v3.Pic1, "OnMouseUp", at(lTaiiku, s.intDnum(2), s.intHnum(2))))
+                   Assert.Equal(lTaiiku, CInt(Sentaku(1).CRLT(rika).intL))
+                   Assert.Equal(room, CInt(Sentaku(1).CRLT(rika).intR))
+                   gintSPv3 = 0
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
     ' ---------------------------------------------------------------- helpers
 
     ''' <summary>
