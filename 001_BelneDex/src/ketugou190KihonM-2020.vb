@@ -505,7 +505,7 @@ Partial Module ketugou
                                             End If
                                         End If
 
-                                        If gintOPTDbl = 1 Then
+                                        If gintOPTDbl = 1 AndAlso gintOPTMdbl <> 1 Then
                                             str = str & Trim(Teach(jt).strName) & "先生の"
                                             str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                             str = str & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複するので残り駒としました" & vbCrLf
@@ -521,7 +521,7 @@ Partial Module ketugou
                                             End If
 
                                             'メッセージ追加せず追加制限オプション使用
-                                        Else
+                                        ElseIf gintOPTMdbl <> 1 Then
                                             str = str & Trim(Teach(jt).strName) & "先生の"
                                             str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                             str = str & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複しています" & vbCrLf
@@ -673,7 +673,7 @@ Partial Module ketugou
                                         str = str & "に" & wkString3 & "がほかの授業と重複しています" & vbCrLf
                                     End If
                                 End If
-                                If gintOPTDbl = 1 Then
+                                If gintOPTDbl = 1 AndAlso gintOPTMdbl <> 1 Then
                                     str = str & Trim(Class_Renamed(nc).strName) & "クラスの"
                                     str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                     str = str & "に" & wkString3 & "がほかの授業と重複するので残り駒としました" & vbCrLf
@@ -689,7 +689,7 @@ Partial Module ketugou
                                     End If
 
                                     'メッセージ追加せず追加制限オプション使用
-                                Else
+                                ElseIf gintOPTMdbl <> 1 Then
                                     str = str & Trim(Class_Renamed(nc).strName) & "クラスの"
                                     str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                     str = str & "に" & wkString3 & "がほかの授業と重複しています" & vbCrLf
@@ -722,7 +722,7 @@ Partial Module ketugou
                                         str = str & "に" & wkString3 & "がほかの授業と重複しています" & vbCrLf
                                     End If
                                 End If
-                                If gintOPTDbl = 1 Then
+                                If gintOPTDbl = 1 AndAlso gintOPTMdbl <> 1 Then
                                     str = str & Trim(Teach(jt).strName) & "先生の"
                                     str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                     str = str & "に" & wkString3 & "がほかの授業と重複するので残り駒としました" & vbCrLf
@@ -738,7 +738,7 @@ Partial Module ketugou
                                     End If
 
                                     'メッセージ追加せず追加制限オプション使用
-                                Else
+                                ElseIf gintOPTMdbl <> 1 Then
                                     str = str & Trim(Teach(jt).strName) & "先生の"
                                     str = str & Trim(gstrDay(Day)) & Trim(gstrHour(Hou))
                                     str = str & "に" & wkString3 & "がほかの授業と重複しています" & vbCrLf
