@@ -748,12 +748,12 @@ Partial Module ketugou
                     Next
                 End If
             ElseIf i > 0 Then
-                ' For a found lesson the indices come straight from the incoming record. The name
-                ' logged is that of the matched loaded lesson.
-                nc = MJUGYO(i).CRLT(0).intC
-                jr = MJUGYO(i).CRLT(0).intR
-                nj = MJUGYO(i).CRLT(0).intL
-                jt = MJUGYO(i).CRLT(0).intT
+                ' For a found lesson the indices and the name logged are those of the matched
+                ' loaded lesson.
+                nc = JUGYO(bk).CRLT(0).intC
+                jr = JUGYO(bk).CRLT(0).intR
+                nj = JUGYO(bk).CRLT(0).intL
+                jt = JUGYO(bk).CRLT(0).intT
 
                 str = str & "授業 "
                 str = str & Trim(Teach(jt).strName) & "先生の"
