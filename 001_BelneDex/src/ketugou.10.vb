@@ -420,7 +420,7 @@ Partial Module ketugou
                     If Sentaku(I_JC).strName = MSentaku(I_JC).strName And Sentaku(I_JC).strName1 = MSentaku(I_JC).strName1 And Sentaku(I_JC).strName2 = MSentaku(I_JC).strName2 And Sentaku(I_JC).intCRLTMAX = MSentaku(I_JC).intCRLTMAX And Sentaku(I_JC).numMAX = MSentaku(I_JC).numMAX Then
                         'idが同じだと限らない。特に分割した後の連結だと数が三つ以上になることもあるので、これだけでは不完全～！
                         For i = 1 To Sentaku(I_JC).intCRLTMAX
-                            If Sentaku(I_JC).CRLT(i).intC = MSentaku(I_JC).CRLT(i).intC And Sentaku(I_JC).CRLT(i).intR = MSentaku(I_JC).CRLT(i).intR And Sentaku(I_JC).CRLT(i).intL = MSentaku(I_JC).CRLT(i).intL And Sentaku(I_JC).CRLT(i).intT = MSentaku(I_JC).CRLT(i).intT Then
+                            If Sentaku(I_JC).CRLT(i).intC = MerId(DicMerClass, MSentaku(I_JC).CRLT(i).intC) And Sentaku(I_JC).CRLT(i).intR = MerId(DicMerRoom, MSentaku(I_JC).CRLT(i).intR) And Sentaku(I_JC).CRLT(i).intL = MerId(DicMerLesson, MSentaku(I_JC).CRLT(i).intL) And Sentaku(I_JC).CRLT(i).intT = MerId(DicMerTeach, MSentaku(I_JC).CRLT(i).intT) Then
 
                             Else
                                 ' -1 marks a mismatch. A loop that completes leaves i at
@@ -447,7 +447,7 @@ Partial Module ketugou
                                 For i = 1 To Sentaku(d_CI).intCRLTMAX
                                     ' Rows are compared position by position, so the same rows in
                                     ' a different order do not match.
-                                    If Sentaku(d_CI).CRLT(i).intC = MSentaku(I_JC).CRLT(i).intC And Sentaku(d_CI).CRLT(i).intR = MSentaku(I_JC).CRLT(i).intR And Sentaku(d_CI).CRLT(i).intL = MSentaku(I_JC).CRLT(i).intL And Sentaku(d_CI).CRLT(i).intT = MSentaku(I_JC).CRLT(i).intT Then
+                                    If Sentaku(d_CI).CRLT(i).intC = MerId(DicMerClass, MSentaku(I_JC).CRLT(i).intC) And Sentaku(d_CI).CRLT(i).intR = MerId(DicMerRoom, MSentaku(I_JC).CRLT(i).intR) And Sentaku(d_CI).CRLT(i).intL = MerId(DicMerLesson, MSentaku(I_JC).CRLT(i).intL) And Sentaku(d_CI).CRLT(i).intT = MerId(DicMerTeach, MSentaku(I_JC).CRLT(i).intT) Then
 
                                     Else
                                         i = -1
