@@ -273,7 +273,7 @@ Partial Module ketugou
             Class_Renamed(i).Initialize()
         Next
 
-        On Error GoTo 0
+        On Error GoTo L0
         For i = 1 To MintClass
 
             Input(fFile, MClass(i).intNum)
