@@ -956,7 +956,7 @@ check_TEACH:
             For s1 = 1 To Sentaku(Target4).intCRLTMAX
                 ' A Mid assignment replaces characters but never makes the string longer, so flags
                 ' that fall past the current end of jFlg are not stored.
-                Mid(Sentaku(Target4).CRLT(s1).jFlg, Sentaku(Target4).numMAX + 1, MintDay) = Left(MSentaku(i).CRLT(s1).jFlg, MSentaku(i).numMAX)
+                Mid(Sentaku(Target4).CRLT(s1).jFlg, Sentaku(Target4).numMAX + 1, MSentaku(i).numMAX) = Left(MSentaku(i).CRLT(s1).jFlg, MSentaku(i).numMAX)
             Next s1
 
             ' numMAX must grow only after the copy loops, because they use the old value as the
@@ -1156,7 +1156,7 @@ check_SENTAKU:
 
             ' The Mid assignment writes the incoming flags after the existing numMAX characters
             ' and never lengthens jFlg.
-            Mid(JUGYO(Target4).CRLT(0).jFlg, JUGYO(Target4).numMAX + 1, MintDay) = Left(MJUGYO(i).CRLT(0).jFlg, MJUGYO(i).numMAX)
+            Mid(JUGYO(Target4).CRLT(0).jFlg, JUGYO(Target4).numMAX + 1, MJUGYO(i).numMAX) = Left(MJUGYO(i).CRLT(0).jFlg, MJUGYO(i).numMAX)
 
             JUGYO(Target4).numMAX = JUGYO(Target4).numMAX + MJUGYO(i).numMAX
             MJUGYO(i).intNum = Target4
