@@ -67,6 +67,7 @@ ReLoadID:
                 bolERR = False
                 If TypeOf Exp Is System.IO.FileNotFoundException Then
                     MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
+                    funGetIdexFileM = Err.Number
                     Exit Function
                 ElseIf TypeOf Exp Is System.IO.DirectoryNotFoundException Then
                     If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Exclamation, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
@@ -107,7 +108,6 @@ ReLoadID:
                                 bolERR = True
                                 GoTo ReLoadID
                             Else
-                                Exit Function
                             End If
 
                         Case 71, 68
@@ -677,12 +677,14 @@ ReLoadID:
                 Exit Function
 
             Catch ex As Exception
+                Dim errNo As Integer = Err.Number
                 If MsgBox("システムのエンコード", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton1, "") = MsgBoxResult.Yes Then
 
                     Try
                         Dim nFile2 As Integer
                         nFile2 = FreeFile()
                         FileOpen(nFile2, FileName, OpenMode.Input)
+                        FileClose(nFile2)
                     Catch exp As Exception
 
                     End Try
@@ -693,8 +695,8 @@ ReLoadID:
                 ' Err.Number becomes the result. 9 is the subscript-out-of-range error, raised by
                 ' a short row or too few rows. 1098 is raised above for the format number and 1099
                 ' for the section tags.
-                funGetIdexFileM = Err.Number
-                Select Case Err.Number
+                funGetIdexFileM = errNo
+                Select Case errNo
                     Case 9 'InvalidFile
                         MsgBox("指定されたファイルは、データが壊れているか、文字コードが異なるため、読み込むことができません。", MsgBoxStyle.Exclamation, "エラー")
                     Case 1098
