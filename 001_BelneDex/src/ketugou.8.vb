@@ -64,6 +64,7 @@ Partial Module ketugou
                     '2019.06.18 フォルダが見つからない場合の処理
                     If TypeOf ex Is System.IO.FileNotFoundException Then
                         MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
+                        funGetIdeFileM = Err.Number
                         Exit Function
                     ElseIf TypeOf ex Is System.IO.DirectoryNotFoundException Then
                         '# 例外: "パスが見つかりません。"
@@ -119,8 +120,6 @@ Partial Module ketugou
                                     funGetIdeFileM = 0
                                     jg = True
                                     Continue While
-                                Else
-                                    Exit Function
                                 End If
                             Case 68, 71         ' デバイスが開いていないか、準備ができていません。
                                 'ディスクがドライブに入っていません。
