@@ -1023,8 +1023,7 @@ HERE3:
                                                     MsgBox(Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複して配置されます", MsgBoxStyle.Exclamation, "授業の重複配置")
                                                     strRead = strRead & Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複しています" & vbCrLf
                                                 End If
-                                            End If
-                                            If gintOPTDbl = 1 Then
+                                            ElseIf gintOPTDbl = 1 Then
                                                 strRead = strRead & Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & Trim(MSentaku(i).strName) & "がほかの授業と重複するので残り駒としました" & vbCrLf
                                                 MSentaku(i).intDnum(j) = 0
                                                 MSentaku(i).intHnum(j) = 0
@@ -1301,8 +1300,7 @@ HERE3:
                                             MsgBox(Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複して配置されます", MsgBoxStyle.Exclamation, "授業の重複配置")
                                             strRead = strRead & Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複しています" & vbCrLf
                                         End If
-                                    End If
-                                    If gintOPTDbl = 1 Then
+                                    ElseIf gintOPTDbl = 1 Then
                                         strRead = strRead & Trim(Teach(pT).strName) & "先生の" & Trim(gstrDay(yy)) & Trim(gstrHour(act)) & "に" & strLogbuf & "がほかの授業と重複するので残り駒としました" & vbCrLf
                                         MJUGYO(i).intDnum(j) = 0
                                         MJUGYO(i).intHnum(j) = 0
