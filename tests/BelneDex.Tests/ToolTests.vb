@@ -139,6 +139,8 @@ Public Class ToolTests
                    Assert.Equal("1", GetSetting("belneDexT", "OPTION", "OPTMdbl"))
                    Dim seen = UI.ChoosingFile(b, Sub() mdi2020.Instance.menuketuM_Click(Nothing, EventArgs.Empty))
                    Assert.Contains(seen, Function(s) s.Contains("ほかの授業と重複するコマが残りゴマとなりました"))
+                   ' The one clash (1-1 on 月1) is written to the log once.
+                   Assert.Equal(2, fmLOG.Instance.Text1.Text.Split({"重複するので残り駒としました"}, StringSplitOptions.None).Length)
                    Assert.Equal(3, gintClass)
                    Assert.Equal(4, gintTeach)
                    Assert.Equal(9, gintJyugyo)
