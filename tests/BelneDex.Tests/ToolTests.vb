@@ -168,6 +168,16 @@ Public Class ToolTests
                    Assert.Contains(seen, Function(s) s.Contains("データを正しく読み込めませんでした"))
                    Assert.Equal(3, gintClass)
                    Assert.Equal(7, gintJyugyo)
+
+                   ' A file gone since it was chosen is not a completed load for either loader.
+                   Dim gone = IO.Path.Combine(folder, "gone.idex")
+                   Dim loaded = 0
+                   seen = UI.AnsweringOK(Sub() loaded = ketugou.funGetIdexFileM(gone))
+                   Assert.Contains(seen, Function(s) s.Contains("指定されたファイルが見つかりません"))
+                   Assert.NotEqual(0, loaded)
+                   seen = UI.AnsweringOK(Sub() loaded = ketugou.funGetIdeFileM(IO.Path.ChangeExtension(gone, ".ide")))
+                   Assert.Contains(seen, Function(s) s.Contains("指定されたファイルが見つかりません"))
+                   Assert.NotEqual(0, loaded)
                    Timetable.CloseAll()
                End Sub)
     End Sub
