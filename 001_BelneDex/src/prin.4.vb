@@ -120,7 +120,7 @@ Partial Module prin
 						For cntR = 1 To Sentaku(k).intCRLTMAX
 							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName1) Then
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName1) '**分割文字 1:、 2: ・
-								If strRSV = "" Then
+								If strRSV = " " Then
 									strRN = fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName1, gintLetters, 1)
 								Else
 									'**一致しているか確認
@@ -166,7 +166,7 @@ Partial Module prin
 						For cntR = 1 To Sentaku(k).intCRLTMAX
 							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName2) Then
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName2) '**分割文字 1:、 2: ・
-								If strRSV = "" Then
+								If strRSV = " " Then
 									strRN = fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName2, gintLetters, 1)
 								Else
 									'**一致しているか確認
