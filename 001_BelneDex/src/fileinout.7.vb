@@ -70,10 +70,11 @@ Partial Module fileinout
                 ' The file must be Shift_JIS, and byte-order-mark detection is off. A file in
                 ' another encoding is decoded wrongly and typically fails a later check with
                 ' error 9 or 1099.
-                Dim SR As New StreamReader(FileName, Encoding.GetEncoding("shift_jis"), False, 1)
-                string1 = SR.ReadToEnd()
-                SR.Close()
-                SR.Dispose()
+                Using SR As New StreamReader(FileName, Encoding.GetEncoding("shift_jis"), False, 1)
+                    string1 = SR.ReadToEnd()
+                    SR.Close()
+                    SR.Dispose()
+                End Using
 
                 '2019v19SP16 改行コードをCRに統一
                 string1 = string1.Replace(Chr(34), "")
@@ -97,7 +98,7 @@ Partial Module fileinout
                     GoTo ExitFunction
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then
                     If MsgBox("フォルダが見つかりません。" & Chr(13) & Chr(10) &
-                               "再試行しますか？", vbYesNo + vbQuestion + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
+                               "再試行しますか？", vbYesNo + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         ' The read is retried whether or not TryNETDrive succeeds.
                         If TryNETDrive(FileName) Then
                             Continue Do
@@ -112,7 +113,7 @@ Partial Module fileinout
                     End If
                 ElseIf TypeOf ex Is IOException Then
                     If MsgBox(ex.Message.ToString & Chr(13) & Chr(10) &
-                               "再試行しますか？", vbYesNo + vbQuestion + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
+                               "再試行しますか？", vbYesNo + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         bFlg = True
                         Continue Do
                     Else
