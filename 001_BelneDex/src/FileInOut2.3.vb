@@ -54,7 +54,7 @@ Partial Public Module FileInOut2
                     Err.Clear()
                     Return 53
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then
-                    If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
+                    If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         'パスの問題は、ネットワークドライブ切断によると推定し、ネットからを試みてみる。
                         If fileinout.TryNETDrive(FileName) Then        '入力ファイル名をパスとフォルダに分解し、対応するドライブが切断されている場合、再接続を試みる。
                             xy = True
@@ -75,7 +75,7 @@ Partial Public Module FileInOut2
                         Return e
                     End If
                 ElseIf TypeOf ex Is IOException Then
-                    If MsgBox(ex.Message.ToString & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
+                    If MsgBox(ex.Message.ToString & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         xy = True
                         Err.Clear()
                         Continue Do 'do it again
