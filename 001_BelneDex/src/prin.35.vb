@@ -45,10 +45,10 @@ Partial Module prin
         strFileName = strPathName
         intFNo = FreeFile()
         ' Only FileOpen is covered by the handler, so Resume in the retry cases runs FileOpen
-        ' again. Errors after the handler is reset are not caught here.
+        ' again. Errors while writing close the file and are passed on.
         On Error GoTo IOErrRtn
         FileOpen(intFNo, strFileName, OpenMode.Output)
-        On Error GoTo 0
+        On Error GoTo IOErrWrite
         WriteLine(intFNo, "＜教室の授業時間割一覧＞")
         Write(intFNo, "教室名 ")
         ' Element 0 holds the room count, and elements 1..count hold room numbers. The data rows
@@ -223,6 +223,10 @@ Partial Module prin
             MsgBox(printEnd, , "終了")
         End If
         Exit Sub
+IOErrWrite:
+        Dim exWrite As Exception = Err.GetException()
+        FileClose(intFNo)
+        Throw exWrite
 IOErrRtn:
         Select Case Err.Number
             Case 53
@@ -289,7 +293,7 @@ IOErrRtn:
         gBakFontSize = PFont.Size
         '20200323
         Do While PFont.Size * (Len(gstrTitles) + 12) * 1 > PPEV.PageBounds.Width * 0.8
-            PFont = New System.Drawing.Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+            SetPFontSize(PFont.Size * 0.8F)
         Loop
         gHEADFontSize = PFont.Size
         ' With gintNNoPage nonzero and gintNNoPageN zero, no heading is drawn at all.
@@ -313,7 +317,7 @@ IOErrRtn:
                 A4Graphics.DrawString(gintPrintPage & "ページ", PFont, PBrush, PrintXY.X, PrintXY.Y)
             End If
         End If
-        PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+        SetPFontSize(gBakFontSize)
         PrintXY.X = PPen.Width
         ' With more than one line per cell, the column caption moves down one line to match the
         ' labels below.
@@ -325,13 +329,13 @@ IOErrRtn:
         PrintXY = PrintXY + kaishiSNG
         '20200919
         If gintLetters > 2 Then
-            PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            SetPFontSize(gBakFontSize)
             If gintNNoPage = 0 Or (gintNNoPage <> 0 And gintNNoPageT <> 0) Then
                 A4Graphics.DrawString("教室名", PFont, PBrush, PrintXY.X, PrintXY.Y)
             Else
                 A4Graphics.DrawString("　　　", PFont, PBrush, PrintXY.X, PrintXY.Y)
             End If
-            PFont = New System.Drawing.Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+            SetPFontSize(gBakFontSize)
         End If
         For Cols = 1 To gintPageYobiSu
             '20200427
