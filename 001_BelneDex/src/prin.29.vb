@@ -507,10 +507,10 @@ CancelPrint:
 
         On Error GoTo FilExistCheckEr
 
-        ' The handler covers only FileOpen. After the next line, write errors are not caught here.
+        ' The handler covers only FileOpen. After the next line, write errors close the file and are passed on.
         FileOpen(iPath, strPath12, OpenMode.Output)
 
-        On Error GoTo 0
+        On Error GoTo FilWriteEr
 
         WriteLine(iPath, "＜先生毎の授業設定＞")
 
@@ -608,6 +608,10 @@ CancelPrint:
         End If
 
         Exit Sub
+
+FilWriteEr:
+        FileClose(iPath)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 
 FilExistCheckEr:
 
