@@ -485,10 +485,10 @@ errPrint_Renamed:
         strFN = f1
         ' FreeFile returns a file number not yet in use.
         p1 = FreeFile()
-        ' Only FileOpen is covered by err1; after On Error GoTo 0 a failing write raises normally.
+        ' Only FileOpen is covered by err1; a failing write closes the file and raises normally.
         On Error GoTo err1
         FileOpen(p1, strFN, OpenMode.Output)
-        On Error GoTo 0
+        On Error GoTo err2
 
         ' WriteLine writes its arguments as comma-separated fields, strings quoted, then a line
         ' break.
@@ -591,6 +591,9 @@ errPrint_Renamed:
             MsgBox(printEnd, , "終了")
         End If
         Exit Sub
+err2:
+        FileClose(p1)
+        Err.Raise(Err.Number, Err.Source, Err.Description)
 err1:
         ' These are Visual Basic file error numbers raised by FileOpen. Retry on 70, 71 or 68 runs
         ' FileOpen again. Any other case, or Cancel, ends after the message with nothing written.
