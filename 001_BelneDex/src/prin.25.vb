@@ -40,10 +40,10 @@ Partial Module prin
         Dim FF As Integer
         FF = FreeFile()
         ' Only FileOpen is covered by this handler. Errors from the writes below do not reach
-        ' FileErr.
+        ' FileErr; they close the file and are passed on.
         On Error GoTo FileErr
         FileOpen(FF, strLfile, OpenMode.Output)
-        On Error GoTo 0
+        On Error GoTo FileWriteErr
 
         'ファイルが開かれた状態
         WriteLine(FF, "＜先生の授業時間割一覧＞")
@@ -234,6 +234,11 @@ Partial Module prin
         End If
         ' Keeps the normal path from falling into the error handler.
         Exit Sub
+
+FileWriteErr:
+        Dim exWrite As Exception = Err.GetException()
+        FileClose(FF)
+        Throw exWrite
 
 FileErr:
 
