@@ -28,7 +28,7 @@ Partial Module prin
             'ファイルを書き込み用のファイルとしてオープンします。
             On Error GoTo Err_Catch
             FileOpen(FIN, strPath, OpenMode.Output)
-            On Error GoTo 0
+            On Error GoTo Err_Write
 
             'ファイルに文字列を書き込みます。
             WriteLine(FIN, "＜教室の授業時間割一覧＞")
@@ -173,6 +173,10 @@ Partial Module prin
             End If
 
             Exit Sub
+Err_Write:
+            Dim exWrite As Exception = Err.GetException()
+            FileClose(FIN)
+            Throw exWrite
 Err_Catch:
             Select Case Err.Number
                 Case 53
