@@ -80,6 +80,58 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' 先生の授業設定 printed at a font so large that 井上's eight lessons outrun a page: the rows past
+    ''' the page's last row go on to the next page (with the heading again), none below the paper.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintingATeachersLessonSettingsBreaksThePageInsideALongBlock()
+        Dim since = Date.Now
+        Dim names As String() = Nothing, rows As Integer, printed As List(Of String) = Nothing
+        UI.Run(Sub()
+                   NewPlaced()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   AddLessons("井上", "体育", 1, {"1-1", "1-2"})
+                   AddLessons("井上", "国語", 1, {"1-3"})
+                   AddLessons("井上", "理科", 1, {"1-2", "1-3"})
+                   frmJyugyo.Instance.Close()
+                   Dim teacher = Timetable.Index(Teach, gintTeach, "井上")
+                   names = Enumerable.Range(1, gintJyugyo).Where(Function(j) JUGYO(j).CRLT(0).intT = teacher).Select(Function(j) Trim(JUGYO(j).strName)).ToArray()
+
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   PrnSet.Instance.optSenakuPrn1(1).Checked = True
+                   PrnSet.Instance._comPrnSetOK_1.PerformClick()
+                   Dim choose = PrnFrm1.Instance
+                   Tick(choose.chkSenPrn1, Teach, gintTeach, "井上")
+                   ' A font so large that a page holds 8 rows: 井上's block (name, heading, 8 lessons)
+                   ' does not fit one page.
+                   Dim size = gintRFontSize
+                   Try
+                       gintRFontSize = 100
+                       printed = UI.AnsweringOK(Sub()
+                                                    choose._comSenPrn1_0.PerformClick()
+                                                    rows = gintprnRowALL
+                                                    frmPreView.Instance._Command2_0.PerformClick()
+                                                    frmPreView.Instance.Command11.PerformClick()
+                                                End Sub)
+                   Finally
+                       gintRFontSize = size
+                   End Try
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Equal(8, names.Length)
+        Assert.True(rows < 10, "rows a page: " & rows)
+        Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
+        ' Page 1 holds the title only (the block does not fit under it), page 2 the name, the
+        ' heading and the first lessons, page 3 the title again and the last lessons.
+        Dim pages = PrintedText(since).Split(ChrW(12)).Where(Function(p) p.Trim() <> "").ToArray()
+        Assert.True(pages.Length = 3, String.Join(vbLf & "----" & vbLf, pages))
+        Assert.Contains("先生名", pages(1))
+        Assert.Contains(names.First(), pages(1))
+        Assert.Contains(names.Last(), pages(2))
+    End Sub
+
+    ''' <summary>
     ''' テキストファイル(CSV)出力: PrnSet1 shows the text of the chosen output (the remaining pieces,
     ''' then the class timetables) → テキスト出力 → PrnFrm2 (1-3 then 1-1 ticked) → a cancelled save
     ''' dialog writes nothing; again (the order kept) → the file named holds those two timetables
