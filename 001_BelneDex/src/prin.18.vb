@@ -41,11 +41,9 @@ Partial Module prin
 
         pathx = strPATH
         f = FreeFile()
-        ' Only the opening of the frame page goes to NoPrint. Errors while its lines are written
-        ' do not.
+        ' The opening of the frame page and the writing of its lines go to NoPrint.
         On Error GoTo NoPrint
         FileOpen(f, pathx, OpenMode.Output)
-        On Error GoTo 0
         PrintLine(f, "<html>")
         PrintLine(f, "<head>")
         PrintLine(f, "<Title>＜クラスの授業時間割＞</Title>")
