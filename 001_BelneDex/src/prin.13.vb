@@ -12,7 +12,6 @@ Partial Module prin
         Dim intPcnt As Integer
         Dim gh As Graphics = PPEV.Graphics
         On Error GoTo L2
-        On Error GoTo 0
 
         Dim fstateT As Integer
         Dim j As Integer
