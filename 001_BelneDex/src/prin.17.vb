@@ -36,9 +36,9 @@ Partial Module prin
         intFileNo = FreeFile()
         On Error GoTo L0
         FileOpen(intFileNo, strFile, OpenMode.Output)
-        ' Only FileOpen is routed to L0; On Error GoTo 0 turns handling off again, so a failure
-        ' while writing raises an exception to the caller instead of showing a dialog.
-        On Error GoTo 0
+        ' Only FileOpen is routed to L0; a failure while writing closes the file and raises an
+        ' exception to the caller instead of showing a dialog.
+        On Error GoTo WriteErr
         ' Write and WriteLine emit comma-separated fields with strings in double quotes, so each
         ' line of this file is a CSV-style record.
         WriteLine(intFileNo, "＜クラスの授業時間割＞")
@@ -138,11 +138,18 @@ Partial Module prin
             Next intIdx
         End If
         FileClose(intFileNo)
+        On Error GoTo 0
         ' The completion dialog appears only when GBolTextFile is set.
         If GBolTextFile Then
             MsgBox(printEnd, MsgBoxStyle.OkOnly, "終了")
         End If
         Exit Sub
+
+WriteErr:
+
+        Dim exWrite As Exception = Err.GetException()
+        FileClose(intFileNo)
+        Throw exWrite
 L0:
         Select Case Err.Number
             Case 53
