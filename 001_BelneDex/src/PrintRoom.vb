@@ -21,10 +21,10 @@ Partial Module prin
             Dim logFILE As String = i
             j = FreeFile()
             ' Only FileOpen is covered by this handler; a Resume from ERR_PROC retries that open,
-            ' and errors after the handler is switched off are not caught here.
+            ' and errors while writing close the file and go to the caller.
             On Error GoTo ERR_PROC
             FileOpen(j, logFILE, OpenMode.Output)
-            On Error GoTo 0
+            On Error GoTo WriteErr
 
             WriteLine(j, "＜教室の授業時間割＞")
 
@@ -106,11 +106,17 @@ Partial Module prin
                 End If
             Next
             FileClose(j)
+            On Error GoTo 0
             ' The end message is shown only when GBolTextFile is set.
             If GBolTextFile = True Then
                 MsgBox(printEnd, , "終了")
             End If
             Exit Sub
+
+WriteErr:
+            Dim exWrite As Exception = Err.GetException()
+            FileClose(j)
+            Throw exWrite
 
 ERR_PROC:
             Select Case Err.Number
