@@ -132,6 +132,43 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' 残り駒 printed with the second short names (略称２): PrnSet → PrnFrm4 (印刷) → frmPreView → 印刷
+    ''' → the printer's PDF gives the heading's columns in their order, 授業ＩＤ, 選択授業, 先生名,
+    ''' 科目名, クラス名, 教室名, with the subject column between the teacher and the class.
+    ''' </summary>
+    <Fact>
+    Public Sub RemainingPiecesPrintedWithTheSecondShortNamesKeepTheSubjectColumn()
+        Dim since = Date.Now
+        Dim printed As List(Of String) = Nothing
+        Dim was As Integer
+        UI.Run(Sub()
+                   NewPlaced()
+                   was = gintprnRYAKU
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   Dim settings = PrnSet.Instance
+                   settings.optSenakuPrn1(6).Checked = True
+                   settings._Option1_2.Checked = True
+                   settings._comPrnSetOK_1.PerformClick()
+                   printed = UI.AnsweringOK(Sub()
+                                                PrnFrm4.Instance._comSenPrn4_0.PerformClick()
+                                                frmPreView.Instance._Command2_0.PerformClick()
+                                                frmPreView.Instance.Command11.PerformClick()
+                                                Timetable.CloseAll()
+                                            End Sub)
+                   ' The short names stay a setting of this test only.
+                   gintprnRYAKU = was
+                   subSetPrinterReg()
+               End Sub)
+
+        Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
+        Dim pdf = PrintedText(since)
+        Dim heading = pdf.Split({vbCrLf, vbLf}, StringSplitOptions.None).First(Function(l) l.Contains("先生名"))
+        Dim columns = {"授業ＩＤ", "選択授業", "先生名", "科目名", "クラス名", "教室名"}.Select(Function(c) heading.IndexOf(c)).ToArray()
+        Assert.True(columns.All(Function(i) i >= 0), heading)
+        Assert.Equal(columns.OrderBy(Function(i) i), columns)
+    End Sub
+
+    ''' <summary>
     ''' テキストファイル(CSV)出力: PrnSet1 shows the text of the chosen output (the remaining pieces,
     ''' then the class timetables) → テキスト出力 → PrnFrm2 (1-3 then 1-1 ticked) → a cancelled save
     ''' dialog writes nothing; again (the order kept) → the file named holds those two timetables
