@@ -16,6 +16,7 @@ Partial Module prin
         Dim fstateT As Integer
         Dim j As Integer
         Dim singFontSize As Single = PFont.Size
+        Dim MadeFont As Font = Nothing
         gintPrintPage = 1
         Dim x As Integer = 0
 
@@ -66,13 +67,13 @@ Partial Module prin
                     PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 0.254) / 6 + PPEV.PageSettings.Margins.Left * 0.254
                     PrintXY.Y = SPPC
 
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style), MadeFont)
                     ' Estimates the width as one point per character and shrinks the font by 20%
                     ' until the title fits in 80% of the page width. For example, a 50-character
                     ' title on an 827-wide page needs 661.6 or less, so the size goes 20 to 16 to
                     ' 12.8. With an empty title the loop never runs.
                     While PFont.Size * Len(gstrTitles) * 1 > PPEV.PageBounds.Width * 0.8
-                        PFont = New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style)
+                        sPFontSet(New Font(PFont.FontFamily, PFont.Size * 0.8F, PFont.Style), MadeFont)
                     End While
                     ' This size is kept so the totals line can be drawn in the header font later.
                     gHEADFontSize = PFont.Size
@@ -86,7 +87,7 @@ Partial Module prin
                     End If
 
                     ' The page number uses half the base font size.
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio * 0.5F, PFont.Style), MadeFont)
                     PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 0.254) / 5 * 4 + PPEV.PageSettings.Margins.Left * 0.254
                     PrintXY.Y = SPPC
                     If gintPrinter = True Then
@@ -107,7 +108,7 @@ Partial Module prin
                         SPPC = CInt(SPPC + gintzahyoY / 2) 'マージン分
                     End If
 
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
+                    sPFontSet(New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style), MadeFont)
 
                 End If
                 ' The cell width is letters × zahyoX + 2 and the cell height is x rows × zahyoY +
@@ -403,7 +404,7 @@ Partial Module prin
                 ' The body font size is saved so the header-size totals line can be drawn, then
                 ' restored afterwards.
                 gBakFontSize = PFont.Size
-                PFont = New Font(PFont.FontFamily, gHEADFontSize, PFont.Style)
+                sPFontSet(New Font(PFont.FontFamily, gHEADFontSize, PFont.Style), MadeFont)
                 PrintXY.X = YY + gintzahyoX
                 PrintXY.Y = (gintPrnHmax + 1) * (gintzahyoY * x + 2) + gintzahyoY + SPPC + 1
 
@@ -457,7 +458,7 @@ Partial Module prin
                     gh.DrawString(" ", PFont, PBrush, PrintXY.X, PrintXY.Y)
                     gh.DrawString(" ", PFont, PBrush, PrintXY.X, PrintXY.Y)
                 End If
-                PFont = New Font(PFont.FontFamily, gBakFontSize, PFont.Style)
+                sPFontSet(New Font(PFont.FontFamily, gBakFontSize, PFont.Style), MadeFont)
                 ' Hour totals are per teacher and must be reset before the next teacher.
                 intPcnt = 0
                 intTcnt = 0
