@@ -290,7 +290,7 @@ Partial Module prin2
                         SubHutoAll(Kaisu)
                         prnCTKekaRanM(PPEV, jigen, WKPrnTableC(0).iNum, WKPrnTableT(0).iNum)
                     End If
-                    If Cnt = 1 Or WKPrnTable(Kaisu).iCNT = 1 Then
+                    If Cnt = 1 Or WKPrnTableT(Kaisu).iCNT = 1 Then
                         PrintXY.X = 1
                         prnTColorSet(G, sb)
                         j = PFont.Size
