@@ -213,11 +213,9 @@ Partial Module prin2
         End If
         Exit Sub
 
-' The file is closed before the message appears. Only codes 70, 68 and 71 offer Retry. Every other
+' The file is closed after the message. Only codes 70, 68 and 71 offer Retry. Every other
 ' code ends the export after one message.
 ErrHandler:
-        On Error Resume Next
-        FileClose(fuairu)
         Select Case Err.Number
             Case 53
                 MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
@@ -236,6 +234,8 @@ ErrHandler:
             Case Else
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation, "エラー")
         End Select
+        On Error Resume Next
+        FileClose(fuairu)
 
     End Sub
 
@@ -459,8 +459,6 @@ ErrHandler:
         Exit Sub
 
 ErrHandler:
-        On Error Resume Next
-        FileClose(fuairu)
         Select Case Err.Number
             Case 53
                 MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
@@ -479,6 +477,8 @@ ErrHandler:
             Case Else
                 MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation, "エラー")
         End Select
+        On Error Resume Next
+        FileClose(fuairu)
 
     End Sub
 
