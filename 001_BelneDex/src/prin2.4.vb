@@ -24,7 +24,7 @@ Partial Module prin2
         Dim iNum As Integer
         Dim TabA As prin2.tblCRLTStar
 
-        On Error GoTo 0
+        On Error GoTo Err0
 
         i = PPEV.Graphics
 
