@@ -432,7 +432,9 @@ Partial Module prin2
         Dim iKlass As Integer
 
         ReDim WKPrnTable(1)
+        ReDim WKPrnTableC(1)
         WKPrnTable(0).iNum = 0
+        WKPrnTableC(0).iNum = 0
 
         Dim kcnt As Integer
         Dim intMAX As Integer
@@ -443,7 +445,7 @@ Partial Module prin2
         Dim kintDay As Integer, jntHour As Integer
         Dim kintJyugyo As Integer, kintSJyugyo As Integer
         cntW = 0
-        ' An empty list leaves WKPrnTable with a count of 0 and WKPrnTableC unchanged.
+        ' An empty list leaves WKPrnTable and WKPrnTableC with a count of 0.
         If wkPTable(0).iNum <= 0 Then
             Exit Sub
         End If
