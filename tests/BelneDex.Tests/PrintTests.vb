@@ -419,6 +419,43 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' PrnFrm12 (クラス先生授業設定印刷): 1-1 and 1-2 ticked get 1, 2, and the teachers 青木, 井上, 上田
+    ''' follow them as 3, 4, 5. 0 typed into 1-2's box (Enter) keeps the classes' order; 3 typed into
+    ''' 上田's box puts 上田 first of the teachers. Applied and opened again, the boxes show the same.
+    ''' </summary>
+    <Fact>
+    Public Sub NumberTypedIntoTheClassAndTeacherOrderMovesOnlyThatTeacher()
+        Dim ticking As List(Of String) = Nothing, classes As String() = Nothing, moved As String() = Nothing, reopened As String() = Nothing
+        UI.Run(Sub()
+                   NewPlaced()
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   PrnSet.Instance.optSenakuPrn1(13).Checked = True
+                   PrnSet.Instance._comPrnSetOK_1.PerformClick()
+                   Dim choose = PrnFrm12.Instance
+                   ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1", "1-2")
+                   ticking.AddRange(Tick(choose.chkSenPrn1, Teach, gintTeach, "青木", "井上", "上田"))
+                   Dim teachers = Function() {"青木", "井上", "上田"}.Select(Function(n) PrnFrm12.Instance.txtSenPrin1(Timetable.Index(Teach, gintTeach, n)).Text).ToArray()
+                   Dim classBox = choose.txtSenPrin2(Timetable.Index(Class_Renamed, gintClass, "1-2"))
+                   classBox.Text = "0"
+                   CallPrivate(choose, "txtSenPrin2_KeyPress", classBox, New KeyPressEventArgs(ChrW(13)))
+                   classes = {"1-1", "1-2"}.Select(Function(n) choose.txtSenPrin2(Timetable.Index(Class_Renamed, gintClass, n)).Text).ToArray()
+                   Dim box = choose.txtSenPrin1(Timetable.Index(Teach, gintTeach, "上田"))
+                   box.Text = "3"
+                   CallPrivate(choose, "txtSenPrin1_KeyPress", box, New KeyPressEventArgs(ChrW(13)))
+                   moved = teachers()
+                   choose._comSenPrn1_6.PerformClick()
+                   PrnSet.Instance._comPrnSetOK_1.PerformClick()
+                   reopened = teachers()
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Empty(ticking)
+        Assert.Equal({"1", "2"}, classes)
+        Assert.Equal({"4", "5", "3"}, moved)
+        Assert.Equal({"4", "5", "3"}, reopened)
+    End Sub
+
+    ''' <summary>
     ''' 印刷設定's multiplier box (倍率): 40000, a number past the 16-bit range, gets the range
     ''' message and leaves the multiplier as it was.
     ''' </summary>
