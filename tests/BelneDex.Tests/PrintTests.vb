@@ -169,6 +169,40 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' クラス先生授業設定印刷 with 全て印刷 (the class and teacher list): class 1-1 and teacher 江藤
+    ''' ticked in PrnFrm12 → preview → 印刷: 江藤's row holds his own lesson, 体育 in 1-3.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintingTheClassAndTeacherListPutsTheTeachersOwnLessonsInHisRow()
+        Dim since = Date.Now
+        Dim ticking As List(Of String) = Nothing, printed As List(Of String) = Nothing
+        UI.Run(Sub()
+                   NewPlaced()
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   Dim settings = PrnSet.Instance
+                   settings.optSenakuPrn1(13).Checked = True
+                   settings.ChkTate.CheckState = CheckState.Unchecked
+                   settings.CheckPrnALL.CheckState = CheckState.Checked
+                   settings._comPrnSetOK_1.PerformClick()
+                   Dim choose = PrnFrm12.Instance
+                   ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1")
+                   ticking.AddRange(Tick(choose.chkSenPrn1, Teach, gintTeach, "江藤"))
+                   choose._comSenPrn1_0.PerformClick()
+                   printed = UI.AnsweringOK(Sub() frmPreView.Instance._Command2_0.PerformClick())
+                   frmPreView.Instance.Command11.PerformClick()
+                   PrnSet.Instance.CheckPrnALL.CheckState = CheckState.Unchecked
+                   Timetable.CloseAll()
+               End Sub)
+
+        Assert.Empty(ticking)
+        Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
+        Dim pdf = PrintedText(since)
+        For Each word In {"1-1", "国語", "江藤", "体育", "1-3"}
+            Assert.Contains(word, pdf)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' テキストファイル(CSV)出力: PrnSet1 shows the text of the chosen output (the remaining pieces,
     ''' then the class timetables) → テキスト出力 → PrnFrm2 (1-3 then 1-1 ticked) → a cancelled save
     ''' dialog writes nothing; again (the order kept) → the file named holds those two timetables
