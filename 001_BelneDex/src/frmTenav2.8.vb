@@ -173,7 +173,7 @@ Partial Class frmTenav2
                 TeDDD.sTC = TeDDS.sTC
                 intY3 = (1 - curOptLesyM - Ystart) * (curOptLesyM <> 0)
 
-                If intY3 < 0 Or intY3 > gintRoom Then
+                If intY3 > gintRoom Then
                     sTeTCRTClear(TeDDD)
                     Pic1.Enabled = True
 
@@ -185,7 +185,7 @@ Partial Class frmTenav2
                 TeDDD.sRR = vRoomNo(1, intY3)
                 TiXY = vRoomNo(2, intY3)
                 ' This range check is on the looked-up room number. The row itself was only
-                ' range-checked above.
+                ' compared with gintRoom above.
                 If TeDDD.sRR < 1 Or TeDDD.sRR > gintRoom Then
                     sTeTCRTClear(TeDDD)
                     Pic1.Enabled = True

@@ -184,10 +184,6 @@ Partial Public Class frmTenav3
             End If
 
             slnCol.Dispose()
-            ' This check comes after the grid lines, so the cell's frame is still drawn.
-            If iHH > TENAOSI.TenatblVICnt Then
-                Exit Sub
-            End If
 
 
             ' For a negative column or row number, the cell is drawn blank white with a grey frame

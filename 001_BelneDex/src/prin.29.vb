@@ -122,55 +122,11 @@ Partial Module prin
                     ' A break happens when fewer than n + 5 rows remain: the total row, a two-row
                     ' gap with the name, the heading row, n lesson rows and one spare. For
                     ' example, 50 rows with k = 40 and n = 6 gives 10 < 11, so a new page starts.
-                    NewP = NewPage(PPEV, Px)
-
-                    ' With a printer and a page range, a False from NewPage stops only once the
-                    ' counter has passed gintPrintToPage.
-                    If NewP = False And gintPrinter = True And gintPrintRange = PrintRange.SomePages Then
-                        '印刷ページ指定有り 
-
-                        If gintPrintPage > gintPrintToPage Then
-                            '印刷終了時
-                            Exit Sub      '印刷終了
-                        End If
-
-                    Else
-                        If NewP = False And gintPrinter = False Then
-                            Exit Sub      '印刷終了
-                        End If
-
-                    End If
-
-                    ' k is reset on the new page, so rows restart below the title line.
-                    If prnInit(PPEV) Then
+                    If prnTeaOptNextPage(PPEV, Px) Then
                         Exit Sub
                     End If
-
-                    PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
-
-                    '見出し
+                    ' k is reset on the new page, so rows restart below the title line.
                     k = 0
-
-                    PrintXY.X = gintzahyoX
-                    PrintXY.Y = gintzahyoY * k
-                    PrintXY = PrintXY + kaishiSNG
-
-
-                    Px.DrawString("＜先生の授業設定＞", PFont, PBrush, PrintXY.X, PrintXY.Y)
-
-
-                    PrintXY.X = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 0.254) / 3 * 2 + PPEV.PageSettings.Margins.Left * 0.254
-                    PrintXY.Y = gintzahyoY * k
-                    PrintXY = PrintXY + kaishiSNG
-
-
-                    '印刷時 or それ以外でページ数表示の分岐
-                    If gintPrinter = True Then
-                        Px.DrawString(gintPrintPage & "ページ", PFont, PBrush, PrintXY.X, PrintXY.Y)
-
-                    Else
-                        Px.DrawString(gintPrintPage & "ページ", PFont, PBrush, PrintXY.X, PrintXY.Y)
-                    End If
 
 
                 End If
@@ -709,11 +665,13 @@ subTeaJyuPRNFin2:
     End Function
 
     ''' <summary>
-    ''' Starts a new page inside a teacher block and draws the title line. Returns True when
+    ''' Starts a new page and draws its title line and page number. Returns True when
     ''' printing should end.
     ''' </summary>
     Private Function prnTeaOptNextPage(ByRef PPEV As System.Drawing.Printing.PrintPageEventArgs, ByRef Px As Graphics) As Boolean
         NewP = NewPage(PPEV, Px)
+        ' With a printer and a page range, a False from NewPage stops only once the counter has
+        ' passed gintPrintToPage.
         If NewP = False And gintPrinter = True And gintPrintRange = PrintRange.SomePages Then
             If gintPrintPage > gintPrintToPage Then
                 Return True
