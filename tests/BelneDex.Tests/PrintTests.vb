@@ -188,8 +188,10 @@ Public Class PrintTests
                    ticking = Tick(choose.chkSenPrn2, Class_Renamed, gintClass, "1-1")
                    ticking.AddRange(Tick(choose.chkSenPrn1, Teach, gintTeach, "江藤"))
                    choose._comSenPrn1_0.PerformClick()
-                   printed = UI.AnsweringOK(Sub() frmPreView.Instance._Command2_0.PerformClick())
-                   frmPreView.Instance.Command11.PerformClick()
+                   printed = UI.AnsweringOK(Sub()
+                                                frmPreView.Instance._Command2_0.PerformClick()
+                                                frmPreView.Instance.Command11.PerformClick()
+                                            End Sub)
                    PrnSet.Instance.CheckPrnALL.CheckState = CheckState.Unchecked
                    Timetable.CloseAll()
                End Sub)
