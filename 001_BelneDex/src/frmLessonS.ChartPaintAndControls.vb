@@ -578,7 +578,7 @@ Partial Public Class frmLessonS
 
     ''' <summary>
     ''' Public because other code calls it by name through Object after changing lblLesson
-    ''' (MainAndSub.8.vb). frmLessonS_Paint re-reads the number and closes the window when it is out
+    ''' (MainAndSub.RenumberLessonsAndColors.vb). frmLessonS_Paint re-reads the number and closes the window when it is out
     ''' of range.
     ''' </summary>
     Public Sub frmLessonS_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick

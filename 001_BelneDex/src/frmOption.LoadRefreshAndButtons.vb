@@ -1028,7 +1028,7 @@ Partial Public Class frmOption
     ''' the row after them a new one. A double-click on an A/B/C cell puts ComboL over it (its
     ''' KeyPress/Leave commit the choice); on 行削除 it deletes the row, on 無効 it switches the
     ''' row off or on. A row is off while its A subject is negative: the AI skips such rows and
-    ''' sLessonSQSet keeps the sign (MainAndSub.8.vb).
+    ''' sLessonSQSet keeps the sign (MainAndSub.RenumberLessonsAndColors.vb).
     ''' </summary>
     Private Sub grdABC_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdABC.CellMouseDoubleClick
         Dim i, k As Integer

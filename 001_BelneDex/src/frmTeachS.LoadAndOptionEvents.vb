@@ -292,7 +292,7 @@ ZZ000:
 
     ''' <summary>
     ''' Public because other code calls it by name through Object after changing lblTeach
-    ''' (MainAndSub.7.vb). frmTeachS_Paint re-reads the number and closes the window when it is out
+    ''' (MainAndSub.ClassEditAndRenumber.vb). frmTeachS_Paint re-reads the number and closes the window when it is out
     ''' of range.
     ''' </summary>
     Public Sub frmTeachS_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.DoubleClick

@@ -190,7 +190,7 @@ Public Module ProgramSetup
         ' After the check, LicRegCheck reads the chosen print and text-output setting sets.
         gstrPrtReg = GetSetting(gconstRegName, "USER", "gstrPrtReg", "0")
         gstrCSVReg = GetSetting(gconstRegName, "USER", "gstrCSVReg", "0")
-        ' Then fiRegCheck (MainAndSub.2.vb) reads the undo setting (一手戻し), the options (the chosen
+        ' Then fiRegCheck (MainAndSub.StartupSettings.vb) reads the undo setting (一手戻し), the options (the chosen
         ' option set's over them) and the merge switches; its GSPFLG.. reads are for gintUsers = 5 only.
         gintItteFLG = GetSetting("belneDexT", "USER", "ITTE", 2)
         gintItteView = GetSetting("belneDexT", "OPTION", "ITTEVIEW", 0)
