@@ -1,31 +1,31 @@
 Partial Module AI2020
-    Partial Friend NotInheritable Class aw
-        Public amk As Integer
-        Public aml As Short
-        Public amm As Integer
+    Partial Friend NotInheritable Class LeftoverTally
+        Public SkipCount As Integer
+        Public LengthSum As Short
+        Public JugyoEntryCount As Integer
 
-        Public amn As Dictionary(Of Integer, HashSet(Of Integer))
-        Public amo As Integer
-        Public amp As ax
+        Public TalliedSentakuJnums As Dictionary(Of Integer, HashSet(Of Integer))
+        Public SentakuEntryCount As Integer
+        Public Filter As LeftoverTallyFilter
 
         ''' <summary>
-        ''' Tallies one leftover entry. The first call only raises amk and counts nothing. amk is
+        ''' Tallies one leftover entry. The first call only raises SkipCount and counts nothing. SkipCount is
         ''' never raised again, so every later call is tallied. Entries with intNum of zero or less
         ''' are skipped.
         ''' </summary>
-        Friend Sub amq(NKR As AIgogo.tblNOKORI)
-            If amk = 0 Then
-                amk += 1
+        Friend Sub TallyEntry(NKR As AIgogo.tblNOKORI)
+            If SkipCount = 0 Then
+                SkipCount += 1
             Else
 
                 If NKR.intNum > 0 Then
                     Select Case NKR.Ktype
                         Case 0
-                            ' With amr 0, type-0 entries of any length from 1 up are counted.
+                            ' With LengthFilter 0, type-0 entries of any length from 1 up are counted.
                             ' Below 2, only single-length entries count; at exactly 2, none do;
                             ' above 2, only multi-length ones. Lengths of zero or less never
                             ' count.
-                            If (amp.amr < 2 AndAlso NKR.intLEN = 1) OrElse ((amp.amr > 2 OrElse amp.amr = 0) AndAlso NKR.intLEN > 1) Then
+                            If (Filter.LengthFilter < 2 AndAlso NKR.intLEN = 1) OrElse ((Filter.LengthFilter > 2 OrElse Filter.LengthFilter = 0) AndAlso NKR.intLEN > 1) Then
 
                                 ' Only the first CRLT of the lesson is used, both as a key and for
                                 ' its class, room, lesson and teacher.
@@ -121,19 +121,19 @@ Partial Module AI2020
                             End If
 
 
-                            ' Runs for every type-0 entry, whether counted above or not. aml is a
+                            ' Runs for every type-0 entry, whether counted above or not. LengthSum is a
                             ' Short, so the summed lengths must stay within 32767.
-                            aml += NKR.intLEN
-                            amm += 1
+                            LengthSum += NKR.intLEN
+                            JugyoEntryCount += 1
                         Case 1
-                            ' amn records which Jnum of each elective has already been tallied, so
+                            ' TalliedSentakuJnums records which Jnum of each elective has already been tallied, so
                             ' a repeated (intNum, intJnum) pair is counted once for the life of
                             ' this object.
-                            If (amp.amr > 2 OrElse amp.amr = 0) AndAlso (Not amn.ContainsKey(NKR.intNum) OrElse Not amn(NKR.intNum).Contains(NKR.intJnum)) Then
-                                If Not amn.ContainsKey(NKR.intNum) Then
-                                    amn.Add(NKR.intNum, New HashSet(Of Integer)())
+                            If (Filter.LengthFilter > 2 OrElse Filter.LengthFilter = 0) AndAlso (Not TalliedSentakuJnums.ContainsKey(NKR.intNum) OrElse Not TalliedSentakuJnums(NKR.intNum).Contains(NKR.intJnum)) Then
+                                If Not TalliedSentakuJnums.ContainsKey(NKR.intNum) Then
+                                    TalliedSentakuJnums.Add(NKR.intNum, New HashSet(Of Integer)())
                                 End If
-                                amn(NKR.intNum).Add(NKR.intJnum)
+                                TalliedSentakuJnums(NKR.intNum).Add(NKR.intJnum)
                                 Dim jcnt As Integer
 
 
@@ -225,26 +225,26 @@ Partial Module AI2020
                                 End If
                             End If
                             ' Weighted by the number of CRLT slots: 3 slots of length 2 add 6.
-                            ' Like amo, this runs even when the pair was already counted.
-                            aml += Sentaku(NKR.intNum).intCRLTMAX * NKR.intLEN
-                            amo += 1
+                            ' Like SentakuEntryCount, this runs even when the pair was already counted.
+                            LengthSum += Sentaku(NKR.intNum).intCRLTMAX * NKR.intLEN
+                            SentakuEntryCount += 1
                     End Select
                 End If
             End If
         End Sub
     End Class
     ''' <summary>
-    ''' Holds amr, which decides which entry lengths aw.amq counts.
+    ''' Holds LengthFilter, which decides which entry lengths LeftoverTally.TallyEntry counts.
     ''' </summary>
-    Friend NotInheritable Class ax
-        Public amr As Short
+    Friend NotInheritable Class LeftoverTallyFilter
+        Public LengthFilter As Short
         ''' <summary>
-        ''' Copies amr from ix. With Nothing, amr stays 0, which makes aw.amq count type-0 entries
+        ''' Copies LengthFilter from other. With Nothing, LengthFilter stays 0, which makes LeftoverTally.TallyEntry count type-0 entries
         ''' of every positive length.
         ''' </summary>
-        Public Sub New(ix As ax)
-            If ix IsNot Nothing Then
-                amr = ix.amr
+        Public Sub New(other As LeftoverTallyFilter)
+            If other IsNot Nothing Then
+                LengthFilter = other.LengthFilter
             End If
         End Sub
     End Class
