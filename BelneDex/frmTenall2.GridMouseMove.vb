@@ -33,29 +33,29 @@ Partial Public Class frmTenall2
         LocationPointerDeltete()
     End Sub
 
-    Dim un As Boolean
+    Dim Pic1MouseMoveBusy As Boolean
     Private Sub Pic1_MouseMove(eventSender As System.Object, eventArgs As System.Windows.Forms.MouseEventArgs) Handles Pic1.MouseMove
-        ' While un is set, further moves are ignored.
-        If un Then Exit Sub
+        ' While Pic1MouseMoveBusy is set, further moves are ignored.
+        If Pic1MouseMoveBusy Then Exit Sub
         If TimerP OrElse Pic1.Image Is Nothing Then
-            un = False
+            Pic1MouseMoveBusy = False
             Exit Sub
         Else
             ' Only one worker at a time; a move arriving while it still runs is dropped, not
             ' queued.
             If Not MThread Is Nothing AndAlso MThread.ThreadState = Threading.ThreadState.Running Then
-                un = False : Exit Sub
+                Pic1MouseMoveBusy = False : Exit Sub
             End If
             Try
-                un = True
+                Pic1MouseMoveBusy = True
                 If Me.IsHandleCreated Then
-                    ' The thread only posts the move back to the UI thread, where ep.bew handles it
-                    ' (drag preview, cursor, tooltip) and clears un, as PrnPICS_Shown posts its
+                    ' The thread only posts the move back to the UI thread, where Pic1MoveWork.HandleMove handles it
+                    ' (drag preview, cursor, tooltip) and clears Pic1MouseMoveBusy, as PrnPICS_Shown posts its
                     ' redraw.
                     MThread = New Threading.Thread(Sub()
                                                        Me.BeginInvoke(New MethodInvoker(Sub()
-                                                                                            Dim w As New ep With {.bes = eventArgs, .bet = Me}
-                                                                                            w.bew()
+                                                                                            Dim w As New Pic1MoveWork With {.MouseArgs = eventArgs, .OwnerForm = Me}
+                                                                                            w.HandleMove()
                                                                                         End Sub))
                                                    End Sub)
                 End If
@@ -63,9 +63,9 @@ Partial Public Class frmTenall2
                     MThread.Priority = ThreadPriority.AboveNormal : MThread.Start()
                 End If
             Catch ex As Exception
-                ' A move during form disposal clears un and returns.
+                ' A move during form disposal clears Pic1MouseMoveBusy and returns.
                 If TypeOf ex Is ObjectDisposedException Then
-                    un = False : Exit Sub
+                    Pic1MouseMoveBusy = False : Exit Sub
                 End If
             End Try
         End If
