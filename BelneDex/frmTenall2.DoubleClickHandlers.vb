@@ -6,9 +6,9 @@ Partial Public Class frmTenall2
 
     Public WithEvents Pic3 As System.Windows.Forms.PictureBox
 
-    Private uo As Boolean
-    Private up As Boolean
-    Private ul As Boolean
+    Private Pic2DoubleClickBusy As Boolean
+    Private Pic3DoubleClickBusy As Boolean
+    Private PaintBusy As Boolean
 
     ''' <summary>
     ''' Returns the NOKORI index (1..intNum) with the largest intTesu. It returns 0 when the list is
@@ -213,13 +213,13 @@ Partial Public Class frmTenall2
         Dim ch As Object
         Dim X, loNo, lCNo As Integer
 
-        ' uo blocks re-entry while windows are shown and painted. Both uo and Pic2.Enabled are
+        ' Pic2DoubleClickBusy blocks re-entry while windows are shown and painted. Both Pic2DoubleClickBusy and Pic2.Enabled are
         ' reset when the Try block ends, whether or not an error occurs.
-        If uo Then
+        If Pic2DoubleClickBusy Then
             Exit Sub
         End If
 
-        uo = True
+        Pic2DoubleClickBusy = True
         Pic2.Enabled = False
 
         loNo = 0
@@ -327,7 +327,7 @@ Partial Public Class frmTenall2
                 End If
 
             End With
-            uo = False
+            Pic2DoubleClickBusy = False
             Pic2.Enabled = True
             System.Windows.Forms.Application.DoEvents()
 
@@ -349,7 +349,7 @@ Partial Public Class frmTenall2
 
             End Select
         Finally
-            uo = False
+            Pic2DoubleClickBusy = False
             Pic2.Enabled = True
         End Try
 
@@ -397,14 +397,14 @@ Partial Public Class frmTenall2
 			Exit Sub
 		End If
 
-		If up = True Then
+		If Pic3DoubleClickBusy = True Then
 			Exit Sub
 		End If
 
 
 		Fno = curOptLesxN + Nstart
 
-		up = True
+		Pic3DoubleClickBusy = True
 
 		Dim i, j, k As Integer
 		Dim wch As Object
@@ -552,7 +552,7 @@ ConT2:
 			Next wch
 
 		End With
-		up = False
+		Pic3DoubleClickBusy = False
 		Pic3.Enabled = True
 
 	End Sub

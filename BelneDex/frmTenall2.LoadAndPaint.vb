@@ -388,8 +388,8 @@ Partial Public Class frmTenall2
 		
 		' This flag stops re-entrant painting. Under On Error Resume Next a failing statement does
 		' not skip the reset at the end.
-		If ul = True Then Exit Sub
-		ul = True
+		If PaintBusy = True Then Exit Sub
+		PaintBusy = True
 		
 		Dim iR, iL, iFlg, l1, l2 As Integer
 		Dim g As System.Drawing.Graphics
@@ -453,7 +453,7 @@ Partial Public Class frmTenall2
 			Command8.Enabled = True
 		End If
 		
-		ul = False
+		PaintBusy = False
 		
 		GC.Collect()
 	End Sub
