@@ -6,7 +6,7 @@ Imports System.IO
 Partial Public Module FileInOut2
     ''' <summary>
     ''' Reads a whole timetable file into the global tables. It returns 1 if a load is already
-    ''' running (xy True), 0 on success, 53 when the file is not found, and 55 when the user declines
+    ''' running (GetIdexFileBusy True), 0 on success, 53 when the file is not found, and 55 when the user declines
     ''' a retry on a folder or IO error. Otherwise it returns the Err.Number of the read or parse failure.
     ''' </summary>
     Function funGetIdexFile(ByRef FileName As String) As Integer
@@ -24,10 +24,10 @@ Partial Public Module FileInOut2
         e = 1                       'エラーナンバーを1にして、エラーを発生させる。
         bolGoujou = False
         key = ""
-        If xy = True Then
+        If GetIdexFileBusy = True Then
             Return e
         End If
-        xy = True                   '処理中フラグをオン
+        GetIdexFileBusy = True                   '処理中フラグをオン
         Call subSetOptReg()      '見える化(IDEAGENERAL)レジストリに登録
         ' The current value is kept here so it can be put back after the temporary "0" is
         ' registered while options are read.
@@ -47,7 +47,7 @@ Partial Public Module FileInOut2
                 KKK = key.Split(New String() {vbCrLf}, System.StringSplitOptions.None)
                 System.GC.Collect()
             Catch ex As System.Exception
-                xy = False 'システムagendaを解除
+                GetIdexFileBusy = False 'システムagendaを解除
                 If TypeOf ex Is FileNotFoundException Then
                     gstrDESTPATH = gstrDataFileName
                     MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
@@ -57,13 +57,13 @@ Partial Public Module FileInOut2
                     If MsgBox("フォルダが見つかりません。" & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         'パスの問題は、ネットワークドライブ切断によると推定し、ネットからを試みてみる。
                         If fileinout.TryNETDrive(FileName) Then        '入力ファイル名をパスとフォルダに分解し、対応するドライブが切断されている場合、再接続を試みる。
-                            xy = True
+                            GetIdexFileBusy = True
                             Err.Clear()
                             ' Both outcomes of TryNETDrive retry the read. The loop ends only on
                             ' success or when the user answers No.
                             Continue Do 'out your kidding?
                         Else
-                            xy = True
+                            GetIdexFileBusy = True
                             Err.Clear()
                             Continue Do
                         End If
@@ -76,7 +76,7 @@ Partial Public Module FileInOut2
                     End If
                 ElseIf TypeOf ex Is IOException Then
                     If MsgBox(ex.Message.ToString & vbCrLf & "再試行しますか？", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
-                        xy = True
+                        GetIdexFileBusy = True
                         Err.Clear()
                         Continue Do 'do it again
                     Else
@@ -99,7 +99,7 @@ Partial Public Module FileInOut2
                             gstrDESTPATH = gstrDataFileName
                             If MsgBox("ディスクが準備されていません。", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo Or MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then
                                 e = 0
-                                xy = True
+                                GetIdexFileBusy = True
                                 Err.Clear()
                                 Continue Do 'do it again
                             End If
@@ -109,7 +109,7 @@ Partial Public Module FileInOut2
                             gstrDESTPATH = gstrDataFileName
                             If MsgBox("ディスクの準備ができていません。", MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo Or MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then
                                 e = 0
-                                xy = True
+                                GetIdexFileBusy = True
                                 Err.Clear()
                                 Continue Do 'do it again
                             End If
@@ -997,16 +997,16 @@ Partial Public Module FileInOut2
             If FileName = GetSetting("belneDexT", "OPTION", "SAVEPATH", GetSetting("belneDexT", "USER", "AplPath", ".\") & "自動バックアップ.ide") Then
                 MsgBox("バックアップファイルからデータを読み込みました。この後、すぐに「名前を変えて保存」を行って下さい。", vbExclamation, "注意")
             End If
-            ' xy is cleared before sJSSETALL, and its errors are swallowed, so the load still
+            ' GetIdexFileBusy is cleared before sJSSETALL, and its errors are swallowed, so the load still
             ' returns 0.
-            xy = False
+            GetIdexFileBusy = False
             Try
                 Call sJSSETALL(True)
             Catch ex As Exception
             End Try
             System.GC.Collect()
         Catch ex As System.Exception
-            xy = False
+            GetIdexFileBusy = False
             ' Error 9 here usually means the file ended early or a line had too few fields. 1098
             ' means a wrong marker in the first lines, and 1099 means a missing section tag.
             e = Err.Number
@@ -1021,7 +1021,7 @@ Partial Public Module FileInOut2
                     MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
                     gstrDESTPATH = gstrDataFileName
             End Select
-            xy = False        'システムagendaを解除
+            GetIdexFileBusy = False        'システムagendaを解除
         End Try
         Return e
     End Function

@@ -20,16 +20,16 @@ Partial Public Module FileInOut2
         ' Stays 1 through both early exits below; it is reset to 0 only once writing starts.
         funPutIdexFile = 1
 
-        ' xx blocks overlapping saves. Every exit path must set it back to False, or each later
+        ' PutIdexFileBusy blocks overlapping saves. Every exit path must set it back to False, or each later
         ' call returns 1 without saving.
-        If xx = True Then
+        If PutIdexFileBusy = True Then
             Return funPutIdexFile
         End If
-        xx = True
+        PutIdexFileBusy = True
 
         If Directory.Exists(Path.GetDirectoryName(FileName)) = False Then
             MsgBox("保存先のフォルダを参照できません。指定しなおしてください。")
-            xx = False
+            PutIdexFileBusy = False
             Exit Function
         End If
 
@@ -314,7 +314,7 @@ Partial Public Module FileInOut2
             GDaySaveAutoSuccessful = Now
         End If
 
-        xx = False
+        PutIdexFileBusy = False
 
         Exit Function
 
@@ -359,7 +359,7 @@ On_Err_Kakunin:
 
                 MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ソラネのＡＩ時間割 2021 Pro 体験版　")
 
-                xx = False
+                PutIdexFileBusy = False
 
             Else
 
@@ -375,7 +375,7 @@ On_Err_Kakunin:
 
                         If FileName = "" Then
                             MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ソラネのＡＩ時間割 2021 Pro 体験版　")
-                            xx = False
+                            PutIdexFileBusy = False
                             Exit Function
                         End If
 
@@ -391,7 +391,7 @@ On_Err_Kakunin:
 
                 MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ソラネのＡＩ時間割 2021 Pro 体験版　")
 
-                xx = False
+                PutIdexFileBusy = False
             End If
         Else
             funPutIdexFile = Err.Number
@@ -447,7 +447,7 @@ On_Err_Kakunin:
             End If
 
             ' The guard is released so the next save can proceed.
-            xx = False
+            PutIdexFileBusy = False
         End If
 
 

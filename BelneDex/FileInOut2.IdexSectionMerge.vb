@@ -35,11 +35,11 @@ Partial Public Module FileInOut2
         Dim anlFileReadAll As String = ""
 
         intRetCode = 1
-        ' ya prevents re-entry: a second call during a load returns 1 without touching data. Each
+        ' GetIdexFileSettingBusy prevents re-entry: a second call during a load returns 1 without touching data. Each
         ' catch clears it before returning.
-        If ya Then
+        If GetIdexFileSettingBusy Then
         Else
-            ya = True
+            GetIdexFileSettingBusy = True
             MainAndSub.subSetOptReg()
 
             strWork = gstrOptReg
@@ -59,7 +59,7 @@ TryNewFile1:
                 sFile = anlFileReadAll.Split(New String() {vbCrLf}, StringSplitOptions.None)
                 System.GC.Collect()
             Catch ex As Exception
-                ya = False
+                GetIdexFileSettingBusy = False
                 If TypeOf ex Is FileNotFoundException Then
                     gstrDESTPATH = gstrDataFileName
                     MsgBox("指定されたファイルが見つかりません。", vbExclamation, "エラー")
@@ -71,7 +71,7 @@ TryNewFile1:
                         If TryNETDrive(FileName) Then
                             GoTo TryNewFile1
                         End If
-                        ya = True
+                        GetIdexFileSettingBusy = True
                         GoTo TryNewFile1
                     End If
                     gstrDESTPATH = gstrDataFileName
@@ -80,8 +80,8 @@ TryNewFile1:
                     Return intRetCode
                 ElseIf TypeOf ex Is IOException Then
                     If MsgBox(ex.Message.ToString() & vbCrLf & "再試行しますか？", MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
-                        ' The catch cleared ya, so it is set again before reading once more.
-                        ya = True
+                        ' The catch cleared GetIdexFileSettingBusy, so it is set again before reading once more.
+                        GetIdexFileSettingBusy = True
                         GoTo TryNewFile1
                     End If
                     intRetCode = 55
@@ -100,7 +100,7 @@ TryNewFile1:
                             gstrDESTPATH = gstrDataFileName
                             If MsgBox("ディスクが準備されていません。", MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "エラー") = MsgBoxResult.Retry Then
                                 intRetCode = 0
-                                ya = True
+                                GetIdexFileSettingBusy = True
                                 GoTo TryNewFile1
                             End If
                             Return intRetCode
@@ -108,7 +108,7 @@ TryNewFile1:
                             gstrDESTPATH = gstrDataFileName
                             If MsgBox("ディスクの準備ができていません。", MsgBoxStyle.OkCancel Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "エラー") = MsgBoxResult.Retry Then
                                 intRetCode = 0
-                                ya = True
+                                GetIdexFileSettingBusy = True
                                 GoTo TryNewFile1
                             End If
                         Case Else
@@ -1072,12 +1072,12 @@ TryNewFile1:
                 ' gives no warning.
                 If FileName = GetSetting("belneDexT", "OPTION", "SAVEPATH", GetSetting("belneDexT", "USER", "AplPath", ".\") & "自動バックアップ.ide") Then MsgBox("バックアップファイルからデータを読み込みました。この後、すぐに「名前を変えて保存」を行って下さい。", vbExclamation, "注意")
 
-                ya = False
+                GetIdexFileSettingBusy = False
                 System.GC.Collect()
                 Return intRetCode
 
             Catch ex As Exception
-                ya = False
+                GetIdexFileSettingBusy = False
                 gintClass = COUNTClass : gintRoom = COUNTRoom : gintLesson = COUNTLesson
                 gintTeach = COUNTTeach : gintSJyugyo = COUNTSJyugyo : gintJyugyo = COUNTJyugyo
                 ' The VB error number becomes the return code. It is 9 for an index past the end
@@ -1096,7 +1096,7 @@ TryNewFile1:
                         gstrDESTPATH = gstrDataFileName
                 End Select
             End Try
-            ya = False
+            GetIdexFileSettingBusy = False
         End If
         Return intRetCode
     End Function

@@ -33,9 +33,9 @@ Partial Public Module FileInOut2
 
         ' Re-entry guard. A nested call leaves here and returns Nothing, not "".
         ' AI2020.LearningClear above still runs on that path.
-        If xz Then Exit Function
+        If GetIdeFileStateBusy Then Exit Function
 
-        xz = True
+        GetIdeFileStateBusy = True
 
 
         Try
@@ -180,7 +180,7 @@ Partial Public Module FileInOut2
 
             strErrLHRname = ""
 
-            xz = False
+            GetIdeFileStateBusy = False
 
             If strA = "" Then
                 Return ""
@@ -190,7 +190,7 @@ Partial Public Module FileInOut2
 
         Catch EXC As Exception
             ' The flag must be cleared here too, or every later call would exit at the guard.
-            xz = False
+            GetIdeFileStateBusy = False
             Select Case Err.Number
                 Case 9
                     MsgBox("指定されたファイルは、データが壊れているか、文字コードが異なるため、読み込むことができません。", MsgBoxStyle.Exclamation, "エラー")
@@ -207,7 +207,7 @@ Partial Public Module FileInOut2
 
         End Try
 
-        xz = False
+        GetIdeFileStateBusy = False
 
     End Function
 

@@ -5,11 +5,11 @@ Partial Public Module FileInOut2
     ''' <summary>
     ''' All four start False; every part of FileInOut2 shares one copy.
     ''' </summary>
-    Private xx As Boolean
-    Private xy As Boolean
-    Private xz As Boolean
+    Private PutIdexFileBusy As Boolean
+    Private GetIdexFileBusy As Boolean
+    Private GetIdeFileStateBusy As Boolean
 
-    Private ya As Boolean
+    Private GetIdexFileSettingBusy As Boolean
 
 #End Region
 End Module
