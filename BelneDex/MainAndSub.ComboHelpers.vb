@@ -3,7 +3,7 @@ Option Explicit On
 
 Partial Module MainAndSub
 
-    Private xj As Boolean
+    Private EnableAllBusy As Boolean
 
     ''' <summary>
     ''' Sets Enabled to BTorF on the other MDI children, then brings Meform to the front.
@@ -12,10 +12,10 @@ Partial Module MainAndSub
 
         Dim i As Object
         ' Re-entry guard: a nested call made while the loop runs returns at once.
-        If xj = True Then
+        If EnableAllBusy = True Then
             Exit Sub
         End If
-        xj = True
+        EnableAllBusy = True
 
         For Each i In mdi2020.Instance.MdiChildren
             ' The test is by Name, so every window sharing Meform's form name keeps its Enabled
@@ -26,7 +26,7 @@ Partial Module MainAndSub
         Next
         Meform.BringToFront()
 
-        xj = False
+        EnableAllBusy = False
 
     End Sub
 
