@@ -3,7 +3,7 @@ Option Explicit On
 Partial Public Class PrnSet
 	Inherits System.Windows.Forms.Form
 
-	Private zm As Boolean
+	Private PrintPageBusy As Boolean
 
 	''' <summary>
 	''' Index picks the print type. gintPrnBANGO is later read by pdPreview_PrintPage to choose the
@@ -173,10 +173,10 @@ Partial Public Class PrnSet
 
 	'印刷（プレビュー画面）
 	Private Sub pdPreview_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles pdPreview.PrintPage
-		' zm guards against a nested PrintPage. While one page is being drawn, another call
+		' PrintPageBusy guards against a nested PrintPage. While one page is being drawn, another call
 		' returns without drawing.
-		If zm = True Then Exit Sub
-		zm = True
+		If PrintPageBusy = True Then Exit Sub
+		PrintPageBusy = True
 
 		Dim pagecnt As Integer
 
@@ -278,7 +278,7 @@ Partial Public Class PrnSet
 
 		End Select
 
-		zm = False
+		PrintPageBusy = False
 
 		' Only one page is drawn per PrintPage. The page shown comes from gintViewPage, not from a
 		' running page count.
