@@ -281,14 +281,14 @@ INIT_ERR:
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
-    Dim ju As Boolean
+    Dim Picture1DoubleClickBusy As Boolean
 
     Sub Picture1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         If Not IsNumeric(eventSender.Tag) Then Exit Sub
         Dim Index As Integer = eventSender.Tag
         ' Guards against a second double-click re-entering while DoEvents runs.
-        If ju <> 0 Then Exit Sub
-        ju = True
+        If Picture1DoubleClickBusy <> 0 Then Exit Sub
+        Picture1DoubleClickBusy = True
         gintCNO = Index
         Me.WindowState = System.Windows.Forms.FormWindowState.Normal
         Dim childForm As Object
@@ -300,7 +300,7 @@ INIT_ERR:
                     childForm.Show()
                     childForm.WindowState = 0 'FormWin.Normal
                     childForm.BringToFront()
-                    ju = False
+                    Picture1DoubleClickBusy = False
                     Exit Sub
                 End If
             End If
@@ -308,7 +308,7 @@ INIT_ERR:
         Dim frm As New frmClassJS
         frm.Show()
         frm.BringToFront()
-        ju = False
+        Picture1DoubleClickBusy = False
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
