@@ -180,12 +180,12 @@ Lbl_NXT:
             MESfrmClassJSA = 1
         End If
     End Sub
-    Private ka As Boolean
+    Private PaintBusy As Boolean
     Public Sub frmClassJSA_Paint(eventSender As Object)
-        ' ka blocks re-entry while the grid is being rebuilt. Errors after On Error resume on the
-        ' next line, so a failing step does not leave ka set.
-        If ka Then Exit Sub
-        ka = True
+        ' PaintBusy blocks re-entry while the grid is being rebuilt. Errors after On Error resume on the
+        ' next line, so a failing step does not leave PaintBusy set.
+        If PaintBusy Then Exit Sub
+        PaintBusy = True
         Me.SuspendLayout()
         Dim i As Integer, j As Integer
         Dim JusW As Integer
@@ -239,7 +239,7 @@ Lbl_NXT:
             Call prnClsJYUGYO(cNO)
         Next cNO
         If i >= grdJyu.RowCount Or j >= grdJyu.ColumnCount Then i = 0 : j = 1
-        ka = False
+        PaintBusy = False
         Me.ResumeLayout(True)
     End Sub
 
