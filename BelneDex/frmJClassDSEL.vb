@@ -536,15 +536,15 @@ Public Class frmJClassDSEL
     End Sub
 
 
-    Dim kk As Boolean  'True:処理中(重複入力禁止)    False:処理終了
+    Dim SenPrinEnterBusy As Boolean  'True:処理中(重複入力禁止)    False:処理終了
     '選択するチェックボックスを自動的にチェックし重複処理を禁止
     'このテキストボックスが入力できるようになったときに発生するイベント
     Private Sub txtSenPrin_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim Index As Integer = eventSender.Tag
-        ' Checking the box raises CheckStateChanged; kk stops that chain from re-entering this
+        ' Checking the box raises CheckStateChanged; SenPrinEnterBusy stops that chain from re-entering this
         ' handler.
-        If kk = True Then Exit Sub
-        kk = True
+        If SenPrinEnterBusy = True Then Exit Sub
+        SenPrinEnterBusy = True
         If txtSenPrin(Index).Text = "" Then
 
             chkSenPrn1(Index).CheckState = System.Windows.Forms.CheckState.Checked
@@ -555,7 +555,7 @@ Public Class frmJClassDSEL
         Me.CancelButton = Nothing
         Text_Sel(txtSenPrin(Index))
 
-        kk = False
+        SenPrinEnterBusy = False
 
         Application.DoEvents()
     End Sub
@@ -583,13 +583,13 @@ Public Class frmJClassDSEL
         End If
     End Sub
 
-    Dim kl As Boolean  'True:処理中(重複入力禁止)    False:処理終了
+    Dim SenPrinLeaveBusy As Boolean  'True:処理中(重複入力禁止)    False:処理終了
 
     'テキストボックスから使用されたときのイベント
     Private Sub txtSenPrin_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim Index As Integer = eventSender.Tag
-        If kl = True Then Exit Sub
-        kl = True
+        If SenPrinLeaveBusy = True Then Exit Sub
+        SenPrinLeaveBusy = True
 
         '2005/10/13
         txtSenPrin(Index).Text = StrConv(txtSenPrin(Index).Text, VbStrConv.Narrow, &H0S)   'カナは半角
@@ -611,7 +611,7 @@ Public Class frmJClassDSEL
         Me.AcceptButton = comSenPrn1(0)
         Me.CancelButton = comSenPrn1(1)
 
-        kl = False
+        SenPrinLeaveBusy = False
 
         Application.DoEvents()
     End Sub
