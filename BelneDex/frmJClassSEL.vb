@@ -715,15 +715,15 @@ Public Class frmJClassSEL
 
     End Sub
 
-    Private kn As Boolean
+    Private SenPrinEnterBusy As Boolean
     Private Sub txtSenPrin_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
         Dim index As Integer = eventSender.Tag
-        ' kn stops this handler from running again while the check below is still being handled.
-        If kn = True Then
+        ' SenPrinEnterBusy stops this handler from running again while the check below is still being handled.
+        If SenPrinEnterBusy = True Then
             Exit Sub
         Else
-            kn = True
+            SenPrinEnterBusy = True
         End If
         ' Entering an empty box checks its class, which gives it the next order.
         If txtSenPrin(index).Text = "" Then
@@ -735,7 +735,7 @@ Public Class frmJClassSEL
         CancelButton = Nothing
 
         Text_Sel(txtSenPrin(index))
-        kn = False
+        SenPrinEnterBusy = False
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
@@ -763,17 +763,17 @@ Public Class frmJClassSEL
         End If
     End Sub
 
-    Private ko As Boolean
+    Private SenPrinLeaveBusy As Boolean
     Private Sub txtSenPrin_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
         Dim index As Integer = eventSender.Tag
 
-        ' ko stops nested runs, because unchecking below calls gintSenClassD, which rewrites the
+        ' SenPrinLeaveBusy stops nested runs, because unchecking below calls gintSenClassD, which rewrites the
         ' boxes.
-        If ko = True Then
+        If SenPrinLeaveBusy = True Then
             Exit Sub
         Else
-            ko = True
+            SenPrinLeaveBusy = True
         End If
 
         ' Full-width digits are narrowed so Val can read them. An empty box removes the class from
@@ -799,7 +799,7 @@ Public Class frmJClassSEL
         subLblTeach()
 
         '***************************************************
-        ko = False
+        SenPrinLeaveBusy = False
         System.Windows.Forms.Application.DoEvents()
     End Sub
 
