@@ -83,7 +83,7 @@ EXIT_Function:
     Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
         MainAndSub.subHELPOpen("html/05045m9e.htm")
     End Sub
-    Dim kq As Boolean
+    Dim SearchBusy As Boolean
 
     Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
 
@@ -91,12 +91,12 @@ EXIT_Function:
         Dim intFind As Integer
         Dim J As Integer
 
-        ' kq blocks a second search while the input box or DoEvents lets another click through.
-        ' Resume Next lets the run reach the reset of kq.
-        If kq Then
+        ' SearchBusy blocks a second search while the input box or DoEvents lets another click through.
+        ' Resume Next lets the run reach the reset of SearchBusy.
+        If SearchBusy Then
             Exit Sub
         End If
-        kq = True
+        SearchBusy = True
         On Error Resume Next
         '--------------------------------------------------------------------------------
         'V1.12.2 2010/12/10 INSERT START< 先生の検索が必要
@@ -124,7 +124,7 @@ EXIT_Function:
         'V1.12.2 2010/12/10 INSERT END>
         '--------------------------------------------------------------------------------
 
-        kq = False
+        SearchBusy = False
         Application.DoEvents()
 
     End Sub
