@@ -310,8 +310,8 @@ Private Sub grdJyu_SelectionChanged(ByVal sender As System.Object, ByVal e As Sy
                     End If
                 End If
                 ' Moving to another row resets JCNO to 7, whatever was set above.
-                If ni <> JNO Then JCNO = 7
-                ni = JNO
+                If LastJNO <> JNO Then JCNO = 7
+                LastJNO = JNO
                 Call frmJyugyo_Paint(Me, False)
             End If
 
@@ -518,6 +518,6 @@ Public Sub frmJyugyo_DoubleClick(ByVal eventSender As System.Object, ByVal event
     Call frmJyugyo_Paint(Me, True)
 End Sub
 #Region " ninnzuu load "
-    Dim ni As Integer
+    Dim LastJNO As Integer
 #End Region
 End Class

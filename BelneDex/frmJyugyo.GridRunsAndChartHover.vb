@@ -1,10 +1,10 @@
 Partial Public Class frmJyugyo
     Inherits System.Windows.Forms.Form
 
-    Private ne As Integer
-    Private nf As Integer
-    Private ng As Integer
-    Private nh As Boolean
+    Private RenTeach As Integer
+    Private RenClass As Integer
+    Private RenNumMax As Integer
+    Private Picture1MouseMoveBusy As Boolean
 
     Private Sub grdJyu_CellMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles grdJyu.CellMouseUp
         Dim pX, pY As Single
@@ -124,30 +124,30 @@ Partial Public Class frmJyugyo
             If rt > gintJyugyo Then
                 grdJyu.Enabled = True : Exit Sub
             End If
-            nf = JUGYO(rt).CRLT(0).intC
-            ne = JUGYO(rt).CRLT(0).intT
-            ng = JUGYO(rt).numMAX
+            RenClass = JUGYO(rt).CRLT(0).intC
+            RenTeach = JUGYO(rt).CRLT(0).intT
+            RenNumMax = JUGYO(rt).numMAX
             ' &HFF is red in OLE colour order, and &H80000012 is the system button-text colour.
-            If fTJcheck(ne, ts1, cs1, ts2, cs2) > 0 Then
+            If fTJcheck(RenTeach, ts1, cs1, ts2, cs2) > 0 Then
                 lblT(0).ForeColor = System.Drawing.ColorTranslator.FromOle(&HFF)
             Else
                 lblT(0).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
             End If
             ' The name is shown only for an index from 1 to gintTeach, while the counts below are
             ' always shown.
-            If ne <= gintTeach And ne > 0 Then
-                lblT(0).Text = Trim(Teach(ne).strName) & "先生の授業"
+            If RenTeach <= gintTeach And RenTeach > 0 Then
+                lblT(0).Text = Trim(Teach(RenTeach).strName) & "先生の授業"
             Else
                 lblT(0).Text = ""
             End If
             lblT(1).Text = CStr(ts1) & " / " & CStr(ts2)
-            If fCJcheck(nf, ks1, ps1, ks2, ps2) > 0 Then
+            If fCJcheck(RenClass, ks1, ps1, ks2, ps2) > 0 Then
                 lblC(0).ForeColor = System.Drawing.ColorTranslator.FromOle(&HFF)
             Else
                 lblC(0).ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
             End If
-            If nf <= gintClass And nf > 0 Then
-                lblC(0).Text = Trim(Class_Renamed(nf).strName) & " の授業"
+            If RenClass <= gintClass And RenClass > 0 Then
+                lblC(0).Text = Trim(Class_Renamed(RenClass).strName) & " の授業"
             Else
                 lblC(0).Text = ""
             End If
@@ -176,19 +176,19 @@ Partial Public Class frmJyugyo
         ' pXX and pYY are the chart cell width and height; both are divisors below, so nothing
         ' happens until they are non-zero.
         If X < 0 Or Y < 0 Or pXX = 0 Or pYY = 0 Then Exit Sub
-        ' nh blocks re-entry while DoEvents below runs, so every exit after this point must reset
-        ' nh to False.
-        If nh = True Then Exit Sub
-        nh = True
+        ' Picture1MouseMoveBusy blocks re-entry while DoEvents below runs, so every exit after this point must reset
+        ' Picture1MouseMoveBusy to False.
+        If Picture1MouseMoveBusy = True Then Exit Sub
+        Picture1MouseMoveBusy = True
         ' A failing index from here on skips only that statement, so the end of the handler still
-        ' resets nh.
+        ' resets Picture1MouseMoveBusy.
         On Error Resume Next
 
         Dim mm, Nn, kk, aa, bb, cc As Integer
         If grdJyu.SelectedCells.Count > 0 Then
             cc = grdJyu.SelectedCells(0).RowIndex
         Else
-            nh = False : Exit Sub
+            Picture1MouseMoveBusy = False : Exit Sub
         End If
         bb = cc
         ' Day column from the pointer, e.g. X = 130 and pXX = 50 give Int(2.6) + 1 = 3; Nn is
@@ -197,7 +197,7 @@ Partial Public Class frmJyugyo
         Nn = Int(Y / pYY) + 1
         ' Only the upper bounds are checked here, since negative X and Y already exit above.
         If aa > gintDay OrElse Nn > gintHour Then
-            nh = False
+            Picture1MouseMoveBusy = False
             Exit Sub
         End If
         kk = JUGYO(bb).iOPT(aa, Nn)
@@ -328,10 +328,10 @@ Partial Public Class frmJyugyo
             Next
         End If
 
-        ' Lets the tooltip repaint; a MouseMove raised during this call returns at the nh check.
+        ' Lets the tooltip repaint; a MouseMove raised during this call returns at the Picture1MouseMoveBusy check.
         System.Windows.Forms.Application.DoEvents()
 
-        nh = False
+        Picture1MouseMoveBusy = False
     End Sub
 
 End Class
