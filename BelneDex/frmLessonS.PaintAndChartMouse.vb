@@ -309,7 +309,7 @@ Partial Public Class frmLessonS
     End Sub
 
 
-    Dim ol As Boolean
+    Dim Picture1MouseMoveBusy As Boolean
     Private Sub Picture1_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseMove
         Dim button As Integer = eventArgs.Button \ &H100000
         Dim shift As Integer = System.Math.Abs(CInt((System.Windows.Forms.Control.ModifierKeys And Keys.Shift) = Keys.Shift))
@@ -321,13 +321,13 @@ Partial Public Class frmLessonS
         Dim iDay As Integer, iHour As Integer
         Dim CYSTR As Integer
 
-        ' ol stops a second MouseMove from running while one is still building the tooltip.
-        If ol Then Exit Sub
+        ' Picture1MouseMoveBusy stops a second MouseMove from running while one is still building the tooltip.
+        If Picture1MouseMoveBusy Then Exit Sub
         ' A cell size of 0 means no grid to map onto, so a zero size stops the lookup before any
         ' division.
         If pXX = 0 Or pYY = 0 Or pXX = 0 Or pYY = 0 Then Exit Sub
 
-        ol = True
+        Picture1MouseMoveBusy = True
 
         ' This converts pixels to a 1-based cell. For example, with pXX 80, x 250 gives Int(3.125)
         ' + 1 = 4. A small negative x gives 0 and is rejected below.
@@ -336,12 +336,12 @@ Partial Public Class frmLessonS
 
         If iDay <= gintDay And iHour <= gintHour And iDay > 0 Then
         Else
-            ol = False
+            Picture1MouseMoveBusy = False
             Exit Sub
         End If
         If iHour > 0 Then
         Else
-            ol = False
+            Picture1MouseMoveBusy = False
             Exit Sub
         End If
 
@@ -406,7 +406,7 @@ Partial Public Class frmLessonS
 
         End If
 
-        ol = False
+        Picture1MouseMoveBusy = False
 
     End Sub
 
