@@ -15,7 +15,7 @@ Partial Public Class frmMsg
 	End Property
 	Private Shared _instance As frmMsg
 
-    Private oy As System.Threading.Thread
+    Private T1Thread As System.Threading.Thread
 
     Private Sub comCHUDAN_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles comCHUDAN.Click
         ' In a learning run, zeroing the limit makes the next Timer2 tick, if it is running, close
@@ -119,13 +119,13 @@ Partial Public Class frmMsg
         ' Above 11 cores, the tick hands off to a worker thread that marshals T1sub back to the
         ' UI. A new thread starts only once the previous one has stopped, so at most one runs.
         If gintCores > 11 Then
-            If oy Is Nothing Then
-                oy = New Threading.Thread(AddressOf T1INV)
-                oy.Start()
+            If T1Thread Is Nothing Then
+                T1Thread = New Threading.Thread(AddressOf T1INV)
+                T1Thread.Start()
             Else
-                If oy.ThreadState = Threading.ThreadState.Stopped Then
-                    oy = New Threading.Thread(AddressOf T1INV)
-                    oy.Start()
+                If T1Thread.ThreadState = Threading.ThreadState.Stopped Then
+                    T1Thread = New Threading.Thread(AddressOf T1INV)
+                    T1Thread.Start()
                 End If
             End If
         Else
