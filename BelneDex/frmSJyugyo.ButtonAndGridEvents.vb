@@ -3,7 +3,7 @@ Imports BelneDex.Define
 Partial Public Class frmSJyugyo
     Inherits System.Windows.Forms.Form
 
-    Private rh As Integer
+    Private LastJNO As Integer
 
     Private Sub grdSJyu_Pasted() Handles grdSJyu.Pasted
         Dim ErrComboC, ErrComboR, ErrComboL, ErrComboT, ErrTEXTG, ErrTensuu, ErrOver50 As Boolean
@@ -192,12 +192,12 @@ Partial Public Class frmSJyugyo
                         End If
                     End If
                 End If
-                If rh <> JNO Then   'comboや、textが入っている時に他のセルにマウス移動した時はlostfocusになっても変化無しだとcomboが消えない時がある為
+                If LastJNO <> JNO Then   'comboや、textが入っている時に他のセルにマウス移動した時はlostfocusになっても変化無しだとcomboが消えない時がある為
                     ' Column 8 lies outside the editable columns, so a row change forgets the
                     ' previous column.
                     JCNO = 8
                 End If
-                rh = JNO
+                LastJNO = JNO
                 If sFin Then
                     ' Only rows below 51 trigger a repaint.
                     If JNO < 51 Then

@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class frmSJyugyo
     Inherits System.Windows.Forms.Form
 
-    Private rg As Boolean
+    Private Picture1MouseMoveBusy As Boolean
 
 
     'ＭｏｕｓｅＭｏｖｅイベントでX，Y座標を取得する
@@ -21,9 +21,9 @@ Partial Public Class frmSJyugyo
         X = eventArgs.X
         Y = eventArgs.Y
 
-        ' rg is set at 59 and cleared at 226, so a MouseMove raised inside the DoEvents at 225
+        ' Picture1MouseMoveBusy is set at 59 and cleared at 226, so a MouseMove raised inside the DoEvents at 225
         ' exits here. A negative SNo means no student column is selected.
-        If rg Or SNo < 0 Then Exit Sub
+        If Picture1MouseMoveBusy Or SNo < 0 Then Exit Sub
         If Picture1.ClientRectangle.Contains(eventArgs.Location) = False Then Exit Sub
         Try
 
@@ -55,7 +55,7 @@ Partial Public Class frmSJyugyo
             If j <= gintDay And k <= gintHour Then
                 If j > 0 And k > 0 Then
 
-                    rg = True
+                    Picture1MouseMoveBusy = True
 
                     I = Sentaku(SNo).iOPT(j, k)
                     Select Case Sentaku(SNo).iOPT(j, k)
@@ -238,9 +238,9 @@ Partial Public Class frmSJyugyo
                     ' is the one shown.
                     ToolTip1.SetToolTip(Picture1, mStr)
                     ' DoEvents lets the tooltip update now. It can also dispatch another
-                    ' MouseMove, which the rg guard rejects.
+                    ' MouseMove, which the Picture1MouseMoveBusy guard rejects.
                     System.Windows.Forms.Application.DoEvents()
-                    rg = False
+                    Picture1MouseMoveBusy = False
                 End If
             End If
         Catch ex As Exception

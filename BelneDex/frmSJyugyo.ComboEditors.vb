@@ -222,7 +222,7 @@ Partial Public Class frmSJyugyo
 		End If
 	End Sub
 	
-	Dim rb As Boolean
+	Dim ComboNChangeBusy As Boolean
 	Private Sub ComboN_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboN.SelectedIndexChanged
 		Dim newMax, sNumOPT As Integer
 		If sFin = False Then Exit Sub
@@ -230,18 +230,18 @@ Partial Public Class frmSJyugyo
 		Dim i, iK, iR, k, ComboN_NewIndex As Integer
 		Dim noCircle As Boolean = True
 		
-		' rb stops this handler from re-entering itself. The Escape key handler sets SelectedIndex
+		' ComboNChangeBusy stops this handler from re-entering itself. The Escape key handler sets SelectedIndex
 		' while Enabled is False, so that reset is also skipped here.
-		If rb OrElse Not ComboN.Enabled Then Exit Sub
-		rb = True
+		If ComboNChangeBusy OrElse Not ComboN.Enabled Then Exit Sub
+		ComboNChangeBusy = True
 		
 		Try
 			' An SNo below 1 means no elective exists yet, and the Sentaku lookups below need one.
 			If SNo < 1 Then
 				MsgBox("[新規]ボタンをクリックして、選択科目を登録して下さい", MsgBoxStyle.OkOnly, "選択科目が存在しません")
-				' rb must be cleared before this early exit, because the reset at the end of the
+				' ComboNChangeBusy must be cleared before this early exit, because the reset at the end of the
 				' method is not reached. Otherwise every later change would be ignored.
-				rb = False
+				ComboNChangeBusy = False
 				Exit Sub
 			End If
 			
@@ -384,7 +384,7 @@ Partial Public Class frmSJyugyo
 		
 		' This runs after the empty Catch, so an exception in the block above still releases the
 		' guard.
-		rb = False
+		ComboNChangeBusy = False
 	End Sub
 	Private Sub ComboN_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboN.Leave
 		'変更時のみ、後続の処理を実行する
