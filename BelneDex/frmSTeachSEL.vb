@@ -205,10 +205,10 @@ Partial Public Class frmSTeachSEL
 		subHELPOpen("html/05051xwx.htm")
 
 	End Sub
-	Private sh As Boolean
+	Private SearchBusy As Boolean
 	Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
-		If sh = True Then Exit Sub
-		sh = True
+		If SearchBusy = True Then Exit Sub
+		SearchBusy = True
 
 		Dim i As Integer
 		On Error Resume Next
@@ -232,7 +232,7 @@ Partial Public Class frmSTeachSEL
 			End If
 		End If
 
-		sh = False
+		SearchBusy = False
 		Application.DoEvents()
 
 	End Sub
@@ -568,12 +568,12 @@ Partial Public Class frmSTeachSEL
 		End If
 
 	End Sub
-	Private si As Boolean
+	Private SenPrinEnterBusy As Boolean
 	Private Sub txtSenPrin_Enter(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		Dim Index As Integer = eventSender.Tag
 
-		If si = True Then Exit Sub
-		si = True
+		If SenPrinEnterBusy = True Then Exit Sub
+		SenPrinEnterBusy = True
 		' Entering an empty box checks the teacher, which gives it the next number.
 		If txtSenPrin(Index).Text = "" Then chkSenPrn3(Index).CheckState = System.Windows.Forms.CheckState.Checked
 
@@ -582,7 +582,7 @@ Partial Public Class frmSTeachSEL
 		Me.AcceptButton = Nothing
 		Me.CancelButton = Nothing
 		Text_Sel(txtSenPrin(Index))
-		si = False
+		SenPrinEnterBusy = False
 
 
 	End Sub
@@ -613,12 +613,12 @@ Partial Public Class frmSTeachSEL
 		End If
 	End Sub
 
-	Private sj As Boolean
+	Private SenPrinLeaveBusy As Boolean
 	Private Sub txtSenPrin_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 		Dim Index As Integer = eventSender.Tag
 
-		If sj = True Then Exit Sub
-		sj = True
+		If SenPrinLeaveBusy = True Then Exit Sub
+		SenPrinLeaveBusy = True
 
 		' Val reads only half-width digits, so full-width IME input is narrowed first.
 		txtSenPrin(Index).Text = StrConv(txtSenPrin(Index).Text, VbStrConv.Narrow, 0)
@@ -638,7 +638,7 @@ Partial Public Class frmSTeachSEL
 
 		Me.AcceptButton = _comSenPrn1_0
 		Me.CancelButton = _comSenPrn1_1
-		sj = False
+		SenPrinLeaveBusy = False
 		Application.DoEvents()
 
 	End Sub
