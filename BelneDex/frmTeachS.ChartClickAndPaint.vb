@@ -2,7 +2,7 @@ Option Strict Off
 Partial Public Class frmTeachS
     Inherits System.Windows.Forms.Form
 
-    Dim tl As Boolean
+    Dim Picture1MouseUpBusy As Boolean
 
     Private Sub Picture1_MouseUp(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseUp
         ' MouseButtons values are shifted down, so Left gives 1, Right 2 and Middle 4.
@@ -16,10 +16,10 @@ Partial Public Class frmTeachS
         ' DwnFlg is cleared before any other check, so one press yields at most one action.
         If DwnFlg = 0 Or X < 0 Or Y < 0 Then Exit Sub
         DwnFlg = 0
-        ' tl blocks re-entry: MsgBox and the DoEvents at the end pump messages, so a second
+        ' Picture1MouseUpBusy blocks re-entry: MsgBox and the DoEvents at the end pump messages, so a second
         ' MouseUp can arrive mid-handler. pXX and pYY stay 0 until Picture1_Paint has run, and the
         ' division below needs them nonzero.
-        If tl Or pXX = 0 Or pYY = 0 Then Exit Sub
+        If Picture1MouseUpBusy Or pXX = 0 Or pYY = 0 Then Exit Sub
         Try
             Dim wT As Integer
             Dim DD, HH As Integer
@@ -33,7 +33,7 @@ Partial Public Class frmTeachS
             Else
                 Exit Sub
             End If
-            tl = True
+            Picture1MouseUpBusy = True
 
             Dim tNO_Acopy As Integer
             ' JyuFLG 0 is blocking mode: a click toggles the period between blocked (90) and its
@@ -239,11 +239,11 @@ Partial Public Class frmTeachS
         Catch ex As System.Exception
 
         End Try
-        ' Only Exit Sub statements before tl is set leave early, and errors are swallowed by the
+        ' Only Exit Sub statements before Picture1MouseUpBusy is set leave early, and errors are swallowed by the
         ' Catch, so every later path reaches here and releases the guard.
         System.Windows.Forms.Application.DoEvents()
         Me.BringToFront()
-        tl = False
+        Picture1MouseUpBusy = False
     End Sub
 
     Public Sub Picture1_Paint(ByVal eventSender As Object)

@@ -17,11 +17,11 @@ Partial Public Class frmTeachS
 	''' <summary>
 	''' This is True only while grdNOKORISET is filling the grid.
 	''' </summary>
-	Dim td As Boolean
+	Dim NokoriSetBusy As Boolean
 
 	Private Sub grdNOKORISET()
 
-		If td Then Exit Sub
+		If NokoriSetBusy Then Exit Sub
 
 		tNOKORISET()
 
@@ -36,9 +36,9 @@ Partial Public Class frmTeachS
 			Exit Sub
 		End If
 
-		' td guards against re-entry while the grid is being filled. It is set only after the
+		' NokoriSetBusy guards against re-entry while the grid is being filled. It is set only after the
 		' empty case has returned, so that case never leaves it stuck.
-		td = True
+		NokoriSetBusy = True
 
 		grdNokori.RowCount = 1 + tNOKORI(0).intNum
 
@@ -85,7 +85,7 @@ Partial Public Class frmTeachS
 		grdNokori.Columns(5).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW05", CStr(660))) / 15)
 		grdNokori.Columns(6).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW06", CStr(780))) / 15)
 
-		td = False
+		NokoriSetBusy = False
 	End Sub
 	
 	Private Sub Check1_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

@@ -337,7 +337,7 @@ Partial Public Class frmTeachS
 
     End Sub
 
-    Private tg As Boolean
+    Private NokoriDoubleClickBusy As Boolean
     Private Sub grdNokori_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles grdNokori.CellMouseDoubleClick
         Try
             ' An empty first entry means the teacher has no remaining lessons.
@@ -346,15 +346,15 @@ Partial Public Class frmTeachS
                 Exit Sub
             End If
 
-            ' tg blocks a second double-click while one is being handled; every exit after it is
+            ' NokoriDoubleClickBusy blocks a second double-click while one is being handled; every exit after it is
             ' set clears it again.
-            If tg Then Exit Sub
-            tg = True
+            If NokoriDoubleClickBusy Then Exit Sub
+            NokoriDoubleClickBusy = True
 
 
             TeachTeNaMode = 5
             ' A header double-click gives RowIndex -1; the array access then throws, and the Catch
-            ' ends the handler with tg cleared.
+            ' ends the handler with NokoriDoubleClickBusy cleared.
             Dim ii As Integer = e.RowIndex
 
             TenaSJ = tNOKORI(ii).Ktype + 1
@@ -368,7 +368,7 @@ Partial Public Class frmTeachS
             '先生マスク有りはスルー（制約画面以外先生マスクはスルーするため）
             If fTeachMASKCheck(tenaNUM, TenaSJ * 20, 0) Then
                 MsgBox("先生マスクが有効なため、提案できません", MsgBoxStyle.OkOnly, "マスクされています")
-                tg = False
+                NokoriDoubleClickBusy = False
                 Exit Sub
             End If
 
@@ -376,7 +376,7 @@ Partial Public Class frmTeachS
             frmTEIAN.Instance.Show(mdi2020.Instance)
         Catch ex As Exception
         End Try
-        tg = False
+        NokoriDoubleClickBusy = False
     End Sub
 
     Private Sub grdNokori_Scroll(eventSender As Object, eventArgs As EventArgs)
@@ -405,19 +405,19 @@ Partial Public Class frmTeachS
         Dim Y As Single = eventArgs.Y
         DwnFlg = 1
     End Sub
-    Private th As Boolean
-    Private ti, tj, tk As Integer
+    Private Picture1MouseMoveBusy As Boolean
+    Private LastRendoLesson, LastRendoClass, LastRendoRoom As Integer
     Private Sub Picture1_MouseMove(eventSender As Object, eventArgs As MouseEventArgs) Handles Picture1.MouseMove
         Dim Button As Integer = eventArgs.Button \ &H100000
         Dim Shift As Integer = Math.Abs(CInt((System.Windows.Forms.Control.ModifierKeys And System.Windows.Forms.Keys.Shift) = System.Windows.Forms.Keys.Shift))
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
 
-        ' th stops re-entry while a tooltip is being built. pXX and pYY are the cell width and
+        ' Picture1MouseMoveBusy stops re-entry while a tooltip is being built. pXX and pYY are the cell width and
         ' height; a zero in either means no grid size is known yet.
-        If th = True Or pXX = 0 Or pYY = 0 Or X < 0 Or Y < 0 Then Exit Sub
+        If Picture1MouseMoveBusy = True Or pXX = 0 Or pYY = 0 Or X < 0 Or Y < 0 Then Exit Sub
         If pXX = 0 Or pYY = 0 Then Exit Sub
-        th = True
+        Picture1MouseMoveBusy = True
         Dim i As Integer
         ' Slots are 1-based: with pXX 40, X 85 gives day column 3. Positions past the last column
         ' or row are clamped to gintDay or gintHour.
@@ -491,9 +491,9 @@ Partial Public Class frmTeachS
             End If
             ' sRendo runs only when the class, lesson and room triple changes; moving from a
             ' lesson onto an empty slot calls it with zeros.
-            If tj <> Max22 Or ti <> Max24 Or tk <> Max23 Then
+            If LastRendoClass <> Max22 Or LastRendoLesson <> Max24 Or LastRendoRoom <> Max23 Then
                 Call sRendo(Max22, Max24, Max23)
-                tj = Max22 : ti = Max24 : tk = Max23
+                LastRendoClass = Max22 : LastRendoLesson = Max24 : LastRendoRoom = Max23
             End If
         End If
 
@@ -504,6 +504,6 @@ Partial Public Class frmTeachS
                 Call Picture1_Paint(Picture1)
             End If
         End If
-        th = False
+        Picture1MouseMoveBusy = False
     End Sub
 End Class
