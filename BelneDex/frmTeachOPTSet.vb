@@ -116,12 +116,12 @@ Partial Public Class frmTeachOPTSet
         Call frmTeachOPTSet_Paint(Me)
         Call sfrmPaintALL()
     End Sub
-    Private ta As Boolean
+    Private SearchBusy As Boolean
     Private Sub Command6_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command6.Click
         ' This guard stops a second search from starting while the first is still running. Any
         ' error is swallowed, and the guard is always cleared afterwards.
-        If ta Then Exit Sub
-        ta = True
+        If SearchBusy Then Exit Sub
+        SearchBusy = True
         Try
             If gintTeach > 0 Then
                 Dim strname As String  '_____先生名称の検索文字列
@@ -145,7 +145,7 @@ Partial Public Class frmTeachOPTSet
             End If
         Catch ex As Exception
         End Try
-        ta = False
+        SearchBusy = False
     End Sub
 
     Private Sub comSenPrn1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _comSenPrn1_0.Click, _comSenPrn1_1.Click, _comSenPrn1_2.Click, _comSenPrn1_3.Click, _comSenPrn1_4.Click, _comSenPrn1_5.Click
