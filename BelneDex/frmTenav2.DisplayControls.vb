@@ -1,11 +1,11 @@
 Partial Public Class frmTenav2
 	Inherits System.Windows.Forms.Form
 
-	Private vd As Boolean
-	Private ve As Boolean
-	Private vf As Boolean
-	Private vg As Boolean
-	Private vh As Boolean
+	Private ZoomBusy As Boolean
+	Private FullViewBusy As Boolean
+	Private FitWidthBusy As Boolean
+	Private PaintBusy As Boolean
+	Private ResizeBusy As Boolean
 
 	''' <summary>
 	''' A new form is made on first use and again after the old one has been disposed, such as after
@@ -364,10 +364,10 @@ End Sub
 	End Sub
 	Private Sub Command2_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Command2_1.Click, _Command2_0.Click
 		Dim Index As Integer = CInt(eventSender.Tag)
-		' vd stops a second zoom from starting until this one, including the resize at the end,
+		' ZoomBusy stops a second zoom from starting until this one, including the resize at the end,
 		' has finished.
-		If vd = True Then Exit Sub
-		vd = True
+		If ZoomBusy = True Then Exit Sub
+		ZoomBusy = True
 		Dim XX As Integer
 		Dim sY1 As Integer
 		Dim iBEFO2 As Integer
@@ -431,7 +431,7 @@ End Sub
 
 		End Select
 		frmTenav2_Resize(Me, New System.EventArgs())
-		vd = False
+		ZoomBusy = False
 
 	End Sub
 	Private Sub Command2_DragDrop(ByRef Index As Integer, ByRef Source As System.Windows.Forms.Control, ByRef X As Single, ByRef Y As Single)
@@ -451,8 +451,8 @@ End Sub
 	End Sub
 	Private Sub Command7_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command7.Click
 		' 全体表示ボタン
-		If ve = True Then Exit Sub
-		ve = True
+		If FullViewBusy = True Then Exit Sub
+		FullViewBusy = True
 		' If none of the three options is checked, YMAX keeps this value in the full view.
 		YMAX = Slider1.Maximum
 
@@ -491,7 +491,7 @@ End Sub
 		End If
 		SaveSetting("belneDexT", "v2SIZE" & sAA, "iYokoFLG", CStr(iYOKOFLG))
 		frmTenav2_Resize(Me, New System.EventArgs())
-		ve = False
+		FullViewBusy = False
 	End Sub
 	Private Sub Command7_DragDrop(ByRef Index As Integer, ByRef Source As System.Windows.Forms.Control, ByRef X As Single, ByRef Y As Single)
 		'固定チェック
@@ -507,8 +507,8 @@ End Sub
 		End If
 	End Sub
 	Private Sub Command9_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command9.Click
-		If vf = True Then Exit Sub
-		vf = True
+		If FitWidthBusy = True Then Exit Sub
+		FitWidthBusy = True
 		YMAX = Slider1.Maximum
 
 		iYOKOFLG = 1
@@ -538,7 +538,7 @@ End Sub
 		End If
 		Slider1.Enabled = True
 		frmTenav2_Resize(Me, New System.EventArgs())
-		vf = False
+		FitWidthBusy = False
 	End Sub
 	Private Sub Command9_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles Command9.KeyPress
 		Dim KeyAscii As Integer = Asc(eventArgs.KeyChar)

@@ -7,7 +7,7 @@ Partial Public Class frmTenav2
 #Region "Windows フォーム デザイナによって生成されたコード "
 #End Region
 
-    Private vj As Boolean
+    Private Pic1MouseMoveBusy As Boolean
 
     ''' <summary>
     ''' Clears the highlighted column and row headers. Both fields are zeroed before the two
@@ -57,11 +57,11 @@ Partial Public Class frmTenav2
         Dim Lastxm, Lastym As Single
         Dim Lastjj As Integer
         ' Re-entry guard: DoEvents further down can dispatch another MouseMove while this one is
-        ' running. Every exit after this point must set vj back to False.
-        If vj Then Exit Sub
-        vj = True
+        ' running. Every exit after this point must set Pic1MouseMoveBusy back to False.
+        If Pic1MouseMoveBusy Then Exit Sub
+        Pic1MouseMoveBusy = True
 
-        ' Errors skip the failing statement and carry on, so the final reset of vj and the restore
+        ' Errors skip the failing statement and carry on, so the final reset of Pic1MouseMoveBusy and the restore
         ' of gintSIKO are still reached.
         On Error Resume Next
         TENAOSI.TeDDS.Shift = Shift
@@ -243,9 +243,9 @@ Partial Public Class frmTenav2
 
 
 
-                ' The drag branch returns before the tooltip code and must clear vj itself.
+                ' The drag branch returns before the tooltip code and must clear Pic1MouseMoveBusy itself.
                 bol.Dispose()
-                vj = False : Exit Sub
+                Pic1MouseMoveBusy = False : Exit Sub
             End If
         Else
             If TeDDS.sCC = 0 And TeDDS.sTT = 0 Or TeDDS.sTC = 2 Then
@@ -345,9 +345,9 @@ Partial Public Class frmTenav2
                 ToolTip1.SetToolTip(Pic1, "")
             End If
         Else
-            ' Rows past gintRoom leave early, clearing vj. vRoomNo(2, row) gives the entry
+            ' Rows past gintRoom leave early, clearing Pic1MouseMoveBusy. vRoomNo(2, row) gives the entry
             ' position iRR inside the room's slot.
-            If iTT > gintRoom Then vj = False : Exit Sub
+            If iTT > gintRoom Then Pic1MouseMoveBusy = False : Exit Sub
             ii = vRoomNo(1, iTT) : iRR = vRoomNo(2, iTT)
             If ii <= gintRoom Then
                 If InRoom2020(ii).DDHH(iOP1)(iList).intNum(0) > 1 Then
@@ -439,6 +439,6 @@ Partial Public Class frmTenav2
             End If
         End If
         ' Must be reached on every path that passed the guard.
-        vj = False
+        Pic1MouseMoveBusy = False
     End Sub
 End Class

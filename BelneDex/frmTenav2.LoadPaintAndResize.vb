@@ -301,9 +301,9 @@ Partial Public Class frmTenav2
 
         On Error Resume Next
 
-        ' vg stops a nested call from redrawing while a redraw is in progress.
-        If vg = True Then Exit Sub
-        vg = True
+        ' PaintBusy stops a nested call from redrawing while a redraw is in progress.
+        If PaintBusy = True Then Exit Sub
+        PaintBusy = True
 
         ClsP(Pic1)
         Dim X, Y As Integer
@@ -317,7 +317,7 @@ Partial Public Class frmTenav2
         Next X
         g.Dispose()
 
-        vg = False
+        PaintBusy = False
 
         SaveSetting("belneDexT", "v2SIZE" & sAA, "YMAX", YMAX) '縦表示数
         SaveSetting("belneDexT", "v2SIZE" & sAA, "XMAX", XMAX) '横表示数
@@ -333,10 +333,10 @@ Partial Public Class frmTenav2
         Dim Status As Integer
 
         If SFin = False Then Exit Sub
-        ' vh stops reentry, because setting Me.Height or Me.Width below raises Resize again.
-        If vh = True Or Me.Enabled = False Or Me.Visible = False Then Exit Sub
+        ' ResizeBusy stops reentry, because setting Me.Height or Me.Width below raises Resize again.
+        If ResizeBusy = True Or Me.Enabled = False Or Me.Visible = False Then Exit Sub
 
-        vh = True
+        ResizeBusy = True
 
         Vbar.Enabled = False : Hbar.Enabled = False
         Slider1.Enabled = False
@@ -351,7 +351,7 @@ Partial Public Class frmTenav2
             iLcnt = _Check1_0.CheckState + _Check1_1.CheckState + _Check1_2.CheckState + _Check1_3.CheckState
             ' With no lines selected the handler returns before any layout or saving.
             If iLcnt = 0 Then
-                vh = False
+                ResizeBusy = False
                 Exit Sub
             End If
             If _Option1_0.Checked = True Then
@@ -470,7 +470,7 @@ Partial Public Class frmTenav2
 
         Slider1.Enabled = True
 
-        vh = False
+        ResizeBusy = False
     End Sub
 
     Private Sub frmTenav2_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
