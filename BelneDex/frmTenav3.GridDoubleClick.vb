@@ -3,7 +3,7 @@ Option Explicit On
 Partial Public Class frmTenav3
     Inherits System.Windows.Forms.Form
 
-    Private vy As Boolean
+    Private Pic1DoubleClickBusy As Boolean
 
     Private Sub Pic1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Pic1.DoubleClick
         Dim Index As Integer = eventSender.Tag
@@ -37,16 +37,16 @@ Partial Public Class frmTenav3
 
         If gintDAME > 0 Then Exit Sub
 
-        ' This clear runs before the vy check, so it also runs for a double-click that then exits
+        ' This clear runs before the Pic1DoubleClickBusy check, so it also runs for a double-click that then exits
         ' on the guard.
         Call sTeTCRTClear(TeDDS)
 
         x = 1
 
-        ' vy blocks a second double-click while this one runs. The early exit above happens before
-        ' vy is set, so it leaves vy unchanged.
-        If vy Then Exit Sub
-        vy = True
+        ' Pic1DoubleClickBusy blocks a second double-click while this one runs. The early exit above happens before
+        ' Pic1DoubleClickBusy is set, so it leaves Pic1DoubleClickBusy unchanged.
+        If Pic1DoubleClickBusy Then Exit Sub
+        Pic1DoubleClickBusy = True
         curLESX = curOptLesx
         curLESY = curOptLesy
         '
@@ -439,7 +439,7 @@ Partial Public Class frmTenav3
 
         End If
         ' This clears the reentry guard so the next double-click is handled.
-        vy = False
+        Pic1DoubleClickBusy = False
         Application.DoEvents()
         Exit Sub
 
@@ -454,7 +454,7 @@ ERR_Renamed:
 
         Application.DoEvents()
         ' Any other error skips the failing statement. A crlt value can then stay 0, and no window
-        ' opens for that entity, but the run still reaches the reset of vy.
+        ' opens for that entity, but the run still reaches the reset of Pic1DoubleClickBusy.
         Resume Next
     End Sub
 

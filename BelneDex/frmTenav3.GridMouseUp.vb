@@ -1,7 +1,7 @@
 Partial Public Class frmTenav3
     Inherits System.Windows.Forms.Form
 
-    Private wb As Boolean
+    Private Pic1MouseUpBusy As Boolean
 
     ''' <summary>
     ''' Handles the drop at the end of a drag on the timetable grid. TeDDS holds what was picked up
@@ -68,18 +68,18 @@ Partial Public Class frmTenav3
                     Exit Sub
                 End If
             End If
-            ' Any positive gintDAME ignores the drop. This happens before wb is taken, so no reset
+            ' Any positive gintDAME ignores the drop. This happens before Pic1MouseUpBusy is taken, so no reset
             ' is needed.
             If gintDAME > 0 Then
                 Exit Sub
             End If
-            If wb Then
+            If Pic1MouseUpBusy Then
                 Exit Sub
             End If
-            ' wb blocks a second drop while this one is running. Every Exit Sub below this line
+            ' Pic1MouseUpBusy blocks a second drop while this one is running. Every Exit Sub below this line
             ' sets it back to False first. A new exit path must do the same, or the grid ignores
             ' every later drop.
-            wb = True
+            Pic1MouseUpBusy = True
             curOptLesxM = Int(X / Xdiff)
             ' A pointer left of the grid gives a negative column. It is clamped to 0 so the index
             ' below stays in range.
@@ -113,7 +113,7 @@ Partial Public Class frmTenav3
                 Call MsgBox("提案マスクされています", vbOKOnly, "理由表示")
                 TeDDD.sTT = 0
                 Call sTeTCRTClear(TeDDS)
-                wb = False
+                Pic1MouseUpBusy = False
                 Exit Sub
             End If
             ' Reset so that the mask checks see zeros when crltV matches none of the cases below.
@@ -124,7 +124,7 @@ Partial Public Class frmTenav3
             ' A row outside the table, or nothing held on either side, ends the drop with a
             ' repaint.
             If Not (atmp > 0 AndAlso atmp <= TenatblVICnt) OrElse (TeDDS.IsCleared() AndAlso TeDDD.IsCleared()) Then
-                wb = False
+                Pic1MouseUpBusy = False
                 Call sTeTCRTClear(TeDDS)
                 Call frmTenav3_Paint(Me)
                 Exit Sub
@@ -143,7 +143,7 @@ Partial Public Class frmTenav3
                     If TeDDD.sTT < 1 Or TeDDD.sTT > gintTeach Then
                         TeDDD.sTT = 0
                         Call sTeTCRTClear(TeDDS)
-                        wb = False
+                        Pic1MouseUpBusy = False
                         Exit Sub
                     End If
                     ' For an Integer, Nothing is 0, so this tests whether the destination cell
@@ -204,7 +204,7 @@ Partial Public Class frmTenav3
                     ' instead of TeDDS.
                     If TeDDD.sLL < 1 Or TeDDD.sLL > gintLesson Then
                         Call sTeTCRTClear(TeDDD)
-                        wb = False
+                        Pic1MouseUpBusy = False
                         Exit Sub
                     End If
                     ' The same lookup as for a teacher, keyed on the lesson number. The teacher is
@@ -257,7 +257,7 @@ Partial Public Class frmTenav3
                     ' A room number outside 1..gintRoom ends the drop.
                     If TeDDD.sRR < 1 Or TeDDD.sRR > gintRoom Then
                         Call sTeTCRTClear(TeDDD)
-                        wb = False
+                        Pic1MouseUpBusy = False
                         Exit Sub
                     End If
                     ' The same lookup, keyed on the room. Class, lesson and teacher come from the
@@ -306,7 +306,7 @@ Partial Public Class frmTenav3
                     ' A class number outside 1..gintClass ends the drop.
                     If TeDDD.sCC < 1 Or TeDDD.sCC > gintClass Then
                         Call sTeTCRTClear(TeDDD)
-                        wb = False
+                        Pic1MouseUpBusy = False
                         Exit Sub
                     End If
                     ' The same lookup, keyed on the class. Room, lesson and teacher come from the
@@ -356,7 +356,7 @@ Partial Public Class frmTenav3
                     Call MsgBox("先生マスクされています", vbOKOnly, "理由表示")
                     TeDDD.sTT = 0
                     Call sTeTCRTClear(TeDDS)
-                    wb = False
+                    Pic1MouseUpBusy = False
                     Exit Sub
                 End If
             End If
@@ -367,7 +367,7 @@ Partial Public Class frmTenav3
                     Call MsgBox("クラスマスクされています", vbOKOnly, "理由表示")
                     TeDDD.sCC = 0
                     Call sTeTCRTClear(TeDDS)
-                    wb = False
+                    Pic1MouseUpBusy = False
                     Exit Sub
                 End If
             End If
@@ -378,7 +378,7 @@ Partial Public Class frmTenav3
                     Call MsgBox("科目マスクされています", vbOKOnly, "理由表示")
                     TeDDD.sCC = 0
                     Call sTeTCRTClear(TeDDS)
-                    wb = False
+                    Pic1MouseUpBusy = False
                     Exit Sub
                 End If
             End If
@@ -408,7 +408,7 @@ Partial Public Class frmTenav3
             If TeDDS.sDD = TeDDD.sDD And TeDDS.sHH = TeDDD.sHH And TeDDS.sJJ = TeDDD.sJJ And TeDDS.sjNUM = TeDDD.sjNUM And TeDDS.sKnum = TeDDD.sKnum Then
                 Call sTeTCRTClear(TeDDS)
                 Call sfrmPaintALL()
-                wb = False
+                Pic1MouseUpBusy = False
                 Exit Sub
             End If
             ' Dropping onto the row of the same teacher, in the same sTC, reassigns nothing. It is
@@ -486,7 +486,7 @@ Partial Public Class frmTenav3
                     If MsgBox("授業の受け持ち先生や対象クラスまたは使用教室を変更しますか？", vbYesNo, "ＡＩ手直し") = vbNo Then
                         Call sTeTCRTClear(TeDDS)
                         Call sTeTCRTClear(TeDDD)
-                        wb = False
+                        Pic1MouseUpBusy = False
                         Call frmTenav3_Paint(Me)
                         Exit Sub
                     End If
@@ -640,7 +640,7 @@ Partial Public Class frmTenav3
                                         Call sTeTCRTClear(TeDDD)
                                         Call sJSSETALL(False)
                                         Call sfrmPaintALL()
-                                        wb = False
+                                        Pic1MouseUpBusy = False
                                         Exit Sub
                                     End If
                                 End If
@@ -673,7 +673,7 @@ Partial Public Class frmTenav3
                             Call sTeTCRTClear(TeDDD)
                             Call sJSSETALL(False)
                             Call sfrmPaintALL()
-                            wb = False
+                            Pic1MouseUpBusy = False
                             Exit Sub
                         End If
                     ElseIf TenatblVI(atmp).crltV = 1 And TeDDS.sTC = TeDDD.sTC And TeDDS.sCC <> TeDDD.sCC Then
@@ -788,7 +788,7 @@ Partial Public Class frmTenav3
                                         Call sTeTCRTClear(TeDDD)
                                         Call sJSSETALL(False)
                                         Call sfrmPaintALL()
-                                        wb = False
+                                        Pic1MouseUpBusy = False
                                         Exit Sub
                                     End If
                                 End If
@@ -815,7 +815,7 @@ Partial Public Class frmTenav3
                             Call sTeTCRTClear(TeDDD)
                             Call sJSSETALL(False)
                             Call sfrmPaintALL()
-                            wb = False
+                            Pic1MouseUpBusy = False
                             Exit Sub
                         End If
                     ElseIf TenatblVI(atmp).crltV = 2 And TeDDS.sTC = TeDDD.sTC And TeDDS.sRR <> TeDDD.sRR Then
@@ -930,7 +930,7 @@ Partial Public Class frmTenav3
                                         Call sTeTCRTClear(TeDDD)
                                         Call sJSSETALL(False)
                                         Call sfrmPaintALL()
-                                        wb = False
+                                        Pic1MouseUpBusy = False
                                         Exit Sub
                                     End If
                                 End If
@@ -958,7 +958,7 @@ Partial Public Class frmTenav3
                             Call sTeTCRTClear(TeDDD)
                             Call sJSSETALL(False)
                             Call sfrmPaintALL()
-                            wb = False
+                            Pic1MouseUpBusy = False
                             Exit Sub
                         End If
                     ElseIf TenatblVI(atmp).crltV = 3 And TeDDS.sTC = TeDDD.sTC And TeDDS.sLL <> TeDDD.sLL Then
@@ -1073,7 +1073,7 @@ Partial Public Class frmTenav3
                                         Call sTeTCRTClear(TeDDD)
                                         Call sJSSETALL(False)
                                         Call sfrmPaintALL()
-                                        wb = False
+                                        Pic1MouseUpBusy = False
                                         Exit Sub
                                     End If
                                 End If
@@ -1101,7 +1101,7 @@ Partial Public Class frmTenav3
                             Call sTeTCRTClear(TeDDD)
                             Call sJSSETALL(False)
                             Call sfrmPaintALL()
-                            wb = False
+                            Pic1MouseUpBusy = False
                             Exit Sub
                         End If
 
@@ -1283,14 +1283,14 @@ Partial Public Class frmTenav3
                     Call MsgBox("ここには授業が入りません", vbOKOnly, "理由表示")
             End Select
             ' Every drop that reaches this point ends the same way. Both selections are cleared,
-            ' sJSSETALL(False) runs and both views are repainted, and only then is wb released.
+            ' sJSSETALL(False) runs and both views are repainted, and only then is Pic1MouseUpBusy released.
             Call sTeTCRTClear(TeDDS)
             Call sTeTCRTClear(TeDDD)
             Call sJSSETALL(False)
             Call sTeTCRTClear(TeDDS)
             Call sfrmPaintALL()
             Call frmTenav3_Paint(Me)
-            wb = False
+            Pic1MouseUpBusy = False
         End If
     End Sub
 End Class
