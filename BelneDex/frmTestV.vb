@@ -287,12 +287,12 @@ frmTestV_Paint_Err:
         frmAutoReport.Instance.frmAutoReport_Paint(frmAutoReport.Instance)
 
     End Sub
-    Dim we As Boolean
+    Dim Picture1DoubleClickBusy As Boolean
     Private Sub Picture1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim Index As Integer = eventSender.Tag
-        ' we blocks re-entry while DoEvents runs during form creation.
-        If we Then Exit Sub
-        we = True
+        ' Picture1DoubleClickBusy blocks re-entry while DoEvents runs during form creation.
+        If Picture1DoubleClickBusy Then Exit Sub
+        Picture1DoubleClickBusy = True
         gintCNO = Index
         Me.WindowState = FormWindowState.Normal
         For Each f As Object In mdi2020.Instance.MdiChildren
@@ -303,7 +303,7 @@ frmTestV_Paint_Err:
                     f.Show()
                     f.WindowState = FormWindowState.Normal
                     f.BringToFront()
-                    we = False
+                    Picture1DoubleClickBusy = False
                     Exit Sub
                 End If
             End If
@@ -314,7 +314,7 @@ frmTestV_Paint_Err:
             .Show()
             .BringToFront()
         End With
-        we = False
+        Picture1DoubleClickBusy = False
     End Sub
 
     Public Sub Picture1_Paint(ByVal eventSender As Object)
