@@ -436,22 +436,22 @@ Partial Public Class mdi2020
     End Sub
 
 
-    Dim xk As Boolean
+    Dim JugyoJisuJBusy As Boolean
     Public Sub menuJugyoJisuJ_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoJisuJ.Click
 
         Dim i As Integer
         Dim intFLG As Integer
         Dim intCount As Integer
         Dim intcHOPT As Integer
-        ' xk blocks re-entry while the dialog is open. It has to be reset to False on every exit
+        ' JugyoJisuJBusy blocks re-entry while the dialog is open. It has to be reset to False on every exit
         ' path.
-        If xk = True Then
+        If JugyoJisuJBusy = True Then
             Exit Sub
         End If
-        xk = True
+        JugyoJisuJBusy = True
         If gintJyugyo = 0 Then
             MsgBox("登録されている授業がありません", MsgBoxStyle.Information, "授業未登録")
-            xk = False
+            JugyoJisuJBusy = False
             Exit Sub
         End If
         ' When no unit has been chosen yet, unit 3 is used by default and gstrSJNAME is cleared
@@ -465,7 +465,7 @@ Partial Public Class mdi2020
         Call frmJTLessonSEL.Instance.ShowDialog(Me)   '単位の変更
         Call sJSSETALL(True)
         Call sfrmPaintALL()
-        xk = False
+        JugyoJisuJBusy = False
     End Sub
     Public Sub menuJugyoJisuS_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoJisuS.Click
         Dim i As Integer

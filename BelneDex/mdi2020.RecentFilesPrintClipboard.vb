@@ -6,7 +6,7 @@ Imports System.Security.Permissions
 Partial Public Class mdi2020
     Inherits System.Windows.Forms.Form
 
-    Private xo As Integer
+    Private AutoSaveTicks As Integer
 
     '************************************************************************
     '**  教師表示用アイテムコマンド
@@ -153,19 +153,19 @@ Partial Public Class mdi2020
         '使用中
 
         If gintSaveAuto > 0 Then
-            ' xo counts ticks only while auto-save is on. Turning it off resets the count, so each
+            ' AutoSaveTicks counts ticks only while auto-save is on. Turning it off resets the count, so each
             ' new setting starts from zero.
-            xo += 1
+            AutoSaveTicks += 1
         Else
-            xo = 0
+            AutoSaveTicks = 0
             Exit Sub
         End If
 
         ' The save fires on tick gintSaveAuto × 10: with gintSaveAuto 3, on the 30th tick. While
-        ' gintDAME is nonzero xo keeps rising, so the save runs on the first tick after gintDAME
+        ' gintDAME is nonzero AutoSaveTicks keeps rising, so the save runs on the first tick after gintDAME
         ' returns to 0.
-        If gintSaveAuto * 10 <= xo And gintDAME = 0 Then
-            xo = 0
+        If gintSaveAuto * 10 <= AutoSaveTicks And gintDAME = 0 Then
+            AutoSaveTicks = 0
             Call subSaveAuto()
         End If
     End Sub
@@ -271,17 +271,17 @@ Partial Public Class mdi2020
         LayoutMdi(System.Windows.Forms.MdiLayout.ArrangeIcons)
     End Sub
 
-    Dim xp As Boolean
+    Dim RecentOpenBusy As Boolean
     Public Sub RecentOpen(index As Short)
         's1N Recent　ファイルリスト4
 
         Dim ITTEBACKUP As Short
         Dim xFNAME As String
-        ' xp blocks re-entry while a file is opening. Every exit path below clears it, including
+        ' RecentOpenBusy blocks re-entry while a file is opening. Every exit path below clears it, including
         ' the error exit and Catch.
-        If xp = True Then Exit Sub
+        If RecentOpenBusy = True Then Exit Sub
 
-        xp = True
+        RecentOpenBusy = True
 
         Try
             ' sItteCLEAR runs with gintItteFLG forced to 0, and the flag is then restored.
@@ -329,7 +329,7 @@ Partial Public Class mdi2020
                     Me.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & ChrW(12288) & "(エラー)"
                     ' On failure the guard is released and menus reset here, and SetREPandTena is
                     ' skipped.
-                    xp = False : gintModeFLG = 0 : Call subMenuSET()
+                    RecentOpenBusy = False : gintModeFLG = 0 : Call subMenuSET()
                     Exit Sub
                 End If
 
@@ -354,15 +354,15 @@ Partial Public Class mdi2020
                 Else
                     ' The older reader has said why; as a failed .ide/.idex load above.
                     Me.Text = "イデアのＡＩ時間割 2021 Pro 体験版" & ChrW(12288) & "(エラー)"
-                    xp = False : gintModeFLG = 0 : Call subMenuSET()
+                    RecentOpenBusy = False : gintModeFLG = 0 : Call subMenuSET()
                     Exit Sub
                 End If
                 gintUpdateFlg = 1
             End If
             SetREPandTena()
-            xp = False
+            RecentOpenBusy = False
         Catch ex As Exception
-            xp = False
+            RecentOpenBusy = False
         End Try
     End Sub
 
