@@ -8,7 +8,7 @@ Partial Module prin
     ''' <summary>
     ''' Set once the fit warning has been shown.
     ''' </summary>
-    Dim yc As Integer
+    Dim TeaKekaRanWarned As Integer
     ''' <summary>
     ''' Draws the teacher overview into one PrintPage event, splitting pages by teachers and by
     ''' bands of days.
@@ -82,10 +82,10 @@ Partial Module prin
         ' teacher.
         If gintPageTeaSu = 0 Then gintPageTeaSu = 1
 
-        ' yc is module level, so this warning shows at most once while yc stays 1. It is skipped
+        ' TeaKekaRanWarned is module level, so this warning shows at most once while TeaKekaRanWarned stays 1. It is skipped
         ' when width fitting is on.
-        If yc = 0 And maxi > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
-            yc = 1
+        If TeaKekaRanWarned = 0 And maxi > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
+            TeaKekaRanWarned = 1
             If gintWidthSizeFlg = 0 Then
                 MsgBox("文字サイズが小さくなりすぎるために、１ページに収めることができません。", MsgBoxStyle.Exclamation)
             End If

@@ -7,10 +7,10 @@ Imports System.Drawing
 Partial Module prin
 
     ''' <summary>
-    ''' yd makes the size warning show only once for the life of the module.
+    ''' TeaKekaRanTWarned makes the size warning show only once for the life of the module.
     ''' </summary>
-    Dim yd As Integer
-    Dim ye As Integer
+    Dim TeaKekaRanTWarned As Integer
+    Dim ItteVFLG As Integer
 
     Sub prnTeaKekaRanT(ByRef PPEV As Printing.PrintPageEventArgs, ByRef ViewPage As Integer)
         Dim gr As Graphics
@@ -108,10 +108,10 @@ Partial Module prin
             gintPageTeaSu = Int((PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 2 - gintzahyoX * 3 - 1) / (gintzahyoX * gintLetters + 2)) - 1
         End If
         If gintPageTeaSu = 0 Then gintPageTeaSu = 1
-        ' yd is module level and never reset here, so the warning appears at most once. It appears
+        ' TeaKekaRanTWarned is module level and never reset here, so the warning appears at most once. It appears
         ' only when the width is not auto-sized.
-        If yd = 0 And intNinzu > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
-            yd = 1
+        If TeaKekaRanTWarned = 0 And intNinzu > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
+            TeaKekaRanTWarned = 1
             If gintWidthSizeFlg = 0 Then
                 MsgBox("文字サイズが小さくなりすぎるために、１ページに収めることができません。", MsgBoxStyle.Exclamation)
             End If
@@ -259,8 +259,8 @@ Partial Module prin
                         intJugyonum = Define2.InTeach2020(intTeach).DDHH(intDH)(TOKI).intNum(1)
                         intKnum = Define2.InTeach2020(intTeach).DDHH(intDH)(TOKI).intKnum(1)
                         wstrD = fstrKakuStar(Define2.InTeach2020(intTeach).DDHH(intDH)(TOKI).intHOPT(1))
-                        ye = ItteModosi.sItteModosiTZN(intSFlg + 1, intJugyonum, 0, intDH, TOKI, False, 0)
-                        prin2.FontBI(ye)
+                        ItteVFLG = ItteModosi.sItteModosiTZN(intSFlg + 1, intJugyonum, 0, intDH, TOKI, False, 0)
+                        prin2.FontBI(ItteVFLG)
                         ' gintTPflg(k) holds the text row (1 to 4) for item k: 1 subject, 2 class,
                         ' 3 lesson name, 4 room. A value of 0 never matches TP, so that item is
                         ' skipped. Two items with the same value print on the same row.
