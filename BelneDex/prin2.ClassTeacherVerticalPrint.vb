@@ -2,7 +2,7 @@ Imports System.Drawing.Printing
 
 Partial Module prin2
 
-    Dim zz As Integer
+    Dim CTKekaRanTWarned As Integer
 
     ''' <summary>
     ''' 印刷処理。
@@ -92,12 +92,12 @@ Partial Module prin2
         End If
         ' Class and teacher columns use the same per-page column count.
         gintPageClsSu = gintPageTeaSu
-        ' zz is only set here and never reset in this sub, so the warning appears at most once
-        ' while zz stays 1. It only shows in fit-to-page mode without the width flag, when the
+        ' CTKekaRanTWarned is only set here and never reset in this sub, so the warning appears at most once
+        ' while CTKekaRanTWarned stays 1. It only shows in fit-to-page mode without the width flag, when the
         ' teachers alone need more columns than fit. The message says the characters would become
         ' too small to fit on one page.
-        If zz = 0 And py > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
-            zz = 1
+        If CTKekaRanTWarned = 0 And py > gintPageTeaSu And (gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1) Then
+            CTKekaRanTWarned = 1
             If gintWidthSizeFlg = 0 Then
                 MsgBox("文字サイズが小さくなりすぎるために、１ページに収めることができません。", MsgBoxStyle.Exclamation)
             End If

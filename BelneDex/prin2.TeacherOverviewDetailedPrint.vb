@@ -4,7 +4,7 @@ Imports System.Drawing.Printing
 
 
 Partial Module prin2
-    Dim yf As Integer
+    Dim TeaKekaRanAWarned As Integer
     Sub prnTeaKekaRanA(ByRef PPEV As PrintPageEventArgs, ByRef ViewPage As Integer)
 
         Dim IdouBi As Integer
@@ -72,8 +72,8 @@ Partial Module prin2
         If prin.gintPageTeaSu = 0 Then prin.gintPageTeaSu = 1
         ' Warns only in fit-to-page mode when the teachers still need more rows than one page
         ' holds. The message is skipped when only width fitting is on.
-        If yf = 0 And LessonA > prin.gintPageTeaSu And (prin.gintPageSizeFlg = 1 Or prin.gintWidthSizeFlg = 1) Then
-            yf = 1
+        If TeaKekaRanAWarned = 0 And LessonA > prin.gintPageTeaSu And (prin.gintPageSizeFlg = 1 Or prin.gintWidthSizeFlg = 1) Then
+            TeaKekaRanAWarned = 1
             If prin.gintWidthSizeFlg = 0 Then
                 MsgBox("文字サイズが小さくなりすぎるために、１ページに収めることができません。", MsgBoxStyle.Exclamation)
             End If
