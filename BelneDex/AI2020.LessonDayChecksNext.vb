@@ -29,9 +29,9 @@ Partial Module AI2020
         Dim SEN As Integer = Nothing
         Dim iHH As Integer
         ' Slot rows for class, room and teacher on day iDD, indexed by period from 1 to gintHour.
-        Dim pb() As Define2.tblINDH2020 = InClass2020(CC).DDHH(iDD) '学級
-        Dim yy() As Define2.tblINDH2020 = InRoom2020(RR).DDHH(iDD) '講義室
-        Dim act() As Define2.tblINDH2020 = InTeach2020(TT).DDHH(iDD) '教師
+        Dim ClassDDHH() As Define2.tblINDH2020 = InClass2020(CC).DDHH(iDD) '学級
+        Dim RoomDDHH() As Define2.tblINDH2020 = InRoom2020(RR).DDHH(iDD) '講義室
+        Dim TeachDDHH() As Define2.tblINDH2020 = InTeach2020(TT).DDHH(iDD) '教師
         Dim jBtn, jkt, bol As Integer
         Dim INMp() As INMSet = INM(iDD)
         Dim OPTABCDIC As Boolean = False
@@ -79,12 +79,12 @@ Partial Module AI2020
                 ' Teacher 0 stands for a joint teaching and skips the teacher's own slot checks.
                 If TT > 0 Then '教師合同は、教師のルールを　チェックしない
                     '教師コマ数チェック
-                    If act(nHH).intNum(0) >= 1 Then '制約・(授業)・拘束
+                    If TeachDDHH(nHH).intNum(0) >= 1 Then '制約・(授業)・拘束
                         ' Another lesson, or any entry with priority 29 or more, holds the
                         ' teacher's period. Codes 20-23 and 40-43 reject, while 30-33 and 10-13
                         ' only make the start removable.
-                        If act(nHH).INumFind(JJ) = False OrElse act(nHH).intHOPT(1) >= 29 Then
-                            Select Case act(nHH).intHOPT(1) '拘束優先度チェック
+                        If TeachDDHH(nHH).INumFind(JJ) = False OrElse TeachDDHH(nHH).intHOPT(1) >= 29 Then
+                            Select Case TeachDDHH(nHH).intHOPT(1) '拘束優先度チェック
                                 Case 20 To 23, 40 To 43 '禁止
                                     INMp(iHH).RType = -1 '     FCJ-EXIT
                                     INMp(iHH).BolAR(25) = True
@@ -95,17 +95,17 @@ Partial Module AI2020
                                     INMp(iHH).Canremove = 1
                                     INMp(iHH).BolAR(22) = True
                             End Select
-                        ElseIf act(nHH).intHOPT(1) < 29 AndAlso INMp(nHH).Bol62 = False Then '同じ授業だったら　可
+                        ElseIf TeachDDHH(nHH).intHOPT(1) < 29 AndAlso INMp(nHH).Bol62 = False Then '同じ授業だったら　可
                             INMp(iHH).Bol63 = True
                         End If
                     End If
                 End If
                 '-----------------------------------------------------------
-                If pb(nHH).intNum(0) >= 1 Then '制約・(授業)・拘束
+                If ClassDDHH(nHH).intNum(0) >= 1 Then '制約・(授業)・拘束
                     ' A nonzero result rejects with reason 52 and skips every later rule for this
                     ' start.
-                    If AIgogo.fTeachMASKCheck(pb(nHH).intNum(1), pb(nHH).intHOPT(1), 0) = 0 Then
-                        Select Case pb(nHH).intHOPT(1)
+                    If AIgogo.fTeachMASKCheck(ClassDDHH(nHH).intNum(1), ClassDDHH(nHH).intHOPT(1), 0) = 0 Then
+                        Select Case ClassDDHH(nHH).intHOPT(1)
                             Case 20 To 23, 40 To 43
                                 INMp(iHH).RType = -1 '     FCJ-EXIT
                                 INMp(iHH).BolAR(25) = True
@@ -127,16 +127,16 @@ Partial Module AI2020
                 If RR > 0 Then '教室
                     ' The room is free if it already holds the same lecture or is empty. Only a
                     ' count at or above the room's intLEN sets Bol21.
-                    If yy(nHH).INumFind(pb(nHH).intNum(1)) AndAlso yy(nHH).HOPTFind(pb(nHH).intHOPT(1)) Then '同じ講義だったら　可
-                    ElseIf yy(nHH).intNum(0) = 0 Then
-                    ElseIf yy(nHH).intNum(0) >= Define.Room(RR).intLEN Then '４−３講義室数チェック
+                    If RoomDDHH(nHH).INumFind(ClassDDHH(nHH).intNum(1)) AndAlso RoomDDHH(nHH).HOPTFind(ClassDDHH(nHH).intHOPT(1)) Then '同じ講義だったら　可
+                    ElseIf RoomDDHH(nHH).intNum(0) = 0 Then
+                    ElseIf RoomDDHH(nHH).intNum(0) >= Define.Room(RR).intLEN Then '４−３講義室数チェック
                         INMp(iHH).Bol21 = True 'FCJ-EXIT
                     End If
                     ' Without the room push-out option Bol21 stays set and nothing is rejected
                     ' here. With the option, HOPTsafeRoom decides between rejecting (25) and a
                     ' removable start (24); the removable case also clears Bol21.
                     If INMp(iHH).Bol21 = True AndAlso Define.gintOSIDASIRoom = 1 Then '４−３講義室数チェック
-                        Select Case yy(nHH).HOPTsafeRoom(Define.Room(RR).intLEN, 1)
+                        Select Case RoomDDHH(nHH).HOPTsafeRoom(Define.Room(RR).intLEN, 1)
                             Case False
                                 INMp(iHH).RType = -1 '     FCJ-EXIT
                                 INMp(iHH).BolAR(25) = True
@@ -160,21 +160,21 @@ Partial Module AI2020
                     ' A block starting right after period gintHiruyasumi is not adjacent across
                     ' that break, so nothing is checked.
                     If iHH - 1 = Define.gintHiruyasumi Then '授業開始時間が（開始前）とめん目なら
-                    ElseIf act(iHH - 1).intNum(0) > 0 AndAlso (INMp(iHH - 1).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
-                        Select Case act(iHH - 1).intHOPT(1) '拘束優先度チェック()
+                    ElseIf TeachDDHH(iHH - 1).intNum(0) > 0 AndAlso (INMp(iHH - 1).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
+                        Select Case TeachDDHH(iHH - 1).intHOPT(1) '拘束優先度チェック()
                             Case 10 To 13, 20 To 23  '講座・群
-                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(TT).optTCLSRen > 0) AndAlso Define.JUGYO(act(iHH - 1).intNum(1)).CRLT(0).intC = CC Then '◇教師　同じクラス連続不可
+                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(TT).optTCLSRen > 0) AndAlso Define.JUGYO(TeachDDHH(iHH - 1).intNum(1)).CRLT(0).intC = CC Then '◇教師　同じクラス連続不可
                                     INMp(iHH).RType = -1 '     FCJ-EXIT
                                     INMp(iHH).BolAR(38) = True
                                     Continue For
-                                ElseIf Define.Teach(TT).optGakunen > 0 AndAlso Define.Class_Renamed(CC).strZoku1 <> Define.Class_Renamed(Define.JUGYO(act(iHH - 1).intNum(1)).CRLT(0).intC).strZoku1 Then
+                                ElseIf Define.Teach(TT).optGakunen > 0 AndAlso Define.Class_Renamed(CC).strZoku1 <> Define.Class_Renamed(Define.JUGYO(TeachDDHH(iHH - 1).intNum(1)).CRLT(0).intC).strZoku1 Then
                                     INMp(iHH).RType = -1 '     FCJ-EXIT
                                     INMp(iHH).BolAR(43) = True
                                     Continue For
                                 End If
                             Case 30 To 33, 40 To 43   '選択・択
-                                SEN = act(iHH - 1).intNum(1)
-                                sJnum = act(iHH - 1).intJnum(1)
+                                SEN = TeachDDHH(iHH - 1).intNum(1)
+                                sJnum = TeachDDHH(iHH - 1).intJnum(1)
                                 ' For a selection the rule applies only when the selection can be
                                 ' entered and TT teaches in it at sJnum. It records 38 if CC is
                                 ' one of its classes, and 43 if any of its classes has another
@@ -198,21 +198,21 @@ Partial Module AI2020
                     ' The period after the block is the first after the break, so it is not
                     ' adjacent.
                     If jBtn = Define.gintHiruyasumi + 1 Then
-                    ElseIf act(jBtn).intNum(0) > 0 AndAlso (INMp(jBtn).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
-                        Select Case act(jBtn).intHOPT(1) '拘束優先度チェック()
+                    ElseIf TeachDDHH(jBtn).intNum(0) > 0 AndAlso (INMp(jBtn).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
+                        Select Case TeachDDHH(jBtn).intHOPT(1) '拘束優先度チェック()
                             Case 10 To 13, 20 To 23  '講座・群
-                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(TT).optTCLSRen > 0) AndAlso Define.JUGYO(act(jBtn).intNum(1)).CRLT(0).intC = CC Then '◇教師　同じクラス連続不可
+                                If (Define.gintTCLSRen > 0 OrElse Define.Teach(TT).optTCLSRen > 0) AndAlso Define.JUGYO(TeachDDHH(jBtn).intNum(1)).CRLT(0).intC = CC Then '◇教師　同じクラス連続不可
                                     INMp(iHH).RType = -1 '     FCJ-EXIT
                                     INMp(iHH).BolAR(38) = True
                                     Continue For
-                                ElseIf Define.Teach(TT).optGakunen > 0 AndAlso Define.Class_Renamed(CC).strZoku1 <> Define.Class_Renamed(Define.JUGYO(act(jBtn).intNum(1)).CRLT(0).intC).strZoku1 Then
+                                ElseIf Define.Teach(TT).optGakunen > 0 AndAlso Define.Class_Renamed(CC).strZoku1 <> Define.Class_Renamed(Define.JUGYO(TeachDDHH(jBtn).intNum(1)).CRLT(0).intC).strZoku1 Then
                                     INMp(iHH).RType = -1 '     FCJ-EXIT
                                     INMp(iHH).BolAR(43) = True
                                     Continue For
                                 End If
                             Case 30 To 33, 40 To 43   '選択・択
-                                SEN = act(jBtn).intNum(1)
-                                sJnum = act(jBtn).intJnum(1)
+                                SEN = TeachDDHH(jBtn).intNum(1)
+                                sJnum = TeachDDHH(jBtn).intJnum(1)
                                 If Define.Sentaku(SEN).CannotIn = False AndAlso Define.Sentaku(SEN).JTTdict.ContainsKey(sJnum) AndAlso Array.Exists(Define.Sentaku(SEN).JTTdict(sJnum), Function(t) t = TT) Then
                                     If (Define.gintTCLSRen > 0 OrElse Define.Teach(TT).optTCLSRen > 0) AndAlso Array.Exists(Define.Sentaku(SEN).JCCdict(sJnum), Function(c) c = CC) Then
                                         INMp(iHH).RType = -1 '     FCJ-EXIT
@@ -233,10 +233,10 @@ Partial Module AI2020
                 '開始前
                 If iHH > 1 Then '１時間目の時、上のコマはない
                     If iHH - 1 = Define.gintHiruyasumi Then '授業開始時間が（開始前）とめん目なら
-                    ElseIf pb(iHH - 1).intNum(0) > 0 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(iHH - 1).Bol62 = False) Then
-                        Select Case pb(iHH - 1).intHOPT(1) '拘束優先度チェック()
+                    ElseIf ClassDDHH(iHH - 1).intNum(0) > 0 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(iHH - 1).Bol62 = False) Then
+                        Select Case ClassDDHH(iHH - 1).intHOPT(1) '拘束優先度チェック()
                             Case 10 To 13, 20 To 23  '講座・群
-                                If Define.Lesson(Define.JUGYO(pb(iHH - 1).intNum(1)).CRLT(0).intL).strZoku2 = Define.Lesson(LL).strZoku2 AndAlso (INMp(iHH - 1).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
+                                If Define.Lesson(Define.JUGYO(ClassDDHH(iHH - 1).intNum(1)).CRLT(0).intL).strZoku2 = Define.Lesson(LL).strZoku2 AndAlso (INMp(iHH - 1).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
                                     ' A start flagged Bol62 is exempt.
                                     If INMp(iHH).Bol62 = False Then
                                         INMp(iHH).RType = -1 '     FCJ-EXIT
@@ -245,8 +245,8 @@ Partial Module AI2020
                                     End If
                                 End If
                             Case 30 To 33, 40 To 43   '選択・択
-                                SEN = pb(iHH - 1).intNum(1)
-                                sJnum = pb(iHH - 1).intJnum(1)
+                                SEN = ClassDDHH(iHH - 1).intNum(1)
+                                sJnum = ClassDDHH(iHH - 1).intJnum(1)
                                 If Define.Sentaku(SEN).JCCdict.ContainsKey(sJnum) AndAlso Array.Exists(Define.Sentaku(SEN).JCCdict(sJnum), Function(c) c = CC) Then
                                     ' Only selection entries with sJnum up to numMAX are compared.
                                     If sJnum <= Define.Sentaku(SEN).numMAX Then
@@ -263,10 +263,10 @@ Partial Module AI2020
                 '後方
                 If (iHH + jLen - 1) < Define.gintHour Then
                     If jBtn = Define.gintHiruyasumi + 1 Then
-                    ElseIf pb(jBtn).intNum(0) > 0 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(jBtn).Bol62 = False) Then
-                        Select Case pb(jBtn).intHOPT(1) '拘束優先度チェック()
+                    ElseIf ClassDDHH(jBtn).intNum(0) > 0 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(jBtn).Bol62 = False) Then
+                        Select Case ClassDDHH(jBtn).intHOPT(1) '拘束優先度チェック()
                             Case 10 To 13, 20 To 23  '講座・群
-                                If Define.Lesson(Define.JUGYO(pb(jBtn).intNum(1)).CRLT(0).intL).strZoku2 = Define.Lesson(LL).strZoku2 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(jBtn).Bol62 = False) Then
+                                If Define.Lesson(Define.JUGYO(ClassDDHH(jBtn).intNum(1)).CRLT(0).intL).strZoku2 = Define.Lesson(LL).strZoku2 AndAlso (TENAOSI.TenaLEVEL > 1 OrElse INMp(jBtn).Bol62 = False) Then
                                     If INMp(iHH).Bol62 = False Then
                                         INMp(iHH).RType = -1 '     FCJ-EXIT
                                         INMp(iHH).BolAR(42) = True
@@ -274,8 +274,8 @@ Partial Module AI2020
                                     End If
                                 End If
                             Case 30 To 33, 40 To 43   '選択・択
-                                SEN = pb(jBtn).intNum(1)
-                                sJnum = pb(jBtn).intJnum(1)
+                                SEN = ClassDDHH(jBtn).intNum(1)
+                                sJnum = ClassDDHH(jBtn).intJnum(1)
                                 If Define.Sentaku(SEN).JCCdict.ContainsKey(sJnum) AndAlso Array.Exists(Define.Sentaku(SEN).JCCdict(sJnum), Function(c) c = CC) Then
                                     If sJnum <= Define.Sentaku(SEN).numMAX Then
                                         If Define.Sentaku(SEN).JLLdict.ContainsKey(sJnum) AndAlso Array.Exists(Define.Sentaku(SEN).JLLdict(sJnum), Function(x) Define.Lesson(x).strZoku2 = Define.Lesson(LL).strZoku2) Then
@@ -336,10 +336,10 @@ Partial Module AI2020
                         ' SEN holds the last selection checked within one period, so a selection
                         ' listed twice in a row is checked once. It is reset for each period.
                         SEN = 0
-                        If pb(kk).intNum(0) > 0 Then '自クラス希望あり（クラスの講義（選択）を全部取り出してチェックする）
-                            For j = 1 To pb(kk).intNum(0)
-                                If pb(kk).intHOPT(j) < 29 Then '講義（講座　群）
-                                    If Define.JUGYO(pb(kk).intNum(j)).CRLT(0).intL = LL AndAlso (pb(kk).intNum(j) <> JJ OrElse pb(kk).intJnum(j) <> jnum) Then
+                        If ClassDDHH(kk).intNum(0) > 0 Then '自クラス希望あり（クラスの講義（選択）を全部取り出してチェックする）
+                            For j = 1 To ClassDDHH(kk).intNum(0)
+                                If ClassDDHH(kk).intHOPT(j) < 29 Then '講義（講座　群）
+                                    If Define.JUGYO(ClassDDHH(kk).intNum(j)).CRLT(0).intL = LL AndAlso (ClassDDHH(kk).intNum(j) <> JJ OrElse ClassDDHH(kk).intJnum(j) <> jnum) Then
                                         For hh = 1 To Define.gintHour
                                             INMp(hh).RType = -1 '     FCJ-EXIT
                                             INMp(hh).BolAR(30) = True
@@ -348,8 +348,8 @@ Partial Module AI2020
                                     End If
                                 Else '講義（選択）
                                     ' Selections are only checked when gintONAJIJS is 0.
-                                    If Define.gintONAJIJS = 0 AndAlso SEN <> pb(kk).intNum(j) Then
-                                        SEN = pb(kk).intNum(j)
+                                    If Define.gintONAJIJS = 0 AndAlso SEN <> ClassDDHH(kk).intNum(j) Then
+                                        SEN = ClassDDHH(kk).intNum(j)
                                         If Array.Exists(Define.Sentaku(SEN).JLLdict(InClass2020(CC).DDHH(iDD)(kk).intJnum(j)), Function(x) x = LL) Then
                                             For hh = 1 To Define.gintHour
                                                 INMp(hh).RType = -1 '     FCJ-EXIT
@@ -420,13 +420,13 @@ Partial Module AI2020
                     For kk = 1 To Define.gintHour '◆教師最大授業時間数  チェック
                         ' Periods inside the block are left out, because the block adds jLen
                         ' below.
-                        If act(kk).intNum(0) > 0 AndAlso (kk < iHH OrElse kk > iHH + jLen - 1) Then
-                            If act(kk).intHOPT(1) < 29 Then
+                        If TeachDDHH(kk).intNum(0) > 0 AndAlso (kk < iHH OrElse kk > iHH + jLen - 1) Then
+                            If TeachDDHH(kk).intHOPT(1) < 29 Then
                                 ' For a selection the counted lesson is the first CRLT entry
                                 ' taught by TT.
-                                l = Define.JUGYO(act(kk).intNum(1)).CRLT(0).intL
+                                l = Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intL
                             Else
-                                SEN = act(kk).intNum(1)
+                                SEN = TeachDDHH(kk).intNum(1)
                                 For i = 1 To Define.Sentaku(SEN).intCRLTMAX
                                     If Define.Sentaku(SEN).CRLT(i).intT = TT Then
                                         l = Define.Sentaku(SEN).CRLT(i).intL
@@ -437,7 +437,7 @@ Partial Module AI2020
                             If Define.Lesson(l).intNOCount = 0 Then '0:カウントする
                                 ' Another part of this same lesson (same JJ and jnum) is not
                                 ' counted again.
-                                If act(kk).intHOPT(1) < 29 AndAlso act(kk).intNum(1) = JJ AndAlso act(kk).intJnum(1) = jnum Then '同じ授業だった場合は　カウントしない。
+                                If TeachDDHH(kk).intHOPT(1) < 29 AndAlso TeachDDHH(kk).intNum(1) = JJ AndAlso TeachDDHH(kk).intJnum(1) = jnum Then '同じ授業だった場合は　カウントしない。
                                 Else
                                     cnt = cnt + 1
                                 End If
@@ -477,11 +477,11 @@ Partial Module AI2020
                             ' earlier counted non-Bol62 period adds 1. An empty or uncounted
                             ' period ends the run.
                             For kk = iHH To 1 Step -1
-                                If act(kk).intNum(0) > 0 OrElse kk = iHH Then
-                                    If act(kk).intHOPT(1) < 29 Then
-                                        l = Define.JUGYO(act(kk).intNum(1)).CRLT(0).intL
+                                If TeachDDHH(kk).intNum(0) > 0 OrElse kk = iHH Then
+                                    If TeachDDHH(kk).intHOPT(1) < 29 Then
+                                        l = Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intL
                                     Else
-                                        SEN = act(kk).intNum(1)
+                                        SEN = TeachDDHH(kk).intNum(1)
                                         For i = 1 To Define.Sentaku(SEN).intCRLTMAX
                                             If Define.Sentaku(SEN).CRLT(i).intT = TT Then
                                                 l = Define.Sentaku(SEN).CRLT(i).intL
@@ -534,16 +534,16 @@ Partial Module AI2020
                             ' Walks forward from the first period after the block. A Bol62 period
                             ' also ends the run here.
                             For kk = iHH + jLen To Define.gintHour
-                                If act(kk).intNum(0) > 0 Then
+                                If TeachDDHH(kk).intNum(0) > 0 Then
                                     ' Crossing the break ends a run that started in the morning
                                     ' when bol is 0.
                                     If bol = 0 AndAlso iHH <= Define.gintHiruyasumi AndAlso kk = Define.gintHiruyasumi + 1 Then
                                         Exit For
                                     End If
-                                    If act(kk).intHOPT(1) < 29 Then
-                                        l = Define.JUGYO(act(kk).intNum(1)).CRLT(0).intL
+                                    If TeachDDHH(kk).intHOPT(1) < 29 Then
+                                        l = Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intL
                                     Else
-                                        SEN = act(kk).intNum(1)
+                                        SEN = TeachDDHH(kk).intNum(1)
                                         For i = 1 To Define.Sentaku(SEN).intCRLTMAX
                                             If Define.Sentaku(SEN).CRLT(i).intT = TT Then
                                                 l = Define.Sentaku(SEN).CRLT(i).intL
@@ -690,7 +690,7 @@ Partial Module AI2020
                         ' The periods the block covers, for jLen 1 to 3, are skipped.
                         If kk = iHH OrElse (kk = iHH + 1 AndAlso jLen = 2) OrElse (kk = iHH + 1 AndAlso jLen = 3) OrElse (kk = iHH + 2 AndAlso jLen = 3) Then Continue For
                         If kk <> iHH AndAlso INMp(kk).Bol62 = False Then
-                            If act(kk).intNum(0) = 0 AndAlso Define.Teach(TT).iOPT.iNM(iDD, kk) > 0 Then
+                            If TeachDDHH(kk).intNum(0) = 0 AndAlso Define.Teach(TT).iOPT.iNM(iDD, kk) > 0 Then
                                 If Define.Teach(TT).iOPT.iNM(iDD, kk) >= 89 AndAlso Define.gintOPT1JKI <> 1 AndAlso Define.Teach(TT).opt1JKin <> 1 Then
                                 Else
                                     cnt = cnt + 1
@@ -699,10 +699,10 @@ Partial Module AI2020
                                     End If
                                 End If
                             Else
-                                If act(kk).intHOPT(1) < 29 Then '時間数計算は講座の時間数を優先
-                                    l = Define.JUGYO(act(kk).intNum(1)).CRLT(0).intL
+                                If TeachDDHH(kk).intHOPT(1) < 29 Then '時間数計算は講座の時間数を優先
+                                    l = Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intL
                                 Else
-                                    SEN = act(kk).intNum(1)
+                                    SEN = TeachDDHH(kk).intNum(1)
                                     For i = 1 To Define.Sentaku(SEN).intCRLTMAX
                                         If Define.Sentaku(SEN).CRLT(i).intT = TT Then
                                             l = Define.Sentaku(SEN).CRLT(i).intL
@@ -717,7 +717,7 @@ Partial Module AI2020
                                     End If
                                 End If
                             End If
-                        ElseIf act(kk).intNum(0) = 0 AndAlso INMp(kk).Bol62 = True Then
+                        ElseIf TeachDDHH(kk).intNum(0) = 0 AndAlso INMp(kk).Bol62 = True Then
                             cnt = cnt + 1
                             If kk <= Define.gintHiruyasumi OrElse (kk <= 4 AndAlso Define.gintHiruyasumi <= 0) Then
                                 amCount = amCount + 1
@@ -759,16 +759,16 @@ Partial Module AI2020
             '-----------------------------------------------------------
             If Define.Teach(TT).optONAJ = 1 AndAlso Define.Lesson(LL).intNOCount = 0 Then
                 For kk = 1 To Define.gintHour
-                    If kk <> iHH AndAlso act(kk).intNum(0) > 0 AndAlso (INMp(kk).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
-                        If act(kk).intHOPT(1) < 29 Then '講義（講座　群)により　判別
-                            If CC = Define.JUGYO(act(kk).intNum(1)).CRLT(0).intC AndAlso
-                                Define.Lesson(Define.JUGYO(act(kk).intNum(1)).CRLT(0).intL).intNOCount <> 1 Then
+                    If kk <> iHH AndAlso TeachDDHH(kk).intNum(0) > 0 AndAlso (INMp(kk).Bol62 = False OrElse TENAOSI.TenaLEVEL > 1) Then
+                        If TeachDDHH(kk).intHOPT(1) < 29 Then '講義（講座　群)により　判別
+                            If CC = Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intC AndAlso
+                                Define.Lesson(Define.JUGYO(TeachDDHH(kk).intNum(1)).CRLT(0).intL).intNOCount <> 1 Then
                                 INMp(iHH).RType = -1 '     FCJ-EXIT
                                 INMp(iHH).BolAR(39) = True
                                 Exit For
                             End If
                         Else '選択
-                            SEN = act(kk).intNum(1) : sJnum = act(kk).intJnum(1)
+                            SEN = TeachDDHH(kk).intNum(1) : sJnum = TeachDDHH(kk).intJnum(1)
                             If Define.Sentaku(SEN).JCCdict.ContainsKey(sJnum) AndAlso
                                 Define.Sentaku(SEN).JTTdict.ContainsKey(sJnum) AndAlso
                                 Define.Sentaku(SEN).JOPT_NoCountOrnot.ContainsKey(sJnum) AndAlso
