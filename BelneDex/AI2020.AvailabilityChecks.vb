@@ -528,10 +528,6 @@ Continue10:
         Dim wkJNum As Integer
         Dim wkKNum As Integer
         Dim wkLEN As Integer       '授業時間数
-        Dim C As Integer
-        Dim R As Integer
-        Dim L As Integer
-        Dim T As Integer
 
 
         If (Define.gintCores <= 4 AndAlso Define.gintCores < Define.gintDay) _
@@ -707,10 +703,6 @@ Continue40:
         Dim wkJNum As Integer
         Dim wkKNum As Integer
         Dim wkLEN As Integer       '授業時間数
-        Dim C As Integer
-        Dim R As Integer
-        Dim L As Integer
-        Dim T As Integer
 
         ' Results is a Short and is widened to Integer on return.
         Dim Results As Short = 0        '戻り値を準備 多分 0

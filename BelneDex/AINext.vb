@@ -216,15 +216,9 @@ Module AINext
                ByVal JJ As Integer, ByVal CC As Integer, ByVal RR As Integer, ByVal LL As Integer, ByVal TT As Integer,
                ByVal jnum As Integer, ByVal knum As Integer, ByVal iABCmax As Integer, ByVal IabcB() As Integer, ByVal IabcC() As Integer)
         Dim i As Integer
-        Dim x As Integer
         Dim y As Integer
-        Dim yIABCmax As Integer
         Dim yy As Integer
         Dim ii As Integer
-        Dim By As Integer
-        Dim bX As Integer
-        Dim Jnum2 As Integer
-        Dim Knum2 As Integer
         Dim SS As Integer
         Dim INTG As Integer
         Dim INDTMAX As Integer
@@ -1238,7 +1232,7 @@ EXITRC:
     ''' </summary>
     Sub FCSTHR(ByVal TenaTeian As TENAOSI.tblTEIAN, ByVal iDD As Integer, ByVal jLen As Integer, ByRef INM(,) As Integer, ByVal SS As Integer, ByVal SX As Integer, ByVal iRR_Renamed As Integer,
                ByVal CC As Integer, ByVal RR As Integer, ByVal LL As Integer, ByVal TT As Integer, ByVal jnum As Integer, ByVal knum As Integer, ByVal iABCmax As Integer, ByVal IabcB() As Integer, ByVal IabcC() As Integer)
-        Dim i, j, x, y, z, yIABCmax, yy, jj, ii, Jnum2, Knum2, INTG, INTG2, INDTMAX, bb, dd, hh, kk, oo As Integer
+        Dim i, j, y, yy, ii, INTG, INDTMAX, bb, dd, hh, kk As Integer
         Dim OPTMAX, xx, LLi, BBN, BBX, zzh, yABC, yLLY, jcrt2, yLLX As Integer
         Dim IN62 As Boolean
         For hh = 1 To gintHour

@@ -14,12 +14,9 @@ Partial Module AIgogo
         Dim jFLG As Integer, kFLG As Integer
         Dim TeTu As Integer
         Dim SikoMAXTmp As Integer
-        Dim OrgTateCNT As Integer
-        Dim OrgYokoCNT As Integer
         Dim intTeachMASKwk As Integer
         Dim intClassMASKwk As Integer
         Dim intLESSONMASKwk As Integer
-        Dim ZensiLIMITwk As Integer
         Dim flgAutoLOG As Boolean
 
         flgAutoLOG = mdi2020.Instance.menuView.Checked
@@ -226,7 +223,6 @@ TukutteHeikin:      '駒造り終了
 Kaizen_Pt1:
         gintCHUDAN = 0
         ' 初期の最適保持は本来は蛍光ペンの最適であるべき！！
-        Dim flgWK As Boolean
         ' iNM(0,0) is restored from iNM(0,1), not from a copy saved in this method.
         gintMASK.iNM(0, 0) = gintMASK.iNM(0, 1)
         gintTeachMASK = intTeachMASKwk
@@ -257,12 +253,9 @@ fTudukiEXIT:
         Dim jFLG As Integer, kFLG As Integer
         Dim TeTu As Integer
         Dim SikoMAXTmp As Integer
-        Dim OrgTateCNT As Integer
-        Dim OrgYokoCNT As Integer
         Dim intTeachMASKwk As Integer
         Dim intClassMASKwk As Integer
         Dim intLESSONMASKwk As Integer
-        Dim ZensiLIMITwk As Integer
         Dim flgAutoLOG As Boolean
 
         ' True only while this function runs. Each of its three exits sets it back to False.
@@ -358,7 +351,6 @@ fTudukiEXIT:
         jFLG = 0
         kFLG = 0
         TeTu = 0
-        Dim intCNT As Integer
         Dim KaiCNT As Integer
         KaiCNT = 0
 
@@ -452,9 +444,8 @@ fTudukiEXIT:
         Dim intWKC As Integer
         Dim iAT As Integer
         Dim iDay As Integer, iClass As Integer
-        Dim iLesson As Integer
         Dim intRecCNT As Integer
-        Dim i As Integer, j As Integer
+        Dim i As Integer
         ' Indexes 1 to 32 are used. A 33rd matching period raises an exception, which the Catch
         ' below swallows.
         Dim aDay(32) As Integer, aHour(32) As Integer

@@ -3,8 +3,8 @@ Option Explicit On
 Partial Module AIgogo
 
     Public Function FSenDOAK2020(ByVal sGoFlg As Integer, ByVal SS As Integer, ByVal JJ As Integer) As Integer
-        Dim i, j, ss0Cnt, ssCnt, s, u, LLL, flgSMATCH, k, k0 As Integer
-        Dim wI, wJ, D, H, w, ww, waIint As Integer
+        Dim i, j, ss0Cnt, ssCnt, s, u, LLL, k, k0 As Integer
+        Dim wI, wJ, D, H, ww, waIint As Integer
         Dim iNOKCHK As Integer
         Dim iKOMACHK As Integer
         Dim stblTEIAN(50) As tblTEIAN

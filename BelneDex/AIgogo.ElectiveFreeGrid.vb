@@ -8,7 +8,6 @@ Partial Module AIgogo
    '=====checksub=====複数時限●●●●●
     Public Function fChkS(ByRef TenaTEIAN As TENAOSI.tblTEIAN, ByRef sTenaARI As tbl1416) As Integer
         Dim Knum As Integer '座標
-        Dim Jnum As Integer
         Dim CRLTnum As Integer
         Dim LENnum As Integer
         Dim T As Integer '教師
@@ -16,30 +15,19 @@ Partial Module AIgogo
         Dim L As Integer '科目
         Dim x As Integer '曜日
         Dim s As Integer '時限
-        Dim Gx As Integer  '学年
         Dim GC As Integer  'クラス
    '拘束情報
-        Dim FULLC As Integer
         Dim FullFlg As Integer
         Dim Kr(100) As Integer,  Gs(100) As Integer
-        Dim FJCC As Integer, JCnum As Integer
+        Dim JCnum As Integer
         Dim FTTO As Integer  'サブクラスでの複数時数科目用
-        Dim FllT As Integer
-        Dim CAD As Integer '         加算対象クラス
-        Dim SAD As Integer '         加算対象順序
-        Dim PAD As Integer '         加算時数
-        Dim rFTTO As Integer
-        Dim SUU As Integer '先に入れた数値
         Dim SAM As Integer '先に入れた数値
-        Dim AFW As Integer '空き検索
 
         Knum = TenaTEIAN.intNum
         JCnum = TenaTEIAN.intJnum
         CRLTnum = TenaTEIAN.intKnum
         LENnum = TenaTEIAN.intLEN
 
-        Dim KamC As Integer, KamR As Integer, KamL As Integer
-        Dim JoutK As Integer, JouK As Integer, Kam0 As Integer, KENFG As Integer
 
         For x = 1 To gintDay  '      'チェック
             For s = 1 To gintHour

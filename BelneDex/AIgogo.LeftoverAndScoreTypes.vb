@@ -327,7 +327,6 @@ Partial Module AIgogo
         Dim dd As Integer
         Dim hh As Integer
         Dim yy As Integer
-        Dim xx As Integer
         ' Indexes run from 0 to gintDay. Index 0 holds the running total and days use 1 to
         ' gintDay.
         Dim intDEF(Define.gintDay) As Integer

@@ -17,18 +17,17 @@ Partial Module AIgogo
     Public Function fWatchJ(ByRef TenaTEIAN As tblTEIAN, ByRef Hyouka As tblHYOUKA) As Integer
         Dim i As Integer
         Dim c As Integer, r As Integer
-        Dim j As Integer, k As Integer, m As Integer, NUMB As Integer
+        Dim j As Integer, m As Integer
         Dim act As String = ""
         Dim tCrlt As String = ""
-        Dim x As Integer, y As Integer, h As Integer, o As Integer, hs As Integer, ob As Integer
+        Dim y As Integer, o As Integer, hs As Integer, ob As Integer
         Dim [tO] As Integer, tS As Integer, oLL As Integer
         Dim cls1 As Integer, cls As Integer, nff As Integer
         Dim LEN As Integer, jCls As Integer
-        Dim DDD As Integer, DHH As Integer, iDHH As Integer
-        Dim hT As Integer, hR As Integer, honlen As Integer
-        Dim gas As Integer
+        Dim DDD As Integer, DHH As Integer
+        Dim hT As Integer, hR As Integer
         Dim hLL As Integer
-        Dim aCH As Integer, aCH2 As Short, ONNA As Integer
+        Dim aCH As Integer, aCH2 As Short
         Dim c1 As Integer, curH As Integer, curD As Integer
 
 

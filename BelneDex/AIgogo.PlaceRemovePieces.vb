@@ -19,8 +19,6 @@ Partial Module AIgogo
         Dim j As Integer
 
         Dim Rw As Integer
-        Dim Cl As Integer
-        Dim i As Integer
         Dim k As Integer
         Dim tCnum As Integer
         Dim tRnum As Integer
@@ -28,9 +26,7 @@ Partial Module AIgogo
         Dim tTnum As Integer
         Dim tOpt As Integer
 
-        Dim ToR, ToC, ToL, ToT As Integer
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
         tCnum = JUGYO(JyUGYO).CRLT(0).intC
         tRnum = JUGYO(JyUGYO).CRLT(0).intR
@@ -148,7 +144,7 @@ Partial Module AIgogo
     <MethodImpl(MethodImplOptions.AggressiveInlining)>
     Public Sub sJSetKakutei2(ByVal SNo As Integer, ByVal jnum As Integer, ByRef jLen As Integer, ByVal iD As Integer, ByVal iH As Integer)
         ''11/04
-        Dim i, j, k1, k2, k, j1, j2, hp, Rw, Cl, ii As Integer
+        Dim i, j, k1, k2, k, j1, j2, hp, Rw, ii As Integer
 
         ' Places elective SNo the same way, but the tables come per piece from the KCCdict,
         ' KRRdict, KLLdict and KTTdict lists keyed by the piece's intKnum. One period can
@@ -159,15 +155,10 @@ Partial Module AIgogo
         Dim iRoom As Integer
         Dim sFlg As Boolean = False
 
-        Dim bC As Integer
-        Dim bR As Integer
-        Dim bL As Integer
-        Dim bT As Integer
 
         ii = 0
         k = 0
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
         ' For this team-teaching entry, every listed room gets exactly one entry per period and
         ' DiciRR_Renamed is not consulted.
@@ -301,20 +292,14 @@ Partial Module AIgogo
         ' Removes a regular lesson block. It restores each period of the lesson grid from
         ' gintKihon.iNM, clears WK_Dnum and WK_Hnum for each piece, and has each slot table drop
         ' the entry for JyUGYO and jnum. The room comes straight from CRLT(0).intR with no clamp.
-        Dim i As Integer
         Dim Rw As Integer
-        Dim Cl As Integer
-        Dim j As Integer
         Dim k As Integer
-        Dim wk As Integer
         Dim tOpt As Integer
         Dim tCnum As Integer
         Dim tRnum As Integer
         Dim tLnum As Integer
         Dim tTnum As Integer
-        Dim ToR, ToC, ToL, ToT As Integer '20201207
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
 
         ' Only day 0 together with a period of 0 or below is skipped. Day 0 with a positive period
@@ -368,21 +353,15 @@ Partial Module AIgogo
         ' table listed in the dictionaries.
         Dim i As Integer
         Dim Rw As Integer
-        Dim Cl As Integer
         Dim j As Integer
         Dim k As Integer
         Dim wk As Integer
-        Dim ToR As Integer
-        Dim ToC As Integer
-        Dim ToL As Integer
-        Dim ToT As Integer ';20201207
 
         If iD = 0 AndAlso iH <= 0 Then
             Exit Sub
         End If
 
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
         If jLen = 0 Then
             wk = Sentaku(SNo).intJnum(jnum)
@@ -442,8 +421,8 @@ Partial Module AIgogo
     ''' </summary>
     Public Sub sJOutTujyo20(ByVal SNo As Integer, ByVal jnum As Integer, ByRef jLen As Integer, ByVal iD As Integer, ByVal iH As Integer)
 
-        Dim i, j, k1, k2, k3, k4, k, wk As Integer
-        Dim Rw, Cl, ToR, ToC, ToL, ToT, jruleNo As Integer
+        Dim i, j, wk As Integer
+        Dim Rw, ToR, ToC, ToL, ToT, jruleNo As Integer
         Dim wCount As Integer
         Dim wCount3 As Integer
         If iD = 0 AndAlso iH <= 0 Then
@@ -535,9 +514,7 @@ Partial Module AIgogo
             Exit Sub
         End If
 
-        Dim i As Integer
         Dim Rw As Integer
-        Dim Cl As Integer
         Dim j As Integer
         Dim tOpt As Integer
         Dim k As Integer
@@ -547,7 +524,6 @@ Partial Module AIgogo
         Dim tTnum As Integer
 
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
         tCnum = JUGYO(JyUGYO).CRLT(0).intC
         tRnum = JUGYO(JyUGYO).CRLT(0).intR
@@ -641,20 +617,13 @@ Partial Module AIgogo
         End If
         Dim i As Integer
         Dim Rw As Integer
-        Dim Cl As Integer
-        Dim j As Integer
         Dim hp As Integer
         Dim k As Integer
         Dim j1 As Integer
         Dim j2 As Integer
         Dim j3 As Integer
-        Dim j4 As Integer
         Dim k1 As Integer
 
-        Dim bC As Integer
-        Dim bR As Integer
-        Dim bL As Integer
-        Dim bT As Integer
 
         Dim kNum2 As Integer
 
@@ -667,7 +636,6 @@ Partial Module AIgogo
             sFlg = True
         End If
         Dim wCount As Integer
-        Dim wCount2 As Integer
         Dim wCount3 As Integer
 
         Dim iRoom As Integer

@@ -13,10 +13,10 @@ Partial Module AIgogo
     Public Const sBLK_ As Integer = 0, sKYUJITU_ As Integer = 17, sTOKU_Sys_ As Integer = 57
 
     Public Function fTJcheck(ByVal TT As Integer, ByRef Jcnt As Integer, ByRef SJcnt As Integer, ByRef TTcnt As Integer, ByRef t0 As Integer) As Integer
-        Dim e, i, j, jno, cntT, kougi, ko, cnt As Integer
-        Dim Ss, ts, jgn, cntA, ZnumS, znummax As Integer
-        Dim F1, x, cnt1 As Integer
-        Dim iR, ss1, ss2, ss3, ss4, ss5, ss6, jS, i1, i2 As Integer
+        Dim e, i, j, cnt As Integer
+        Dim ts, cntA As Integer
+        Dim x, cnt1 As Integer
+        Dim ss1, ss2, ss3, ss4, ss5, ss6, i1, i2 As Integer
         Dim LCNT1(,), LCNT2(,) As Integer
         ReDim LCNT1(gintDay, gintHour), LCNT2(gintDay, gintHour)
         e = 0 : t0 = 0 : cnt = 0 : ss1 = 0 : ss2 = 0 : ss3 = 0 : ss4 = 0 : ss5 = 0 : ss6 = 0 : cnt1 = 0
@@ -182,15 +182,14 @@ skip1:
 
 
     Public Function fChkART() As Integer
-        Dim jno, jC, j, s, i, ss, ss1, ss2, ss3 As Integer
-        Dim jgn As String
+        Dim jC, j, s, ss, ss1, ss2, ss3 As Integer
         Dim e As Integer = 0
         Dim cnt As Integer = 0
 
         Dim jnameT As String = ""
         Dim jnameC As String = ""
         Dim jnameR As String
-        Dim flagT, flagC, flagR As Integer
+        Dim flagC, flagR As Integer
         '授業チェック
         If gintJyugyo = 0 And gintSJyugyo = 0 Then
             ' 99 means nothing is registered; 1 means at least one teacher, class or room is
@@ -263,9 +262,8 @@ skip1:
     ''' codes but not others.
     ''' </summary>
     Public Function fChkTeacher(ByRef TT As Integer, ByRef iD As Integer, ByRef iH As Integer) As Integer
-        Dim strMSG As String
-        Dim i, j, jno, cnt, jgn, s, cnt1, ittiFLG, errNUM, cntT, x As Integer
-        Dim intSC(100), intSC2(100), kk, kN, kiF, klv, kS3 As Integer
+        Dim j, cnt, jgn, s, cnt1, errNUM, cntT, x As Integer
+        Dim intSC(100), intSC2(100) As Integer
 
         errNUM = 0
         'MASK指定か
@@ -287,9 +285,8 @@ skip1:
         Dim strFLG1 As Integer
         Dim strFLG2 As Integer = 0
         Dim strFLG3 As Integer
-        Dim strHR As Integer
-        Dim iRen, iRen1, iRen2, cntA, ss, ss1, aS2 As Integer
-        Dim iB1, iB2, i1, i2, JS, iG, JS1, iP As Integer
+        Dim iRen, cntA, ss, ss1, aS2 As Integer
+        Dim iB1, iB2, i1, JS, iG, JS1, iP As Integer
         Dim LCNT(), LCNT2(,) As Integer
         Dim TTer() As Integer
 
@@ -587,7 +584,7 @@ SKIP_KYORI:
         End If
 
 
-        Dim ss10, ss11, ss12, s21 As Integer
+        Dim ss10, ss11 As Integer
         '1日の授業が1時限のみの禁止 
         If gintOPT1JKN > 0 And Teach(TT).opt1JKN = 0 Or Teach(TT).optNJKN > 0 Then
 

@@ -1374,7 +1374,6 @@ fError:
     ''' after a memory failure.
     ''' </summary>
     Public Sub sItteCLEAR()
-        Dim ii As Integer
         Dim jj As Integer
         Dim cleared As Integer = 0
         ' With history off this is a full reset. Every list is rebuilt with slots 0 to 10, all of
@@ -1649,11 +1648,7 @@ fError:
         Dim classMax As Integer
         Dim csaveNo As Integer
         Dim DNo As Integer
-        Dim wgintRoom As Integer
-        Dim wgintLesson As Integer
-        Dim wgintTeach As Integer
         Dim tCLSCNT1 As Integer
-        Dim tCLSCNT2 As Integer
 
         ii = 0
         jj = 0
@@ -2186,9 +2181,7 @@ fError:
         Dim wgintRoom As Integer
         Dim tCLSCNT As Integer
         Dim wgintLesson As Integer
-        Dim tCLSCNT1 As Integer
         Dim wgintTeach As Integer
-        Dim tCLSCNT2 As Integer
         Dim wgintSJyugyo As Integer
         Dim wgintJyugyo As Integer
 
@@ -2658,11 +2651,8 @@ fError:
         Dim ii As Integer
         Dim jidx As Integer
         Dim itten As Integer
-        Dim seikaiFlg As Integer
         Dim csaveNo As Integer
-        Dim classMax As Integer
         Dim DelFlg As Boolean = False
-        Dim DNo As Integer
 
         ' ITV 0 falls back to gintItteView. When UseITV is set, 0 is kept and nothing is compared.
         If ITV = 0 AndAlso Not UseITV Then

@@ -288,7 +288,6 @@ Partial Module TENAOSI
         gintUpdateFlg = 1
         Dim i As Integer
         Dim x As Integer
-        Dim j As Integer
         If JisyuSJ = 0 Then
             sItteJ(0)
             Dim k As Integer = 0

@@ -25,7 +25,6 @@ Partial Module TENAOSI
     ''' </summary>
     Friend Sub TenaTBLMake()
         Dim i As Integer
-        Dim j As Integer
         Dim ii As Integer
         Dim it As Integer
         Dim k As Integer
@@ -33,14 +32,10 @@ Partial Module TENAOSI
         Dim iH As Integer
         Dim iD1 As Integer
         Dim iH1 As Integer
-        Dim iFLG As Integer
         ' N and C are indexed by day, so gintDay must not exceed 20.
         Dim N(20) As Integer
         Dim C(20) As Integer
         Dim i1 As Integer
-        Dim i2 As Integer
-        Dim i1Max As Integer
-        Dim i2Max As Integer
         Dim i1Min As Integer
         Dim tblWork As tblJIKAN
         Dim A(2) As tbl1416
@@ -431,9 +426,7 @@ Partial Module TENAOSI
         Dim N(20) As Integer
         Dim C(20) As Integer
         Dim i1 As Integer
-        Dim i2 As Integer
         Dim i1Max As Integer
-        Dim i2Max As Integer
         Dim i1Min As Integer
         Dim tblWork As tblJIKAN
         Dim A(2) As tbl1416
