@@ -8,8 +8,7 @@ Partial Module prin
     Public Function fstrJSCH(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
 
         Dim vv, v4, Mojiretsu4, Mojiretsu0 As String
-        Dim x, y, p As String
-        Dim jj, DH1, DH2, DH3, z, w, DH4, DH5, DH6, DH7, DH8, k As Integer
+        Dim jj, DH1, DH2, z, w, DH4, DH5, DH8, k As Integer
 
         ' DX is the last elective index written. DY is 0 before anything is written, 1 after an
         ' elective class name, and 2 after a regular lesson entry.
@@ -424,9 +423,9 @@ Partial Module prin
     ''' </summary>
     Public Function fstrJSC(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
 
-        Dim vv, v4, Mojiretsu0, Mojiretsu4 As String
+        Dim vv, v4 As String
         Dim x, y As String
-        Dim jj, DH1, DH2, DH3, z, w, DH4, DH5, DH6, DH7, DH8 As Integer
+        Dim jj, DH1, DH2, DH4, DH5, DH8 As Integer
         Dim DX As Integer = 0
         Dim DY As Integer = 0
 
@@ -500,7 +499,7 @@ Partial Module prin
     Public Function fstrSR(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
 
         Dim vv, v4 As String
-        Dim jj, DH1, DH2, DH3, z, w, DH4, DH5, DH6, DH7, DH8 As Integer
+        Dim DH2, DH8 As Integer
 
         DH2 = InNK.intNum(1)
         DH8 = InNK.intKnum(1)

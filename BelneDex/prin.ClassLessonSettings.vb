@@ -637,7 +637,7 @@ err1:
         Dim Kensu As Integer
         Dim KI As Integer
         Dim CRLTMAX As Integer
-        Dim Ky As Integer, Ly As Integer, My As Integer
+        Dim Ky As Integer
         RETKENSUU = 0
         If Clsnum = 0 Or gintJyugyo = 0 Then
         Else
@@ -673,7 +673,7 @@ err1:
         Dim Kensu As Integer
         Dim KI As Integer
         Dim CRLTMAX As Integer
-        Dim Ky As Integer, Ly As Integer, My As Integer
+        Dim Ky As Integer
         RETKENSUU = 0
         If Clsnum = 0 Or gintJyugyo = 0 Then
         Else
@@ -708,7 +708,7 @@ err1:
         Dim Kensu As Integer
         Dim KI As Integer
         Dim CRLTMAX As Integer
-        Dim Ky As Integer, Ly As Integer, My As Integer
+        Dim Ky As Integer
         RETKENSUU = 0
         If Clsnum = 0 Or gintJyugyo = 0 Then
         Else

@@ -24,7 +24,6 @@ Partial Module prin
                 cFGname = ""
                 JFGname = ""
 
-                Dim hcnt As Integer
                 Dim Tno As Integer
 
                 Dim fcol As String = "</font>"
@@ -143,7 +142,7 @@ Partial Module prin
         '非選択用
         Function fstrJJSS(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
             With InNK
-                Dim Sc, Tno, ii, Si, Sj, Sx As Integer
+                Dim Sc, Tno, ii, Si, Sx As Integer
 
                 Dim JName As String
                 Dim cName As String
@@ -162,7 +161,6 @@ Partial Module prin
 
                 Dim Hc As Integer
                 Dim BTno As Integer
-                Dim Htno As Integer
 
                 BTno = 0
                 Dim Tno1 As Integer
@@ -266,7 +264,7 @@ Partial Module prin
         ''' </summary>
         Function fstrJJSSH(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
             With InNK
-                Dim Sc, Tno, ii, Si, Sj, Sx As Integer
+                Dim Sc, Tno, ii, Si, Sx As Integer
 
                 Dim JName As String
                 Dim cName As String
@@ -444,9 +442,6 @@ Partial Module prin
                 cFGname = ""
                 JFGname = sPH
 
-                Dim hcnt As Integer
-                Dim Tno As Integer
-                Dim Kno As Integer
                 '選択登録用処理
 
                 JFGname = JFGname & fstrSenCSV(ii, 1, Sx, cntFLG, cntT)

@@ -220,7 +220,7 @@ L0:
     Public Sub TprnTBLSet(ByRef GintPrnTBL() As tprnTBL, ByRef WKintPrnTBL() As tprnTBL,
                  ByVal GintSize As Integer, ByVal KindsofType As Integer)
 
-        Dim ix As Integer, IY As Integer, FLG As Integer
+        Dim ix As Integer, FLG As Integer
 
         Dim TJun As Integer
         Dim I As Integer

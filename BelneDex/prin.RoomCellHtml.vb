@@ -17,10 +17,10 @@ Partial Module prin
         ' intKyoCnt is 0 before anything is printed, 1 after an elective room and 2 after an
         ' ordinary lesson.
         Dim nCnt, nCntKyo, nSen, nCYoubi, nJnum, nKnum, intKyoCnt, nCntDup As Integer
-        Dim intTADD, CCR, flgYobi As Integer
+        Dim intTADD, CCR As Integer
         ' strKyo holds the last room name printed, trimmed and untruncated, and is the value
         ' repeats are compared against.
-        Dim strKyoCodeOld, strKyo, strKyo2, strSepaTi As String
+        Dim strKyo As String
         Dim strSepa As String = ""
         Dim strKyo1 As String
         Dim cSenBk As Integer = 0
@@ -332,8 +332,8 @@ Partial Module prin
         ' Returns the elective text for a cell: sPH followed by what fstrSenCSV builds from the
         ' first entry.
         Dim strWork, strName, strNamewk As String
-        Dim nSYoubi, nCnt As Integer
-        Dim nJnum, nKnum As Integer
+        Dim nSYoubi As Integer
+        Dim nKnum As Integer
 
         ' Only entry 1 is read. intNum(0) and intHOPT(1) are not checked here, so the caller
         ' decides that the cell holds an elective.

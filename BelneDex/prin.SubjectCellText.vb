@@ -12,7 +12,7 @@ Partial Module prin
         fstrJSLH = ""
         Dim strZENR As String = "", i As Integer, j As Integer, k As Integer, intSUBCD As Integer, InNKLcd As Integer
         Dim strZENN As String = "", strZENNS As String = ""
-        Dim ZENSflg As Integer, ZENLflg As Integer, ZENRflg As Integer
+        Dim ZENLflg As Integer, ZENRflg As Integer
         Dim ZENS As Integer = 0
 
         ' intNum(0) holds the entry count and entries start at 1. A count of 0 or less returns "".
@@ -255,9 +255,9 @@ Partial Module prin
     ''' sPH.
     ''' </summary>
     Function fstrSS(ByRef InNK As tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
-        Dim i As Integer, j As Integer, k As Integer, strZENN As String
+        Dim j As Integer, strZENN As String
         Dim intSUBCD As Integer, InNKLcd As Integer
-        Dim ZENSflg As String, ZENLflg As String, ZENRflg As Integer, ZENSENMEIflg As Integer
+        Dim ZENSflg As String, ZENLflg As String, ZENRflg As Integer
 
         InNKLcd = InNK.intNum(1)
         intSUBCD = InNK.intKnum(1)

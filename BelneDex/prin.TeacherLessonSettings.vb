@@ -616,13 +616,10 @@ FilExistCheckEr:
     ''' </summary>
     Public Function subTeaJyuPRN(ByRef Teanum As Integer) As Integer
 
-        Dim it As Integer
-        Dim ij As Integer
         subTeaJyuPRN = 0
 
         Dim i As Integer
         Dim j As Integer
-        Dim k As Integer
         Dim imax As Integer
         Dim JMAX As Integer
 

@@ -276,7 +276,7 @@ Partial Module prin
     'イメージカラーメモリーへ格納　////////////////////////////////////////////   start
     Public Function fstrRGBbColor(ByRef Incolor As Integer) As String
         Dim strLTrim As String
-        Dim strBColor As String, strBColor1 As String, strBColor2 As String
+        Dim strBColor As String, strBColor1 As String
         Dim strBColorB As String
         Dim strBColorR As String, strBColorG As String
 
@@ -302,7 +302,6 @@ Partial Module prin
         Dim intLASTno2 As Integer
         Dim intnoLNO As Integer
         Dim tmpsenCNT As Integer
-        Dim tmpsenAToZ As Integer
         fintLjikanT = 0
         If InNK.intNum(0) = 0 Then
 
@@ -340,7 +339,6 @@ Partial Module prin
     ''' entry of the lesson is used.
     ''' </summary>
     Public Function fstrJC(ByRef InNK As Define2.tblINDH2020) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Try
             fstrJC = ""
@@ -371,7 +369,6 @@ Partial Module prin
     ''' Same rules as fstrJC, applied to the room of the first CRLT entry.
     ''' </summary>
     Public Function fstrJR(ByRef InNK As Define2.tblINDH2020) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Try
             fstrJR = ""
@@ -400,7 +397,6 @@ Partial Module prin
     ''' Same rules as fstrJC, applied to the subject of the first CRLT entry.
     ''' </summary>
     Public Function fstrJL(ByRef InNK As Define2.tblINDH2020) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Try
             fstrJL = ""
@@ -428,7 +424,6 @@ Partial Module prin
     ''' Same rules as fstrJC, applied to the teacher of the first CRLT entry.
     ''' </summary>
     Public Function fstrJT(ByRef InNK As Define2.tblINDH2020) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Try
             fstrJT = ""
@@ -457,7 +452,6 @@ Partial Module prin
     ''' All three abbreviation modes use the same JUGYO strName. A value outside 0-2 returns "".
     ''' </summary>
     Public Function fstrJJ(ByRef InNK As Define2.tblINDH2020) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Try
             fstrJJ = ""
@@ -476,22 +470,15 @@ Partial Module prin
     End Function
 
     Public Function fstrSC(ByRef InNK As Define2.tblINDH2020, ByRef cntT As Integer, ByRef cntFLG As Integer) As String
-        Dim intLetters2 As Integer
         Dim strTMP As String
         Dim strTMP2 As String '選択科目２つ目から文字列 　
         Dim tmpLNum As Integer
         Dim tmpKNum As Integer
-        Dim tmpSNum As Integer
-        Dim tmpSKnum As Integer
-        Dim tmpsenCNT As Integer
-        Dim tmpsenAToZ As Integer
 
         tmpLNum = InNK.intNum(1)
         tmpKNum = InNK.intKnum(1)
 
 
-        Dim strTMP99 As String
-        Dim strTMPT As String
         Dim strPRIOD As String
 
         ' Starting from sPH lets the check below tell whether fstrSenCSV added anything.

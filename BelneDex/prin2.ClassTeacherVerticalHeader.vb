@@ -199,7 +199,7 @@ RETURN1:
     Public Function fintCMPInHnDDHH(ByRef Intbl1 As TblIN2020, ByRef Hntbl1 As TblIN2020, ByRef DD As Integer, ByRef HH As Integer) As Integer
         ' This uses the same rules as fintCMPInHn, applied to one day and period only.
         Dim CMP As Integer = 0
-        Dim i, j, k As Integer
+        Dim j As Integer
 
 
         If Intbl1.DDHH(DD)(HH).intNum(0) > Hntbl1.DDHH(DD)(HH).intNum(0) Then

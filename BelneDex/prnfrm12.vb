@@ -91,7 +91,6 @@ Partial Public Class PrnFrm12
 	Private Sub gintPrnOptClass2D(ByVal iTD As Integer)
 		Dim i As Integer
 		Dim iPOint As Integer
-		Dim strPOut As String
 		Dim iJUNMax As Integer
 		
 		
@@ -407,7 +406,6 @@ Partial Public Class PrnFrm12
     Private Sub comSenPrn1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _comSenPrn1_6.Click, _comSenPrn1_5.Click, _comSenPrn1_0.Click, _comSenPrn1_1.Click, _comSenPrn1_2.Click, _comSenPrn1_3.Click, _comSenPrn1_4.Click
         Dim index As Integer = eventSender.Tag
         Dim wputtrplg As Integer    '出力可能チェックフラグ
-        Dim ipx As Integer
         Dim jpx As Integer
         Dim kpx As Integer
         Select Case index
