@@ -15,7 +15,7 @@ Partial Public Module FileInOut2
         Dim dt() As Object
         Dim kk() As Char = New Char(48) {}
         Dim key As String = ""
-        Dim d, b, strOptReg As String
+        Dim d, strOptReg As String
         Dim KKK() As String
         Dim bolGoujou As Boolean
         ' This runs before the busy check, so it also runs when the call returns 1 at once.

@@ -9,7 +9,7 @@ Partial Public Module FileInOut2
     ''' is affected, and Nothing when a call is already running or the check fails.
     ''' </summary>
     Public Function funGetIdeFileState() As String
-        Dim i, n As Integer
+        Dim i As Integer
         Dim strA As String
         Dim strErrLHRname As String
         Dim strErrINRENBRK As String '先生同じ授業を連続させない（昼休みをはさむ）

@@ -23,21 +23,17 @@ Partial Module ketugou
     ''' </summary>
     Public Function funGetIdexFileM(ByRef FileName As String) As Integer
         Dim strsBind() As String
-        Dim bl As Integer
         Dim i1 As Integer
         Dim J As Integer
         ' Static, so it survives between calls and blocks a second load while True. Every exit
         ' after the first read attempt sets it back to False.
         Static bolERR As Boolean
-        Dim startNo As Integer
         Dim k As Integer
         Dim strZen As String
         Dim ts() As String
         Dim tb() As Object
 
         Dim Buf2(48) As Char
-        Dim strErr As String
-        Dim msg As String
 
         Dim st As String = ""
         funGetIdexFileM = 1

@@ -146,7 +146,6 @@ Partial Module ketugou
         Dim wkc As Short, wkr As Short, wkl As Short, wkt As Short
         Dim i As Short
         Dim wkinum As Short, j As Short, wkhh As Short
-        Dim ss As Short              'wjugyo(sentaku)のc,r,l,tの数
         Dim wkJnum As Short
 
         '確定時点　モンダイあり？

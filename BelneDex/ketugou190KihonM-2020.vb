@@ -9,25 +9,14 @@ Partial Module ketugou
     Public Function FunMergeFile(ByVal FileName As String)
         Dim s, y, x As Short, i, o As Integer
         Dim j, k As Integer
-        Dim Kn, Ri, Ry, Ji, Ln, Jg, Mn, Lk, iKn, iRi, iRy, iLr, iLv As Integer
-        Dim JnH, rea, Kik, wkDOW, wkString1, wkString2, wkString3 As String
-        Dim ia, iTK, Mai, KenMsg, Mou As Short
-        Dim bl As Boolean
-        Dim bl2, bl3 As Boolean
-        Dim ii, ij, xn As Integer
-        Dim ik, jk As Integer
-        Dim kj, jj, ki, kc, kb, cb, il, rh, ig, bk, ih, it, iu, iv, ib, cc, ic, oc As Short
-        Dim ma, MSg2, MSg3, MSg4 As String
-        Dim lp, WKLPT, nn, m, d, L As Integer
-        Dim lk1, lk2, lk3, sja, sjb, xu, g, w, p As Short
+        Dim wkString3 As String
+        Dim bk, oc As Short
+        Dim d As Integer
+        Dim w As Short
 
-        Dim msg As String
 
-        Dim tk1, tk2, tk3, tka, tkb, xut, lvt, vt, lsh, ltek As Short
 
-        Dim bk1, bk2, bk3, bka, bkb, xxu As Short
 
-        Dim Loball As Integer
 
         Dim Day, Hou, nc, jr, nj, jt As Short
 
