@@ -142,7 +142,7 @@ Partial Public Class mdi2020
         PopJUGYOS = Sentaku(popSENNO).ConvertToJyugyo(MultiJINDEXf, MultiJINDEXt)
     End Sub
     Public Sub popSJCUT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popSJCUT.Click
-        Dim J As Integer, k As Integer, I As Integer, S As Integer
+        Dim J As Integer, k As Integer, I As Integer
         TesuCNT += 1  'ADD H180108
         '
         'ADD H170810
@@ -191,7 +191,7 @@ Partial Public Class mdi2020
 
     End Sub
     Public Sub popSJDEL_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popSJDEL.Click
-        Dim J As Integer, k As Integer, I As Integer, S As Integer
+        Dim J As Integer, k As Integer, I As Integer
 
         TesuCNT += 1  'ADD H180108
         '

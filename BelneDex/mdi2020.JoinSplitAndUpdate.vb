@@ -24,7 +24,6 @@ Partial Public Class mdi2020
 
         ' ファイル読み取り
         Dim strGetFile As String
-        Dim strGetPath As String
         ' Keeps the previous merge file name so it can be put back when the chosen file cannot be
         ' read.
         Dim preFile As String = ketugou.gstrMDataFileName

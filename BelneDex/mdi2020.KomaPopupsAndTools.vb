@@ -142,7 +142,7 @@ Partial Public Class mdi2020
 
     Private Sub Pop2komaAdd_Click(sender As Object, e As System.EventArgs) Handles Pop2komaAdd.Click
         'コマ追加クリック
-        Dim ix, iy, ia As Integer
+        Dim ix, ia As Integer
         Dim ix1 As Integer
         Dim inty, ints, intr, intt As Integer
         Dim intj As Integer

@@ -169,7 +169,6 @@ Partial Public Class mdi2020
     End Sub
 
     Public Sub popJDEL_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popJDEL.Click
-        Dim i As Integer
         TesuCNT = TesuCNT + 1
         ItteCount += 1
         gintUpdateFlg = 1

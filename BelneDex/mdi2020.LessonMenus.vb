@@ -417,7 +417,6 @@ Partial Public Class mdi2020
 
     Public Sub menuJugyoDelS_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoDelS.Click
 
-        Dim i As Integer
 
         If gintSJyugyo = 0 Then
             MsgBox("登録されている選択合同展開ＴＴ授業がありません", MsgBoxStyle.Information, "選択合同展開ＴＴ授業未登録")
@@ -439,10 +438,6 @@ Partial Public Class mdi2020
     Dim JugyoJisuJBusy As Boolean
     Public Sub menuJugyoJisuJ_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoJisuJ.Click
 
-        Dim i As Integer
-        Dim intFLG As Integer
-        Dim intCount As Integer
-        Dim intcHOPT As Integer
         ' JugyoJisuJBusy blocks re-entry while the dialog is open. It has to be reset to False on every exit
         ' path.
         If JugyoJisuJBusy = True Then
@@ -468,7 +463,6 @@ Partial Public Class mdi2020
         JugyoJisuJBusy = False
     End Sub
     Public Sub menuJugyoJisuS_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoJisuS.Click
-        Dim i As Integer
 
         If gintSJyugyo = 0 Then
             MsgBox("登録されている選択・合同・展開・ＴＴ授業がありません", MsgBoxStyle.Information, "選択授業未登録")
@@ -482,7 +476,7 @@ Partial Public Class mdi2020
 
     Public Sub menuJugyoTTDel_Click(eventSender As Object, eventArgs As EventArgs) Handles menuJugyoTTDel.Click
 
-        Dim i, j, k, m As Integer
+        Dim i, j, m As Integer
         ' Only Cancel stops the reset; closing the box also returns Cancel.
         If MsgBoxResult.Cancel = MsgBox("登録されている全授業の先生欄を未設定に戻しますか？" & vbCr & vbCr & "配置済みの授業はすべて残り駒になります", MsgBoxStyle.OkCancel, "削除の確認") Then
             Exit Sub

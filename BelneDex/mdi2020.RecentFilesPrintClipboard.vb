@@ -15,7 +15,7 @@ Partial Public Class mdi2020
     '入力関連
     Public Sub popTINS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles popTINS.Click
         Try
-            Dim I, II As Integer
+            Dim I As Integer
             'ｶｳﾝﾀｰ
             TesuCNT = TesuCNT + 1
             ItteCount = ItteCount + 1
