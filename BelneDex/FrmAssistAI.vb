@@ -50,7 +50,6 @@ Public Class FrmAssistAI
         ' The sort buttons' Tag values 0 to 4 pick the order; CInt reads both the string tag "0"
         ' and the integer tags.
         ntype = CInt(eventSender.Tag)
-        Dim i As Integer, j As Integer
         Dim TeNOKORI As New TblNOKORI
 
         ' Fewer than two entries leave nothing to reorder.

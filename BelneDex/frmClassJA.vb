@@ -173,7 +173,6 @@ INIT_ERR:
             End If
         End If
         Dim sw As Integer
-        Dim ism As Object
         If gintClass > 0 Then
             For sw = 1 To gintClass
                 If sw >= CurPoint And sw < CurPoint + Pcount Then

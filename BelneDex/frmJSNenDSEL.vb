@@ -75,7 +75,6 @@ Partial Public Class frmJSNenDSEL
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
-        Dim s As String
         Me.comSenPrn1(0) = _comSenPrn1_0
         Me.comSenPrn1(1) = _comSenPrn1_1
         Me.comSenPrn1(2) = _comSenPrn1_2

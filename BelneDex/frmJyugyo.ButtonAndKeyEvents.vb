@@ -297,7 +297,6 @@ Private Sub grdJyu_KeyUp(ByVal sender As Object, ByVal eventArgs As System.Windo
 
 End Sub
 Private Sub grdJyu_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grdJyu.SelectionChanged
-    Dim i As Integer
     If grdJyu.SelectedCells.Count > 0 Then
         ' Row 0 and rows past gintJyugyo never change JNO.
         If grdJyu.SelectedCells(0).RowIndex > 0 Then

@@ -50,7 +50,7 @@ Partial Public Class frmJyugyo
     End Sub
 
     Private Sub GrdRen()
-        Dim i, j, rt, rs, KOMA1, KOMA2, KOMA3, KOMA4 As Integer
+        Dim i, j, rt, KOMA1, KOMA2, KOMA3, KOMA4 As Integer
         Dim ps1, ts1, cs1, ks1 As Integer
         Dim ps2, ts2, cs2, ks2 As Integer
         ' Columns above 6 are period columns; column minus 6 gives the period, e.g. column 9 is

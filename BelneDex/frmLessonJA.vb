@@ -374,8 +374,6 @@ REPORT:
     Public Sub Picture1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Static nz As Boolean
         Dim i As Integer
-        Dim iexist As Integer
-        Dim ii As Integer
         Dim objx As Object
         Dim xxfrom As frmLessonJS
 
@@ -444,10 +442,9 @@ REPORT:
     End Sub
     Public Sub Picture1_Paint(ByVal eventSender As Object)
         Dim i As Integer
-        Dim a1 As Integer, a2 As Integer, a3 As Integer, a4 As Integer, a5 As Integer
-        Dim a6 As Integer, a7 As Integer, a8 As Integer
+        Dim a1 As Integer, a4 As Integer, a5 As Integer
+        Dim a6 As Integer, a7 As Integer
         Dim sx As Single, sy As Single
-        Dim sxx As Single, syy As Single
         Dim g As Graphics
 
         If Not IsNumeric(eventSender.Tag) Then Exit Sub

@@ -47,7 +47,6 @@ Partial Public Class frmLessonOPTSel
 	End Sub
 	
 	Private Sub frmLessonOPTSel_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-		Dim intI As Integer
 		
 		'**** ラジオボタン変数を作成 ****
 		comKekaNokori = New Button() {_comKekaNokori_0, _comKekaNokori_1}

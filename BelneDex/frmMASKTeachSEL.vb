@@ -35,7 +35,7 @@ Public Class frmMASKTeachSEL
     End Sub
 
     Private Sub Combo1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Combo1.SelectedIndexChanged
-        Dim ik, i As Integer
+        Dim i As Integer
         If sFin = False Then Exit Sub
         If Combo1.Enabled = False Then Exit Sub
         ' Index 1 is the prompt inserted at load, so only later entries trigger the selection.

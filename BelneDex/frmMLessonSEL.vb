@@ -47,7 +47,6 @@ Public Class frmMLessonSEL
         Dim C As Integer
         Dim J As Integer
         Dim Z As Integer
-        Dim wCRLT As Integer
 
         'setting jugyo   2003
         For I = 0 To gintJyugyo

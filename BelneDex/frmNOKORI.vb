@@ -37,7 +37,6 @@ Partial Public Class frmNOKORI
         ' SsortNokori.
         Dim Index As Integer = eventSender.Tag
         Static iCalled As Boolean
-        Dim i As Integer, ii As Integer
         Dim TBLSET As tblNOKORI = New AIgogo.tblNOKORI
 
         '↓再帰的に大量に呼ばれる場合があるリスクファクタ対策

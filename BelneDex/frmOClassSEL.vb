@@ -41,7 +41,6 @@ Partial Public Class frmOClassSEL
 
     Private Sub comSenPrn1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _comSenPrn1_0.Click, _comSenPrn1_1.Click, _comSenPrn1_2.Click, _comSenPrn1_4.Click
 
-        Dim Z As Integer
 
         Select Case CInt(eventSender.Tag)
             Case 0 '複数クラスも選択
@@ -144,8 +143,6 @@ Partial Public Class frmOClassSEL
 
     Private Sub frmOClassSEL_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim Z As Integer
-        Dim w As Integer
-        Dim s As Integer
 
 
         If closetype = -1 Then

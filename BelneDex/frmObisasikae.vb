@@ -65,8 +65,8 @@ Partial Public Class frmObisasikae
         ReDim ketugou.MJUGYO(Define.gintJyugyo + 1)
         ReDim ketugou.MSentaku(Define.gintSJyugyo + 1)
 
-        Dim D, H, J, K, M As Short '作業用
-        Dim CC, LL, RR, TT, NN, XX, YY, ZZ As Short '（変換されていく順番を示す）
+        Dim D, H, K, M As Short '作業用
+        Dim CC, LL, RR, TT, XX, YY As Short '（変換されていく順番を示す）
 
         For D = 0 To Define.gintClass + 1 : MClass(D).Initialize() : Next
         For D = 0 To Define.gintRoom + 1 : MRoom(D).Initialize() : Next
@@ -504,7 +504,7 @@ Partial Public Class frmObisasikae
     ''' with another. A cell's code always moves together with its source position.
     ''' </summary>
     Private Sub subSwapKihon()
-        Dim H, D, TT, J, CC, RR, LL, NN, XX, YY, ZZ As Short
+        Dim H, J, XX, YY As Short
         ' This is set before the early exit, so closing will ask whether to apply changes even
         ' when this drag swapped nothing.
         modeFLG = 1
@@ -592,7 +592,7 @@ Partial Public Class frmObisasikae
         CatchDD = 0 'キャッチフラグｵﾌ
         ReleaseHH = 0 'キャッチフラグｵﾌ
         ReleaseDD = 0 'キャッチフラグｵﾌ
-        Dim D, DD, H, HH, J, K, L, M As Short
+        Dim D, DD, H, HH, J, K, M As Short
 
         ' Every period whose code is 1, 9, 17 or 57 is numbered in day-major order. gintobiNum
         ' maps a day and hour to its band number, and gintObiMax is the total. Example: 5 days of
@@ -692,7 +692,6 @@ Partial Public Class frmObisasikae
     ''' </summary>
     Private Sub frmsasikae_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         If modeFLG = 1 Then
-            Dim XX, YY, ZZ As Short
             modeFLG = MsgBox("帯スライド処理を行いますか", MsgBoxStyle.YesNoCancel, "終了")
             If modeFLG = 2 Then eventArgs.Cancel = True : modeFLG = 1 : Exit Sub
         End If

@@ -433,19 +433,13 @@ PaintERR:
     End Sub
 
     Sub Picture1_Paint(ByVal eventSender As System.Object)
-        Dim Xstr As Single
-        Dim i As Integer
         Dim tempC As Integer
         Dim index As Integer
-        Dim grxp As Single
-        Dim gryp As Single
-        Dim Y As Single
 
         Dim L1 As Integer
         Dim L2 As Integer
         Dim MT1 As Integer
         Dim MT2 As Integer
-        Dim gg As Integer
         Dim NX As Single
         Dim NY As Single
 

@@ -10,11 +10,9 @@ Partial Public Class frmSJyugyo
 	
 	Public Sub Picture1_Paint(ByVal eventSender As System.Object)
 		''実践モードの表示
-        Dim W1 As Integer
         Dim i, j, k, m As Integer
         Dim ItteCnt As Integer
         Dim OPTNO, CRLTNO As Integer
-        Dim x, y, sx1, sy1 As Single
 
         Dim x1 As Single = 0
         Dim y1 As Single = 0
@@ -25,8 +23,7 @@ Partial Public Class frmSJyugyo
         Dim xa2 As Single = 0
         Dim ya2 As Single = 0
         Dim sw As Single = 2
-        Dim sw1 As Integer
-        Dim JCNO1, JCNO2, JCNO3, JCNO4, k1, k2 As Integer
+        Dim JCNO1, JCNO2 As Integer
 
         Dim grPicS As System.Drawing.Graphics
 
@@ -312,7 +309,6 @@ Partial Public Class frmSJyugyo
         End If
 
         Try
-		    Dim strJ As String
             FLG = 0
             ' A row past intCRLTMAX is a new relation. sItteS records one undo step for the whole
             ' group before the count grows. Rows from the old maximum up to JNO are then marked

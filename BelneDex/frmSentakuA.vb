@@ -624,7 +624,6 @@ NEXT200:
 		Dim X As Single = eventArgs.X
 		Dim Y As Single = eventArgs.Y
 		Dim Index As Integer = eventSender.Tag
-		Dim cnt, suu, mode As Integer
 		If Button = 2 Then '右クリック
 			'2009/06/10
 			'座標x, yを保存

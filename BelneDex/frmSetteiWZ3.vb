@@ -658,7 +658,7 @@ Public Class frmSetteiWZ3
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
 
-        Dim iD, iH As Short
+        Dim iH As Short
         If iButton = 2 Then
             Exit Sub
         End If
@@ -680,9 +680,8 @@ Public Class frmSetteiWZ3
     Private Sub PicJ_Paint()
 
         Dim iH As Short
-        Dim Y0, Ysizeg, Ysizeo, Ysizet As Single
+        Dim Y0, Ysizeg, Ysizet As Single
         Dim wstart As Single
-        Dim iD As Short
         '時間軸表示
         If gintHour > 0 And gintHour < 17 Then
             ClsP(PicJ)
@@ -736,7 +735,7 @@ Public Class frmSetteiWZ3
         Dim X As Single = eventArgs.X
         Dim Y As Single = eventArgs.Y
         If iButton = 2 Then Exit Sub
-        Dim iD, iH As Short
+        Dim iD As Short
         If iButton = 1 Then
             Dim Cno1 As Short
             Cno1 = 0
@@ -753,7 +752,7 @@ Public Class frmSetteiWZ3
     Private Sub PicY_Paint()
 
         Dim iD As Short
-        Dim X0, Xsizeg, Xsizeo, Xsizet, xstart, ystart As Single
+        Dim Xsizeg, Xsizet, xstart, ystart As Single
 
         ClsP(PicY)
         With System.Drawing.Graphics.FromImage(PicY.Image)

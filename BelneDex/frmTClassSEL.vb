@@ -34,7 +34,7 @@ Public Class frmTClassSEL
 
 	''クラスの順番を入力された番号に移動し、間のクラスの順番を前後にずらす
 	Private Sub gintSenClassR(iTD As Integer)
-		Dim iCCB, iRRK, iRRe, vCC, fRes2 As Integer
+		Dim iRRK, iRRe, vCC As Integer
 
 		'変更先が上の場合
 		'件数埋め込み用
@@ -80,7 +80,7 @@ Public Class frmTClassSEL
 	'クラスの順番をプルダウン番号変化に伴い１件削減
 	'
 	Private Sub gintSenClassD(iTD As Integer)
-		Dim iRRK, vCC, fRes2, After As Integer
+		Dim iRRK, vCC, After As Integer
 
 		iRRK = gintSenClass(iTD).iJUN
 		gintSenClass(iTD).iJUN = 0
@@ -165,7 +165,7 @@ Public Class frmTClassSEL
 
 		Select Case CInt(eventSender.Tag)
 			Case 0 ''実行クリック時
-				Dim cntClass, ccClass, PageS, PageE As Integer
+				Dim cntClass, ccClass As Integer
 
 				cntClass = 0
 				For ccClass = 1 To gintClass
@@ -383,7 +383,7 @@ Public Class frmTClassSEL
 	Private Sub frmTClassSEL_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 		Try
 
-			Dim ii, JCTL, KK, MyCount As Integer
+			Dim ii, KK As Integer
 
 			''チェック及び入力からの逆取得
 			For ii = 1 To gintClass

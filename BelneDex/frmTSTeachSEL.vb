@@ -251,7 +251,6 @@ Public Class frmTSTeachSEL
 		Dim Index As Integer = eventSender.Tag
 		Dim i As Integer
 		Dim cnt As Integer
-		Dim NowPage As Integer
 		Dim NowPageStartNo As Integer
 		Dim NowPageLastNo As Integer
 		
@@ -510,7 +509,6 @@ Public Class frmTSTeachSEL
 	End Sub
 	
 	Private Sub frmTSTeachSEL_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-		Dim TeachJyugyoID As Integer
 		Try
 			'キャンセル
 			If closetype = 3 Then

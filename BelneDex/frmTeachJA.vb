@@ -378,7 +378,6 @@ ErrorHandler:
     End Sub
     Public Sub Picture1_DoubleClick(ByVal eventSender As Object, ByVal eventArgs As System.EventArgs)
         Static st As Boolean
-        Dim index As Integer
         Dim CindexDBL As Integer
         Dim frm As Object
         Dim ffTeachJS As frmTeachJS
@@ -447,11 +446,8 @@ ErrorHandler:
     Public Sub Picture1_Paint(ByVal eventSender As Object)
 
         Dim Index As Integer
-        Dim strWK As String
-        Dim lngX, lngY As Single
         Dim cC As Integer
         Dim SS, sCS, sCE, s As Integer
-        Dim FAJ As Boolean
 
         If IsNumeric(eventSender.Tag) = False Then Exit Sub
         Index = eventSender.Tag

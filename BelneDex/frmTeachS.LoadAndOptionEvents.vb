@@ -56,7 +56,6 @@ Partial Public Class frmTeachS
     ''' </summary>
     Private Sub sKinseiCHGY(ByRef TT As Integer, ByRef iD As Integer)
         Dim i As Integer
-        Dim j As Integer
         Dim WA As Integer
 
 
@@ -101,7 +100,6 @@ ZZ000:
     ''' </summary>
     Private Sub sKinseiCHGH(ByRef TT As Integer, ByRef iH As Integer)
         Dim i As Integer
-        Dim j As Integer
         Dim WA As Integer
 
 

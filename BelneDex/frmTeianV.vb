@@ -307,7 +307,7 @@ Partial Public Class frmTeianV
         ReDim Picture3(gintTeach)
         ReDim Picture4(gintLesson)
 
-        Dim n1, j, mj As Integer, Crlt As String
+        Dim n1, j As Integer
         ' With no entries the arrays stay empty and no tiles are shown.
         If TenatblVCnt > 0 Then
             For j = 1 To TenatblVCnt

@@ -19,12 +19,9 @@ Partial Public Class frmTenall2
         Dim NJUGYO As Integer
         'クラスの授業内容修正
         Dim NC As Integer
-        Dim NR As Integer
-        Dim NT As Integer
-        Dim NL As Integer
-        Dim NJ, NS, NTC, NH, JN, KN, LN, ND, NO As Integer
-        Dim NDAY, NJIG, SWKIN As Integer
-        Dim DAY, JIGen, KKK As Integer
+        Dim NS, NH, JN, ND, NO As Integer
+        Dim NJIG, SWKIN As Integer
+        Dim KKK As Integer
         Dim TENACNT, III, IIKO, NNN, SIKOBAK As Integer
 
         ' NewIcn is disposed on every mouse-up, before the right-button and guard exits.

@@ -14,7 +14,6 @@ Partial Public Class frmTenav2
         Dim GTC, Gn As Integer
 
         Dim ou As Integer
-        Dim J, Ami, Ami2 As Integer
         Dim GSJNO As Integer
         Dim GKFG As Integer
         Dim GKK As Integer
@@ -29,7 +28,7 @@ Partial Public Class frmTenav2
 
         Dim CMN, CMNO As Integer
         Dim CMR, KK, CMK, JNK As Integer
-        Dim OPT, RAN, BI As Integer
+        Dim RAN, BI As Integer
 
         CMN = 0
         CMNO = 0

@@ -1192,7 +1192,7 @@ Partial Public Class frmsinki
     Private Sub PicY_Paint(ByVal eventSender As System.Object)
         Call ClsP(PicY)
         Dim i As Integer
-        Dim x, y, v, w1 As Single
+        Dim y, v, w1 As Single
         Dim g As System.Drawing.Graphics
         g = System.Drawing.Graphics.FromImage(PicY.Image)
 
