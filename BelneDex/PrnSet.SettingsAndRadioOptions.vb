@@ -292,9 +292,7 @@ Partial Public Class PrnSet
 		If sfin = False Then Exit Sub
 		If eventSender.Checked Then
 			
-			Dim b As Integer
-			b = CInt(eventSender.Tag)
-			gintprnRYAKU = b
+			gintprnRYAKU = CInt(eventSender.Tag)
 			PicPreView_Paint(Me)
             PicPreview.InvalidatePreview()
 
@@ -302,9 +300,7 @@ Partial Public Class PrnSet
 	End Sub
 	
 	Private Sub Option2_MouseDoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles _Option2_5.MouseDoubleClick, _Option2_4.MouseDoubleClick, _Option2_3.MouseDoubleClick, _Option2_2.MouseDoubleClick, _Option2_1.MouseDoubleClick, _Option2_0.MouseDoubleClick
-		Dim b As Integer
-		b = CInt(eventSender.Tag)
-		Option2_DblClick(b)
+		Option2_DblClick(CInt(eventSender.Tag))
 	End Sub
 	
 	''' <summary>
@@ -440,9 +436,7 @@ Partial Public Class PrnSet
 		If sfin = False Then Exit Sub
 		If eventSender.Checked Then
 			
-			Dim b As Integer
-			b = CInt(eventSender.Tag)
-			gintPrintKei = b
+			gintPrintKei = CInt(eventSender.Tag)
 			PicPreView_Paint(Me)
             PicPreview.InvalidatePreview()
         End If
@@ -452,9 +446,7 @@ Partial Public Class PrnSet
 		If sfin = False Then Exit Sub
 		If eventSender.Checked Then
 			
-			Dim b As Integer
-			b = CInt(eventSender.Tag)
-			gintSenflg = b
+			gintSenflg = CInt(eventSender.Tag)
             If gintSenflg = 1 Then
                 ChkScls.Enabled = True
                 OptsenM(0).Enabled = True
@@ -474,9 +466,7 @@ Partial Public Class PrnSet
         If sfin = False Then Exit Sub
         If eventSender.Checked Then
 
-            Dim Index As Integer
-            Index = CInt(eventSender.Tag)
-            gintPrnBANGO = Index
+            gintPrnBANGO = CInt(eventSender.Tag)
             ' The printer choice is persisted immediately under the active profile.
             Call SaveSetting("belneDexT", "Print" & gstrPrtReg, "PrnBANGO", CStr(gintPrnBANGO))
 
@@ -503,9 +493,7 @@ Partial Public Class PrnSet
 		If sfin = False Then Exit Sub
 		If eventSender.Checked Then
 			
-			Dim b As Integer
-			b = CInt(eventSender.Tag)
-			gintSenMeiflg = b
+			gintSenMeiflg = CInt(eventSender.Tag)
 			PicPreView_Paint(Me)
             PicPreview.InvalidatePreview()
         End If

@@ -85,10 +85,7 @@ Partial Public Class PrnSet1
 	
 	Private Sub OptsenM_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _OptsenM_1.CheckedChanged, _OptsenM_0.CheckedChanged
 		If eventSender.Checked Then
-			Dim intTag As Integer
-			intTag = CInt(eventSender.Tag)
-			
-			prin.gintCSVSenMeiflg = intTag
+			prin.gintCSVSenMeiflg = CInt(eventSender.Tag)
 			
 			If sFin Then TextBox1.Text = fileinout.FunTempWrite()
 		End If
