@@ -513,16 +513,13 @@ exit_command5:
         System.Windows.Forms.Application.DoEvents() 'この１行はエラー時の復帰の為　エラー検出時速やかに復帰する為
     End Sub
     Private Sub Option4_CheckedChanged(ByVal eventSender As Object, ByVal eventArgs As EventArgs) Handles _Option4_7.CheckedChanged, _Option4_10.CheckedChanged, _Option4_13.CheckedChanged
-        Dim Index As Integer
-
         'UPGRADE_WARNING: Control Option4 can be accessed with an index. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="92AFD0B1-87B6-4EDD-92FB-25B55A50FDBF"'
         'UPGRADE_WARNING: Couldn't resolve default property of object Option4().Value. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
         If eventSender.Checked Then
             'UPGRADE_WARNING: Couldn't resolve default property of object eventSender.Tag. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-            Index = eventSender.Tag
             ' The button losing its check also fires this handler, but only the checked one gets
             ' here. Its Tag is the size itself.
-            Define.gintFontRatioT = Index
+            Define.gintFontRatioT = eventSender.Tag
             SaveSetting("belneDexT", "SIZE", "FontRatioT", CStr(Define.gintFontRatioT))
             LowPer = 20 + 2 * (10 - Define.gintFontRatioT)
             ' Compares the columns needed, in twips, with the form width in twips. Example: 50

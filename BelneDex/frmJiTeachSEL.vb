@@ -308,12 +308,10 @@ EXIT_Function:
 
     Private Sub Option4_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Option4_13.CheckedChanged, _Option4_10.CheckedChanged, _Option4_7.CheckedChanged
 
-        Dim x As Integer
         ' CheckedChanged also fires on the button losing its check. Only the newly checked one
         ' acts.
         If eventSender.Checked Then
-            x = CInt(eventSender.Tag)
-            Define.gintFontRatioT = x
+            Define.gintFontRatioT = CInt(eventSender.Tag)
             SaveSetting("belneDexT", "SIZE", "FontRatioT", CStr(Define.gintFontRatioT))
             Me.LowPer = 20 + 2 * (10 - Define.gintFontRatioT)
             ' The column count is Int(gintTeach/LowPer)+1. For 45 teachers at LowPer 20, that is 3

@@ -349,12 +349,9 @@ EXI_TNA_SBJ2:
     End Sub
     Private Sub Option4_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         'ラジオボタン選択時に文字サイズを変更して再配置
-        Dim Index As Integer '20170306
-
         ' Unchecking a radio button also raises this event; only the newly checked button acts.
         If eventSender.Checked Then
-            Index = eventSender.Tag
-            Define.gintFontRatioL = Index
+            Define.gintFontRatioL = eventSender.Tag
 
             SaveSetting("belneDexT", "SIZE", "FontRatioL", Define.gintFontRatioL)
             LowPer = 20 + 2 * (10 - Define.gintFontRatioL)

@@ -277,12 +277,9 @@ Exit_Renamed:
     End Sub
 
     Private Sub Option4_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Option4_13.CheckedChanged, _Option4_10.CheckedChanged, _Option4_7.CheckedChanged
-        Dim Index As Integer
-
         ' CheckedChanged also fires for the button being cleared; only the newly checked one acts.
         If Not eventSender.Checked Then Exit Sub
-        Index = eventSender.Tag
-        gintFontRatioS = Index
+        gintFontRatioS = eventSender.Tag
         SaveSetting("belneDexT", "SIZE", "FontRatioS", CStr(gintFontRatioS))
         LowPer = 20 + (2 * (10 - gintFontRatioS))      '---実際表示される1ページの横の授業数
         PageMax = Int(((Int(gintSJyugyo / LowPer) + 1) * 1800 / (LowPer) * 20 + 200 * 8.34) / (15 * Me.Width) + 1)

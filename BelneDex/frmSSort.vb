@@ -590,11 +590,9 @@ End Sub
 
     Private Sub Option4_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _Option4_13.CheckedChanged, _Option4_10.CheckedChanged, _Option4_7.CheckedChanged
 
-        Dim Index As Integer
         If eventSender.Checked Then
-            Index = eventSender.Tag
             ' The Tag holds the font size itself (7, 10 or 13), so it is stored as is.
-            gintFontRatioS = Index
+            gintFontRatioS = eventSender.Tag
             SaveSetting("belneDexT", "SIZE", "FontRatioS", gintFontRatioS)
             LowPer = 20 + 2 * (10 - gintFontRatioS)
             ' With size 10, LowPer is 20, PageLow is 15 and PagePer is 20 * 15 = 300. Then 450

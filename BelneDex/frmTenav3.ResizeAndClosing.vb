@@ -207,11 +207,8 @@ Partial Public Class frmTenav3
         If eventSender.Checked Then
 
 
-            Dim b As Integer
             ' The button's Tag holds the ratio value.
-            b = eventSender.Tag
-
-            gintFontRatiov2 = b
+            gintFontRatiov2 = eventSender.Tag
             ' This is saved under "SIZE", not "v3SIZE".
             SaveSetting("belneDexT", ("SIZE" & sAA), "FontRatiov2", CStr(gintFontRatiov2))
 
