@@ -77,11 +77,9 @@ Partial Public Class frmLessonOPTSel
 	
 	Private Sub selOpt_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _selOpt_5.CheckedChanged, _selOpt_0.CheckedChanged, _selOpt_1.CheckedChanged, _selOpt_3.CheckedChanged, _selOpt_2.CheckedChanged, _selOpt_4.CheckedChanged, _selOpt_6.CheckedChanged
 		If eventSender.Checked Then
-			Dim intI As Short
 			' Tag is a string on some buttons and a number on others; late binding turns both into
 			' the option number 0 to 6.
-			intI = eventSender.Tag
-			selectOption = intI
+			selectOption = eventSender.Tag
 		End If
 	End Sub
 End Class

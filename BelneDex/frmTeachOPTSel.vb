@@ -84,10 +84,7 @@ Partial Public Class frmTeachOPTSel
         ' CheckedChanged also fires on the button being unchecked, so only the checked one is
         ' recorded.
         If eventSender.Checked Then
-            Dim tmpSelcet As Short
-
-            tmpSelcet = eventSender.Tag
-            selectOption = tmpSelcet
+            selectOption = eventSender.Tag
         End If
     End Sub
 End Class
