@@ -443,41 +443,35 @@ Partial Public Class frmTsuika
 #Enable Warning IDE1006 ' 命名スタイル
 
         Dim Index As Integer
-        Dim tB As Integer
 
         ' TryParse leaves Index at 0 when Tag is empty or not a number, so such a button selects
         ' option 0.
         Integer.TryParse(eventSender.Tag, Index)
         If Index < 0 Then Index = 0
 
-        tB = Index
-        pintClassSEL = tB
+        pintClassSEL = Index
 
     End Sub
 #Disable Warning IDE1006 ' 命名スタイル
     Private Sub OptLesson_CheckedChanged(sender As Object, e As EventArgs) Handles _OptLesson_0.CheckedChanged, _OptLesson_1.CheckedChanged, _OptLesson_2.CheckedChanged
 #Enable Warning IDE1006 ' 命名スタイル
         Dim Index As Integer
-        Dim tB As Integer
 
         Integer.TryParse(sender.Tag, Index)
         If Index < 0 Then Index = 0
 
-        tB = Index
-        pintLessonSEL = tB
+        pintLessonSEL = Index
     End Sub
 #Disable Warning IDE1006 ' 命名スタイル
     Private Sub OptTeach_CheckedChanged(sender As Object, e As EventArgs) Handles _OptTeach_2.CheckedChanged, _OptTeach_1.CheckedChanged
 #Enable Warning IDE1006 ' 命名スタイル
 
-        Dim tB As Integer
         Dim Index As Integer
 
         Integer.TryParse(sender.Tag, Index)
         If Index < 0 Then Index = 0
 
-        tB = Index
-        pintTeachSEL = tB
+        pintTeachSEL = Index
 
     End Sub
     ''' <summary>
