@@ -15,7 +15,6 @@ Partial Module fileinout
         Dim fnum1 As Integer
         Dim FileName As String
         Dim iCount As Integer
-        Dim strInputTemp As String
         Dim strInput As String
         Dim varBuf As Object
         Dim intNameCount As Integer
@@ -41,8 +40,7 @@ Partial Module fileinout
         intNameCount = 0
 
         While Not EOF(fnum1)
-            strInputTemp = LineInput(fnum1)
-            strInput = strInputTemp
+            strInput = LineInput(fnum1)
 
             varBuf = Split(strInput, vbTab)
             ' Join with no delimiter uses a space, so each tab and punctuation mark stripped here
@@ -196,7 +194,6 @@ Exit_CLASSOPEN:
         Dim fnum1 As Integer
         Dim strName As String
         Dim strInput As String
-        Dim strInputTemp As String
 
         strName = sFilename
         fnum1 = FreeFile
@@ -206,8 +203,7 @@ Exit_CLASSOPEN:
         ReDim Preserve Class_Renamed(gintClass)
         While Not EOF(fnum1)
             strInput = LineInput(fnum1)
-            strInputTemp = strInput
-            subClassGetPP(strInputTemp, iR)
+            subClassGetPP(strInput, iR)
 
         End While
 
