@@ -60,11 +60,7 @@ Partial Public Class frmMsg
         gintCHUDAN = 0
 
 
-        Dim tmpImage As image
-
-        tmpImage = New System.Drawing.Bitmap(picBox.Width, picBox.Height)
-
-        Me.picBox.Image = tmpImage
+        Me.picBox.Image = New System.Drawing.Bitmap(picBox.Width, picBox.Height)
 
 
         WindowState = System.Windows.Forms.FormWindowState.Normal
