@@ -410,9 +410,9 @@ Partial Public Class frmSJyugyo
                     ClassNo = Sentaku(SNo).CRLT(KYCT).intC
                     TeachNo = Sentaku(SNo).CRLT(KYCT).intT
                     MTno = Sentaku(SNo).numMAX
-                    ' &HFF is red as an OLE color. &H80000012 is the system button-text color.
+                    ' vbRed (&HFF) is red as an OLE color. &H80000012 is the system button-text color.
                     If fTJcheck(TeachNo, tm, SUMT, SUM, rm) > 0 Then
-                        _lblT_0.ForeColor = ColorTranslator.FromOle(&HFF)
+                        _lblT_0.ForeColor = ColorTranslator.FromOle(vbRed)
                     Else
                         _lblT_0.ForeColor = ColorTranslator.FromOle(&H80000012)
                     End If
@@ -424,7 +424,7 @@ Partial Public Class frmSJyugyo
                     End If
                     _lblT_1.Text = SUMT & " / " & SUM
                     If fCJcheck(ClassNo, jmm, SUMG, jm, kc) > 0 Then
-                        _lblC_0.ForeColor = ColorTranslator.FromOle(&HFF)
+                        _lblC_0.ForeColor = ColorTranslator.FromOle(vbRed)
                     Else
                         _lblC_0.ForeColor = ColorTranslator.FromOle(&H80000012)
                     End If

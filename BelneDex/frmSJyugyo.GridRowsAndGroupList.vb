@@ -108,10 +108,10 @@ Partial Public Class frmSJyugyo
         ' HH, intHt, intCt and intTD go in at zero and are read back after the call. Any result
         ' above zero turns the label red.
         If AIgogo.fTJcheck(intT, HH, intHt, intCt, intTD) > 0 Then
-            _lblT_0.ForeColor = System.Drawing.ColorTranslator.FromOle(&HFF)
+            _lblT_0.ForeColor = System.Drawing.ColorTranslator.FromOle(vbRed)
         Else
             ' &H80000012 has the OLE system-colour flag set, so the normal colour follows the
-            ' Windows theme. &HFF is pure red in OLE's BGR order.
+            ' Windows theme. vbRed (&HFF) is pure red in OLE's BGR order.
             _lblT_0.ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
         End If
         ' Only numbers 1 to gintTeach index Teach. Zero or an out-of-range number blanks the label
@@ -126,7 +126,7 @@ Partial Public Class frmSJyugyo
 
 
         If AIgogo.fCJcheck(intC, CHH, intCHt, intCCt, CDD) > 0 Then
-            _lblC_0.ForeColor = System.Drawing.ColorTranslator.FromOle(&HFF)
+            _lblC_0.ForeColor = System.Drawing.ColorTranslator.FromOle(vbRed)
         Else
             _lblC_0.ForeColor = System.Drawing.ColorTranslator.FromOle(&H80000012)
         End If
