@@ -629,12 +629,12 @@ SKIP_KYORI:
             If gintOPT1JKN > 0 And Teach(TT).opt1JKN = 0 And Teach(TT).optNJKN <= 0 Then '1日1時限禁
                 ' STATE_NTEACH_JIKATSUKIN replaces only 0, STATE_SET_SONOTA, STATE_SET_JYUGYO or
                 ' STATE_SET_RENGYO. Stronger earlier codes are kept.
-                If s <= gintOPT1JKN - 1 And (errNUM = 0 Or errNUM = STATE_SET_SONOTA Or errNUM = STATE_SET_JYUGYO Or errNUM = STATE_SET_RENGYO) Then
+                If s <= gintOPT1JKN - 1 And (errNUM = STATE_NOTSET_SONZAI Or errNUM = STATE_SET_SONOTA Or errNUM = STATE_SET_JYUGYO Or errNUM = STATE_SET_RENGYO) Then
                     errNUM = STATE_NTEACH_JIKATSUKIN '35
                     GoTo Errup
                 End If
             ElseIf Teach(TT).optNJKN > 0 Then '1日の指定時限まで連続禁
-                If s <= Teach(TT).optNJKN - 1 And (errNUM = 0 Or errNUM = STATE_SET_SONOTA Or errNUM = STATE_SET_JYUGYO Or errNUM = STATE_SET_RENGYO) Then
+                If s <= Teach(TT).optNJKN - 1 And (errNUM = STATE_NOTSET_SONZAI Or errNUM = STATE_SET_SONOTA Or errNUM = STATE_SET_JYUGYO Or errNUM = STATE_SET_RENGYO) Then
                     errNUM = STATE_NTEACH_JIKATSUKIN '35
                     GoTo Errup
                 End If
