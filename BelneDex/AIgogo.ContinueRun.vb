@@ -469,7 +469,7 @@ fTudukiEXIT:
                     ' Periods whose gintKihon value is 57 are collected day by day. For example,
                     ' day 1 hour 6 and day 3 hour 6 give intRecCNT = 2, aDay(1..2) = 1,3 and
                     ' aHour(1..2) = 6,6.
-                    If gintKihon.iNM(iDay, iClass) = 57 Then
+                    If gintKihon.iNM(iDay, iClass) = sTOKU_Sys_ Then
                         intRecCNT = intRecCNT + 1
                         aDay(intRecCNT) = iDay
                         aHour(intRecCNT) = iClass

@@ -212,7 +212,7 @@ Partial Module AIgogo
 
                     ' Stops at the first period whose gintKihon.iNM is 0, 17 or 57, so later
                     ' periods of the span are not checked.
-                    If Not (gintKihon.iNM(wTE.intDDD, wHour) <> 0 AndAlso gintKihon.iNM(wTE.intDDD, wHour) <> 17) OrElse gintKihon.iNM(wTE.intDDD, wHour) = 57 Then
+                    If Not (gintKihon.iNM(wTE.intDDD, wHour) <> sBLK_ AndAlso gintKihon.iNM(wTE.intDDD, wHour) <> sKYUJITU_) OrElse gintKihon.iNM(wTE.intDDD, wHour) = sTOKU_Sys_ Then
                         Exit For
                     End If
 
@@ -572,7 +572,7 @@ Partial Module AIgogo
 
                                         End If
 
-                                        While Not (gintKihon.iNM(wDD, wHH) <> 0 AndAlso gintKihon.iNM(wDD, wHH) <> 17) OrElse gintKihon.iNM(wDD, wHH) = 57
+                                        While Not (gintKihon.iNM(wDD, wHH) <> sBLK_ AndAlso gintKihon.iNM(wDD, wHH) <> sKYUJITU_) OrElse gintKihon.iNM(wDD, wHH) = sTOKU_Sys_
 
                                             wHH += 1
 
@@ -646,7 +646,7 @@ Partial Module AIgogo
                                             If wDD < 1 Then wDD = gintDay
                                         End If
 
-                                        While Not (gintKihon.iNM(wDD, wHH) <> 0 AndAlso gintKihon.iNM(wDD, wHH) <> 17) OrElse gintKihon.iNM(wDD, wHH) = 57
+                                        While Not (gintKihon.iNM(wDD, wHH) <> sBLK_ AndAlso gintKihon.iNM(wDD, wHH) <> sKYUJITU_) OrElse gintKihon.iNM(wDD, wHH) = sTOKU_Sys_
                                             wHH -= 1
                                             If wHH < 1 Then
                                                 wHH = gintHour

@@ -198,9 +198,9 @@ L6:
 
                '追加　時限制約を科目開始時刻と重複させるためのチェック
                '            13-May-16
-               If gintKihon.iNM(iD, d) = 0 _
-               Or gintKihon.iNM(iD, d) = 17 _
-               Or gintKihon.iNM(iD, d) = 57 _
+               If gintKihon.iNM(iD, d) = sBLK_ _
+               Or gintKihon.iNM(iD, d) = sKYUJITU_ _
+               Or gintKihon.iNM(iD, d) = sTOKU_Sys_ _
                Or Class_Renamed(T).iOPT.iNM(iD, d) = 0 _
                Then
                   fChkTS = 99
@@ -965,9 +965,9 @@ KAKU01:
                         ' Slots whose kihon value is 0, 17 or 57 are skipped, and the GoTo
                         ' re-enters the test. At least one slot in the week must hold another
                         ' value, or this skip never ends.
-                        While gintKihon.iNM(iJ, iY) = 0 OrElse _
-                        gintKihon.iNM(iJ, iY) = 17 OrElse _
-                        gintKihon.iNM(iJ, iY) = 57
+                        While gintKihon.iNM(iJ, iY) = sBLK_ OrElse _
+                        gintKihon.iNM(iJ, iY) = sKYUJITU_ OrElse _
+                        gintKihon.iNM(iJ, iY) = sTOKU_Sys_
                            iY = iY + 1
                            If iY > gintHour Then  'OBI-Flgに影響してはまづい
 
@@ -1054,9 +1054,9 @@ KAKU01:
 KAKU02:
 
 
-                        While gintKihon.iNM(iJ, iY) = 0 OrElse _
-                        gintKihon.iNM(iJ, iY) = 17 OrElse _
-                        gintKihon.iNM(iJ, iY) = 57
+                        While gintKihon.iNM(iJ, iY) = sBLK_ OrElse _
+                        gintKihon.iNM(iJ, iY) = sKYUJITU_ OrElse _
+                        gintKihon.iNM(iJ, iY) = sTOKU_Sys_
                            iY = iY - 1
                            If iY < 1 Then  'OBI-Flgに影響してはまづい
                               iY = gintHour

@@ -72,7 +72,7 @@ Partial Module AIgogo
                             ' Cells whose base value is 0, 17 or 57 are skipped and do not use up
                             ' a buffer step. The grid must hold at least one other cell, or this
                             ' loop never ends.
-                            While gintKihon.iNM(jDnum, jHnum) = 0 Or gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                            While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                 jHnum = jHnum + 1
                                 If jHnum > gintHour Then
                                     jHnum = 1 : jDnum = jDnum + 1
@@ -91,7 +91,7 @@ Partial Module AIgogo
                                 iHnum = gintHour : iDnum = iDnum - 1
                                 If iDnum < 1 Then iDnum = gintDay
                             End If
-                            While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or gintKihon.iNM(iDnum, iHnum) = 57
+                            While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                 iHnum = iHnum - 1
                                 If iHnum < 1 Then
                                     iHnum = gintHour : iDnum = iDnum - 1
@@ -131,7 +131,7 @@ Partial Module AIgogo
                                 jHnum = 1 : jDnum = jDnum + 1
                                 If jDnum > gintDay Then jDnum = 1
                             End If
-                            While gintKihon.iNM(jDnum, jHnum) = 0 Or gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                            While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                 jHnum = jHnum + 1
                                 If jHnum > gintHour Then
                                     jHnum = 1 : jDnum = jDnum + 1
@@ -145,7 +145,7 @@ Partial Module AIgogo
                                 iHnum = gintHour : iDnum = iDnum - 1
                                 If iDnum < 1 Then iDnum = gintDay
                             End If
-                            While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or gintKihon.iNM(iDnum, iHnum) = 57
+                            While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                 iHnum = iHnum - 1
                                 If iHnum < 1 Then
                                     iHnum = gintHour : iDnum = iDnum - 1
@@ -198,8 +198,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                         jHnum = 1 : jDnum = jDnum + 1
                                         If jDnum > gintDay Then jDnum = 1
                                     End If
-                                    While gintKihon.iNM(jDnum, jHnum) = 0 Or _
-                                    gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                                    While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or _
+                                    gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                         jHnum = jHnum + 1
                                         If jHnum > gintHour Then
                                             jHnum = 1 : jDnum = jDnum + 1
@@ -214,8 +214,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                         iHnum = gintHour : iDnum = iDnum - 1
                                         If iDnum < 1 Then iDnum = gintDay
                                     End If
-                                    While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or _
-                                    gintKihon.iNM(iDnum, iHnum) = 57
+                                    While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or _
+                                    gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                         iHnum = iHnum - 1
                                         If iHnum < 1 Then
                                             iHnum = gintHour : iDnum = iDnum - 1
@@ -262,8 +262,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                     jHnum = 1 : jDnum = jDnum + 1
                                     If jDnum > gintDay Then jDnum = 1
                                 End If
-                                While gintKihon.iNM(jDnum, jHnum) = 0 Or _
-                                gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                                While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or _
+                                gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                     jHnum = jHnum + 1
                                     If jHnum > gintHour Then
                                         jHnum = 1 : jDnum = jDnum + 1
@@ -278,8 +278,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                     iHnum = gintHour : iDnum = iDnum - 1
                                     If iDnum < 1 Then iDnum = gintDay
                                 End If
-                                While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or _
-                                gintKihon.iNM(iDnum, iHnum) = 57
+                                While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or _
+                                gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                     iHnum = iHnum - 1
                                     If iHnum < 1 Then
                                         iHnum = gintHour : iDnum = iDnum - 1
@@ -324,8 +324,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                         jHnum = 1 : jDnum = jDnum + 1
                                         If jDnum > gintDay Then jDnum = 1
                                     End If
-                                    While gintKihon.iNM(jDnum, jHnum) = 0 Or _
-                                    gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                                    While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or _
+                                    gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                         jHnum = jHnum + 1
                                         If jHnum > gintHour Then
                                             jHnum = 1 : jDnum = jDnum + 1
@@ -340,8 +340,8 @@ JUGYO(iNUM).intJnum(j) <> iJNUM) Then
                                         iHnum = gintHour : iDnum = iDnum - 1
                                         If iDnum < 1 Then iDnum = gintDay
                                     End If
-                                    While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or _
-                                    gintKihon.iNM(iDnum, iHnum) = 57
+                                    While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or _
+                                    gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                         iHnum = iHnum - 1
                                         If iHnum < 1 Then
                                             iHnum = gintHour : iDnum = iDnum - 1
@@ -387,8 +387,8 @@ Sentaku(iSNUM).intJnum(j) <> iJNUM) Then
                                             jHnum = 1 : jDnum = jDnum + 1
                                             If jDnum > gintDay Then jDnum = 1
                                         End If
-                                        While gintKihon.iNM(jDnum, jHnum) = 0 Or _
-                                        gintKihon.iNM(jDnum, jHnum) = 17 Or gintKihon.iNM(jDnum, jHnum) = 57
+                                        While gintKihon.iNM(jDnum, jHnum) = sBLK_ Or _
+                                        gintKihon.iNM(jDnum, jHnum) = sKYUJITU_ Or gintKihon.iNM(jDnum, jHnum) = sTOKU_Sys_
                                             jHnum = jHnum + 1
                                             If jHnum > gintHour Then
                                                 jHnum = 1 : jDnum = jDnum + 1
@@ -403,8 +403,8 @@ Sentaku(iSNUM).intJnum(j) <> iJNUM) Then
                                             iHnum = gintHour : iDnum = iDnum - 1
                                             If iDnum < 1 Then iDnum = gintDay
                                         End If
-                                        While gintKihon.iNM(iDnum, iHnum) = 0 Or gintKihon.iNM(iDnum, iHnum) = 17 Or _
-                                        gintKihon.iNM(iDnum, iHnum) = 57
+                                        While gintKihon.iNM(iDnum, iHnum) = sBLK_ Or gintKihon.iNM(iDnum, iHnum) = sKYUJITU_ Or _
+                                        gintKihon.iNM(iDnum, iHnum) = sTOKU_Sys_
                                             iHnum = iHnum - 1
                                             If iHnum < 1 Then
                                                 iHnum = gintHour : iDnum = iDnum - 1
