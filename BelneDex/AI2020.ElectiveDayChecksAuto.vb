@@ -89,7 +89,7 @@ Partial Module AI2020
                     End If
                     ' This is the same base-timetable test the cross-day walk uses below: a
                     ' gintKihon.iNM value of 0, 17 or 57 closes the period.
-                    If Not (Define.gintKihon.iNM(iDD, jHour) <> 0 AndAlso Define.gintKihon.iNM(iDD, jHour) <> 17) OrElse Define.gintKihon.iNM(iDD, jHour) = 57 Then
+                    If Not (Define.gintKihon.iNM(iDD, jHour) <> AIgogo.sBLK_ AndAlso Define.gintKihon.iNM(iDD, jHour) <> AIgogo.sKYUJITU_) OrElse Define.gintKihon.iNM(iDD, jHour) = AIgogo.sTOKU_Sys_ Then
                         INMDD(iHour).RType = -1
                         GoTo NextHour
                     End If
@@ -650,7 +650,7 @@ Partial Module AI2020
                                     End If
                                     ' Periods closed in gintKihon are stepped over and do not
                                     ' break the run.
-                                    Do While Not (Define.gintKihon.iNM(y, x) <> 0 AndAlso Define.gintKihon.iNM(y, x) <> 17) OrElse Define.gintKihon.iNM(y, x) = 57
+                                    Do While Not (Define.gintKihon.iNM(y, x) <> AIgogo.sBLK_ AndAlso Define.gintKihon.iNM(y, x) <> AIgogo.sKYUJITU_) OrElse Define.gintKihon.iNM(y, x) = AIgogo.sTOKU_Sys_
                                         x = x + 1
                                         If x > Define.gintHour Then
                                             x = 1
@@ -705,7 +705,7 @@ Partial Module AI2020
                                         y = y - 1
                                         If y < 1 Then y = Define.gintDay
                                     End If
-                                    Do While Not (Define.gintKihon.iNM(y, x) <> 0 AndAlso Define.gintKihon.iNM(y, x) <> 17) OrElse Define.gintKihon.iNM(y, x) = 57
+                                    Do While Not (Define.gintKihon.iNM(y, x) <> AIgogo.sBLK_ AndAlso Define.gintKihon.iNM(y, x) <> AIgogo.sKYUJITU_) OrElse Define.gintKihon.iNM(y, x) = AIgogo.sTOKU_Sys_
                                         x = x - 1
                                         If x < 1 Then
                                             x = Define.gintHour

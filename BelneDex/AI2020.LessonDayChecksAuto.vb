@@ -65,7 +65,7 @@ Partial Module AI2020
                 End If
                 ' Any block period whose gintKihon value is 0, 17 or 57, or that the class option
                 ' marks 0, closes the start.
-                If Define.gintKihon.iNM(iDD, HRL) = 0 OrElse Define.gintKihon.iNM(iDD, HRL) = 17 OrElse Define.gintKihon.iNM(iDD, HRL) = 57 OrElse Define.Class_Renamed(CC).iOPT.iNM(iDD, HRL) = 0 Then
+                If Define.gintKihon.iNM(iDD, HRL) = AIgogo.sBLK_ OrElse Define.gintKihon.iNM(iDD, HRL) = AIgogo.sKYUJITU_ OrElse Define.gintKihon.iNM(iDD, HRL) = AIgogo.sTOKU_Sys_ OrElse Define.Class_Renamed(CC).iOPT.iNM(iDD, HRL) = 0 Then
                     inm2(HH).RType = -1 : GoTo NxtHH
                 Else
                     If HRL > Define.gintHour Then
@@ -590,7 +590,7 @@ Partial Module AI2020
                                 ' the same values that reject a block period above. The loop
                                 ' always ends: period HH of day iDD passed that test, so the walk
                                 ' reaches it after one pass over the week at the latest.
-                                Do While Not (Define.gintKihon.iNM(m_c, m_b) <> 0 AndAlso Define.gintKihon.iNM(m_c, m_b) <> 17) OrElse Define.gintKihon.iNM(m_c, m_b) = 57
+                                Do While Not (Define.gintKihon.iNM(m_c, m_b) <> AIgogo.sBLK_ AndAlso Define.gintKihon.iNM(m_c, m_b) <> AIgogo.sKYUJITU_) OrElse Define.gintKihon.iNM(m_c, m_b) = AIgogo.sTOKU_Sys_
 
                                     m_b = m_b + 1
                                     If m_b > Define.gintHour Then
@@ -647,7 +647,7 @@ Partial Module AI2020
                                     m_c = m_c - 1
                                     If m_c < 1 Then m_c = Define.gintDay
                                 End If
-                                Do While Not (Define.gintKihon.iNM(m_c, m_b) <> 0 AndAlso Define.gintKihon.iNM(m_c, m_b) <> 17) OrElse Define.gintKihon.iNM(m_c, m_b) = 57
+                                Do While Not (Define.gintKihon.iNM(m_c, m_b) <> AIgogo.sBLK_ AndAlso Define.gintKihon.iNM(m_c, m_b) <> AIgogo.sKYUJITU_) OrElse Define.gintKihon.iNM(m_c, m_b) = AIgogo.sTOKU_Sys_
                                     m_b = m_b - 1
                                     If m_b < 1 Then
                                         m_b = Define.gintHour

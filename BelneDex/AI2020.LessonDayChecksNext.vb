@@ -59,8 +59,8 @@ Partial Module AI2020
                     INMp(iHH).RType = -1
                     INMp(iHH).BolAR(99) = True
                     GoTo FCJTHR2020SKIP 'FCJ-EXIT
-                ElseIf Define.gintKihon.iNM(iDD, nHH) = 0 OrElse Define.gintKihon.iNM(iDD, nHH) = 17 OrElse
-                       Define.gintKihon.iNM(iDD, nHH) = 57 OrElse Define.Class_Renamed(CC).iOPT.iNM(iDD, nHH) = 0 Then '★＊行事　学級休み
+                ElseIf Define.gintKihon.iNM(iDD, nHH) = AIgogo.sBLK_ OrElse Define.gintKihon.iNM(iDD, nHH) = AIgogo.sKYUJITU_ OrElse
+                       Define.gintKihon.iNM(iDD, nHH) = AIgogo.sTOKU_Sys_ OrElse Define.Class_Renamed(CC).iOPT.iNM(iDD, nHH) = 0 Then '★＊行事　学級休み
                     INMp(iHH).RType = -1
                     INMp(iHH).BolAR(99) = True
                     GoTo FCJTHR2020SKIP 'FCJ-EXIT
@@ -586,7 +586,7 @@ Partial Module AI2020
                         For kk = 1 To (jkt - jLen + 1)
                             sHH = sHH + 1
                             If sHH > Define.gintHour Then sHH = 1 : sDD = sDD + 1 : If sDD > Define.gintDay Then sDD = 1
-                            Do While Define.gintKihon.iNM(sDD, sHH) = 0 OrElse Define.gintKihon.iNM(sDD, sHH) = 17 OrElse Define.gintKihon.iNM(sDD, sHH) = 57
+                            Do While Define.gintKihon.iNM(sDD, sHH) = AIgogo.sBLK_ OrElse Define.gintKihon.iNM(sDD, sHH) = AIgogo.sKYUJITU_ OrElse Define.gintKihon.iNM(sDD, sHH) = AIgogo.sTOKU_Sys_
                                 sHH = sHH + 1 : If sHH > Define.gintHour Then sHH = 1 : sDD = sDD + 1 : If sDD > Define.gintDay Then sDD = 1
                             Loop
                             If InTeach2020(TT).DDHH(sDD)(sHH).intNum(0) > 0 OrElse (sHH = iHH AndAlso sDD = iDD) Then
@@ -633,7 +633,7 @@ Partial Module AI2020
                         For kk = 1 To (jkt - jLen + 1)
                             sHH = sHH - 1
                             If sHH < 1 Then sHH = Define.gintHour : sDD = sDD - 1 : If sDD < 1 Then sDD = Define.gintDay
-                            Do While Define.gintKihon.iNM(sDD, sHH) = 0 OrElse Define.gintKihon.iNM(sDD, sHH) = 17 OrElse Define.gintKihon.iNM(sDD, sHH) = 57
+                            Do While Define.gintKihon.iNM(sDD, sHH) = AIgogo.sBLK_ OrElse Define.gintKihon.iNM(sDD, sHH) = AIgogo.sKYUJITU_ OrElse Define.gintKihon.iNM(sDD, sHH) = AIgogo.sTOKU_Sys_
                                 sHH = sHH - 1 : If sHH < 1 Then sHH = Define.gintHour : sDD = sDD - 1 : If sDD < 1 Then sDD = Define.gintDay
                             Loop
                             If InTeach2020(TT).DDHH(sDD)(sHH).intNum(0) > 0 OrElse (sHH = iHH AndAlso sDD = iDD) Then
