@@ -168,7 +168,7 @@ Partial Module prin
         PrintLine(j, "</html>")
         FileClose(j)
         If GBolTextFile Then
-            MsgBox(printEnd, 0, "終了")
+            MsgBox(printEnd, MsgBoxStyle.OkOnly, "終了")
         End If
         Exit Sub
 
@@ -185,13 +185,12 @@ ErrorHandler:
             Case 61  '書き込みができません
                 MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation + MsgBoxStyle.OkOnly, "エラー")
             Case 70  'ディスクに書き込みできません。
-                ' 1 (OkCancel) plus 4 makes 5, which is RetryCancel, and 48 adds the exclamation
-                ' icon. Choosing Retry resumes at FileOpen and tries the file again.
-                If MsgBox("ディスクに書き込みできません。", MsgBoxStyle.OkCancel + 4 + 48, "エラー") = MsgBoxResult.Retry Then
+                ' Choosing Retry resumes at FileOpen and tries the file again.
+                If MsgBox("ディスクに書き込みできません。", MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then
                     Resume
                 End If
             Case 68, 71  'ディスクの準備ができていません
-                If MsgBox("ディスクの準備ができていません。", MsgBoxStyle.OkCancel + 4 + 48, "エラー") = MsgBoxResult.Retry Then
+                If MsgBox("ディスクの準備ができていません。", MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then
                     Resume
                 End If
 

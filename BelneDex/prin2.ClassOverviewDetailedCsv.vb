@@ -283,30 +283,28 @@ SaveErrHandler:
         Select Case intErrNo
             Case 53
                 strw = "指定されたファイルが見つかりません。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
             Case 55
                 strw = "指定されたファイルが使用中か、指定したフォルダが見つかりません。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
             Case 57
                 strw = "デバイス I/O エラーが起きました。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
             Case 61
                 strw = "ディスクの空き容量が不足しています。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
             Case 70
                 strw = "ディスクに書き込みできません。"
-                ' Style 53 is a Retry/Cancel box with the exclamation icon, and 4 is the Retry
-                ' answer.
-                If MsgBox(strw, 53, "エラー") = 4 Then Resume SaveRetry
+                If MsgBox(strw, MsgBoxStyle.Exclamation Or MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then Resume SaveRetry
             Case 68, 71
                 strw = "ディスクの準備ができていません。"
-                If MsgBox(strw, 53, "エラー") = 4 Then Resume SaveRetry
+                If MsgBox(strw, MsgBoxStyle.Exclamation Or MsgBoxStyle.RetryCancel, "エラー") = MsgBoxResult.Retry Then Resume SaveRetry
             Case 75, 76
                 strw = "パスまたはフォルダが無効です。ディスクに書き込みできません。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
             Case Else
                 strw = "保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。"
-                MsgBox(strw, 48, "エラー")
+                MsgBox(strw, MsgBoxStyle.Exclamation, "エラー")
         End Select
 
 

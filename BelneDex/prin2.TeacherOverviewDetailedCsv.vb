@@ -275,13 +275,13 @@ L0:
         '   エラーであればエラーメッセージ出力して終了
         Select Case Err.Number
             Case 53
-                MsgBox("指定されたファイルが見つかりません。", 48, "エラー")
+                MsgBox("指定されたファイルが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
             Case 55
-                MsgBox("指定されたファイルが使用中か、指定したフォルダが見つかりません。", 48, "エラー")
+                MsgBox("指定されたファイルが使用中か、指定したフォルダが見つかりません。", MsgBoxStyle.Exclamation, "エラー")
             Case 57
-                MsgBox("デバイス I/O エラーが起きました。", 48, "エラー")
+                MsgBox("デバイス I/O エラーが起きました。", MsgBoxStyle.Exclamation, "エラー")
             Case 61
-                MsgBox("ディスクの空き容量が不足しています。", 48, "エラー")
+                MsgBox("ディスクの空き容量が不足しています。", MsgBoxStyle.Exclamation, "エラー")
             Case 70
                 ' Style 18 shows Abort/Retry/Ignore. Retry re-runs the statement that failed, and
                 ' any other choice ends the routine.
@@ -293,9 +293,9 @@ L0:
                     Resume
                 End If
             Case 75, 76
-                MsgBox("パスまたはフォルダが無効です。ディスクに書き込みできません。", 48, "エラー")
+                MsgBox("パスまたはフォルダが無効です。ディスクに書き込みできません。", MsgBoxStyle.Exclamation, "エラー")
             Case Else
-                MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", 48, "エラー")
+                MsgBox("保存の作業中にエラーが起きました。エラー原因を取り除いて、やり直してください。", MsgBoxStyle.Exclamation, "エラー")
         End Select
         On Error Resume Next
         FileClose(intFileNum)
