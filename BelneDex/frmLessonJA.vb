@@ -240,7 +240,7 @@ REPORT:
             Case 7
                 ' An out-of-memory error is retried up to six times before the window closes.
                 If i > 5 Then
-                    MsgBox("メモリまたはディスクの作業領域が不足しています。処理を正常に続けられません。", 16, "memory error")
+                    MsgBox("メモリまたはディスクの作業領域が不足しています。処理を正常に続けられません。", MsgBoxStyle.Critical, "memory error")
                     Close()
                     Exit Sub
                 Else
@@ -250,7 +250,7 @@ REPORT:
                 End If
 
         End Select
-        MsgBox("Load Error " & Err.Number, 16, "Load Error")
+        MsgBox("Load Error " & Err.Number, MsgBoxStyle.Critical, "Load Error")
         Resume Next
     End Sub
     Public Sub frmLessonJA_Paint(ByVal eventSender As Object)
