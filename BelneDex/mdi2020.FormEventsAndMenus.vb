@@ -401,20 +401,20 @@ Partial Public Class mdi2020
 
                     If gintCHUDAN = 0 Then '2000/05/07
                         If gintSINTYOK <= 0 Then
-                            ' Style 4 is Yes/No. The overview question is only asked while
-                            ' gintSINTYOK <= 0; otherwise an OK-only notice is shown.
-                            r = MsgBox("時間割作成を完了しました。一覧表示をおこないますか？", 4, "時間割作成")
+                            ' The overview question is only asked while gintSINTYOK <= 0;
+                            ' otherwise an OK-only notice is shown.
+                            r = MsgBox("時間割作成を完了しました。一覧表示をおこないますか？", MsgBoxStyle.YesNo, "時間割作成")
                         Else
-                            r = MsgBox("時間割作成を完了しました。", 0 + 0, "時間割作成")
+                            r = MsgBox("時間割作成を完了しました。", MsgBoxStyle.OkOnly, "時間割作成")
                         End If
                     Else
-                        r = MsgBox("時間割作成を中断しました。", 0 + 0, "時間割作成")
+                        r = MsgBox("時間割作成を中断しました。", MsgBoxStyle.OkOnly, "時間割作成")
                     End If
                 Else
                     If gintCHUDAN = 0 Then
                         ' With gintGuideMSG set, no dialog is shown and r is set to 6 (Yes), so a
                         ' finished run goes straight to the overview.
-                        r = 6
+                        r = MsgBoxResult.Yes
                     End If
                 End If
 
@@ -423,10 +423,10 @@ Partial Public Class mdi2020
                 fmLOG.Instance.Text1.Text = fmLOG.Instance.Text1.Text & vbCrLf & "時間割作成を中断しました" & vbCrLf
 
                 If gintGuideMSG = 0 Then
-                    MsgBox("時間割作成を中断しました", 0 + 0, "時間割作成")
+                    MsgBox("時間割作成を中断しました", MsgBoxStyle.OkOnly, "時間割作成")
 
                 Else
-                    r = 6
+                    r = MsgBoxResult.Yes
                 End If
 
             Case -10
@@ -434,9 +434,9 @@ Partial Public Class mdi2020
                 fmLOG.Instance.Text1.Text = fmLOG.Instance.Text1.Text & vbCrLf & "残り駒がありません。作成を終了しました" & vbCrLf
 
                 If gintSINTYOK <= 0 Then
-                    r = MsgBox("残り駒がありません。作成を終了しました。一覧表示をおこないますか？", 4, "時間割作成")
+                    r = MsgBox("残り駒がありません。作成を終了しました。一覧表示をおこないますか？", MsgBoxStyle.YesNo, "時間割作成")
                 Else
-                    r = MsgBox("残り駒がありません。作成を終了しました。", 0 + 0, "時間割作成")
+                    r = MsgBox("残り駒がありません。作成を終了しました。", MsgBoxStyle.OkOnly, "時間割作成")
                 End If
 
             Case Else
@@ -446,9 +446,9 @@ Partial Public Class mdi2020
                 fmLOG.Instance.Text1.Text = fmLOG.Instance.Text1.Text & vbCrLf & "指定時間になりましたので、時間割作成を中断しました" & vbCrLf
 
                 If gintSINTYOK <= 0 Then
-                    r = MsgBox("指定時間になりましたので、時間割作成を中断しました。一覧表示をおこないますか？", 4, "時間割作成")
+                    r = MsgBox("指定時間になりましたので、時間割作成を中断しました。一覧表示をおこないますか？", MsgBoxStyle.YesNo, "時間割作成")
                 Else
-                    r = MsgBox("指定時間になりましたので、時間割作成を中断しました。", 0 + 0, "時間割作成")
+                    r = MsgBox("指定時間になりましたので、時間割作成を中断しました。", MsgBoxStyle.OkOnly, "時間割作成")
                 End If
         End Select
 
@@ -464,7 +464,7 @@ Partial Public Class mdi2020
         ' Both Yes (6) and OK (1) lead to the overview, so the OK-only notices also open it. Only
         ' No (7), or an r left at 0, skips it. The -5 to -1 branch never assigns the MsgBox
         ' result, so an interruption with gintGuideMSG = 0 never shows the overview.
-        If r = 6 Or r = 1 Then
+        If r = MsgBoxResult.Yes Or r = MsgBoxResult.Ok Then
 
             Call komaCHK.sAllFlgSET(21, "")
 
