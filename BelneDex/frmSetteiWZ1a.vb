@@ -436,7 +436,7 @@ Public Class frmSetteiWZ1a
 		
 		' The guide text appears only while MESfrmSetteiWZ1a is 0, and this block sets it to 1.
 		If Define.MESfrmSetteiWZ1a = 0 Then
-			Define.gstrGuideMES(1) = "授業を構成する四つの要素、「クラス・教室・科目・先生」を登録します。" & Chr(13) & Chr(13) & "エクセルで作成したテキストファイルから読み込みます。" & Chr(13) & Chr(13) & "エクセルから出力したファイルが必要です。"
+			Define.gstrGuideMES(1) = "授業を構成する四つの要素、「クラス・教室・科目・先生」を登録します。" & vbCr & vbCr & "エクセルで作成したテキストファイルから読み込みます。" & vbCr & vbCr & "エクセルから出力したファイルが必要です。"
 			Define.gintGuideFLG = 1
 			frmAutoReport.Instance.Visible = True
 			Define.gintGuideNum = 0

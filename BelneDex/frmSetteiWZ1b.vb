@@ -236,9 +236,9 @@ Partial Public Class frmSetteiWZ1b
         ' Loaded names affect lessons that are already registered, so the user is warned when any
         ' exist.
         If gintJyugyo > 0 Or gintSJyugyo > 0 Then
-            MsgBox("授業の登録後に名称の簡単設定を行うと、授業設定も影響を受け、エラー原因となる場合があります。" & Chr(13) & _
-            Chr(13) & _
-            "名称の簡単設定を行った後は、必ず授業の再設定を行ってください。", 48, "警告：すでに授業が登録されています")
+            MsgBox("授業の登録後に名称の簡単設定を行うと、授業設定も影響を受け、エラー原因となる場合があります。" & vbCr & _
+            vbCr & _
+            "名称の簡単設定を行った後は、必ず授業の再設定を行ってください。", MsgBoxStyle.Exclamation, "警告：すでに授業が登録されています")
         End If
 
         Me.FClass.Enabled = True
@@ -258,10 +258,10 @@ Partial Public Class frmSetteiWZ1b
 
         If MESfrmSetteiWZ1a = 0 Then
 
-            gstrGuideMES(1) = "授業を構成する四つの要素、「クラス・教室・科目・先生」を登録します。" & Chr(13) & _
-                Chr(13) & _
-                "イデアのＡＩ時間割ファイルから読み込みます。" & Chr(13) & _
-                Chr(13) & _
+            gstrGuideMES(1) = "授業を構成する四つの要素、「クラス・教室・科目・先生」を登録します。" & vbCr & _
+                vbCr & _
+                "イデアのＡＩ時間割ファイルから読み込みます。" & vbCr & _
+                vbCr & _
                 "イデアのＡＩ時間割で作成して保存してある時間割ファイルが必要です。"
 
             gintGuideFLG = 1
