@@ -81,8 +81,8 @@ Partial Module fileinout
                 ' LF is removed and the text is split on CR, so CRLF and CR-only files both
                 ' work. A file that uses LF alone collapses into a single line and cannot be
                 ' parsed.
-                string1 = string1.Replace(Chr(10), "")
-                strs = string1.Split(New String() {Chr(13)}, StringSplitOptions.None)
+                string1 = string1.Replace(vbLf, "")
+                strs = string1.Split(New String() {vbCr}, StringSplitOptions.None)
 
                 GC.Collect()
             Catch ex As Exception
@@ -97,7 +97,7 @@ Partial Module fileinout
                     funGetIdeFile = 53
                     GoTo ExitFunction
                 ElseIf TypeOf ex Is DirectoryNotFoundException Then
-                    If MsgBox("フォルダが見つかりません。" & Chr(13) & Chr(10) &
+                    If MsgBox("フォルダが見つかりません。" & vbCrLf &
                                "再試行しますか？", vbYesNo + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         ' The read is retried whether or not TryNETDrive succeeds.
                         If TryNETDrive(FileName) Then
@@ -112,7 +112,7 @@ Partial Module fileinout
                         GoTo ExitFunction
                     End If
                 ElseIf TypeOf ex Is IOException Then
-                    If MsgBox(ex.Message.ToString & Chr(13) & Chr(10) &
+                    If MsgBox(ex.Message.ToString & vbCrLf &
                                "再試行しますか？", vbYesNo + MsgBoxStyle.Critical, "ファイルアクセスエラー") = MsgBoxResult.Yes Then
                         bFlg = True
                         Continue Do
