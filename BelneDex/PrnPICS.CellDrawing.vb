@@ -1060,7 +1060,7 @@ Partial Public Class PrnPICS
                 If iKincj > 1 And gintOPTDBLV = 1 Then
                     Call FenteRio.PRFLMaker(GRP, iXdiff + Xdiff - aida * 2, jYdiff, iXdiff + Xdiff + aida, jYdiff + Ydiff, RGB(0, 0, 0))
                     Call FenteRio.PRFLMaker(GRP, iXdiff, jYdiff + Ydiff - aida * 2, iXdiff + Xdiff - aida, jYdiff + Ydiff, RGB(0, 0, 0))
-                    strSK = CStr(CDbl(Trim(CStr(iKincj))))
+                    strSK = CStr(iKincj)
                     ' Counts above 9 show as "*" so the badge stays one character wide.
                     If iKincj > 9 Then
                         strSK = "*"

@@ -203,7 +203,7 @@ Partial Public Class frmLessonS
                     If (CNT > 1) And (gintOPTDBLV = 1) Then
                         Call PRFLMaker(GRAPHICS_1, x + pX, y, x + pX, y + pY, RGB(0, 0, 0))
                         Call PRFLMaker(GRAPHICS_1, x, y + pY, x + pX, y + pY, RGB(0, 0, 0))
-                        CH = CStr(CDbl(Trim(CStr(CNT))))
+                        CH = CStr(CNT)
                         If CNT > 9 Then
                             CH = "*"
                         End If
