@@ -131,7 +131,7 @@ Partial Public Class frmAutoReport
         End If
 
         If gintDay = 0 Or gintHour = 0 Then
-            Label2(0).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(0).ForeColor = ColorTranslator.FromOle(240)
             Label2(0).Text = "　基本設定：未設定 [ファイル]-[新規]で設定"
             intNO = 10
             strMSG = "時間割ファイルを開いて読み込むか新規に設定して下さい"
@@ -141,7 +141,7 @@ Partial Public Class frmAutoReport
         End If
 
         If gintClass = 0 Then
-            Label2(1).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(1).ForeColor = ColorTranslator.FromOle(240)
             Label2(1).Text = "クラス設定：未設定 登録して下さい"
             ' Like the checks below, this one fills the message only when nothing earlier has set
             ' it, so the basic-settings message stays. Room, subject and teacher only fill the message
@@ -156,7 +156,7 @@ Partial Public Class frmAutoReport
         End If
 
         If gintRoom = 0 Then
-            Label2(2).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(2).ForeColor = ColorTranslator.FromOle(240)
             Label2(2).Text = "　教室設定：未設定 登録して下さい"
             If intNO = 0 Then
                 intNO = 2
@@ -168,7 +168,7 @@ Partial Public Class frmAutoReport
         End If
 
         If gintLesson = 0 Then
-            Label2(3).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(3).ForeColor = ColorTranslator.FromOle(240)
             Label2(3).Text = "　科目設定：未設定 登録して下さい"
             If intNO = 0 Then
                 intNO = 3
@@ -180,7 +180,7 @@ Partial Public Class frmAutoReport
         End If
 
         If gintTeach = 0 Then
-            Label2(4).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(4).ForeColor = ColorTranslator.FromOle(240)
             Label2(4).Text = "　先生設定：未設定 登録して下さい"
             If intNO = 0 Then
                 intNO = 4
@@ -194,7 +194,7 @@ Partial Public Class frmAutoReport
         ' An empty lesson needs both basic and elective counts to be zero, while sGuideMake tests
         ' only gintJyugyo.
         If gintJyugyo = 0 And gintSJyugyo = 0 Then
-            Label2(5).ForeColor = ColorTranslator.FromOle(CInt(240))
+            Label2(5).ForeColor = ColorTranslator.FromOle(240)
             If mdi2020.Instance.menuJyugyo.Enabled = True Then
                 Label2(5).Text = "　授業:　未設定 登録して下さい"
             Else
