@@ -371,7 +371,7 @@ err_rtn:
             chkSenPrn2(i).Width = chkSenPrn2(0).Width
             ' Names of 6 or more characters lose 2pt; names of 9 or more lose a further 1.5pt.
             If Len(VB.Trim(Class_Renamed(i).strName)) >= 6 Then
-                chkSenPrn2(i).Font = NFontSize(chkSenPrn2(i).Font, chkSenPrn2(i).Font.SizeInPoints - CInt(2))
+                chkSenPrn2(i).Font = NFontSize(chkSenPrn2(i).Font, chkSenPrn2(i).Font.SizeInPoints - 2)
                 If Len(VB.Trim(Class_Renamed(i).strName)) >= 9 Then
                     chkSenPrn2(i).Font = NFontSize(chkSenPrn2(i).Font, chkSenPrn2(i).Font.SizeInPoints - 1.5)
                 End If
