@@ -450,9 +450,9 @@ Partial Public Class frmJLessonDSEL
 
         For WKTD = 1 To Define.gintLesson
             If chkSenPrn1(WKTD).CheckState <> System.Windows.Forms.CheckState.Checked Then
-                prin.gintSenLesson(WKTD).FLG = CByte(0)
+                prin.gintSenLesson(WKTD).FLG = 0
             Else
-                prin.gintSenLesson(WKTD).FLG = CByte(1)
+                prin.gintSenLesson(WKTD).FLG = 1
                 WKG = WKG + 1
             End If
         Next
@@ -479,7 +479,7 @@ Partial Public Class frmJLessonDSEL
                     prin.WKintPrnOptLesson(WKTD) = prin.gintSenLesson(WKTD).Clones()
                     prin.WKintPrnOptLesson(WKTD).iNum = WKTD
                 Else
-                    prin.WKintPrnOptLesson(WKTD).FLG = CByte(0)
+                    prin.WKintPrnOptLesson(WKTD).FLG = 0
                     prin.WKintPrnOptLesson(WKTD).iNum = 0
                 End If
             Next
