@@ -60,7 +60,7 @@ Partial Module ketugou
 
         For i = 1 To MintClass
             InClass2020(i).Initialize()
-            y = CShort(0)
+            y = 0
             ' With the option off, or past the end of the loaded list, every incoming class is
             ' appended even if the name already exists. With it on, the same position is tried
             ' first, then the whole list. All three name fields must agree, and the first match
