@@ -85,7 +85,7 @@ Partial Module AI2020
         ' The pairwise terms give -1 only to the side that wins a comparison, and a tie gives it
         ' to neither. So P and Q depend on the neighbour and must be recomputed for every compared
         ' pair.
-        P = CType(-intP, Short) +
+        P = -intP +
             (Define.Sentaku(AIgogo.setSentaku(0, j)).intPRjnum > 0) *
             5 + CTisinTop(Define.Sentaku(AIgogo.setSentaku(0, j)).CRLT) +
             -CType(Define.Sentaku(AIgogo.setSentaku(0, j)).intDifficulty2, Short) +
@@ -99,7 +99,7 @@ Partial Module AI2020
             (AIgogo.setSentaku(1, j) > AIgogo.setSentaku(1, j + 1))
 
 
-        Q = CType(-intQ, Short) +
+        Q = -intQ +
             (Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intPRjnum > 0) *
             5 + CTisinTop(Define.Sentaku(AIgogo.setSentaku(0, j + 1)).CRLT) +
             -CType(Define.Sentaku(AIgogo.setSentaku(0, j + 1)).intDifficulty2, Short) +
@@ -177,7 +177,7 @@ Partial Module AI2020
         '学年のクラスの優先順位は条件付きの優先にする
 
 
-        P = CType(-Kyouin, Short) + CType(-tmpP, Short) +
+        P = -Kyouin + -tmpP +
             (Define.JUGYO(AIgogo.setJugyo(0, j)).intPRjnum > 0) *
             5 + CTisinTop(Define.JUGYO(AIgogo.setJugyo(0, j)).CRLT) +
             (Define.JUGYO(AIgogo.setJugyo(0, j)).intDifficulty2 > Define.JUGYO(AIgogo.setJugyo(0, j + 1)).intDifficulty2) +
@@ -186,7 +186,7 @@ Partial Module AI2020
             (AIgogo.setJugyo(1, j) > AIgogo.setJugyo(1, j + 1))
 
 
-        Q = CType(-KyouinQ, Short) + CType(-tmpQ, Short) +
+        Q = -KyouinQ + -tmpQ +
             (Define.JUGYO(AIgogo.setJugyo(0, j + 1)).intPRjnum > 0) *
             5 + CTisinTop(Define.JUGYO(AIgogo.setJugyo(0, j + 1)).CRLT) +
             (Define.JUGYO(AIgogo.setJugyo(0, j)).intDifficulty2 < Define.JUGYO(AIgogo.setJugyo(0, j + 1)).intDifficulty2) +
