@@ -45,7 +45,7 @@ Partial Module prin
 					If gintSenClsflg = 0 Then '**絞込みしない
 						
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 								' strRS holds the last printed name, so only repeats on adjacent
 								' rows are dropped. Rows A, A, B, A give " A B A".
 								If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName) Then
@@ -64,7 +64,7 @@ Partial Module prin
 						' row matches.
 						strRSV = " "
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName) Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName) Then
 								' The separator comes from the first two different names and is
 								' then kept for the rest of the loop.
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName) '**分割文字 1:、 2: ・
@@ -102,7 +102,7 @@ Partial Module prin
 					If gintSenClsflg = 0 Then '**絞込みしない
 						
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 								' The comparison uses strName1, so adjacent rooms with the same
 								' first part print only once.
 								If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName1) Then
@@ -118,7 +118,7 @@ Partial Module prin
 					Else '**絞込みする
 						strRSV = " "
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName1) Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName1) Then
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName1) '**分割文字 1:、 2: ・
 								If strRSV = " " Then
 									strRN = fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName1, gintLetters, 1)
@@ -150,7 +150,7 @@ Partial Module prin
 					If gintSenClsflg = 0 Then '**絞込みしない
 						
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 								If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName2) Then
 									If gintRColorFlg = 1 Then
 										strRSV = strRSV & " <font color=" & fstrRGBbColor(Room(Sentaku(k).CRLT(cntR).intR).lngColor) & ">" & Trim(fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName2, intLetters, 1)) & "</font>"
@@ -164,7 +164,7 @@ Partial Module prin
 					Else '**絞込みする
 						strRSV = " "
 						For cntR = 1 To Sentaku(k).intCRLTMAX
-							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName2) Then
+							If Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" And strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName2) Then
 								If strSEP = "" And strRS <> "" Then strSEP = fstrSepa(strRS, Room(Sentaku(k).CRLT(cntR).intR).strName2) '**分割文字 1:、 2: ・
 								If strRSV = " " Then
 									strRN = fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName2, gintLetters, 1)
@@ -215,7 +215,7 @@ Partial Module prin
 				Select Case gintprnRYAKU
 					Case 0 '**省略せず印刷
 						' A row must match the key and also be flagged "○" at cntC.
-						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 							If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName) Then
 								If gintRColorFlg = 1 Then
 									strRSV = strRSV & " <font color=" & fstrRGBbColor(Room(Sentaku(k).CRLT(cntR).intR).lngColor) & ">" & Trim(fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName, intLetters, 1)) & "</font>"
@@ -226,7 +226,7 @@ Partial Module prin
 							End If
 						End If
 					Case 1 '**教室名の第１部分のみを印刷する
-						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 							If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName1) Then
 								If gintRColorFlg = 1 Then
 									strRSV = strRSV & " <font color=" & fstrRGBbColor(Room(Sentaku(k).CRLT(cntR).intR).lngColor) & ">" & Trim(fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName1, intLetters, 1)) & "</font>"
@@ -238,7 +238,7 @@ Partial Module prin
 						End If
 					' Only strName2 is printed here, the same as in the selective branch.
 					Case 2 '**教室名の第１部分と第２部分を印刷する
-						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = CStr("○") Then
+						If intBKSort = cntT And Mid(Sentaku(k).CRLT(cntR).jFlg, cntC, 1) = "○" Then
 							If strRS <> Trim(Room(Sentaku(k).CRLT(cntR).intR).strName2) Then
 								If gintRColorFlg = 1 Then
 									strRSV = strRSV & " <font color=" & fstrRGBbColor(Room(Sentaku(k).CRLT(cntR).intR).lngColor) & ">" & Trim(fstrMoji(Room(Sentaku(k).CRLT(cntR).intR).strName2, intLetters, 1)) & "</font>"
