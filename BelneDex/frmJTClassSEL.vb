@@ -130,7 +130,7 @@ Partial Public Class frmJTClassSEL
                 Case MsgBoxResult.Ok
                     j2 = 0
                     For i = 1 To gintClass
-                        If CStr(Trim(Class_Renamed(i).strZoku1)) = Trim(CStr(FenteRio.CMBGetItemString(Combo2, Combo2.SelectedIndex))) Then
+                        If Trim(Class_Renamed(i).strZoku1) = Trim(FenteRio.CMBGetItemString(Combo2, Combo2.SelectedIndex)) Then
                             ' Setting CheckState raises the tick handler, so each class is ordered
                             ' as if ticked by hand.
                             chkSenPrn1(i).CheckState = System.Windows.Forms.CheckState.Checked
