@@ -707,11 +707,11 @@ Partial Module fileinout
                     ' Jnum=5 and Knum=4, the result is Jnum=3 and Knum=2. If Jnum falls to 0
                     ' or below, both are set to j, so j=1, Jnum=2 and Knum=3 gives 1 and 1.
                     If Sentaku(i).intKnum(j) > j Then
-                        Sentaku(i).intJnum(j) = CInt(j + Sentaku(i).intJnum(j) - Sentaku(i).intKnum(j))
-                        Sentaku(i).intKnum(j) = CInt(j)
+                        Sentaku(i).intJnum(j) = j + Sentaku(i).intJnum(j) - Sentaku(i).intKnum(j)
+                        Sentaku(i).intKnum(j) = j
                         If Sentaku(i).intJnum(j) <= 0 Or Sentaku(i).intKnum(j) <= 0 Then
-                            Sentaku(i).intJnum(j) = CInt(j)
-                            Sentaku(i).intKnum(j) = CInt(j)
+                            Sentaku(i).intJnum(j) = j
+                            Sentaku(i).intKnum(j) = j
                         End If
                     End If
                 Next j
@@ -804,9 +804,9 @@ Partial Module fileinout
 
                     If FLG1 > 0 Then JUGYO(i).intDnum(j) = 0 : JUGYO(i).intHnum(j) = 0
                     If JUGYO(i).intKnum(j) > j Then
-                        JUGYO(i).intJnum(j) = CInt(j + JUGYO(i).intJnum(j) - JUGYO(i).intKnum(j))
-                        JUGYO(i).intKnum(j) = CInt(j)
-                        If JUGYO(i).intJnum(j) <= 0 Or JUGYO(i).intKnum(j) <= 0 Then JUGYO(i).intJnum(j) = CInt(j) : JUGYO(i).intKnum(j) = CInt(j)
+                        JUGYO(i).intJnum(j) = j + JUGYO(i).intJnum(j) - JUGYO(i).intKnum(j)
+                        JUGYO(i).intKnum(j) = j
+                        If JUGYO(i).intJnum(j) <= 0 Or JUGYO(i).intKnum(j) <= 0 Then JUGYO(i).intJnum(j) = j : JUGYO(i).intKnum(j) = j
                     End If
                 Next j
             Next i
