@@ -96,7 +96,7 @@ Public Class frmCSort
 
         LockFlg = True
 
-        iTD = CInt(Index)
+        iTD = Index
         '先頭へ
         If _Option1_0.Checked = True Then
             txtSenPrin(iTD).Text = "1"

@@ -335,7 +335,7 @@ Partial Public Class frmSSort
 		Dim I, J, k As Integer
 		
 		
-		Select Case CInt(Index)
+		Select Case Index
 			Case 0 
 				closetype = 1
 				Me.Close()
