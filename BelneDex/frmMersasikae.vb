@@ -625,7 +625,7 @@ Public Class frmMersasikae
         ' The font height is capped at half the strip width so labels fit across PicJ.
         If Ysize > PicJ.Width / 2 Then Ysize = PicJ.Width / 2
 
-        PicJ.Font = CFontSize(PicJ.Font, CSng(Ysize))
+        PicJ.Font = CFontSize(PicJ.Font, Ysize)
         For Col = 1 To Define.gintHour
             ' 少し上にする
             YPos = iMAX * (Col - 1) + iMAX / 2 - Ysize
@@ -792,7 +792,7 @@ Public Class frmMersasikae
         MojiMAXwid = Picture1.ClientRectangle.Height / (Define.gintHour) / 2
         temLineIx = MojiMAXwid
         If MojiMAXwid * 2 > Xsize / 2 Then MojiMAXwid = Xsize / 4
-        Picture1.Font = CFontSize(Picture1.Font, CSng(MojiMAXwid))
+        Picture1.Font = CFontSize(Picture1.Font, MojiMAXwid)
         ' The Select below uses Juni2HI to choose the label format. Example: Xsize 60 and
         ' MojiMAXwid 15 give Int(60 / 20 / 15 + 0.5) = 0, so each label is one character of day
         ' and one of period.
