@@ -261,17 +261,17 @@ Partial Module prin
                             PrintXY.Y = (gintzahyoY * RowI)
                             PrintXY = PrintXY + kaishiSNG
                             prnLColorSet(pg, Sentaku(Ix).CRLT(Jx).intL)
-                            pg.DrawString(Trim(Lesson(CInt(Sentaku(Ix).CRLT(Jx).intL)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                            pg.DrawString(Trim(Lesson(Sentaku(Ix).CRLT(Jx).intL).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                             PrintXY.X = (gintzahyoX * 25) '先生名
                             PrintXY.Y = (gintzahyoY * RowI)
                             PrintXY = PrintXY + kaishiSNG
                             prnTColorSet(pg, Sentaku(Ix).CRLT(Jx).intT)
-                            pg.DrawString(Trim(Teach(CInt(Sentaku(Ix).CRLT(Jx).intT)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                            pg.DrawString(Trim(Teach(Sentaku(Ix).CRLT(Jx).intT).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                             PrintXY.X = (gintzahyoX * 33) '教室名
                             PrintXY.Y = (gintzahyoY * RowI)
                             PrintXY = PrintXY + kaishiSNG
                             prnRColorSet(pg, Sentaku(Ix).CRLT(Jx).intR)
-                            pg.DrawString(Trim(Room(CInt(Sentaku(Ix).CRLT(Jx).intR)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                            pg.DrawString(Trim(Room(Sentaku(Ix).CRLT(Jx).intR).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                             PrintXY.X = (gintzahyoX * 41) ''授業時間
                             PrintXY.Y = (gintzahyoY * RowI)
                             PrintXY = PrintXY + kaishiSNG
@@ -324,17 +324,17 @@ Partial Module prin
                         PrintXY.Y = (gintzahyoY * RowI)
                         PrintXY = PrintXY + kaishiSNG
                         prnLColorSet(pg, JUGYO(Ix).CRLT(0).intL)
-                        pg.DrawString(Trim(Lesson(CInt(JUGYO(Ix).CRLT(0).intL)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                        pg.DrawString(Trim(Lesson(JUGYO(Ix).CRLT(0).intL).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                         PrintXY.X = (gintzahyoX * 25) '先生名
                         PrintXY.Y = (gintzahyoY * RowI)
                         PrintXY = PrintXY + kaishiSNG
                         prnTColorSet(pg, JUGYO(Ix).CRLT(0).intT)
-                        pg.DrawString(Trim(Teach(CInt(JUGYO(Ix).CRLT(0).intT)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                        pg.DrawString(Trim(Teach(JUGYO(Ix).CRLT(0).intT).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                         PrintXY.X = (gintzahyoX * 33) '教室名
                         PrintXY.Y = (gintzahyoY * RowI)
                         PrintXY = PrintXY + kaishiSNG
                         prnRColorSet(pg, JUGYO(Ix).CRLT(0).intR)
-                        pg.DrawString(Trim(Room(CInt(JUGYO(Ix).CRLT(0).intR)).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
+                        pg.DrawString(Trim(Room(JUGYO(Ix).CRLT(0).intR).strName), PFont, PBrush, PrintXY.X, PrintXY.Y)
                         PrintXY.X = (gintzahyoX * 41) ''授業時間
                         PrintXY.Y = (gintzahyoY * RowI)
                         PrintXY = PrintXY + kaishiSNG
@@ -535,9 +535,9 @@ errPrint_Renamed:
                             WriteLine(p1 _
                                     , Trim(Sentaku(Ix).JName(Jx)) _
                                     , Trim(Sentaku(Ix).strName) _
-                                    , Trim(Lesson(CInt(Sentaku(Ix).CRLT(Jx).intL)).strName) _
-                                    , Trim(Teach(CInt(Sentaku(Ix).CRLT(Jx).intT)).strName) _
-                                    , Trim(Room(CInt(Sentaku(Ix).CRLT(Jx).intR)).strName) _
+                                    , Trim(Lesson(Sentaku(Ix).CRLT(Jx).intL).strName) _
+                                    , Trim(Teach(Sentaku(Ix).CRLT(Jx).intT).strName) _
+                                    , Trim(Room(Sentaku(Ix).CRLT(Jx).intR).strName) _
                                     , CStr(Jcnt) _
                                     , CStr(Dtime))
                             ko = ko + Jcnt
@@ -566,9 +566,9 @@ errPrint_Renamed:
                         WriteLine(p1 _
                                 , Trim(JUGYO(Ix).strName) _
                                 , CStr(vbTab) _
-                                , Trim(Lesson(CInt(JUGYO(Ix).CRLT(0).intL)).strName) _
-                                , Trim(Teach(CInt(JUGYO(Ix).CRLT(0).intT)).strName) _
-                                , Trim(Room(CInt(JUGYO(Ix).CRLT(0).intR)).strName) _
+                                , Trim(Lesson(JUGYO(Ix).CRLT(0).intL).strName) _
+                                , Trim(Teach(JUGYO(Ix).CRLT(0).intT).strName) _
+                                , Trim(Room(JUGYO(Ix).CRLT(0).intR).strName) _
                                 , CStr(JUGYO(Ix).numMAX) _
                                 , CStr(Dtime))
 
