@@ -416,7 +416,7 @@ OUT_abc:
                         If JUGYO(RR).CRLT(0).intT > 0 Then
                             TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                             TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 4
-                            TENAOSI.TenatblV(TenatblVCnt).crltNumV = CInt(JUGYO(RR).CRLT(0).intT)
+                            TENAOSI.TenatblV(TenatblVCnt).crltNumV = JUGYO(RR).CRLT(0).intT
                         End If
                         PointY = CSng(SBL2 * 26)
                         If gintLColorFlg = 1 And gintTEIANColor = 1 Then
@@ -448,7 +448,7 @@ OUT_abc:
                         If JUGYO(RR).CRLT(0).intR > 0 Then
                             TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                             TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 2
-                            TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(JUGYO(RR).CRLT(0).intR)
+                            TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = JUGYO(RR).CRLT(0).intR
                         End If
                     Next x
                     ' Moves i to the last period row of this lesson so the next entry starts below
@@ -571,7 +571,7 @@ OUT_abc:
                                 If Sentaku(LL).CRLT(s).intT > 0 Then
                                     TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                     TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 4
-                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(Sentaku(LL).CRLT(s).intT)
+                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = Sentaku(LL).CRLT(s).intT
                                 End If 
                                 PointY = CSng(SBL2 * 26)
                                 If gintLColorFlg = 1 And gintTEIANColor = 1 Then
@@ -582,7 +582,7 @@ OUT_abc:
                                 Call PSTRMaker(PointY, PointY2, Picture2.Font, Picture2.ForeColor, g, "　" & FSTRNW(LESSON(Sentaku(LL).CRLT(s).intL).strName, 4))
                                 TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                 TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 3
-                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(Sentaku(LL).CRLT(s).intL)
+                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = Sentaku(LL).CRLT(s).intL
                                 PointY = CSng(SBL2 * 32)
                                 If gintCColorFlg = 1 And gintTEIANColor = 1 Then
                                     Picture2.ForeColor = ColorTranslator.FromOle(CLASS_RENAMED(Sentaku(LL).CRLT(s).intC).lngColor)
@@ -592,7 +592,7 @@ OUT_abc:
                                 Call PSTRMaker(PointY, PointY2, Picture2.Font, Picture2.ForeColor, g, "　" & FSTRNW(CLASS_RENAMED(Sentaku(LL).CRLT(s).intC).strName, 4))
                                 TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                 TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 1
-                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(Sentaku(LL).CRLT(s).intC)
+                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = Sentaku(LL).CRLT(s).intC
                                 PointY = CSng(SBL2 * 36)
                                 If gintRColorFlg = 1 And gintTEIANColor = 1 Then
                                     Picture2.ForeColor = ColorTranslator.FromOle(ROOM(Sentaku(LL).CRLT(s).intR).lngColor)
@@ -603,7 +603,7 @@ OUT_abc:
                                 If Sentaku(LL).CRLT(s).intR > 0 Then
                                     TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                     TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 2
-                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(Sentaku(LL).CRLT(s).intR)
+                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = Sentaku(LL).CRLT(s).intR
                                 End If
                             End If
                         Next s
@@ -709,7 +709,7 @@ OUT_abc:
                         If JUGYO(RR).CRLT(0).intT > 0 Then
                             TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                             TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 4
-                            TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(JUGYO(RR).CRLT(0).intT)
+                            TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = JUGYO(RR).CRLT(0).intT
                         End If
                         PointY = CSng(SBL2 * 26)
                         If gintLColorFlg = 1 And gintTEIANColor = 1 Then
@@ -852,7 +852,7 @@ OUT_abc:
                                 If SENTAKU(LL).CRLT(s).intT > 0 Then
                                     TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                     TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 4
-                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(SENTAKU(LL).CRLT(s).intT)
+                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = SENTAKU(LL).CRLT(s).intT
                                 End If
                                 PointY = CSng(SBL2 * 26)
                                 If gintLColorFlg = 1 And gintTEIANColor = 1 Then
@@ -863,7 +863,7 @@ OUT_abc:
                                 Call PSTRMaker(PointY, PointY2, Picture2.Font, Picture2.ForeColor, g, "　" & FSTRNW(LESSON(SENTAKU(LL).CRLT(s).intL).strName, 4))
                                 TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                 TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 3
-                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(SENTAKU(LL).CRLT(s).intL)
+                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = SENTAKU(LL).CRLT(s).intL
                                 PointY = CSng(SBL2 * 32)
                                 If gintCColorFlg = 1 And gintTEIANColor = 1 Then
                                     Picture2.ForeColor = ColorTranslator.FromOle(CLASS_RENAMED(SENTAKU(LL).CRLT(s).intC).lngColor)
@@ -873,7 +873,7 @@ OUT_abc:
                                 Call PSTRMaker(PointY, PointY2, Picture2.Font, Picture2.ForeColor, g, "　" & FSTRNW(CLASS_RENAMED(SENTAKU(LL).CRLT(s).intC).strName, 4))
                                 TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                 TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 1
-                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(SENTAKU(LL).CRLT(s).intC)
+                                TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = SENTAKU(LL).CRLT(s).intC
                                 PointY = CSng(SBL2 * 36)
                                 If gintRColorFlg = 1 And gintTEIANColor = 1 Then
                                     Picture2.ForeColor = ColorTranslator.FromOle(ROOM(SENTAKU(LL).CRLT(s).intR).lngColor)
@@ -884,7 +884,7 @@ OUT_abc:
                                 If SENTAKU(LL).CRLT(s).intR > 0 Then
                                     TENAOSI.TenatblVCnt = TENAOSI.TenatblVCnt + 1
                                     TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltV = 2
-                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = CInt(SENTAKU(LL).CRLT(s).intR)
+                                    TENAOSI.TenatblV(TENAOSI.TenatblVCnt).crltNumV = SENTAKU(LL).CRLT(s).intR
                                 End If
                             End If
                         Next s
