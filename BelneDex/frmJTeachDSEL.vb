@@ -393,7 +393,7 @@ exit_command5:
         ' * 280 / 20 * 20 + 750 = 1590 twips, 106 pixels.
         For pJUGYOsTEACH = 1 To Define.gintTeach
             If Define.gintTColorFlg = 0 Then chkSenPrn1(pJUGYOsTEACH).ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(&H80000012))
-            If Define.gintTColorFlg <> 0 Then chkSenPrn1(pJUGYOsTEACH).ForeColor = System.Drawing.ColorTranslator.FromOle(CInt(Define.Teach(pJUGYOsTEACH).lngColor))
+            If Define.gintTColorFlg <> 0 Then chkSenPrn1(pJUGYOsTEACH).ForeColor = System.Drawing.ColorTranslator.FromOle(Define.Teach(pJUGYOsTEACH).lngColor)
 
             ' チェックボックスの表示位置を設定し直す修正に際し処理を変更する
             chkSenPrn1(pJUGYOsTEACH).Top = CInt((1 / 15) * ((((pJUGYOsTEACH - 1) Mod PagePer) Mod LowPer) * 280 / LowPer * 20 + 750) / Define.GSngSysFntHRatio)

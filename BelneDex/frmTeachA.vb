@@ -687,7 +687,7 @@ PIC1DB_RESUME:
 
         '名称にカラーを使用の時の情報表示
         If gintTColorFlg > 0 Then
-            Picture1(ITEM).ForeColor = ColorTranslator.FromOle(CInt(Teach(ITEM).lngColor))
+            Picture1(ITEM).ForeColor = ColorTranslator.FromOle(Teach(ITEM).lngColor)
         Else
             Picture1(ITEM).ForeColor = ColorTranslator.FromOle(0)
         End If
@@ -776,7 +776,7 @@ PIC1DB_RESUME:
                         KNUM = rtn
                         If KNUM <> 0 Then
                             If gintCColorFlg > 0 Then
-                                Picture1(ITEM).ForeColor = ColorTranslator.FromOle(CInt(Class_Renamed(KNUM).lngColor))
+                                Picture1(ITEM).ForeColor = ColorTranslator.FromOle(Class_Renamed(KNUM).lngColor)
                             Else
                                 Picture1(ITEM).ForeColor = ColorTranslator.FromOle(0)
                             End If
