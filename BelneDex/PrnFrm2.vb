@@ -67,7 +67,7 @@ End Property
                 End If
             Next
             gintPrnOptClass(iTD).iJUN = k
-        ElseIf (CInt(gintPrnOptClass(iTD).iJUN) < Val(txtSenPrin(iTD).Text)) Then
+        ElseIf (gintPrnOptClass(iTD).iJUN < Val(txtSenPrin(iTD).Text)) Then
             j = gintPrnOptClass(iTD).iJUN
             k = CInt(Val(txtSenPrin(iTD).Text))
             For i = 1 To gintClass
