@@ -558,7 +558,7 @@ Partial Module MainAndSub
         ' first. A positive order marks the entry on and adds one to the count kept in element 0.
         ' Zero or below clears both order and flag.
         For I = 1 To 18
-            gintGakujiOpt(I).iJUN = GetSetting("belneDexT", "GAKUJI" & gstrCSVReg, Trim(CStr(I)), "0")
+            gintGakujiOpt(I).iJUN = GetSetting("belneDexT", "GAKUJI" & gstrCSVReg, CStr(I), "0")
             If gintGakujiOpt(I).iJUN > 0 Then
                 gintGakujiOpt(I).FLG = 1
                 gintGakujiOpt(0).iNum = gintGakujiOpt(0).iNum + 1

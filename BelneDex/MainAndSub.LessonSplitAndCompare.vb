@@ -405,7 +405,7 @@ Partial Module MainAndSub
             Dim MsgRR As String = ""
             ' Capacity is shown for any value other than 1, including 0. For example, 2 gives
             ' "教室:name、同時収容数 2".
-            If Room(RR).intLEN <> 1 Then MsgRR = "同時収容数 " & Trim$(CStr(Room(RR).intLEN))
+            If Room(RR).intLEN <> 1 Then MsgRR = "同時収容数 " & CStr(Room(RR).intLEN)
             If MsgRR = "" Then
                 fstrRROpt = "教室:" & Trim$(Room(RR).strName)
             Else

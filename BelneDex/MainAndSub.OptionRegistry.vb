@@ -15,7 +15,7 @@ Partial Module MainAndSub
         Array.Clear(gstrAtoB, 0, gstrAtoB.Length)
         ' Pairs are 1-based and row 0 stays empty. A missing key loads as an empty string.
         For i = 1 To gintAtoBMAX
-            stri = Trim(CStr(i))
+            stri = CStr(i)
             gstrAtoB(i, 1) = GetSetting("belneDexT", "OPTJID", "strA" & stri, "")
             gstrAtoB(i, 2) = GetSetting("belneDexT", "OPTJID", "strB" & stri, "")
         Next i
@@ -28,7 +28,7 @@ Partial Module MainAndSub
         ' Keys past the saved count are not removed, but loading reads only up to AtoBMAX, so they
         ' are ignored.
         For i = 1 To gintAtoBMAX
-            stri = Trim(CStr(i))
+            stri = CStr(i)
             ' A Nothing entry writes nothing and leaves any value stored earlier under that key.
             If Not gstrAtoB(i, 1) Is Nothing Then
                 SaveSetting("belneDexT", "OPTJID", "strA" & stri, gstrAtoB(i, 1))

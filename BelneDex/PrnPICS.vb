@@ -757,7 +757,7 @@ Public Class PrnPICS
         If Not sFin Then Exit Sub
 
         Dim Index As Integer = eventSender.Tag
-        Dim hime As String = Trim(CStr(Index))
+        Dim hime As String = CStr(Index)
 
         iLcnt = CInt(_Check1_0.CheckState) + CInt(_Check1_1.CheckState) + CInt(_Check1_2.CheckState) + CInt(_Check1_3.CheckState)
         ' At least one item must stay checked. Re-checking the sender raises this handler again

@@ -182,10 +182,10 @@ Partial Public Class PrnSet
         
         '概況書の設定
         '1行の印刷行数
-        TextLetter.Text = Trim(CStr(gintLetters))
+        TextLetter.Text = CStr(gintLetters)
         '契約種別のオプション
         OptionKei(gintPrintKei).Checked = True
-        TextKeiMulti.Text = Trim(CStr(gintPrintKeiMulti))
+        TextKeiMulti.Text = CStr(gintPrintKeiMulti)
         CheckKeiN.CheckState = gintPrintKeiN
         CheckKeiL.CheckState = gintPrintKeiL
         
@@ -370,7 +370,7 @@ Partial Public Class PrnSet
             Call subSetPrinterReg()
             ' This stores the profile number in the USER section before subGetReg(1) loads the
             ' selected profile.
-            gstrPrtReg = Trim(CStr(b))
+            gstrPrtReg = CStr(b)
             SaveSetting("belneDexT", "USER", "gstrPrtReg", gstrPrtReg)
             Call subGetReg(1)
             optSenakuPrn1(gintPrnBANGO).Checked = True
@@ -582,7 +582,7 @@ Partial Public Class PrnSet
 			Call TextLetter_Leave(TextLetter, New System.EventArgs())
 			KeyAscii = 0
 		ElseIf KeyAscii = 27 Then 
-			TextLetter.Text = Trim(CStr(gintLetters))
+			TextLetter.Text = CStr(gintLetters)
 		End If
 		eventArgs.KeyChar = Chr(KeyAscii)
 		If KeyAscii = 0 Then

@@ -577,7 +577,7 @@ Partial Public Class PrnSet1
 			' Save before gstrCSVReg changes, so the current values go to the profile being left.
 			Call subSetPrinterReg()
 
-			gstrCSVReg = Trim(CStr(Index))
+			gstrCSVReg = CStr(Index)
 
 			SaveSetting("belneDexT", "USER", "gstrCSVReg", gstrCSVReg)
 

@@ -218,7 +218,7 @@ Partial Public Class PrnSet3
                     ' ここまで
                     For Index = 1 To 21
                         If prin.gintGakujiOpt(Index).FLG = 1 Then
-                            txtSenPrin(Index).Text = Trim(CStr(prin.gintGakujiOpt(Index).iJUN))
+                            txtSenPrin(Index).Text = CStr(prin.gintGakujiOpt(Index).iJUN)
                             chkSenPrn2(Index).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
                             txtSenPrin(Index).Text = ""
@@ -270,7 +270,7 @@ Partial Public Class PrnSet3
 
                     For Index = 1 To 21
                         If prin.gintGakujiOpt(Index).FLG = 1 Then
-                            txtSenPrin(Index).Text = Trim(CStr(prin.gintGakujiOpt(Index).iJUN))
+                            txtSenPrin(Index).Text = CStr(prin.gintGakujiOpt(Index).iJUN)
                             chkSenPrn2(Index).CheckState = System.Windows.Forms.CheckState.Checked
                         Else
                             txtSenPrin(Index).Text = ""
@@ -353,7 +353,7 @@ Partial Public Class PrnSet3
 		Me.Enabled = False
 		For Index = 1 To 21
 			If prin.gintGakujiOpt(Index).FLG = 1 Then
-				txtSenPrin(Index).Text = Trim(CStr(prin.gintGakujiOpt(Index).iJUN))
+				txtSenPrin(Index).Text = CStr(prin.gintGakujiOpt(Index).iJUN)
                 chkSenPrn2(Index).CheckState = System.Windows.Forms.CheckState.Checked
 			Else
 				txtSenPrin(Index).Text = ""
@@ -381,7 +381,7 @@ Partial Public Class PrnSet3
 		For i = 1 To 21
 			' Positions 1 to 21 are stored with their index as the key, and unchecked items store
 			' 0.
-			Call SaveSetting(gconstRegName, "GAKUJI" & MainAndSub.gstrCSVReg, Trim(CStr(i)), Trim(CStr(prin.gintGakujiOpt(i).iJUN)))
+			Call SaveSetting(gconstRegName, "GAKUJI" & MainAndSub.gstrCSVReg, CStr(i), CStr(prin.gintGakujiOpt(i).iJUN))
 		Next i
 		Call SaveSetting(gconstRegName, "GAKUJI" & MainAndSub.gstrCSVReg, "RENZOKU", CStr(prin.gintGakujiOpt(0).FLG))
 	End Sub

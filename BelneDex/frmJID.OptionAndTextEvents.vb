@@ -121,7 +121,7 @@ Partial Public Class frmJID
         Optss(Index).Checked = True
         ' senLetters is one value shared by all six boxes, so any box shows the last accepted
         ' count, not the count saved for that index.
-        TextLetter(Index).Text = Trim(CStr(senLetters))
+        TextLetter(Index).Text = CStr(senLetters)
 
     End Sub
     '****
@@ -137,7 +137,7 @@ Partial Public Class frmJID
             Optss(Index).Focus()
         ElseIf KeyAscii = System.Windows.Forms.Keys.Escape Then
             ' Escape restores the last accepted count without swallowing the key.
-            TextLetter(Index).Text = Trim(CStr(senLetters))
+            TextLetter(Index).Text = CStr(senLetters)
         End If
         eventArgs.KeyChar = Chr(KeyAscii)
         If KeyAscii = 0 Then eventArgs.Handled = True

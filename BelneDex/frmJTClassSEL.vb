@@ -57,7 +57,7 @@ Partial Public Class frmJTClassSEL
         MaxLtime = 1
         For i = 1 To gintLesson
             If WKintPrnOptLesson(i).iNum > 0 Then
-                LblTeach.Text = LblTeach.Text & Trim(Lesson(WKintPrnOptLesson(i).iNum).strName) & "(" & Trim(CStr(gintKTANI(WKintPrnOptLesson(i).iNum))) & ")"
+                LblTeach.Text = LblTeach.Text & Trim(Lesson(WKintPrnOptLesson(i).iNum).strName) & "(" & CStr(gintKTANI(WKintPrnOptLesson(i).iNum)) & ")"
                 ' The slot whose index equals the count in slot 0 gets no separator. This marks
                 ' the last entry only while the selected lessons fill slots 1..count.
                 If Not (i = WKintPrnOptLesson(0).iNum) Then LblTeach.Text = LblTeach.Text + "、"

@@ -111,7 +111,7 @@ Partial Public Class frmObiOption
 			If gintObiFH(i) = 0 Then
 				Text4(i).Text = ""
 			Else
-				Text4(i).Text = Trim(CStr(gintObiFH(i)))
+				Text4(i).Text = CStr(gintObiFH(i))
 			End If
 			Text5(i).Text = gstrObiFL(i)
 		Next i
@@ -283,7 +283,7 @@ EventExitSub:
             gintObiFD(Index) = 0
             ' Each field is written to the settings as soon as it passes, under section OBI with
             ' keys FD1 to FD6.
-            SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(gintObiFD(Index)))
+            SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(gintObiFD(Index)))
         Else
             ' Only the first character is kept, so an entry like 月曜 is stored as 月 (1). The
             ' numbers 1 to 7 follow the order 月火水木金土日.
@@ -291,25 +291,25 @@ EventExitSub:
             Select Case eventSender.Text
                 Case "月"
                     gintObiFD(Index) = 1
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(1))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(1))
                 Case "火"
                     gintObiFD(Index) = 2
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(2))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(2))
                 Case "水"
                     gintObiFD(Index) = 3
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(3))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(3))
                 Case "木"
                     gintObiFD(Index) = 4
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(4))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(4))
                 Case "金"
                     gintObiFD(Index) = 5
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(5))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(5))
                 Case "土"
                     gintObiFD(Index) = 6
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(6))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(6))
                 Case "日"
                     gintObiFD(Index) = 7
-                    SaveSetting("belneDexT", "OBI", "FD" & Trim(CStr(Index)), CStr(7))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(7))
                 Case Else
                     MsgBox("曜日を漢字で指定してください（月火水木金土日）。削除するときは空白を入力します")
                     eventSender.Focus()
@@ -355,7 +355,7 @@ EventExitSub:
 
         If Trim(eventSender.Text) = "" Then
             gintObiFH(Index) = 0
-            SaveSetting("belneDexT", "OBI", "FH" & Trim(CStr(Index)), CStr(gintObiFH(Index)))
+            SaveSetting("belneDexT", "OBI", "FH" & CStr(Index), CStr(gintObiFH(Index)))
         Else
             eventSender.Text = StrConv(eventSender.Text, VbStrConv.Narrow)
             If IsNumeric(eventSender.Text) = True Then
@@ -363,7 +363,7 @@ EventExitSub:
                 ' earlier are not checked again here.
                 If Val(eventSender.Text) > 0 And Val(eventSender.Text) <= gintObiHour Then
                     gintObiFH(Index) = eventSender.Text
-                    SaveSetting("belneDexT", "OBI", "FH" & Trim(CStr(Index)), CStr(gintObiFH(Index)))
+                    SaveSetting("belneDexT", "OBI", "FH" & CStr(Index), CStr(gintObiFH(Index)))
                 Else
                     MsgBox("時間割の時限は、時間割の範囲内で指定してください")
                     eventSender.Focus()
@@ -417,7 +417,7 @@ EventExitSub:
         ' Any text is accepted here. Only surrounding spaces are removed before it is saved under
         ' FJ1 to FJ6.
         gstrObiFL(Index) = Trim(eventSender.Text)
-        SaveSetting("belneDexT", "OBI", "FJ" & Trim(CStr(Index)), gstrObiFL(Index))
+        SaveSetting("belneDexT", "OBI", "FJ" & CStr(Index), gstrObiFL(Index))
     End Sub
 	Private Sub Text6_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles _Text6_1.KeyPress, _Text6_2.KeyPress
         Dim KeyAscii As Short = Asc(eventArgs.KeyChar)
@@ -445,31 +445,31 @@ EventExitSub:
 		FlgErr = 0
 		If Trim(eventSender.Text) = "" Then
 			gintObiGD(Index) = 0
-			SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(gintObiGD(Index)))
+			SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(gintObiGD(Index)))
 		Else
 			eventSender.Text = VB.Left(eventSender.Text, 1)
 			Select Case eventSender.Text
 				Case "月"
 					gintObiGD(Index) = 1
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(1))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(1))
 				Case "火"
 					gintObiGD(Index) = 2
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(2))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(2))
 				Case "水"
 					gintObiGD(Index) = 3
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(3))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(3))
 				Case "木"
 					gintObiGD(Index) = 4
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(4))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(4))
 				Case "金"
 					gintObiGD(Index) = 5
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(5))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(5))
 				Case "土"
 					gintObiGD(Index) = 6
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(6))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(6))
 				Case "日"
 					gintObiGD(Index) = 7
-					SaveSetting("belneDexT", "OBI", "GD" & Trim(CStr(Index)), CStr(7))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(7))
 				Case Else
 					MsgBox("曜日を漢字で指定してください（月火水木金土日）。削除するときは空白を入力します")
 					eventSender.Focus()
@@ -508,6 +508,6 @@ EventExitSub:
 		
 		' As with the fixed rows, any text is kept after trimming and saved under GJ1 or GJ2.
 		gstrObiGL(Index) = Trim(eventSender.Text)
-		SaveSetting("belneDexT", "OBI", "GJ" & Trim(CStr(Index)), gstrObiGL(Index))
+		SaveSetting("belneDexT", "OBI", "GJ" & CStr(Index), gstrObiGL(Index))
 	End Sub
 End Class

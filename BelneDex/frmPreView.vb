@@ -308,7 +308,7 @@ L3:
             ' This runs while gstrPrtReg still holds the previous choice, before the new index is
             ' stored.
             Call subSetPrinterReg()
-            gstrPrtReg = Trim(CStr(Index))
+            gstrPrtReg = CStr(Index)
             SaveSetting("belneDexT", "USER", "gstrPrtReg", gstrPrtReg)
             If gintPrinter Then
                 Call subGetReg(1)

@@ -310,7 +310,7 @@ Partial Public Class frmTenall2
 		Dim Index As Integer = eventSender.Tag
 		Dim SS As String
 		
-		SS = Trim(CStr(Index))
+		SS = CStr(Index)
 		' CheckState is 0, 1 or 2, so 0 means every box is cleared.
 		iLcnt = _Check1_0.CheckState + _Check1_1.CheckState + _Check1_2.CheckState + _Check1_3.CheckState
 		If iLcnt = 0 Then

@@ -56,7 +56,7 @@ Partial Public Class frmTenall2
 		Next 
 		
 		For sngc = 1 To 4
-			sAA = Trim(CStr(sngc))
+			sAA = CStr(sngc)
 			gstrItiranSettei(sngc) = GetSetting("belneDexT", "SIZE" & sAA, "SetteiName", "")
 			If gstrItiranSettei(sngc) <> "" Then
 				Option2(sngc).Text = gstrItiranSettei(sngc)
@@ -67,7 +67,7 @@ Partial Public Class frmTenall2
 		Option2(iSizeSEL).Enabled = False
 		Option2(iSizeSEL).Checked = True
 		Option2(iSizeSEL).Enabled = True
-		sAA = Trim(CStr(iSizeSEL))
+		sAA = CStr(iSizeSEL)
 		iYOKOFLG = CShort(GetSetting("belneDexT", "SIZE" & sAA, "iYokoFLG", 0))
 		BSFLG = GetSetting("belneDexT", "SIZE" & sAA, "BSFLG", True)
 		

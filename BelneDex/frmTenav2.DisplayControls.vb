@@ -257,7 +257,7 @@ End Sub
 		If SFin = False Then Exit Sub
 
 		Dim Index As Integer = CInt(eventSender.Tag)
-		Dim sIDX As String = Trim(CStr(Index))
+		Dim sIDX As String = CStr(Index)
 
 		' CheckState is 0 when unchecked and 1 when checked, so this counts the ticked boxes.
 		iLcnt = _Check1_0.CheckState + _Check1_1.CheckState + _Check1_2.CheckState + _Check1_3.CheckState

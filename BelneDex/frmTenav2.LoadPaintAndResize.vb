@@ -55,7 +55,7 @@ Partial Public Class frmTenav2
         Me.Visible = False
 
         For II = 1 To 4
-            sAA = Trim(CStr(II))
+            sAA = CStr(II)
             gstrItiranSetteiv2(II) = GetSetting("belneDexT", "v2SIZE" & sAA, "SetteiName", "")
             If gstrItiranSetteiv2(II) <> "" Then
                 Option2(II).Text = gstrItiranSetteiv2(II)
@@ -74,7 +74,7 @@ Partial Public Class frmTenav2
         Option2(iSizeSEL).Enabled = False
         Option2(iSizeSEL).Checked = True
         Option2(iSizeSEL).Enabled = True
-        sAA = Trim(CStr(iSizeSEL))
+        sAA = CStr(iSizeSEL)
 
         iYOKOFLG = CShort(GetSetting("belneDexT", "v2SIZE" & sAA, "iYokoFLG", 0))
         BSFLG = GetSetting("belneDexT", "v2SIZE" & sAA, "BSFLG", True)

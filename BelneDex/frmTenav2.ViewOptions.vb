@@ -108,7 +108,7 @@ Partial Public Class frmTenav2
 			Hbar.Value = Hbar.Minimum
 			Vbar.Value = Vbar.Minimum
 
-			sAA = Trim(CStr(Index))
+			sAA = CStr(Index)
 
 			' The name prompt appears only while the form is visible, so no dialog shows for a
 			' preset that is set while the form is hidden.
@@ -187,7 +187,7 @@ Partial Public Class frmTenav2
 	End Sub
 
 	Private Sub Option2_DblClick(ByRef Index As Integer)
-		sAA = Trim(CStr(Index))
+		sAA = CStr(Index)
 		Dim RtStr As String
 		RtStr = FenteRio.InhInputBox("四文字以下で「ｸﾗｽ用」や「教師用」など分かり易い表示設定名を入力してください", "表示設定名変更", gstrItiranSetteiv2(Index), -1, -1)
 		If Trim(RtStr) <> "" Then

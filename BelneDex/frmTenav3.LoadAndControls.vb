@@ -450,7 +450,7 @@ Partial Public Class frmTenav3
 		If Not sFin Then Exit Sub
 		Dim Index As Integer = eventSender.Tag
 		Dim wIndex As String
-		wIndex = Trim(CStr(Index))
+		wIndex = CStr(Index)
 		iLcnt = CInt(Check1(0).CheckState) + CInt(Check1(1).CheckState) + CInt(Check1(2).CheckState) + CInt(Check1(3).CheckState)
 		If iLcnt = 0 Then
 			MsgBox("どれかひとつにチェックをつける必要があります", MsgBoxStyle.Information, "表示項目の選択")

@@ -1167,7 +1167,7 @@ Partial Public Class frmsinki
 
 						w0 = w2 * (i - 1&) + w3 + 1
 						h0 = h2 * (j - 1&) + h3
-						If gintobiNum(i, j) > 0 Then PSTRMaker(w0, h0, Picture1.Font, Picture1.ForeColor, g, Trim(CStr(gintobiNum(i, j))))
+						If gintobiNum(i, j) > 0 Then PSTRMaker(w0, h0, Picture1.Font, Picture1.ForeColor, g, CStr(gintobiNum(i, j)))
 
 					End If
 				Next j
