@@ -295,19 +295,19 @@ Public Class FrmAssistAI
         'グリッドの設定
         grdNokori(1, 0).Value = "授業ID"
         ' Saved column widths are read back, with the given default when no setting exists.
-        grdNokori.Columns(1).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd1", CStr(65)))
+        grdNokori.Columns(1).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd1", "65"))
         grdNokori(2, 0).Value = "種別"
-        grdNokori.Columns(2).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd2", CStr(30)))
+        grdNokori.Columns(2).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd2", "30"))
         grdNokori(3, 0).Value = "連単"
-        grdNokori.Columns(3).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd3", CStr(30)))
+        grdNokori.Columns(3).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd3", "30"))
         grdNokori(4, 0).Value = "クラス"
-        grdNokori.Columns(4).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd4", CStr(60)))
+        grdNokori.Columns(4).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd4", "60"))
         grdNokori(5, 0).Value = "教室"
-        grdNokori.Columns(5).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd5", CStr(60)))
+        grdNokori.Columns(5).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd5", "60"))
         grdNokori(6, 0).Value = "科目"
-        grdNokori.Columns(6).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd6", CStr(60)))
+        grdNokori.Columns(6).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd6", "60"))
         grdNokori(7, 0).Value = "先生"
-        grdNokori.Columns(7).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd7", CStr(60)))
+        grdNokori.Columns(7).Width = CInt(GetSetting("belneDexT", "AssistGRD", "grd7", "60"))
         grdNokori(8, 0).Value = ""
         grdNokori.Columns(8).Visible = False
 

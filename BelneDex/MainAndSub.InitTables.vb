@@ -390,18 +390,18 @@ Partial Module MainAndSub
         ' GetSetting reads the current user's VB and VBA Program Settings key. A missing value
         ' returns the given default, "0" here, and Option Strict Off converts the string to the
         ' variable's type.
-        ViewXpC = GetSetting("belneDexT", "SIZE", "ViewXpC", CStr(0))   '表示開始座標
-        ViewXFC = GetSetting("belneDexT", "SIZE", "ViewXFC", CStr(0))   '表示相似値幅
-        ViewXpC2 = GetSetting("belneDexT", "SIZE", "ViewXpC2", CStr(0)) '表示開始座標
-        ViewXFC2 = GetSetting("belneDexT", "SIZE", "ViewXFC2", CStr(0)) '表示相似値幅
-        ViewXpR = GetSetting("belneDexT", "SIZE", "ViewXpR", CStr(0))   '表示開始座標
-        ViewXFR = GetSetting("belneDexT", "SIZE", "ViewXFR", CStr(0))   '表示相似値幅
-        ViewXpL = GetSetting("belneDexT", "SIZE", "ViewXpL", CStr(0))   '表示開始座標.
-        ViewXFL = GetSetting("belneDexT", "SIZE", "ViewXFL", CStr(0))   '表示相似値幅
-        ViewXpT = GetSetting("belneDexT", "SIZE", "ViewXpT", CStr(0))   '表示開始座標
-        ViewXFT = GetSetting("belneDexT", "SIZE", "ViewXFT", CStr(0))   '表示相似値幅
-        ViewXpT2 = GetSetting("belneDexT", "SIZE", "ViewXpT2", CStr(0)) '表示開始座標
-        ViewXFT2 = GetSetting("belneDexT", "SIZE", "ViewXFT2", CStr(0)) '表示相似値幅
+        ViewXpC = GetSetting("belneDexT", "SIZE", "ViewXpC", "0")   '表示開始座標
+        ViewXFC = GetSetting("belneDexT", "SIZE", "ViewXFC", "0")   '表示相似値幅
+        ViewXpC2 = GetSetting("belneDexT", "SIZE", "ViewXpC2", "0") '表示開始座標
+        ViewXFC2 = GetSetting("belneDexT", "SIZE", "ViewXFC2", "0") '表示相似値幅
+        ViewXpR = GetSetting("belneDexT", "SIZE", "ViewXpR", "0")   '表示開始座標
+        ViewXFR = GetSetting("belneDexT", "SIZE", "ViewXFR", "0")   '表示相似値幅
+        ViewXpL = GetSetting("belneDexT", "SIZE", "ViewXpL", "0")   '表示開始座標.
+        ViewXFL = GetSetting("belneDexT", "SIZE", "ViewXFL", "0")   '表示相似値幅
+        ViewXpT = GetSetting("belneDexT", "SIZE", "ViewXpT", "0")   '表示開始座標
+        ViewXFT = GetSetting("belneDexT", "SIZE", "ViewXFT", "0")   '表示相似値幅
+        ViewXpT2 = GetSetting("belneDexT", "SIZE", "ViewXpT2", "0") '表示開始座標
+        ViewXFT2 = GetSetting("belneDexT", "SIZE", "ViewXFT2", "0") '表示相似値幅
 
         ' The default is ViewXFT, so this read must follow the one for ViewXFT. A 0 is replaced
         ' from ViewXFT and saved. For example, ViewXFT = 1200 makes ViewXFT3 1200 on this and
@@ -413,8 +413,8 @@ Partial Module MainAndSub
             SaveSetting("belneDexT", "SIZE", "ViewXFT3", ViewXFT)   '表示相似値幅
         End If
 
-        ViewXpTK = GetSetting("belneDexT", "SIZE", "ViewXpTK", CStr(0))  'Kihon表示開始座標
-        ViewXFTK = GetSetting("belneDexT", "SIZE", "ViewXFTK", CStr(0))  'Kihon表示相似値幅
+        ViewXpTK = GetSetting("belneDexT", "SIZE", "ViewXpTK", "0")  'Kihon表示開始座標
+        ViewXFTK = GetSetting("belneDexT", "SIZE", "ViewXFTK", "0")  'Kihon表示相似値幅
 
         ' The registry key names are crossed here. Key "ViewXpTV3" feeds ViewXpTV and key
         ' "ViewXpTV" feeds ViewXpT3V. Key "ViewXFTV3" feeds ViewXFTV and key "ViewXFTV" feeds
@@ -440,25 +440,25 @@ Partial Module MainAndSub
             SaveSetting("belneDexT", "SIZE", "ViewXpTV", gintDay * 200)
         End If
 
-        ViewXFT3V = GetSetting("belneDexT", "SIZE", "ViewXFTV", CStr(0))
-        ViewXpV = GetSetting("belneDexT", "SIZE", "ViewXpV", CStr(0))   's表示開始座標
-        ViewXFV = GetSetting("belneDexT", "SIZE", "ViewXFV", CStr(0))   's表示相似値幅
-        ViewXpVT = GetSetting("belneDexT", "SIZE", "ViewXpVT", CStr(0)) 'vt表示開始座標
-        ViewXFVT = GetSetting("belneDexT", "SIZE", "ViewXFVT", CStr(0)) 'vt表示相似値幅
-        ViewXpS = GetSetting("belneDexT", "SIZE", "ViewXpS", CStr(0))   's表示開始座標
-        ViewXFS = GetSetting("belneDexT", "SIZE", "ViewXFS", CStr(0))   's表示相似値幅
-        ViewYpC = GetSetting("belneDexT", "SIZE", "ViewYpC", CStr(0))   '表示開始座標
-        ViewYFC = GetSetting("belneDexT", "SIZE", "ViewYFC", CStr(0))   '表示相似値幅
-        ViewYpC2 = GetSetting("belneDexT", "SIZE", "ViewYpC2", CStr(0)) '表示開始座標
-        ViewYFC2 = GetSetting("belneDexT", "SIZE", "ViewYFC2", CStr(0)) '表示相似値幅
-        ViewYpR = GetSetting("belneDexT", "SIZE", "ViewYpR", CStr(0))   '表示開始座標
-        ViewYFR = GetSetting("belneDexT", "SIZE", "ViewYFR", CStr(0))   '表示相似値幅
-        ViewYpL = GetSetting("belneDexT", "SIZE", "ViewYpL", CStr(0))   'L表示開始座標
-        ViewYFL = GetSetting("belneDexT", "SIZE", "ViewYFL", CStr(0))   'L表示相似値幅
-        ViewYpT = GetSetting("belneDexT", "SIZE", "ViewYpT", CStr(0))   'T表示開始座標
-        ViewYFT = GetSetting("belneDexT", "SIZE", "ViewYFT", CStr(0))   'T表示相似値幅
-        ViewYpT2 = GetSetting("belneDexT", "SIZE", "ViewYpT2", CStr(0)) '表示開始座標
-        ViewYFT2 = GetSetting("belneDexT", "SIZE", "ViewYFT2", CStr(0)) '表示相似値幅
+        ViewXFT3V = GetSetting("belneDexT", "SIZE", "ViewXFTV", "0")
+        ViewXpV = GetSetting("belneDexT", "SIZE", "ViewXpV", "0")   's表示開始座標
+        ViewXFV = GetSetting("belneDexT", "SIZE", "ViewXFV", "0")   's表示相似値幅
+        ViewXpVT = GetSetting("belneDexT", "SIZE", "ViewXpVT", "0") 'vt表示開始座標
+        ViewXFVT = GetSetting("belneDexT", "SIZE", "ViewXFVT", "0") 'vt表示相似値幅
+        ViewXpS = GetSetting("belneDexT", "SIZE", "ViewXpS", "0")   's表示開始座標
+        ViewXFS = GetSetting("belneDexT", "SIZE", "ViewXFS", "0")   's表示相似値幅
+        ViewYpC = GetSetting("belneDexT", "SIZE", "ViewYpC", "0")   '表示開始座標
+        ViewYFC = GetSetting("belneDexT", "SIZE", "ViewYFC", "0")   '表示相似値幅
+        ViewYpC2 = GetSetting("belneDexT", "SIZE", "ViewYpC2", "0") '表示開始座標
+        ViewYFC2 = GetSetting("belneDexT", "SIZE", "ViewYFC2", "0") '表示相似値幅
+        ViewYpR = GetSetting("belneDexT", "SIZE", "ViewYpR", "0")   '表示開始座標
+        ViewYFR = GetSetting("belneDexT", "SIZE", "ViewYFR", "0")   '表示相似値幅
+        ViewYpL = GetSetting("belneDexT", "SIZE", "ViewYpL", "0")   'L表示開始座標
+        ViewYFL = GetSetting("belneDexT", "SIZE", "ViewYFL", "0")   'L表示相似値幅
+        ViewYpT = GetSetting("belneDexT", "SIZE", "ViewYpT", "0")   'T表示開始座標
+        ViewYFT = GetSetting("belneDexT", "SIZE", "ViewYFT", "0")   'T表示相似値幅
+        ViewYpT2 = GetSetting("belneDexT", "SIZE", "ViewYpT2", "0") '表示開始座標
+        ViewYFT2 = GetSetting("belneDexT", "SIZE", "ViewYFT2", "0") '表示相似値幅
 
         ' This follows the same rule as ViewXFT3: the T3 values fall back to the T values read
         ' just above and are saved when 0.
@@ -474,10 +474,10 @@ Partial Module MainAndSub
             SaveSetting("belneDexT", "SIZE", "ViewYFT3", ViewYFT)
         End If
 
-        ViewYpTK = GetSetting("belneDexT", "SIZE", "ViewYpTK", CStr(0))  '表示開始座標
-        ViewYFTK = GetSetting("belneDexT", "SIZE", "ViewYFTK", CStr(0))  '表示相似値幅
-        ViewYpTV = GetSetting("belneDexT", "SIZE", "ViewYpTV", CStr(0))  '表示開始座標
-        ViewYFTV = GetSetting("belneDexT", "SIZE", "ViewYFTV", CStr(0))  '表示相似値幅
+        ViewYpTK = GetSetting("belneDexT", "SIZE", "ViewYpTK", "0")  '表示開始座標
+        ViewYFTK = GetSetting("belneDexT", "SIZE", "ViewYFTK", "0")  '表示相似値幅
+        ViewYpTV = GetSetting("belneDexT", "SIZE", "ViewYpTV", "0")  '表示開始座標
+        ViewYFTV = GetSetting("belneDexT", "SIZE", "ViewYFTV", "0")  '表示相似値幅
 
         ' The defaults come from ViewYpTV and ViewYFTV, so these reads must stay after those. Here
         ' the key names match the variable names.
@@ -493,24 +493,24 @@ Partial Module MainAndSub
             SaveSetting("belneDexT", "SIZE", "ViewYFT3V", ViewYFTV)
         End If
 
-        ViewYpV = GetSetting("belneDexT", "SIZE", "ViewYpV", CStr(0))   '表示開始座標
-        ViewYFV = GetSetting("belneDexT", "SIZE", "ViewYFV", CStr(0))   '表示相似値幅
-        ViewYpVT = GetSetting("belneDexT", "SIZE", "ViewYpVT", CStr(0)) '表示開始座標
-        ViewYFVT = GetSetting("belneDexT", "SIZE", "ViewYFVT", CStr(0)) '表示相似値幅
-        ViewYpS = GetSetting("belneDexT", "SIZE", "ViewYpS", CStr(0))   'L表示開始座標
-        ViewYFS = GetSetting("belneDexT", "SIZE", "ViewYFS", CStr(0))   'L表示相似値幅
+        ViewYpV = GetSetting("belneDexT", "SIZE", "ViewYpV", "0")   '表示開始座標
+        ViewYFV = GetSetting("belneDexT", "SIZE", "ViewYFV", "0")   '表示相似値幅
+        ViewYpVT = GetSetting("belneDexT", "SIZE", "ViewYpVT", "0") '表示開始座標
+        ViewYFVT = GetSetting("belneDexT", "SIZE", "ViewYFVT", "0") '表示相似値幅
+        ViewYpS = GetSetting("belneDexT", "SIZE", "ViewYpS", "0")   'L表示開始座標
+        ViewYFS = GetSetting("belneDexT", "SIZE", "ViewYFS", "0")   'L表示相似値幅
 
         ' When unset, the print area defaults to 3980 × 2720.
-        ViewSXPic = GetSetting("belneDexT", "SIZE", "ViewSXPic", CStr(3980))   '印刷表示長
-        ViewSYPic = GetSetting("belneDexT", "SIZE", "ViewSYPic", CStr(2720))   '印刷表示高さ
+        ViewSXPic = GetSetting("belneDexT", "SIZE", "ViewSXPic", "3980")   '印刷表示長
+        ViewSYPic = GetSetting("belneDexT", "SIZE", "ViewSYPic", "2720")   '印刷表示高さ
 
-        ViewNFont = GetSetting("belneDexT", "SIZE", "ViewNFont", CStr(6))
+        ViewNFont = GetSetting("belneDexT", "SIZE", "ViewNFont", "6")
 
-        SViewFLG = GetSetting("belneDexT", "OPTION", "SVIEWFLG", CStr(0))
+        SViewFLG = GetSetting("belneDexT", "OPTION", "SVIEWFLG", "0")
 
         ' Both font ratios default to 10 when absent.
-        gintFontRatio = GetSetting("belneDexT", "SIZE", "FontRatio", CStr(10))
-        gintFontRatiov2 = GetSetting("belneDexT", "SIZE", "FontRatiov2", CStr(10))
+        gintFontRatio = GetSetting("belneDexT", "SIZE", "FontRatio", "10")
+        gintFontRatiov2 = GetSetting("belneDexT", "SIZE", "FontRatiov2", "10")
 
         ' The toolbar text flags always start at 0, unlike the RyakFLG values below, which come
         ' from the registry.
@@ -519,10 +519,10 @@ Partial Module MainAndSub
         MojFLGL = 0         'ツールバー文字表示フラグ
         MojFLGT = 0         'ツールバー文字表示フラグ
 
-        RyakFLGC = GetSetting("belneDexT", "SIZE", "RyakFLGC", CStr(0))
-        RyakFLGR = GetSetting("belneDexT", "SIZE", "RyakFLGR", CStr(0))
-        RyakFLGL = GetSetting("belneDexT", "SIZE", "RyakFLGL", CStr(0))
-        RyakFLGT = GetSetting("belneDexT", "SIZE", "RyakFLGT", CStr(0))
+        RyakFLGC = GetSetting("belneDexT", "SIZE", "RyakFLGC", "0")
+        RyakFLGR = GetSetting("belneDexT", "SIZE", "RyakFLGR", "0")
+        RyakFLGL = GetSetting("belneDexT", "SIZE", "RyakFLGL", "0")
+        RyakFLGT = GetSetting("belneDexT", "SIZE", "RyakFLGT", "0")
 
 
         GstrNameOfHelpP = GetSetting("belneDexT", "USER", "NameOfHelp", "")
@@ -594,14 +594,14 @@ Partial Module MainAndSub
         gintGakujiOpt(0).FLG = GetSetting("belneDexT", "GAKUJI" & gstrCSVReg, "RENZOKU", "0")
 
         '印刷のデフォルト設定
-        gintFRAME = GetSetting("belneDexT", "Print" & gstrPrtReg, "FRAME", CStr(0))
-        gintSenflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Senflg", CStr(0))
-        gintSenClsflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenClsflg", CStr(0))
+        gintFRAME = GetSetting("belneDexT", "Print" & gstrPrtReg, "FRAME", "0")
+        gintSenflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Senflg", "0")
+        gintSenClsflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenClsflg", "0")
 
         ' When unset, the band starts at 1 and covers 5 days and 6 hours.
-        gintObiStart = GetSetting("belneDexT", "OBI", "Start", CStr(1))
-        gintObiDay = GetSetting("belneDexT", "OBI", "Day", CStr(5))
-        gintObiHour = GetSetting("belneDexT", "OBI", "Hour", CStr(6))
+        gintObiStart = GetSetting("belneDexT", "OBI", "Start", "1")
+        gintObiDay = GetSetting("belneDexT", "OBI", "Day", "5")
+        gintObiHour = GetSetting("belneDexT", "OBI", "Hour", "6")
 
         ' Cells of gintKihon.iNM above zero are numbered 1, 2, 3… in day-then-hour order, and
         ' gintObiMax ends as their count. For example, with 2 days × 3 hours and rows
@@ -621,37 +621,37 @@ Partial Module MainAndSub
         '====================================================
         'ver.19.04.02
         '印刷のデフォルト設定
-        gintObiFD(1) = GetSetting("belneDexT", "OBI", "FD1", CStr(0))
-        gintObiFH(1) = GetSetting("belneDexT", "OBI", "FH1", CStr(0))
+        gintObiFD(1) = GetSetting("belneDexT", "OBI", "FD1", "0")
+        gintObiFH(1) = GetSetting("belneDexT", "OBI", "FH1", "0")
         gstrObiFL(1) = GetSetting("belneDexT", "OBI", "FJ1", "")
-        gintObiFD(2) = GetSetting("belneDexT", "OBI", "FD2", CStr(0))
-        gintObiFH(2) = GetSetting("belneDexT", "OBI", "FH2", CStr(0))
+        gintObiFD(2) = GetSetting("belneDexT", "OBI", "FD2", "0")
+        gintObiFH(2) = GetSetting("belneDexT", "OBI", "FH2", "0")
         gstrObiFL(2) = GetSetting("belneDexT", "OBI", "FJ2", "")
-        gintObiFD(3) = GetSetting("belneDexT", "OBI", "FD3", CStr(0))
-        gintObiFH(3) = GetSetting("belneDexT", "OBI", "FH3", CStr(0))
+        gintObiFD(3) = GetSetting("belneDexT", "OBI", "FD3", "0")
+        gintObiFH(3) = GetSetting("belneDexT", "OBI", "FH3", "0")
         gstrObiFL(3) = GetSetting("belneDexT", "OBI", "FJ3", "")
-        gintObiFD(4) = GetSetting("belneDexT", "OBI", "FD4", CStr(0))
-        gintObiFH(4) = GetSetting("belneDexT", "OBI", "FH4", CStr(0))
+        gintObiFD(4) = GetSetting("belneDexT", "OBI", "FD4", "0")
+        gintObiFH(4) = GetSetting("belneDexT", "OBI", "FH4", "0")
         gstrObiFL(4) = GetSetting("belneDexT", "OBI", "FJ4", "")
-        gintObiFD(5) = GetSetting("belneDexT", "OBI", "FD5", CStr(0))
-        gintObiFH(5) = GetSetting("belneDexT", "OBI", "FH5", CStr(0))
+        gintObiFD(5) = GetSetting("belneDexT", "OBI", "FD5", "0")
+        gintObiFH(5) = GetSetting("belneDexT", "OBI", "FH5", "0")
         gstrObiFL(5) = GetSetting("belneDexT", "OBI", "FJ5", "")
-        gintObiFD(6) = GetSetting("belneDexT", "OBI", "FD6", CStr(0))
-        gintObiFH(6) = GetSetting("belneDexT", "OBI", "FH6", CStr(0))
+        gintObiFD(6) = GetSetting("belneDexT", "OBI", "FD6", "0")
+        gintObiFH(6) = GetSetting("belneDexT", "OBI", "FH6", "0")
         gstrObiFL(6) = GetSetting("belneDexT", "OBI", "FJ6", "")
 
         ' The G slots 1 to 6 have only a day and a label, with no hour.
-        gintObiGD(1) = GetSetting("belneDexT", "OBI", "GD1", CStr(0))
+        gintObiGD(1) = GetSetting("belneDexT", "OBI", "GD1", "0")
         gstrObiGL(1) = GetSetting("belneDexT", "OBI", "GJ1", "")
-        gintObiGD(2) = GetSetting("belneDexT", "OBI", "GD2", CStr(0))
+        gintObiGD(2) = GetSetting("belneDexT", "OBI", "GD2", "0")
         gstrObiGL(2) = GetSetting("belneDexT", "OBI", "GJ2", "")
-        gintObiGD(3) = GetSetting("belneDexT", "OBI", "GD3", CStr(0))
+        gintObiGD(3) = GetSetting("belneDexT", "OBI", "GD3", "0")
         gstrObiGL(3) = GetSetting("belneDexT", "OBI", "GJ3", "")
-        gintObiGD(4) = GetSetting("belneDexT", "OBI", "GD4", CStr(0))
+        gintObiGD(4) = GetSetting("belneDexT", "OBI", "GD4", "0")
         gstrObiGL(4) = GetSetting("belneDexT", "OBI", "GJ4", "")
-        gintObiGD(5) = GetSetting("belneDexT", "OBI", "GD5", CStr(0))
+        gintObiGD(5) = GetSetting("belneDexT", "OBI", "GD5", "0")
         gstrObiGL(5) = GetSetting("belneDexT", "OBI", "GJ5", "")
-        gintObiGD(6) = GetSetting("belneDexT", "OBI", "GD6", CStr(0))
+        gintObiGD(6) = GetSetting("belneDexT", "OBI", "GD6", "0")
         gstrObiGL(6) = GetSetting("belneDexT", "OBI", "GJ6", "")
 
         'カーソルを定義する

@@ -9,7 +9,7 @@ Partial Module MainAndSub
         Dim stri As String
         ' This is the number of stored replacement pairs. It is 0 when nothing was saved, and then
         ' the loop does not run. It must not exceed the first upper bound of gstrAtoB.
-        gintAtoBMAX = GetSetting("belneDexT", "OPTJID", "AtoBMAX", CStr(0))
+        gintAtoBMAX = GetSetting("belneDexT", "OPTJID", "AtoBMAX", "0")
         ' Clearing first drops pairs left from an earlier load when the stored count is now
         ' smaller.
         Array.Clear(gstrAtoB, 0, gstrAtoB.Length)

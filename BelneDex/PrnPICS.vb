@@ -147,7 +147,7 @@ Public Class PrnPICS
             Panel5_1.Enabled = False
             publishType = 0
             ' Stored at once, and again by SaveRegPrnPics on close.
-            SaveSetting("belneDexT", "BMPPublish", "PublishType", CStr(0))
+            SaveSetting("belneDexT", "BMPPublish", "PublishType", "0")
             Call txtPicVert_TextChanged(txtPicVert, New EventArgs())
             Call txtPicHoriz_TextChanged(txtPicHoriz, New EventArgs())
 
@@ -157,7 +157,7 @@ Public Class PrnPICS
             Call txtXDiff_TextChanged(txtXDiff, New EventArgs())
             Call txtYDiff_TextChanged(txtYDiff, New EventArgs())
             publishType = 1
-            SaveSetting("belneDexT", "BMPPublish", "PublishType", CStr(1))
+            SaveSetting("belneDexT", "BMPPublish", "PublishType", "1")
         End If
     End Sub
 
@@ -616,7 +616,7 @@ Public Class PrnPICS
         wkDayoutMin = 1
         Call sNarabiSET()
 
-        indexofOption1 = CInt(GetSetting("belneDexT", "BMPPublish", "PublishKind", CStr(0)))
+        indexofOption1 = CInt(GetSetting("belneDexT", "BMPPublish", "PublishKind", "0"))
 
         Select Case indexofOption1
             Case 0
@@ -632,18 +632,18 @@ Public Class PrnPICS
         Call SCombSetTCR(CmbOutFrom, indexofOption1, 0)
         Call SCombSetTCR(CmbOutTo, indexofOption1, YMAX - 1)
 
-        publishType = CInt(GetSetting("belneDexT", "BMPPublish", "PublishType", CStr(0)))
-        Ydiff = CSng(GetSetting("belneDexT", "BMPPublish", "Ydiff", CStr(30)))
-        Xdiff = CSng(GetSetting("belneDexT", "BMPPublish", "Xdiff", CStr(30)))
-        txtPicVert.Text = GetSetting("belneDexT", "BMPPublish", "PicHei", CStr(2000))
-        txtPicHoriz.Text = GetSetting("belneDexT", "BMPPublish", "PicWid", CStr(2400))
-        ChkBlue.Checked = (CInt(GetSetting("belneDexT", "BMPPublish", "Blue", CStr(0))) > 0)
+        publishType = CInt(GetSetting("belneDexT", "BMPPublish", "PublishType", "0"))
+        Ydiff = CSng(GetSetting("belneDexT", "BMPPublish", "Ydiff", "30"))
+        Xdiff = CSng(GetSetting("belneDexT", "BMPPublish", "Xdiff", "30"))
+        txtPicVert.Text = GetSetting("belneDexT", "BMPPublish", "PicHei", "2000")
+        txtPicHoriz.Text = GetSetting("belneDexT", "BMPPublish", "PicWid", "2400")
+        ChkBlue.Checked = (CInt(GetSetting("belneDexT", "BMPPublish", "Blue", "0")) > 0)
         chkAntiAliasing.Checked = (CInt(GetSetting("belneDexT", "BMPPublish", "AntiA", CStr(wkintAntiAlias))) > 0)
         chkRedYellow.Checked = (CInt(GetSetting("belneDexT", "BMPPublish", "RedY", CStr(wkintRedYellow))) > 0)
         If GetSetting("belneDexT", "BMPPublish", "DPIValue", "") <> "" Then
             txtDPI.Text = GetSetting("belneDexT", "BMPPublish", "DPIValue", "")
         End If
-        chkDPI.CheckState = CInt(GetSetting("belneDexT", "BMPPublish", "DPIYN", CStr(0)))
+        chkDPI.CheckState = CInt(GetSetting("belneDexT", "BMPPublish", "DPIYN", "0"))
 
         ' Ystart 1 matches CmbOutFrom at index 0.
         Xstart = 1 : Ystart = 1

@@ -1247,16 +1247,16 @@ Partial Public Class frmClassJS
         ' The defaults are 5860 for the width and 900 per column, which is 60 px at ratio 1. A
         ' stored width or height below the minimum falls back to 443 × 352 px. The height default
         ' is the current height, so a missing key leaves it unchanged.
-        Me.Width = CSng(GetSetting("belneDexT", "CSIZE", "MeW", CStr(5860))) / 15 / Define.GSngSysFntHRatio
+        Me.Width = CSng(GetSetting("belneDexT", "CSIZE", "MeW", "5860")) / 15 / Define.GSngSysFntHRatio
         If 15 * Me.Width < 5860 / Define.GSngSysFntHRatio Then Me.Width = 443 / Define.GSngSysFntHRatio
         Me.Height = CSng(GetSetting("belneDexT", "CSIZE", "MeH", CStr(15 * Me.Height))) / 15 / Define.GSngSysFntHRatio
         If 15 * Me.Height < 4000 / Define.GSngSysFntHRatio Then Me.Height = 352 / Define.GSngSysFntHRatio
-        grdJyu.Columns(0).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW00", CStr(900))) / 15 / Define.GSngSysFntHRatio
-        grdJyu.Columns(1).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW01", CStr(900))) / 15 / Define.GSngSysFntHRatio
-        grdJyu.Columns(2).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW02", CStr(900))) / 15 / Define.GSngSysFntHRatio
-        grdJyu.Columns(3).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW03", CStr(900))) / 15 / Define.GSngSysFntHRatio
-        grdJyu.Columns(4).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW04", CStr(900))) / 15 / Define.GSngSysFntHRatio
-        grdJyu.Columns(5).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW05", CStr(900))) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(0).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW00", "900")) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(1).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW01", "900")) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(2).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW02", "900")) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(3).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW03", "900")) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(4).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW04", "900")) / 15 / Define.GSngSysFntHRatio
+        grdJyu.Columns(5).Width = CDbl(GetSetting("belneDexT", "CSIZE", "COLW05", "900")) / 15 / Define.GSngSysFntHRatio
     End Sub
 
     ''' <summary>

@@ -340,7 +340,7 @@ exit_command5:
         Combo1.Enabled = True
         ' The stored size defaults to 10. A value other than 7, 10 or 13 checks no button but is
         ' still used for layout.
-        Define.gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", CStr(10)))
+        Define.gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", "10"))
         Select Case Define.gintFontRatioT
             ' No size button starts checked, so setting Checked raises Option4_CheckedChanged.
             ' That handler saves the size and lays out through frmJTeachDSEL_Paint before the call

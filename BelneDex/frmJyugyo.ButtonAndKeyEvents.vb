@@ -223,7 +223,7 @@ Private Sub sSaveRegJ()
     Call SaveSetting("belneDexT", "JSIZE", "MeW", 15 * (Me.Width * GSngSysFntHRatio))
     Call SaveSetting("belneDexT", "JSIZE", "MeH", 15 * (Me.Height * GSngSysFntHRatio))
     ' Column 0 is always stored as 0.
-    Call SaveSetting("belneDexT", "JSIZE", "COLW00", CStr(0))
+    Call SaveSetting("belneDexT", "JSIZE", "COLW00", "0")
     Call SaveSetting("belneDexT", "JSIZE", "COLW01", CStr(15 * (grdJyu.Columns(1).Width * GSngSysFntHRatio)))
     Call SaveSetting("belneDexT", "JSIZE", "COLW02", CStr(15 * (grdJyu.Columns(2).Width * GSngSysFntHRatio)))
     Call SaveSetting("belneDexT", "JSIZE", "COLW03", CStr(15 * (grdJyu.Columns(3).Width * GSngSysFntHRatio)))
@@ -239,7 +239,7 @@ End Sub
 Private Sub sGetRegJ()
 
     ' 0.0666… is 1/15, so 9000 at ratio 1 restores to 600.
-    Me.Width = 0.06666666666666667 * CSng(GetSetting("belneDexT", "JSIZE", "MeW", CStr(7900))) / GSngSysFntHRatio
+    Me.Width = 0.06666666666666667 * CSng(GetSetting("belneDexT", "JSIZE", "MeW", "7900")) / GSngSysFntHRatio
     If Me.Width < 603 Then Me.Width = 603
     Me.Height = 0.06666666666666667 * CSng(GetSetting("belneDexT", "JSIZE", "MeH", CStr(15 * Me.Height))) / GSngSysFntHRatio
     ' A height under about 267 is reset to 370. Without a stored MeH, the default keeps the
@@ -247,18 +247,18 @@ Private Sub sGetRegJ()
     If 15 * Me.Height < 4000 Then Me.Height = 370
 
 
-    grdJyu.Columns(1).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW01", CStr(980)) / GSngSysFntHRatio
-    grdJyu.Columns(2).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW02", CStr(1080)) / GSngSysFntHRatio
-    grdJyu.Columns(3).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW03", CStr(1080)) / GSngSysFntHRatio
-    grdJyu.Columns(4).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW04", CStr(900)) / GSngSysFntHRatio
-    grdJyu.Columns(5).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW05", CStr(900)) / GSngSysFntHRatio
-    grdJyu.Columns(6).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW06", CStr(560)) / GSngSysFntHRatio
+    grdJyu.Columns(1).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW01", "980") / GSngSysFntHRatio
+    grdJyu.Columns(2).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW02", "1080") / GSngSysFntHRatio
+    grdJyu.Columns(3).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW03", "1080") / GSngSysFntHRatio
+    grdJyu.Columns(4).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW04", "900") / GSngSysFntHRatio
+    grdJyu.Columns(5).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW05", "900") / GSngSysFntHRatio
+    grdJyu.Columns(6).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW06", "560") / GSngSysFntHRatio
     Dim iI As Integer
     For iI = 7 To 38
 
         ' These columns are capped at 22/GSngSysFntHRatio. At ratio 1 the default 330 gives 22,
         ' the width Command12 restores.
-        grdJyu.Columns(iI).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW" & (String.Format("{0:00}", (iI))), CStr(330)) / GSngSysFntHRatio
+        grdJyu.Columns(iI).Width = 0.06666666666666667 * GetSetting("belneDexT", "JSIZE", "COLW" & (String.Format("{0:00}", (iI))), "330") / GSngSysFntHRatio
         If grdJyu.Columns(iI).Width > 22 / GSngSysFntHRatio Then grdJyu.Columns(iI).Width = CInt(22 / GSngSysFntHRatio)
     Next iI
 

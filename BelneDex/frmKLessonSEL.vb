@@ -362,7 +362,7 @@ Public Class frmKLessonSEL
 		ReDim gintSenLesson(gintLesson + 1)
 		
 		comSenPrn1(5).Visible = False
-		gintFontRatioL = CShort(GetSetting("belneDexT", "SIZE", "FontRatioL", CStr(10)))
+		gintFontRatioL = CShort(GetSetting("belneDexT", "SIZE", "FontRatioL", "10"))
 		If gintFontRatioL = 13 Or gintFontRatioL = 10 Or gintFontRatioL = 7 Then
 			Option4(gintFontRatioL).Checked = True
 		End If

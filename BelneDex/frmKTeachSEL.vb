@@ -330,7 +330,7 @@ Public Class frmKTeachSEL
 		Combo3.Enabled = True
 		
 		' A stored size other than 7, 10 or 13 checks no option but is still used in the layout.
-		Define.gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", CStr(10)))
+		Define.gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", "10"))
 		If Define.gintFontRatioT = 13 Or Define.gintFontRatioT = 10 Or Define.gintFontRatioT = 7 Then
 			Option4(Define.gintFontRatioT).Checked = True
 		End If

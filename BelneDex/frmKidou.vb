@@ -101,7 +101,7 @@ Public Class frmKidou
 
             On Error Resume Next
 
-            giRecentNumber = CShort(GetSetting("belneDexT", "Recent", "Num", CStr(0))) ' レジストリから読み込む
+            giRecentNumber = CShort(GetSetting("belneDexT", "Recent", "Num", "0")) ' レジストリから読み込む
 
             If giRecentNumber > 0 Then
                 Combo1.Items.Add("以前の時間割ファイルを指定")

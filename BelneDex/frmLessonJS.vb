@@ -1143,7 +1143,7 @@ Partial Public Class frmLessonJS
         ' Sizes are stored at 15 times the pixel value and divided back here. The width default
         ' 5860 gives about 391 px, and anything stored below 5860 / GSngSysFntHRatio is replaced
         ' by 443 / GSngSysFntHRatio.
-        Me.Width = CSng(VB.GetSetting("belneDexT", "LSIZE", "MeW", CStr(5860))) / 15
+        Me.Width = CSng(VB.GetSetting("belneDexT", "LSIZE", "MeW", "5860")) / 15
         If 15 * Me.Width < 5860 / GSngSysFntHRatio Then Me.Width = CInt(443 / GSngSysFntHRatio)
 
         ' The height default is the current height. Stored values below 4000 / GSngSysFntHRatio
@@ -1152,12 +1152,12 @@ Partial Public Class frmLessonJS
         If 15 * Me.Height < 4000 / GSngSysFntHRatio Then Me.Height = CInt(352 / GSngSysFntHRatio)
 
         ' The column default 900 gives 60 px, the same width Command12 restores.
-        Me.grdJyu.Columns.Item(0).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW00", CStr(900)) / 15
-        Me.grdJyu.Columns.Item(1).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW01", CStr(900)) / 15
-        Me.grdJyu.Columns.Item(2).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW02", CStr(900)) / 15
-        Me.grdJyu.Columns.Item(3).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW03", CStr(900)) / 15
-        Me.grdJyu.Columns.Item(4).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW04", CStr(900)) / 15
-        Me.grdJyu.Columns.Item(5).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW05", CStr(900)) / 15
+        Me.grdJyu.Columns.Item(0).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW00", "900") / 15
+        Me.grdJyu.Columns.Item(1).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW01", "900") / 15
+        Me.grdJyu.Columns.Item(2).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW02", "900") / 15
+        Me.grdJyu.Columns.Item(3).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW03", "900") / 15
+        Me.grdJyu.Columns.Item(4).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW04", "900") / 15
+        Me.grdJyu.Columns.Item(5).Width = VB.GetSetting("belneDexT", "LSIZE", "COLW05", "900") / 15
 
 
     End Sub

@@ -188,7 +188,7 @@ Partial Public Class frmLessonOPTSet
 
         ' The default is 10. A stored value other than 7, 10 or 13 leaves no size checked. The
         ' rows per column that follow are 26, 20 or 14 for 7, 10 or 13.
-        gintFontRatioL = GetSetting("belneDexT", "SIZE", "FontRatioL", CStr(10))
+        gintFontRatioL = GetSetting("belneDexT", "SIZE", "FontRatioL", "10")
 
         Select Case gintFontRatioL
             Case 7

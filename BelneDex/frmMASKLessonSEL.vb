@@ -257,7 +257,7 @@ Partial Public Class frmMASKLessonSEL
 
         ' The default is 10. A stored value other than 7, 10 or 13 checks no option but is still
         ' used for the layout.
-        gintFontRatioL = CShort(GetSetting("belneDexT", "SIZE", "FontRatioL", CStr(10)))
+        gintFontRatioL = CShort(GetSetting("belneDexT", "SIZE", "FontRatioL", "10"))
         Select Case gintFontRatioL
             Case 7
                 _Option4_7.Checked = True

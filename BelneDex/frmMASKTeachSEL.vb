@@ -173,7 +173,7 @@ Public Class frmMASKTeachSEL
         Combo1.Enabled = True
         ' Defaults to 10 when nothing is stored. The same key is written when the size option
         ' changes.
-        gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", CStr(10)))
+        gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", "10"))
         Select Case gintFontRatioT
             Case 7
                 _Option4_7.Checked = True

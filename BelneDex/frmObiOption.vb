@@ -291,25 +291,25 @@ EventExitSub:
             Select Case eventSender.Text
                 Case "月"
                     gintObiFD(Index) = 1
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(1))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "1")
                 Case "火"
                     gintObiFD(Index) = 2
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(2))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "2")
                 Case "水"
                     gintObiFD(Index) = 3
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(3))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "3")
                 Case "木"
                     gintObiFD(Index) = 4
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(4))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "4")
                 Case "金"
                     gintObiFD(Index) = 5
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(5))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "5")
                 Case "土"
                     gintObiFD(Index) = 6
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(6))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "6")
                 Case "日"
                     gintObiFD(Index) = 7
-                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), CStr(7))
+                    SaveSetting("belneDexT", "OBI", "FD" & CStr(Index), "7")
                 Case Else
                     MsgBox("曜日を漢字で指定してください（月火水木金土日）。削除するときは空白を入力します")
                     eventSender.Focus()
@@ -451,25 +451,25 @@ EventExitSub:
 			Select Case eventSender.Text
 				Case "月"
 					gintObiGD(Index) = 1
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(1))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "1")
 				Case "火"
 					gintObiGD(Index) = 2
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(2))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "2")
 				Case "水"
 					gintObiGD(Index) = 3
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(3))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "3")
 				Case "木"
 					gintObiGD(Index) = 4
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(4))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "4")
 				Case "金"
 					gintObiGD(Index) = 5
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(5))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "5")
 				Case "土"
 					gintObiGD(Index) = 6
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(6))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "6")
 				Case "日"
 					gintObiGD(Index) = 7
-					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), CStr(7))
+					SaveSetting("belneDexT", "OBI", "GD" & CStr(Index), "7")
 				Case Else
 					MsgBox("曜日を漢字で指定してください（月火水木金土日）。削除するときは空白を入力します")
 					eventSender.Focus()

@@ -235,7 +235,7 @@ Partial Public Class frmSChoicee
         Combo1.Enabled = True
         '-----------------------------------------
         'UPGRADE_WARNING: GetSetting は新しい動作を持っています。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="9B7D5ADD-D8FE-4819-A36C-6DEDAF088CC7"' をクリックしてください。
-        gintFontRatioS = CShort(GetSetting("belneDexT", "SIZE", "FontRatioS", CStr(10)))
+        gintFontRatioS = CShort(GetSetting("belneDexT", "SIZE", "FontRatioS", "10"))
         Dim boolwk As Boolean
         boolwk = gintFontRatioS = 13 Or gintFontRatioS = 10 Or gintFontRatioS = 7
         ' Only 7, 10 or 13 check a button. Any other stored value leaves all three unchecked, but

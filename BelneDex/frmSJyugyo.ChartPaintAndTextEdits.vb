@@ -382,7 +382,7 @@ Partial Public Class frmSJyugyo
         SaveSetting("belneDexT", "SSIZE", "MeH", CStr(15 * (Me.Height * GSngSysFntHRatio)))
         ' Column 0 is always stored as 0 and is hidden on load. Column 7 is neither saved nor
         ' restored.
-        SaveSetting("belneDexT", "SSIZE", "COLW00", CStr(0))
+        SaveSetting("belneDexT", "SSIZE", "COLW00", "0")
         SaveSetting("belneDexT", "SSIZE", "COLW01", CStr(15 * (grdSJyu.Columns(1).Width * GSngSysFntHRatio)))
         SaveSetting("belneDexT", "SSIZE", "COLW02", CStr(15 * (grdSJyu.Columns(2).Width * GSngSysFntHRatio)))
         SaveSetting("belneDexT", "SSIZE", "COLW03", CStr(15 * (grdSJyu.Columns(3).Width * GSngSysFntHRatio)))

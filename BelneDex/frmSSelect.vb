@@ -161,7 +161,7 @@ Exit_Renamed:
         ' and font are scaled from index 0.
         chkSenPrn3(0) = _chkSenPrn3_0
 
-        gintFontRatioS = GetSetting("belneDexT", "SIZE", "FontRatioS", CStr(10))
+        gintFontRatioS = GetSetting("belneDexT", "SIZE", "FontRatioS", "10")
         ' Only these three values have a button; any other stored value would reach a Nothing slot
         ' or run past the array.
         If gintFontRatioS = 13 Or gintFontRatioS = 10 Or gintFontRatioS = 7 Then

@@ -223,7 +223,7 @@ Partial Public Class frmSTChoice
         Combo1.Items.Insert(1, "科目指定")
         Combo1.SelectedIndex = 1
         Combo1.Enabled = True
-	    gintFontRatioS = CShort(GetSetting("belneDexT", "SIZE", "FontRatioS", CStr(10)))
+	    gintFontRatioS = CShort(GetSetting("belneDexT", "SIZE", "FontRatioS", "10"))
         ' Stored values other than 7, 10 and 13 leave no size option checked.
         If gintFontRatioS = 13 Or gintFontRatioS = 10 Or gintFontRatioS = 7 Then Option4(gintFontRatioS).Checked = True
 	    ' Rows per column: 20 at size 10, 26 at 7, 14 at 13.

@@ -719,7 +719,7 @@ Public Class frmTSTeachSEL
             If Val(txtSenPrin(Index).Text) > intTjunMax Then
                 txtSenPrin(Index).Text = CStr(intTjunMax)
             ElseIf Val(txtSenPrin(Index).Text) <= 1 Then
-                txtSenPrin(Index).Text = CStr(1)
+                txtSenPrin(Index).Text = "1"
             End If
             Call gintSenTeachR(Index)
         End If

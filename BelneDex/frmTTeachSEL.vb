@@ -563,7 +563,7 @@ Partial Public Class frmTTeachSEL
             txtSenPrin(Index).Text = CStr(intTjunMax)
             Call gintSenTeachR(Index)
         ElseIf Val(txtSenPrin(Index).Text) <= 1 Then
-            txtSenPrin(Index).Text = CStr(1)
+            txtSenPrin(Index).Text = "1"
             Call gintSenTeachR(Index)
         Else
             Call gintSenTeachR(Index)

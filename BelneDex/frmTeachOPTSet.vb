@@ -224,7 +224,7 @@ Partial Public Class frmTeachOPTSet
         sItteT(0)
         ' The saved ratio defaults to 10. A value other than 7, 10 or 13 leaves every size button
         ' unchecked.
-        gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", CStr(10)))
+        gintFontRatioT = CShort(GetSetting("belneDexT", "SIZE", "FontRatioT", "10"))
         Select Case gintFontRatioT
             Case 13 : Option4(gintFontRatioT).Checked = True
             Case 10 : Option4(gintFontRatioT).Checked = True

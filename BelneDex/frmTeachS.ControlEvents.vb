@@ -78,12 +78,12 @@ Partial Public Class frmTeachS
 
 		' Stored widths are 15 times the pixel width. The default 820 gives CInt(54.67) = 55 px.
 		' These values override any width set by the caller before this runs.
-		grdNokori.Columns(1).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW01", CStr(820))) / 15)
-		grdNokori.Columns(2).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW02", CStr(380))) / 15)
-		grdNokori.Columns(3).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW03", CStr(380))) / 15)
-		grdNokori.Columns(4).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW04", CStr(780))) / 15)
-		grdNokori.Columns(5).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW05", CStr(660))) / 15)
-		grdNokori.Columns(6).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW06", CStr(780))) / 15)
+		grdNokori.Columns(1).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW01", "820")) / 15)
+		grdNokori.Columns(2).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW02", "380")) / 15)
+		grdNokori.Columns(3).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW03", "380")) / 15)
+		grdNokori.Columns(4).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW04", "780")) / 15)
+		grdNokori.Columns(5).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW05", "660")) / 15)
+		grdNokori.Columns(6).Width = CInt(CDbl(GetSetting("belneDexT", "TSSIZE", "COLW06", "780")) / 15)
 
 		NokoriSetBusy = False
 	End Sub

@@ -141,7 +141,7 @@ Partial Public Class frmTenav2
 				Ydiff = CInt(GetSetting("belneDexT", "v2SIZE" & sAA, "Ydiff", CStr((15 * Me.Height - 2320) / (YMAX + 2) / 15)))
 				Xdiff = CInt(GetSetting("belneDexT", "v2SIZE" & sAA, "Xdiff", CStr(Ydiff * Hiritu / 5)))
 				iYOKOFLG = CShort(GetSetting("belneDexT", "v2SIZE" & sAA, "iYokoFLG", CStr(iYOKOFLG)))
-				iNokoriDisp = CShort(GetSetting("belneDexT", "v2SIZE" & sAA, "iNokoriDisp", CStr(10)))
+				iNokoriDisp = CShort(GetSetting("belneDexT", "v2SIZE" & sAA, "iNokoriDisp", "10"))
 
 				' The font size is read from the "SIZE" key, not "v2SIZE". Option4_CheckedChanged
 				' saves it under that same key.
@@ -174,7 +174,7 @@ Partial Public Class frmTenav2
 			' This runs after the check boxes are restored and sAA points at the new preset.
 			' Option1_CheckedChanged therefore writes those same values back to this preset. A
 			' missing value selects Option1 index 1.
-			Option1(CInt(GetSetting("belneDexT", "v2SIZE" & sAA, "AOption", CStr(1)))).Checked = True
+			Option1(CInt(GetSetting("belneDexT", "v2SIZE" & sAA, "AOption", "1"))).Checked = True
 
 			If Option2(Index).Enabled Then
 				iSizeSEL = Index

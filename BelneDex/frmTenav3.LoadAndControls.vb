@@ -216,25 +216,25 @@ Partial Public Class frmTenav3
 		Next i
 		
 		'全て表示の際の状況
-		iYOKOFLG = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "iYokoFLG", CStr(0)))
+		iYOKOFLG = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "iYokoFLG", "0"))
 		
-		YMAX = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "YMAX", CStr(8)))
+		YMAX = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "YMAX", "8"))
 		' At least one row is always shown. XMAX and Hiritu fall back to 12 and 8, which differs
 		' from their stored defaults.
 		If YMAX <= 0 Then
 			YMAX = 1
 		End If
-		XMAX = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "XMAX", CStr(12)))
+		XMAX = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "XMAX", "12"))
 		If XMAX <= 0 Then
 			XMAX = 12
 		End If
-		Hiritu = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "Hiritu", CStr(4)))
+		Hiritu = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "Hiritu", "4"))
 		If Hiritu <= 0 Then
 			Hiritu = 8
 		End If
 		
 		'フォントの大きさの割合を取得する
-		gintFontRatiov2 = CShort(GetSetting("belneDexT", "SIZE" & sAA, "FontRatiov2", CStr(10)))
+		gintFontRatiov2 = CShort(GetSetting("belneDexT", "SIZE" & sAA, "FontRatiov2", "10"))
 		' Any other stored ratio is still used for sizing, but no option is selected for it.
 		If gintFontRatiov2 = 12 Or gintFontRatiov2 = 10 Or gintFontRatiov2 = 7 Then
 			Option4(gintFontRatiov2).Checked = True
@@ -249,10 +249,10 @@ Partial Public Class frmTenav3
 		' Sizes and positions are stored in twips and divided by 15 to get pixels, so a stored
 		' 7830 gives a height of 522 and 14820 gives a width of 988. Abs keeps a negative stored
 		' value from giving a negative size.
-		Me.Height = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE" & sAA, "TenaHei", CStr(7830)))))
-		Me.Width = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE" & sAA, "Tenawid", CStr(14820)))))
-		Me.Top = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE", "ATOP", CStr(240)))))
-		Me.Left = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE", "ALEFT", CStr(240)))))
+		Me.Height = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE" & sAA, "TenaHei", "7830"))))
+		Me.Width = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE" & sAA, "Tenawid", "14820"))))
+		Me.Top = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE", "ATOP", "240"))))
+		Me.Left = 0.06666666666666667 * (System.Math.Abs(CInt(GetSetting("belneDexT", "v3SIZE", "ALEFT", "240"))))
 		Nstart = 1
 		
 		' Each row describes one room unit. Column 0 is the running index, column 1 is the room,
@@ -335,7 +335,7 @@ Partial Public Class frmTenav3
 		'生徒最大数に応じてMAXを設定する
 		Hbar.Maximum = Narabi - XMAX + 1 + Hbar.LargeChange - 1
 		
-		iNokoriDisp = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "iNokoriDisp", CStr(10)))
+		iNokoriDisp = CShort(GetSetting("belneDexT", "v3SIZE" & sAA, "iNokoriDisp", "10"))
 		
 		Vbar.Enabled = True
 		Hbar.Enabled = True

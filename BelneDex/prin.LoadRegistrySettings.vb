@@ -41,53 +41,53 @@ Partial Module prin
             ' Each of the four export flag groups reads five values with defaults 4, 1, 2, 4, 3
             ' and then passes the whole array to sDBLCheck. Keep the read order, because sDBLCheck
             ' sees all five values at once.
-            gintTCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg0", CStr(4)))
-            gintTCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg1", CStr(1)))
-            gintTCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg2", CStr(2)))
-            gintTCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg3", CStr(4)))
-            gintTCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg4", CStr(3)))
+            gintTCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg0", "4"))
+            gintTCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg1", "1"))
+            gintTCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg2", "2"))
+            gintTCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg3", "4"))
+            gintTCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "TCFlg4", "3"))
             sDBLCheck(gintTCflg)
 
-            gintCCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg0", CStr(4)))
-            gintCCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg1", CStr(1)))
-            gintCCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg2", CStr(2)))
-            gintCCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg3", CStr(4)))
-            gintCCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg4", CStr(3)))
+            gintCCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg0", "4"))
+            gintCCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg1", "1"))
+            gintCCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg2", "2"))
+            gintCCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg3", "4"))
+            gintCCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CCFlg4", "3"))
             sDBLCheck(gintCCflg)
 
-            gintRCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg0", CStr(4)))
-            gintRCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg1", CStr(1)))
-            gintRCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg2", CStr(2)))
-            gintRCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg3", CStr(4)))
-            gintRCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg4", CStr(3)))
+            gintRCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg0", "4"))
+            gintRCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg1", "1"))
+            gintRCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg2", "2"))
+            gintRCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg3", "4"))
+            gintRCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "RCFlg4", "3"))
             sDBLCheck(gintRCflg)
 
-            gintLCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg0", CStr(4)))
-            gintLCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg1", CStr(1)))
-            gintLCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg2", CStr(2)))
-            gintLCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg3", CStr(4)))
-            gintLCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg4", CStr(3)))
+            gintLCflg(0) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg0", "4"))
+            gintLCflg(1) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg1", "1"))
+            gintLCflg(2) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg2", "2"))
+            gintLCflg(3) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg3", "4"))
+            gintLCflg(4) = CShort(GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "LCFlg4", "3"))
             sDBLCheck(gintLCflg)
 
-            gintCSVRYAKU = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Ryaku", CStr(0))
-            gintCSVSenflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Senflg", CStr(0))
-            gintCSVSenClsflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenClsflg", CStr(0))
-            gintCSVSenUchiflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenUchiflg", CStr(0))
-            gintCSVSenMeiflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenMeiflg", CStr(0))
-            gintCSVTateFlg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Tateflg", CStr(0))
-            gintCSVALLFLG = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CSVALL", CStr(0))
-            gintCLetters = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Letters", CStr(3))
+            gintCSVRYAKU = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Ryaku", "0")
+            gintCSVSenflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Senflg", "0")
+            gintCSVSenClsflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenClsflg", "0")
+            gintCSVSenUchiflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenUchiflg", "0")
+            gintCSVSenMeiflg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "SenMeiflg", "0")
+            gintCSVTateFlg = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Tateflg", "0")
+            gintCSVALLFLG = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CSVALL", "0")
+            gintCLetters = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "Letters", "3")
             ' A zero or negative stored count falls back to 3.
             If gintCLetters <= 0 Then
                 gintCLetters = 3
             End If
-            gintCSVKome = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CSVKOME", CStr(0))
+            gintCSVKome = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "CSVKOME", "0")
 
             ' The default file text is a single space, not an empty string.
             gstrFileMoji = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "FMOJIS", " ")
-            gintFileMoji = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "FMOJIFLG", CStr(1))
+            gintFileMoji = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "FMOJIFLG", "1")
 
-            gintCSVDATE = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "DATE", CStr(0))
+            gintCSVDATE = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "DATE", "0")
             gstrCSVDATE(1) = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "DATE01", "")
             gstrCSVDATE(2) = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "DATE02", "")
             gstrCSVDATE(3) = GetSetting("belneDexT", "CSVOUT" & gstrCSVReg, "DATE03", "")
@@ -122,7 +122,7 @@ Partial Module prin
             gstrLastFile = GetSetting("belneDexT", "USER", "LastFile", "")
 
             gstrRFontName = GetSetting("belneDexT", "Print" & gstrPrtReg, "FontName", "ＭＳ Ｐゴシック")
-            gintRFontSize = GetSetting("belneDexT", "Print" & gstrPrtReg, "FontSize", CStr(10))
+            gintRFontSize = GetSetting("belneDexT", "Print" & gstrPrtReg, "FontSize", "10")
             ' A zero or negative font size falls back to 10.
             If gintRFontSize <= 0 Then gintRFontSize = 10
             ' With Option Strict Off, the Boolean default is passed as the text "False".
@@ -131,79 +131,79 @@ Partial Module prin
             gstrRFontStrike = GetSetting("belneDexT", "Print" & gstrPrtReg, "FontStrike", False)
             gstrRFontLine = GetSetting("belneDexT", "Print" & gstrPrtReg, "FontLine", False)
 
-            gintRPriterTateyo = GetSetting("belneDexT", "Print" & gstrPrtReg, "YOffset", CStr(10))
-            gintRPriterYokoyo = GetSetting("belneDexT", "Print" & gstrPrtReg, "XOffset", CStr(15))
+            gintRPriterTateyo = GetSetting("belneDexT", "Print" & gstrPrtReg, "YOffset", "10")
+            gintRPriterYokoyo = GetSetting("belneDexT", "Print" & gstrPrtReg, "XOffset", "15")
 
 
             ' The print flag groups use the same five defaults and the same sDBLCheck step as the
             ' export groups.
-            gintTPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg0", CStr(4)))
-            gintTPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg1", CStr(1)))
-            gintTPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg2", CStr(2)))
-            gintTPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg3", CStr(4)))
-            gintTPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg4", CStr(3)))
+            gintTPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg0", "4"))
+            gintTPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg1", "1"))
+            gintTPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg2", "2"))
+            gintTPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg3", "4"))
+            gintTPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "TPFlg4", "3"))
             sDBLCheck(gintTPflg)
 
-            gintCPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg0", CStr(4)))
-            gintCPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg1", CStr(1)))
-            gintCPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg2", CStr(2)))
-            gintCPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg3", CStr(4)))
-            gintCPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg4", CStr(3)))
+            gintCPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg0", "4"))
+            gintCPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg1", "1"))
+            gintCPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg2", "2"))
+            gintCPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg3", "4"))
+            gintCPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "CPFlg4", "3"))
             sDBLCheck(gintCPflg)
 
-            gintRPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg0", CStr(4)))
-            gintRPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg1", CStr(1)))
-            gintRPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg2", CStr(2)))
-            gintRPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg3", CStr(4)))
-            gintRPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg4", CStr(3)))
+            gintRPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg0", "4"))
+            gintRPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg1", "1"))
+            gintRPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg2", "2"))
+            gintRPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg3", "4"))
+            gintRPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "RPFlg4", "3"))
             sDBLCheck(gintRPflg)
 
-            gintLPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg0", CStr(4)))
-            gintLPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg1", CStr(1)))
-            gintLPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg2", CStr(2)))
-            gintLPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg3", CStr(4)))
-            gintLPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg4", CStr(3)))
+            gintLPflg(0) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg0", "4"))
+            gintLPflg(1) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg1", "1"))
+            gintLPflg(2) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg2", "2"))
+            gintLPflg(3) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg3", "4"))
+            gintLPflg(4) = CShort(GetSetting("belneDexT", "Print" & gstrPrtReg, "LPFlg4", "3"))
             sDBLCheck(gintLPflg)
 
-            gintprnRYAKU = GetSetting("belneDexT", "Print" & gstrPrtReg, "Ryaku", CStr(0))
-            gintprnRYAKUM = GetSetting("belneDexT", "Print" & gstrPrtReg, "RyakuM", CStr(0))
-            gintSenflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Senflg", CStr(0))
-            gintSenClsflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenClsflg", CStr(0))
-            gintSenMeiflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenMeiflg", CStr(0))
-            gintTateFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Tateflg", CStr(0))
+            gintprnRYAKU = GetSetting("belneDexT", "Print" & gstrPrtReg, "Ryaku", "0")
+            gintprnRYAKUM = GetSetting("belneDexT", "Print" & gstrPrtReg, "RyakuM", "0")
+            gintSenflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Senflg", "0")
+            gintSenClsflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenClsflg", "0")
+            gintSenMeiflg = GetSetting("belneDexT", "Print" & gstrPrtReg, "SenMeiflg", "0")
+            gintTateFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Tateflg", "0")
 
-            gintPrintEView = GetSetting("belneDexT", "Print" & gstrPrtReg, "EView", CStr(1))
-            gintPrintEViewZoom = GetSetting("belneDexT", "Print" & gstrPrtReg, "EViewZ", CStr(0))
-            gDblPrintVZoom = GetSetting("belneDexT", "Print" & gstrPrtReg, "DBLZoom", CStr(1))
+            gintPrintEView = GetSetting("belneDexT", "Print" & gstrPrtReg, "EView", "1")
+            gintPrintEViewZoom = GetSetting("belneDexT", "Print" & gstrPrtReg, "EViewZ", "0")
+            gDblPrintVZoom = GetSetting("belneDexT", "Print" & gstrPrtReg, "DBLZoom", "1")
 
-            gintPRNALLFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "PrnALL", CStr(0))
-            gintPRNStarFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "PRNStar", CStr(0))
-            gintPageSizeFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Pagesizeflg", CStr(0))
-            gintPageSizeFlg2 = GetSetting("belneDexT", "Print" & gstrPrtReg, "Pagesizeflg2", CStr(0))
-            gintPrintSNPP = GetSetting("belneDexT", "Print" & gstrPrtReg, "NumPerPage", CStr(1))
-            gintWidthSizeFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Widthsizeflg", CStr(0))
+            gintPRNALLFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "PrnALL", "0")
+            gintPRNStarFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "PRNStar", "0")
+            gintPageSizeFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Pagesizeflg", "0")
+            gintPageSizeFlg2 = GetSetting("belneDexT", "Print" & gstrPrtReg, "Pagesizeflg2", "0")
+            gintPrintSNPP = GetSetting("belneDexT", "Print" & gstrPrtReg, "NumPerPage", "1")
+            gintWidthSizeFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "Widthsizeflg", "0")
 
-            gintCMTFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "CMTFlg", CStr(0))
+            gintCMTFlg = GetSetting("belneDexT", "Print" & gstrPrtReg, "CMTFlg", "0")
             gstrCMT = GetSetting("belneDexT", "Print" & gstrPrtReg, "CMTTEXT", "")
-            gintKobetu = GetSetting("belneDexT", "Print" & gstrPrtReg, "KOBETU", CStr(0))
+            gintKobetu = GetSetting("belneDexT", "Print" & gstrPrtReg, "KOBETU", "0")
 
-            gintNNoPage = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPage", CStr(0))
-            gintNNoPageN = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageN", CStr(0))
-            gintNNoPageP = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageP", CStr(0))
-            gintNNoPageT = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageT", CStr(0))
+            gintNNoPage = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPage", "0")
+            gintNNoPageN = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageN", "0")
+            gintNNoPageP = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageP", "0")
+            gintNNoPageT = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintNNoPageT", "0")
 
-            gintIttePrintFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "IttePrint", CStr(0))
+            gintIttePrintFLG = GetSetting("belneDexT", "Print" & gstrPrtReg, "IttePrint", "0")
             ' A zero or negative stored count falls back to 3, the same as the export Letters
             ' value.
-            gintLetters = GetSetting("belneDexT", "Print" & gstrPrtReg, "Letters", CStr(3))
+            gintLetters = GetSetting("belneDexT", "Print" & gstrPrtReg, "Letters", "3")
             If gintLetters <= 0 Then
                 gintLetters = 3
             End If
 
-            gintPrintKei = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKei", CStr(0))
-            gintPrintKeiMulti = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiMulti", CStr(1))
-            gintPrintKeiN = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiN", CStr(0))
-            gintPrintKeiL = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiL", CStr(0))
+            gintPrintKei = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKei", "0")
+            gintPrintKeiMulti = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiMulti", "1")
+            gintPrintKeiN = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiN", "0")
+            gintPrintKeiL = GetSetting("belneDexT", "Print" & gstrPrtReg, "gintPrintKeiL", "0")
 
 
             ' HTML options are stored without a suffix and are shared by all settings sets.
@@ -211,9 +211,9 @@ Partial Module prin
             gstrHTMLHome = GetSetting("belneDexT", "HTML", "home", "index.html")
 
 
-            gintPrintNaname = GetSetting("belneDexT", "Print" & gstrPrtReg, "Naname", CStr(0))
+            gintPrintNaname = GetSetting("belneDexT", "Print" & gstrPrtReg, "Naname", "0")
 
-            gintPrintDATE = GetSetting("belneDexT", "Print" & gstrPrtReg, "DATE", CStr(0))
+            gintPrintDATE = GetSetting("belneDexT", "Print" & gstrPrtReg, "DATE", "0")
 
             gstrPrintDATE(1) = GetSetting("belneDexT", "Print" & gstrPrtReg, "DATE01", "")
             gstrPrintDATE(2) = GetSetting("belneDexT", "Print" & gstrPrtReg, "DATE02", "")
