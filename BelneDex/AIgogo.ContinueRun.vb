@@ -546,7 +546,7 @@ RESELECT:
                                     ' rewritten. Each is looked up through intJnum.
                                     For i = 1 To Sentaku(iAC).numMAX
                                         If Sentaku(iAC).intDnum(i) > 0 And Sentaku(iAC).intHnum(i) > 0 Then
-                                            sJOutTujyo2(iAC, CShort(Sentaku(iAC).intJnum(i)), 1, Sentaku(iAC).intDnum(Sentaku(iAC).intJnum(i)), Sentaku(iAC).intHnum(Sentaku(iAC).intJnum(i)))
+                                            sJOutTujyo2(iAC, Sentaku(iAC).intJnum(i), 1, Sentaku(iAC).intDnum(Sentaku(iAC).intJnum(i)), Sentaku(iAC).intHnum(Sentaku(iAC).intJnum(i)))
                                         End If
                                     Next i
                                     ' Slots 1 to intRecCNT get the reserved periods and a "○" in
@@ -597,7 +597,7 @@ RESELECT:
                                 intWKC = 1
                                 For i = 1 To JUGYO(iAC).numMAX
                                     If JUGYO(iAC).intDnum(i) > 0 And JUGYO(iAC).intHnum(i) > 0 Then
-                                        sJOutTujyo(iAC, CShort(JUGYO(iAC).intJnum(i)), 1, JUGYO(iAC).intDnum(JUGYO(iAC).intJnum(i)), JUGYO(iAC).intHnum(JUGYO(iAC).intJnum(i)))
+                                        sJOutTujyo(iAC, JUGYO(iAC).intJnum(i), 1, JUGYO(iAC).intDnum(JUGYO(iAC).intJnum(i)), JUGYO(iAC).intHnum(JUGYO(iAC).intJnum(i)))
                                     End If
                                 Next i
                                 JUGYO(iAC).numMAX = intRecCNT

@@ -209,7 +209,7 @@ Partial Class frmTenav2
                         For TiX = 1 To Sentaku(TeDDD.sJJ).intCRLTMAX
                             ' Here the jFlg position comes from the destination cell's intKnum,
                             ' not from the pick.
-                            If TeDDD.sRR = Sentaku(TeDDD.sJJ).CRLT(TiX).intR And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), CShort(InRoom2020(TeDDD.sRR).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(TiXY)), 1) = "○" Then
+                            If TeDDD.sRR = Sentaku(TeDDD.sJJ).CRLT(TiX).intR And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), InRoom2020(TeDDD.sRR).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(TiXY), 1) = "○" Then
                                 Exit For
                             End If
                         Next
@@ -259,7 +259,7 @@ Partial Class frmTenav2
                         TeDDD.sjNUM = InClass2020(TeDDD.sCC).DDHH(TeDDD.sDD)(TeDDD.sHH).intJnum(1)
                         TeDDD.sKnum = InClass2020(TeDDD.sCC).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(1)
                         For TiX = 1 To Sentaku(TeDDD.sJJ).intCRLTMAX
-                            If TeDDD.sCC = Sentaku(TeDDD.sJJ).CRLT(TiX).intC And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), CShort(InClass2020(TeDDD.sCC).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(1)), 1) = "○" Then
+                            If TeDDD.sCC = Sentaku(TeDDD.sJJ).CRLT(TiX).intC And Mid(New String(Sentaku(TeDDD.sJJ).CRLT(TiX).jFlg), InClass2020(TeDDD.sCC).DDHH(TeDDD.sDD)(TeDDD.sHH).intKnum(1), 1) = "○" Then
 
                                 Exit For
                             End If
