@@ -139,13 +139,26 @@ Public Module UI
 
     ''' <summary>
     ''' Answers every modal window with its accept button (OK or Yes), or OK where it has none. Mono's
-    ''' message boxes give their buttons no DialogResult: the button's own click sets the answer.
+    ''' message boxes give their buttons no DialogResult: the button's own click sets the answer. A
+    ''' click made while the box is still coming up does nothing (its button cannot be selected yet),
+    ''' so a message box still up half a second later is clicked again.
     ''' </summary>
     Public Function AnsweringOK(ByVal body As Action) As List(Of String)
         Return Answering(body, Function(f)
                                    If f.AcceptButton Is Nothing Then Return DialogResult.OK
                                    If f.AcceptButton.DialogResult <> DialogResult.None Then Return f.AcceptButton.DialogResult
                                    f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
+                                   If f.GetType().Name = "MessageBoxForm" Then
+                                       Dim again As New System.Windows.Forms.Timer() With {.Interval = 500}
+                                       AddHandler again.Tick, Sub()
+                                                                  If f.IsDisposed OrElse Not f.Visible Then
+                                                                      again.Dispose()
+                                                                  Else
+                                                                      f.AcceptButton.PerformClick()
+                                                                  End If
+                                                              End Sub
+                                       again.Start()
+                                   End If
                                    Return DialogResult.None
                                End Function)
     End Function
