@@ -140,15 +140,16 @@ Public Module UI
     ''' <summary>
     ''' Answers every modal window with its accept button (OK or Yes), or OK where it has none. Mono's
     ''' message boxes give their buttons no DialogResult: the button's own click sets the answer. A
-    ''' click made while the box is still coming up does nothing (its button cannot be selected yet),
-    ''' so a message box still up half a second later is clicked again.
+    ''' click made while a box is still coming up does nothing (its button cannot be selected yet),
+    ''' so Mono's own boxes (a message box, the print dialog) still up half a second later are clicked
+    ''' again.
     ''' </summary>
     Public Function AnsweringOK(ByVal body As Action) As List(Of String)
         Return Answering(body, Function(f)
                                    If f.AcceptButton Is Nothing Then Return DialogResult.OK
                                    If f.AcceptButton.DialogResult <> DialogResult.None Then Return f.AcceptButton.DialogResult
                                    f.BeginInvoke(Sub() f.AcceptButton.PerformClick())
-                                   If f.GetType().Name = "MessageBoxForm" Then
+                                   If f.GetType().Name = "MessageBoxForm" OrElse f.GetType().Name = "DialogForm" Then
                                        Dim again As New System.Windows.Forms.Timer() With {.Interval = 500}
                                        AddHandler again.Tick, Sub()
                                                                   If f.IsDisposed OrElse Not f.Visible Then
