@@ -110,6 +110,10 @@ Public Class PrintTests
                        printed = UI.AnsweringOK(Sub()
                                                     choose._comSenPrn1_0.PerformClick()
                                                     rows = gintprnRowALL
+                                                    ' 印刷 is pressed once the preview is drawn, as a user sees it: Mono's preview draws its pages
+                                                    ' by printing the same document, and one drawn only while the job is printing takes
+                                                    ' the job's pages into the preview (no job reaches the printer).
+                                                    frmPreView.Instance.PicPreview.Refresh()
                                                     frmPreView.Instance._Command2_0.PerformClick()
                                                     frmPreView.Instance.Command11.PerformClick()
                                                 End Sub)
@@ -151,6 +155,7 @@ Public Class PrintTests
                    settings._comPrnSetOK_1.PerformClick()
                    printed = UI.AnsweringOK(Sub()
                                                 PrnFrm4.Instance._comSenPrn4_0.PerformClick()
+                                                frmPreView.Instance.PicPreview.Refresh()
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
                                                 Timetable.CloseAll()
@@ -189,6 +194,7 @@ Public Class PrintTests
                    ticking.AddRange(Tick(choose.chkSenPrn1, Teach, gintTeach, "江藤"))
                    choose._comSenPrn1_0.PerformClick()
                    printed = UI.AnsweringOK(Sub()
+                                                frmPreView.Instance.PicPreview.Refresh()
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
                                             End Sub)
