@@ -330,7 +330,7 @@ Module FenteRio
                     End If
                     vals2 = Split(ClipRows(I), vbTab)
                     '''''入力規則対策
-                    If cntDGV.ColumnCount < vals2.Length + S Then
+                    If cntDGV.ColumnCount < vals2.Length Then
 
                         If force = False Then
                             rslt = False
@@ -400,7 +400,7 @@ Module FenteRio
                     Dim vals() As String
                     vals = Split(ClipRows(I), vbTab)
                     '''''入力規則対策
-                    If cntDGV.ColumnCount < vals.Length + S Then
+                    If cntDGV.ColumnCount < vals.Length Then
                         ' The user is asked once. force is then set True so later rows truncate
                         ' silently, and the caller gets the choice back ByRef.
                         If force = False Then
