@@ -319,6 +319,7 @@ Module FenteRio
                     cntDGV.RowCount = T + ClipRows.Length
                 End If
 
+                rslt = True
                 For I = 0 To ClipRows.Length - 1
                     If S > 0 Then
                         For K = 0 To S - 1
@@ -449,6 +450,7 @@ Module FenteRio
                 Next I
 
                 cntDGV.EndEdit()
+                rslt = True
                 Return rslt
             End If
         End If
