@@ -344,7 +344,7 @@ Module FenteRio
                     End If
                     '非表示による対策
                     For K = S To cntDGV.Columns.Count - 1
-                        If cntDGV.Columns(K).Visible = False Then
+                        If cntDGV.Columns(K).Visible = False And K < vals2.Length Then
                             Dim bf2(vals2.Length) As String
                             Array.Copy(vals2, bf2, K)
                             Array.Copy(vals2, K, bf2, K + 1, vals2.Length - K)
