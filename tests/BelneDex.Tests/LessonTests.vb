@@ -122,6 +122,40 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' A block pasted from a later column that fits the columns left is written without the
+    ''' 適合しません prompt, and the pastes (DGVPasteT, as the grid's paste uses it, and DGVPaste)
+    ''' report the success.
+    ''' </summary>
+    <Fact>
+    Public Sub PastingAFittingBlockFromALaterColumnAsksNothingAndReportsSuccess()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuJyugyo_Click(mdi2020.Instance.menuJyugyo, EventArgs.Empty)
+                   Dim grid = frmJyugyo.Instance.grdJyu
+                   ' A whole lesson row from 先生 to the last slot: 37 fields for columns 2 to 38.
+                   Clipboard.SetText("井上" & vbTab & "数学" & vbTab & "1-3" & vbTab & "理科室" & vbTab & "３" & StrDup(32, vbTab))
+                   grid.ClearSelection()
+                   grid(2, 1).Selected = True
+                   Assert.Empty(Through(Sub() grid.PasteData(False)))
+                   Assert.Equal("井上/数学/1-3/理科室/3", Lessons()(0))
+
+                   Dim force = False
+                   Dim pasted = False
+                   grid.ClearSelection()
+                   grid(2, 2).Selected = True
+                   Assert.Empty(Through(Sub() pasted = DGVPasteT(grid, force)))
+                   Assert.True(pasted)
+                   Assert.False(force)
+                   Assert.Equal("理科室", grid(5, 2).Value)
+
+                   grid.ClearSelection()
+                   grid(2, 3).Selected = True
+                   Assert.True(DGVPaste(grid, False))
+                   Assert.Equal("理科室", grid(5, 3).Value)
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 授業の設定's own tools: a cell edited through its list (Enter on the room cell, choose, leave),
     ''' 未設定チェック finding that lesson (and saying when none is left), 一手戻し / 一手戻しUndo,
     ''' the sorts by teacher and by class, 先生サーチ with 次へ/前へ (and a click beside the names),
