@@ -491,17 +491,17 @@ Partial Public Class mdi2020
                 If JUGYO(j).numMAX > 0 Then
                     For i = 1 To JUGYO(j).numMAX
                         ' Setting intDnum and intHnum to 0 turns every placed slot back into an
-                        ' unplaced one. The intHOPT values 30–33 go back to 10–13.
+                        ' unplaced one. The intHOPT values 20–23 go back to 10–13.
                         JUGYO(j).intDnum(i) = 0
                         JUGYO(j).intHnum(i) = 0
                         Select Case JUGYO(j).intHOPT(i)
-                            Case 33
+                            Case 23
                                 JUGYO(j).intHOPT(i) = 13
-                            Case 32
+                            Case 22
                                 JUGYO(j).intHOPT(i) = 12
-                            Case 31
+                            Case 21
                                 JUGYO(j).intHOPT(i) = 11
-                            Case 30
+                            Case 20
                                 JUGYO(j).intHOPT(i) = 10
                         End Select
                     Next
@@ -520,15 +520,15 @@ Partial Public Class mdi2020
                         Sentaku(j).intDnum(i) = 0
                         Sentaku(j).intHnum(i) = 0
                         Select Case Sentaku(j).intHOPT(i)
-                            ' Selective-lesson intHOPT values 41–43 go back to 21–23.
+                            ' Selective-lesson intHOPT values 40–43 go back to 30–33.
                             Case 43
-                                Sentaku(j).intHOPT(i) = 23
+                                Sentaku(j).intHOPT(i) = 33
                             Case 42
-                                Sentaku(j).intHOPT(i) = 22
+                                Sentaku(j).intHOPT(i) = 32
                             Case 41
-                                Sentaku(j).intHOPT(i) = 21
+                                Sentaku(j).intHOPT(i) = 31
                             Case 40
-                                Sentaku(j).intHOPT(i) = 40
+                                Sentaku(j).intHOPT(i) = 30
                         End Select
                         ' The teacher reset sits inside the slot loop, so a selective lesson with
                         ' numMAX 0 keeps its teachers.

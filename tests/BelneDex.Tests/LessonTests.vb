@@ -878,6 +878,17 @@ Public Class LessonTests
                    Assert.Equal(3, Sentaku(1).numMAX)
 
                    Timetable.Place(1, 1, 1)
+                   ' 選択A on 金5, placed in 選択授業の設定 as Place does in 授業の設定.
+                   main.menuSjyugyo_Click(main.menuSjyugyo, EventArgs.Empty)
+                   Dim elective = frmSJyugyo.Instance
+                   elective.Picture1_Paint(elective.Picture1)
+                   Dim fri5 As New MouseEventArgs(MouseButtons.Left, 1, CInt(4.5 * elective.Picture1.ClientRectangle.Width / 5 * 0.98), CInt(4.5 * elective.Picture1.ClientRectangle.Height / 6 * 0.98), 0)
+                   UI.AnsweringOK(Sub()
+                                      CallPrivate(elective.Picture1, "OnMouseDown", fri5)
+                                      CallPrivate(elective.Picture1, "OnMouseUp", fri5)
+                                  End Sub)
+                   elective.Close()
+                   Assert.Equal({20, 40}, {CInt(JUGYO(1).intHOPT(1)), CInt(Sentaku(1).intHOPT(1))})
                    Dim cancel = Function(f As Form)
                                     f.DialogResult = DialogResult.Cancel
                                     f.Close()
@@ -890,6 +901,9 @@ Public Class LessonTests
                    Assert.StartsWith("/理科/1-2/", Rows(1))
                    Assert.True(Enumerable.Range(1, Sentaku(1).intCRLTMAX).All(Function(m) Sentaku(1).CRLT(m).intT = 0))
                    Assert.Equal(0, JUGYO(1).intDnum(1))
+                   ' The pieces go back to the codes of unplaced ones: 10 for a lesson, 30 for an elective.
+                   Assert.Equal(0, Sentaku(1).intDnum(1))
+                   Assert.Equal({10, 30}, {CInt(JUGYO(1).intHOPT(1)), CInt(Sentaku(1).intHOPT(1))})
                End Sub)
     End Sub
 
