@@ -356,8 +356,9 @@ Partial Public Class mdi2020
         intCount = 0
         For j = gintSJyugyo To 1 Step -1
             k = 0
-            ' Only selective lessons with at least one CRLT row are compacted here, and only those
-            ' are counted into the new gintSJyugyo.
+            ' Only selective lessons with at least one CRLT row are compacted here; one without
+            ' rows has no remaining slots and is kept as it is. Each kept one is counted into the
+            ' new gintSJyugyo.
             If Sentaku(j).intCRLTMAX > 0 Then
                 For i = Sentaku(j).numMAX To 1 Step -1   '残りコマが０の情報があれば詰める
                     'numMAX数以降はセットされていない情報と思われる。
@@ -408,6 +409,8 @@ Partial Public Class mdi2020
                         Next
                     End If
                 End If
+            Else
+                intCount = intCount + 1
             End If
         Next
         gintSJyugyo = intCount

@@ -833,6 +833,24 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' 残り駒の全削除 keeps a blank elective (空白選択追加: no rows, so its piece is no remaining one)
+    ''' and counts it among the electives left.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingRemainingPiecesKeepsABlankElective()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim main = mdi2020.Instance
+                   Through(Sub() main.menuJSJaddSJ.PerformClick(), Function(f) Type(f, "1"))
+                   Assert.Equal(2, gintSJyugyo)
+                   Through(Sub() main.menuJugyoDelNokori_Click(main.menuJugyoDelNokori, EventArgs.Empty))
+                   Assert.Equal(0, gintJyugyo)
+                   Assert.Equal(1, gintSJyugyo)
+                   Assert.Equal("選択2", Trim(Sentaku(1).strName))
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 単位数の変更: a subject's units for the chosen classes (only classes having that subject can be
     ''' chosen; 次へ with no subject ticked is refused); an elective's units; 先生欄を未設定に: キャンセル
     ''' keeps the teachers, OK clears every teacher of lessons and electives and takes placed pieces
