@@ -333,12 +333,6 @@ Partial Module AI2020
                                             X2 = X1
                                             Y1 = y
                                             Y2 = Y1
-                                            ' Here the start point is marked at (x, y) before the
-                                            ' p-1 preliminary steps. It sits on the block's first
-                                            ' slot, while the other paths mark it on the block's
-                                            ' last slot.
-                                            sTenaARI(X1)(Y1).Bol62 = True
-                                            sTenaARI(X1)(Y1).RType = -1
                                             If p > 1 Then
                                                 For j = 1 To p - 1 '初期スロットより前へもたどる
                                                     Y2 = Y2 - 1
@@ -379,6 +373,10 @@ Partial Module AI2020
                                                     End While
                                                 Next
                                             End If
+                                            ' As on the other paths, the start point is the front
+                                            ' end after the p-1 steps, the block's last slot.
+                                            sTenaARI(X1)(Y1).Bol62 = True
+                                            sTenaARI(X1)(Y1).RType = -1
                                             ' No pp here. With gintOBIFLG 3 and p 2, each side
                                             ' gets 4 slots.
                                             For j = 1 To gintOBIFLG + p - 1

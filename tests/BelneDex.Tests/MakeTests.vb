@@ -171,6 +171,34 @@ Public Class MakeTests
     End Sub
 
     ''' <summary>
+    ''' The spacing band (予備時間, gintOBIFLG) round the 2-period 理科 block, placed on day 2 from
+    ''' period 2, marks its start point (Bol62) where it does with 二時間帯 (gintNIDOBI) on: its
+    ''' other period's block ends on period 4, so period 4 and not period 3.
+    ''' </summary>
+    <Fact>
+    Public Sub TheSpacingBandStartIsTheSameWithOrWithoutNIDOBI()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim rika = Timetable.Index(Lesson, gintLesson, "理科")
+                   Dim j = Enumerable.Range(1, gintJyugyo).First(Function(n) JUGYO(n).CRLT(0).intL = rika)
+                   Timetable.Place(j, 2, 2)
+                   Dim t As TENAOSI.tblTEIAN
+                   t.intSJ = 1 : t.intNum = j : t.intJnum = JUGYO(j).intJnum(1) : t.intKnum = t.intJnum
+                   t.intLEN = 2 : t.intSDD = 2 : t.intSHH = 2
+                   gintOBIFLG = 1
+                   Dim starts = Function(nidobi As Integer)
+                                    gintNIDOBI = nidobi
+                                    Dim grid = Enumerable.Range(0, gintDay + 1).Select(Function(d) Enumerable.Range(0, gintHour + 1).Select(Function(h) New AI2020.INMSet(True)).ToArray()).ToArray()
+                                    AI2020.fChkObi2020(t, grid)
+                                    Return (From d In Enumerable.Range(1, gintDay) From h In Enumerable.Range(1, gintHour) Where grid(d)(h).Bol62 Select d & "." & h).ToArray()
+                                End Function
+                   Assert.Equal({"2.4"}, starts(1))
+                   Assert.Equal({"2.4"}, starts(0))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 学習駒入れ places every piece through its own dialog (frmLearnGo) and says so; 授業設定の
     ''' チェック writes its findings to the log: none on the small timetable, then the teacher with
     ''' more lessons than periods once 井上 gets 19 more 数学 periods.
