@@ -22,7 +22,8 @@ Partial Module AIgogo
         Dim CT2 As Integer
         Dim iLV As Integer
         Dim tagZOKI As Integer
-        ' WK is indexed by level, so a level over 100 throws, and the Catch swallows it.
+        ' WK is indexed by level, so a level over 100 throws, and the Catch swallows it and
+        ' returns 0.
         ReDim WK(100)
 
         Try
@@ -171,6 +172,8 @@ Partial Module AIgogo
                 End If
             End If
         Catch ex As Exception
+            ' A failed move is not reported as done.
+            FJyuDOAK2020 = 0
         End Try
         ' Total 0 is always rebuilt from parts 1 to 3.
         gintKamokuLLres(0) = gintKamokuLLres(1) + gintKamokuLLres(2) + gintKamokuLLres(3)
