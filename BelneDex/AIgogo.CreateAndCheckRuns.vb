@@ -206,6 +206,7 @@ lblExit1:
             gintSIKO = SikoBackup
         Catch ex As Exception
             '2021/06/25 変更なしにする
+            FSenDOAK2020 = 0
         End Try
 
     End Function
