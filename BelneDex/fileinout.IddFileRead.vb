@@ -180,6 +180,7 @@ Partial Module fileinout
                         Call subiddOptSet(gintKihon, getKAMOK02, 0)
                     Else
                         gintClass = gintClass + 1
+                        ReDim Preserve Class_Renamed(gintClass)
                         gintRoom = gintRoom + 1
                         ReDim Preserve Room(gintRoom)
 

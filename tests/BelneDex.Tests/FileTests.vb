@@ -105,6 +105,41 @@ Public Class FileTests
     End Sub
 
     ''' <summary>
+    ''' An old-format (.idd) timetable opens with its classes (each one a room too), subjects and
+    ''' teachers, and its name turns to .ide so that a save writes the new format.
+    ''' </summary>
+    <Fact>
+    Public Sub OldFormatTimetableOpensWithItsClasses()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim folder = NewFolder()
+                   Dim old = IO.Path.Combine(folder, "以前.idd")
+                   ' The head (6 periods, 5 days, nothing placed), the counts (2 classes, 1 subject, 1
+                   ' teacher), 20 option pairs and the days (月 to 金); each section starts with the
+                   ' school's row.
+                   IO.File.WriteAllLines(old, {"0,0,6,5,0,0,""HEAD:""", "2,1,1,0,0,0,0", String.Join(",", Enumerable.Repeat("0", 40)),
+                                               "0,-1,1,-1,2,-1,3,-1,4,-1,-1,-1",
+                                               """CDATA:""", """school"","""",0,0,0", """1-1"","""",1,1,1", """1-2"","""",2,2,1",
+                                               """LDATA:""", """school"","""",0,0,0", """kokugo"","""",1,0,1",
+                                               """TDATA:""", """school"","""",0,0,0", """aoki"","""",1,0,1",
+                                               """SDATA:""", """KDATA:"""})
+                   Try
+                       Dim seen = Timetable.Open(old)
+                       Assert.Contains(seen, Function(m) m.Contains("新しいファイル形式で保存されます"))
+                       Assert.EndsWith("以前.ide", mdi2020.Instance.Text)
+                       Assert.Equal(2, gintClass)
+                       Assert.Equal({"1-1", "1-2"}, {1, 2}.Select(Function(c) Trim(Class_Renamed(c).strName)))
+                       Assert.Equal({"1-1", "1-2"}, {1, 2}.Select(Function(r) Trim(Room(r).strName)))
+                       Assert.Equal("kokugo", Trim(Lesson(1).strName))
+                       Assert.Equal("aoki", Trim(Teach(1).strName))
+                       Assert.Equal("月曜日", gstrDay(1))
+                   Finally
+                       IO.Directory.Delete(folder, True)
+                   End Try
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' The start window (frmKidou, shown by Main after the trial check): its recent list comes from
     ''' the registry; 直前の時間割を開く opens the last timetable, a recent entry opens that one (the
     ''' window closes itself a second later), 時間割を指定して開く opens the one chosen in the open
