@@ -282,9 +282,12 @@ Partial Module MainAndSub
                         .CheckFileExists = True
                         .CheckPathExists = True
                         .ShowReadOnly = False
-                        mdi2020.Instance.CmnDialogOpen.ShowDialog()
-                        mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
-                        fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                        If mdi2020.Instance.CmnDialogOpen.ShowDialog() = System.Windows.Forms.DialogResult.Cancel Then
+                            fstrGetPathName = ""
+                        Else
+                            mdi2020.Instance.CmnDialogSave.FileName = mdi2020.Instance.CmnDialogOpen.FileName
+                            fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                        End If
                     End With
                 Case -2
                     With mdi2020.Instance.CmnDialogOpen
