@@ -458,10 +458,11 @@ Public Class frmSetteiWZ1a
 		' stored as a MsgBoxResult value, so Yes becomes 6, No 7 and Cancel 2.
 		If Me.modeFLG = 1 Then
 			Me.modeFLG = MsgBox("簡単設定の内容を有効にして終了しますか", MsgBoxStyle.YesNoCancel, "簡単設定の終了")
-			' Cancel keeps the dialog open. The Cancel button's own 2 never gets here, because it
-			' skips this prompt.
+			' Cancel keeps the dialog open, and modeFLG 1 so that the next close asks again. The
+			' Cancel button's own 2 never gets here, because it skips this prompt.
 			If Me.modeFLG = 2 Then
 				eventArgs.Cancel = True
+				Me.modeFLG = 1
 				Exit Sub
 			End If
 		End If

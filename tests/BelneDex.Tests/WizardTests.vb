@@ -206,6 +206,33 @@ Partial Public Class WizardTests
                    Assert.True(mdi2020.Instance.Enabled)
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' エクセル出力から closed by its window box and answered キャンセル stays open; closed again it
+    ''' asks again, and はい reads the file.
+    ''' </summary>
+    <Fact>
+    Public Sub NameWizardFromFilesClosedAndCancelledAsksAgain()
+        UI.Run(Sub()
+                   EmptyTimetable()
+                   Dim classes = TextFile("classes.txt", ",1A,,,１年", ",1B,,,１年")
+                   Dim stayed As Boolean
+                   Dim seen = Answer(Sub() mdi2020.Instance.menuKantanE_Click(Nothing, EventArgs.Empty),
+                                     Function(text) If(text.Contains("有効にして終了"), If(stayed, "Yes", "Cancel"), Nothing),
+                                     Sub(f)
+                                         Dim d = CType(f, frmSetteiWZ1a)
+                                         Tick(d.ChkClass, True) : Tick(d.ChkRoom, False) : Tick(d.ChkLesson, False) : Tick(d.ChkTeach, False)
+                                         d.TextCSVFile(0).Text = classes
+                                         d.Close()
+                                         stayed = d.Visible
+                                         d.Close()
+                                     End Sub)
+                   Assert.True(stayed)
+                   Assert.Equal(2, seen.Where(Function(m) m.Contains("簡単設定の内容を有効にして終了しますか")).Count())
+                   Assert.Equal({"1A", "1B"}, Names(gintClass, Function(i) Class_Renamed(i).strName))
+                   Assert.True(mdi2020.Instance.Enabled)
+               End Sub)
+    End Sub
 End Class
 
 Partial Public Class WizardTests
