@@ -291,23 +291,23 @@ Partial Public Class frmSetteiWZ1b
         Dim c1 As Integer
         Dim c2 As Integer
 
-        ' The form is hidden before the prompts so it does not sit behind the message boxes.
-        Me.Visible = False
-
         If modeFLG = 1 Then
 
             modeFLG = MsgBox("簡単設定の内容を有効にして終了しますか", MsgBoxStyle.YesNoCancel, "簡単設定の終了")
 
-            ' Cancel in the prompt keeps the form open. Yes and No carry on, like finish and
-            ' cancel.
+            ' Cancel in the prompt keeps the form open, and modeFLG 1 so that the next close asks
+            ' again. Yes and No carry on, like finish and cancel.
             If modeFLG = 2 Then
                 eventArgs.Cancel = True
-
+                modeFLG = 1
                 Exit Sub
             End If
 
 
         End If
+
+        ' The form is hidden before the later prompts so it does not sit behind the message boxes.
+        Me.Visible = False
 
         Select Case modeFLG
 

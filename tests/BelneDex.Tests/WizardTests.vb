@@ -275,6 +275,35 @@ Partial Public Class WizardTests
     End Sub
 
     ''' <summary>
+    ''' 既存時間割から closed by its window box and answered キャンセル stays up, the main window
+    ''' still waiting on it; closed again it asks again, and はい reads the names.
+    ''' </summary>
+    <Fact>
+    Public Sub NameWizardFromATimetableClosedAndCancelledAsksAgain()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Dim path = TextFile("small.idex")
+                   Assert.Equal(0, Timetable.Save(path))
+                   EmptyTimetable()
+                   Dim stayed As Boolean
+                   Dim seen = Answer(Sub() mdi2020.Instance.menuKantanJK_Click(Nothing, EventArgs.Empty),
+                                     Function(text) If(text.Contains("有効にして終了"), If(stayed, "Yes", "Cancel"), If(text.Contains("引き続き"), "No", Nothing)),
+                                     Sub(f)
+                                         Dim d = CType(f, frmSetteiWZ1b)
+                                         Tick(d.ChkClass, True) : Tick(d.ChkRoom, False) : Tick(d.ChkLesson, False) : Tick(d.ChkTeach, False)
+                                         d.TextCSVFile(0).Text = path
+                                         d.Close()
+                                         stayed = d.Visible AndAlso d.Modal
+                                         d.Close()
+                                     End Sub)
+                   Assert.True(stayed)
+                   Assert.Equal(2, seen.Where(Function(m) m.Contains("簡単設定の内容を有効にして終了しますか")).Count())
+                   Assert.Equal(ClassNames, Names(gintClass, Function(i) Trim(Class_Renamed(i).strName)))
+                   Assert.True(mdi2020.Instance.Enabled)
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 名称の簡単設定>直接入力 (frmTsuika): its automatic part generates classes with their rooms
     ''' and the special rooms of 特別教室.dat, and reads two subject sets (高校普通科, 高校工業科);
     ''' the grids show them, a teacher typed into its grid is applied with 適用. 適用 with an empty
