@@ -923,7 +923,10 @@ Partial Public Class frmsinki
             End Select
 
         Catch ex As Exception
-
+            ' A failed apply is shown, and the form stays open and asks again on the next close.
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text)
+            eventArgs.Cancel = True
+            modeFLG = 1
         End Try
     End Sub
 

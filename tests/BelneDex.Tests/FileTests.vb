@@ -8,7 +8,8 @@ Public Class FileTests
     ''' 新規 opens the basic set-up window frmsinki; what is typed there becomes the new timetable's
     ''' frame and names, and the main window leaves start mode. A day count out of range is refused
     ''' on leaving its box (with a message), and one still out of range at 終了 becomes the default 5;
-    ''' a period count over 16 still in its box when the window is closed (×, はい) becomes 6.
+    ''' a period count over 16 still in its box when the window is closed (×, はい) becomes 6, and a
+    ''' day count that is no number there is reported and keeps the window open.
     ''' </summary>
     <Fact>
     Public Sub NewTimetableTakesItsFrameAndNamesFromTheBasicSetUp()
@@ -52,6 +53,20 @@ Public Class FileTests
                    Assert.True(frmSetteiWZ.Instance.Visible)
                    frmSetteiWZ.Instance._ComMae_0.PerformClick()
                    Assert.Equal(6, gintHour)
+                   Assert.Equal(0, gintDAME)
+
+                   ' A day count that is no number, closed so (×, はい): the error is shown and the
+                   ' window stays; with the count mended the next close applies it.
+                   UI.Answering(Sub() mdi2020.Instance.menuShinki_Click(mdi2020.Instance.menuShinki, EventArgs.Empty), AddressOf Timetable.NotSaving)
+                   frmsinki.Instance._Text2_0.Text = "x"
+                   seen = UI.AnsweringOK(Sub() frmsinki.Instance.Close())
+                   Assert.Contains(seen, Function(m) m.StartsWith("新規時間割: "))
+                   Assert.True(frmsinki.Instance.Visible)
+                   frmsinki.Instance._Text2_0.Text = "4"
+                   UI.AnsweringOK(Sub() frmsinki.Instance.Close())
+                   Assert.True(frmSetteiWZ.Instance.Visible)
+                   frmSetteiWZ.Instance._ComMae_0.PerformClick()
+                   Assert.Equal(4, gintDay)
                    Assert.Equal(0, gintDAME)
                End Sub)
     End Sub
