@@ -102,13 +102,14 @@ Partial Public Class frmMerDayHourSet
     '------------フォームの終了処理
 	Private Sub frmDayHourSet_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
 		If modeFLG = 0 And updateFLG = 1 Then
-			' MsgBox returns 6 for Yes, 7 for No and 2 for Cancel. Cancel keeps the dialog open,
-			' Yes is turned into mode 1 so the choice is saved, and No leaves 7 so nothing is
-			' stored.
+			' MsgBox returns 6 for Yes, 7 for No and 2 for Cancel. Cancel keeps the dialog open
+			' and mode 0 so that the next close asks again, Yes is turned into mode 1 so the
+			' choice is saved, and No leaves 7 so nothing is stored.
 			modeFLG = MsgBox("曜日と時限の指定を変更しますか", MsgBoxStyle.YesNoCancel, "終了")
             Select Case modeFLG
                 Case 2
                     eventArgs.Cancel = True
+                    modeFLG = 0
                     Exit Sub
                 Case 6
                     modeFLG = 1

@@ -335,7 +335,7 @@ Public Class ToolTests
     ''' <summary>
     ''' frmMerDayHourSet, as 一括入替え opens it on a double-clicked cell (gintSelDD/gintSelHH hold the
     ''' cell's day and period, 0 for 授業無し), shows them on both lists; closed untouched, it asks
-    ''' nothing and keeps them.
+    ''' nothing and keeps them. Changed and closed, キャンセル keeps it open until the next close.
     ''' </summary>
     <Fact>
     Public Sub DayHourDialogShowsTheCellAndClosesUntouched()
@@ -359,6 +359,28 @@ Public Class ToolTests
                    Next
                    Assert.Equal({"3-1", "0-0"}, shown)
                    Assert.DoesNotContain(seen, Function(s) s.Contains("曜日と時限の指定を変更しますか"))
+
+                   ' Changed and closed, キャンセル keeps it open; the next close asks again, and はい
+                   ' takes the day and period chosen.
+                   Dim stayed As Boolean
+                   seen = UI.Answering(Sub() Call New frmMerDayHourSet().ShowDialog(mdi2020.Instance),
+                                       Function(d)
+                                           If TypeOf d Is frmMerDayHourSet Then
+                                               Dim pick = CType(d, frmMerDayHourSet)
+                                               d.BeginInvoke(Sub()
+                                                                 pick.ComboDD.SelectedIndex = 4
+                                                                 pick.ComboHH.SelectedIndex = 2
+                                                                 pick.Close()
+                                                                 stayed = pick.Visible
+                                                                 pick.Close()
+                                                             End Sub)
+                                               Return DialogResult.None
+                                           End If
+                                           Return If(stayed, DialogResult.Yes, DialogResult.Cancel)
+                                       End Function)
+                   Assert.True(stayed)
+                   Assert.Equal(2, seen.Where(Function(s) s.Contains("曜日と時限の指定を変更しますか")).Count())
+                   Assert.Equal({4, 2}, {gintSelDD, gintSelHH})
                    Timetable.CloseAll()
                End Sub)
     End Sub
