@@ -280,15 +280,22 @@ Lbl_NXT:
     Private Sub frmClassJSA_FormClosing(eventSender As System.Object, eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         System.Windows.Forms.Application.DoEvents()
     End Sub
+    ' The grid moves on to the next row as Enter goes down, so the row Enter was pressed on is
+    ' kept here for the key-up.
+    Private KeyRow As Integer
+    Private Sub grdJyu_KeyDown(sender As Object, e As KeyEventArgs) Handles grdJyu.KeyDown
+        If grdJyu.SelectedCells.Count > 0 Then KeyRow = grdJyu.SelectedCells(0).RowIndex
+    End Sub
     Private Sub grdJyu_KeyUp(sender As Object, e As KeyEventArgs) Handles grdJyu.KeyUp
         Dim iX As Integer, iY As Integer
         If grdJyu.SelectedCells.Count > 0 Then
             iX = grdJyu.SelectedCells(0).ColumnIndex
             iY = grdJyu.SelectedCells(0).RowIndex
             Select Case e.KeyValue
-                ' Enter and Space act like a double-click on the first selected cell.
+                ' Enter and Space act like a double-click on the first selected cell, Enter on the
+                ' row it was pressed on.
                 Case Is = 13
-                    grdJyu_DblClick(iX, iY)
+                    grdJyu_DblClick(iX, KeyRow)
                 Case Is = 32
                     grdJyu_DblClick(iX, iY)
             End Select

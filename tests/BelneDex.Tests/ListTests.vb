@@ -360,7 +360,7 @@ Public Class ListTests
     ''' 授業の確認: the per-class, room, subject and teacher views show a tile for each entry, marked
     ''' when a class, room or teacher has more lessons than periods (1-1, its room and 井上 after a
     ''' 24-a-week 数学 is added to 1-1) or, for a class, fewer; the all-class view a row of hours per
-    ''' class, and popupClassJ's 詳細 the lessons of the one clicked.
+    ''' class (Enter on one opens that class), and popupClassJ's 詳細 the lessons of the one clicked.
     ''' </summary>
     <Fact>
     Public Sub LessonCheckViewsListEachEntrysLessonsAndMarkOverloads()
@@ -385,6 +385,13 @@ Public Class ListTests
                    Dim row = Function(name As String) Enumerable.Range(0, all.RowCount).Single(Function(r) Trim(CStr(all(0, r).Value)) = name)
                    Assert.Equal({"34", "4", "28", "2"}, Enumerable.Range(1, 4).Select(Function(c) Trim(CStr(all(c, row("1-1")).Value))))
                    Assert.Equal({"8", "4 (2 +  選択A)"}, {1, 5}.Select(Function(c) Trim(CStr(all(c, row("1-3")).Value))))
+                   ' Enter on 1-1's row opens 1-1, though the grid moves on to 1-2 as the key goes down.
+                   all.CurrentCell = all(0, row("1-1"))
+                   CallPrivate(all, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                   CallPrivate(all, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                   Timetable.Settle()
+                   Assert.Equal({"クラスの詳細（1-1)"}, Open(Of frmClassJS)().Select(Function(f) f.Text))
+                   Open(Of frmClassJS)().Single().Close()
 
                    ' Tiles 1 and 2: classes and rooms 1-1 and 1-2, teachers 青木 and 井上.
                    Dim tip = Function(f As Object, tile As Integer) CStr(f.ToolTip1.GetToolTip(f.Picture1(tile)))
