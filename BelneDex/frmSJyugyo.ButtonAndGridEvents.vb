@@ -34,13 +34,13 @@ Partial Public Class frmSJyugyo
             For Each idxC In grdSJyu.SelectedCells
                 hControl = idxC.ColumnIndex
                 JNO = idxC.RowIndex
-                ' Rows from the old maximum to the new one get a circle in every position from 1
-                ' to numMAX. For example, with a maximum of 3 and a paste at row 5, rows 3, 4 and
-                ' 5 are marked.
+                ' Rows past the old maximum up to the new one get a circle in every position from
+                ' 1 to numMAX. For example, with a maximum of 3 and a paste at row 5, rows 4 and 5
+                ' are marked.
                 If JNO > Sentaku(SNo).intCRLTMAX AndAlso Sentaku(SNo).CRLT.Length > JNO Then   'CL数が増えた場合
                     R1 = Sentaku(SNo).intCRLTMAX
                     Sentaku(SNo).intCRLTMAX = JNO
-                    For R2 = R1 To Sentaku(SNo).intCRLTMAX
+                    For R2 = R1 + 1 To Sentaku(SNo).intCRLTMAX
                         For i = 1 To Sentaku(SNo).numMAX
                             Mid(Sentaku(SNo).CRLT(R2).jFlg, i, 1) = "○"
                         Next
@@ -471,7 +471,7 @@ Partial Public Class frmSJyugyo
                     If JNO > Sentaku(SNo).intCRLTMAX Then   'CL数が増えた場合
                         R1 = Sentaku(SNo).intCRLTMAX
                         Sentaku(SNo).intCRLTMAX = JNO
-                        For R2 = R1 To Sentaku(SNo).intCRLTMAX
+                        For R2 = R1 + 1 To Sentaku(SNo).intCRLTMAX
                             For i As Integer = 1 To Sentaku(SNo).numMAX
                                 Mid(Sentaku(SNo).CRLT(R2).jFlg, i, 1) = "○"
                             Next

@@ -311,8 +311,8 @@ Partial Public Class frmSJyugyo
         Try
             FLG = 0
             ' A row past intCRLTMAX is a new relation. sItteS records one undo step for the whole
-            ' group before the count grows. Rows from the old maximum up to JNO are then marked
-            ' "○" at positions 1 to numMAX, so the old last row is re-marked as well.
+            ' group before the count grows. Rows past the old maximum up to JNO are then marked
+            ' "○" at positions 1 to numMAX; the old last row keeps its marks.
             If JNO > Sentaku(SNo).intCRLTMAX Then
                 TesuCNT = TesuCNT + 1
                 ItteCount = ItteCount + 1
@@ -322,7 +322,7 @@ Partial Public Class frmSJyugyo
                 If JNO > Sentaku(SNo).intCRLTMAX Then
                     SSNO = Sentaku(SNo).intCRLTMAX
                     Sentaku(SNo).intCRLTMAX = JNO ''追加
-                    For i = SSNO To Sentaku(SNo).intCRLTMAX
+                    For i = SSNO + 1 To Sentaku(SNo).intCRLTMAX
                         For k = 1 To Sentaku(SNo).numMAX
                             Mid(Sentaku(SNo).CRLT(i).jFlg, k, 1) = "○"
                         Next k

@@ -49,12 +49,12 @@ Partial Public Class frmSJyugyo
 				
 				Call sSchange(SNo, 1, Sentaku(SNo).CRLT(JNO).intC, comboC.SelectedIndex, JNO)
 				
-				' Editing a row past the current row count grows intCRLTMAX to JNO. Every row from
+				' Editing a row past the current row count grows intCRLTMAX to JNO. Every row past
 				' the old maximum up to JNO then gets all slots marked.
 				If JNO > Sentaku(SNo).intCRLTMAX Then
 					YobiMAX1 = Sentaku(SNo).intCRLTMAX
 					Sentaku(SNo).intCRLTMAX = JNO
-					For jnow As Integer = YobiMAX1 To Sentaku(SNo).intCRLTMAX
+					For jnow As Integer = YobiMAX1 + 1 To Sentaku(SNo).intCRLTMAX
 						For j As Integer = 1 To Sentaku(SNo).numMAX
 							Mid(Sentaku(SNo).CRLT(jnow).jFlg, j, 1) = "○"
 						Next j
@@ -151,7 +151,7 @@ Partial Public Class frmSJyugyo
 				If JNO > Sentaku(SNo).intCRLTMAX Then
 					YobiMAX5 = Sentaku(SNo).intCRLTMAX
 					Sentaku(SNo).intCRLTMAX = JNO
-					For jnow As Integer = YobiMAX5 To Sentaku(SNo).intCRLTMAX
+					For jnow As Integer = YobiMAX5 + 1 To Sentaku(SNo).intCRLTMAX
 						For j As Integer = 1 To Sentaku(SNo).numMAX
 							Mid(Sentaku(SNo).CRLT(jnow).jFlg, j, 1) = "○"
 						Next j
@@ -524,7 +524,7 @@ Partial Public Class frmSJyugyo
 				If JNO > Sentaku(SNo).intCRLTMAX Then
 					Yobimax2 = Sentaku(SNo).intCRLTMAX
 					Sentaku(SNo).intCRLTMAX = JNO
-					For jnow As Integer = Yobimax2 To Sentaku(SNo).intCRLTMAX
+					For jnow As Integer = Yobimax2 + 1 To Sentaku(SNo).intCRLTMAX
 						For j As Integer = 1 To Sentaku(SNo).numMAX
 							Mid(Sentaku(SNo).CRLT(jnow).jFlg, j, 1) = "○"
 						Next j
@@ -644,7 +644,7 @@ Partial Public Class frmSJyugyo
 				If JNO > Sentaku(SNo).intCRLTMAX Then
 					Yobimax4 = Sentaku(SNo).intCRLTMAX
 					Sentaku(SNo).intCRLTMAX = JNO
-					For jnow As Integer = Yobimax4 To Sentaku(SNo).intCRLTMAX
+					For jnow As Integer = Yobimax4 + 1 To Sentaku(SNo).intCRLTMAX
 						For j As Integer = 1 To Sentaku(SNo).numMAX
 							Mid(Sentaku(SNo).CRLT(jnow).jFlg, j, 1) = "○"
 						Next j

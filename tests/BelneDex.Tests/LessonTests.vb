@@ -530,6 +530,28 @@ Public Class LessonTests
     End Sub
 
     ''' <summary>
+    ''' A name pasted on 選択授業の設定's blank row adds a row marked for every period; the last row
+    ''' keeps its own marks (選択A's 2nd row, its 2nd period taken off by a double-click).
+    ''' </summary>
+    <Fact>
+    Public Sub ElectiveRowPastedBelowLeavesTheLastRowsPeriods()
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+                   Dim grid = frmSJyugyo.Instance.grdSJyu
+                   Dim marks = Function(r As Integer) Left(New String(Sentaku(1).CRLT(r).jFlg), Sentaku(1).numMAX)
+                   CallPrivate(grid, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(9, 2, 3, 3, New MouseEventArgs(MouseButtons.Left, 2, 3, 3, 0)))
+                   Assert.Equal("○　", marks(2))
+                   grid.CurrentCell = grid(1, 3)
+                   Clipboard.SetText("選択C")
+                   Through(Sub() grid.PasteData(False))
+                   Assert.Equal(3, Sentaku(1).intCRLTMAX)
+                   Assert.Equal({"○○", "○　", "○○"}, Enumerable.Range(1, 3).Select(marks))
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 選択授業の設定's 変更 (frmSName) with the units typed as text, 「３コマ」: they are read as 3
     ''' and the new name is kept.
     ''' </summary>
