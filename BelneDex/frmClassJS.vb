@@ -1054,6 +1054,12 @@ Partial Public Class frmClassJS
 	End Sub
 
 
+    ' The grid moves on to the next row as Enter goes down, so the row Enter was pressed on is
+    ' kept here for the key-up.
+    Private KeyRow As Integer
+    Private Sub grdJyu_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles grdJyu.KeyDown
+        If grdJyu.SelectedCells.Count > 0 Then KeyRow = grdJyu.SelectedCells(0).RowIndex
+    End Sub
     Private Sub grdJyu_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles grdJyu.KeyUp
 
         If grdJyu.SelectedCells.Count <= 0 Then Exit Sub
@@ -1062,9 +1068,10 @@ Partial Public Class frmClassJS
         Colin = grdJyu.SelectedCells(0).ColumnIndex
         Rowin = grdJyu.SelectedCells(0).RowIndex
         Select Case e.KeyValue
-            ' Enter and Space open the editor just as a double-click does.
+            ' Enter and Space open the editor just as a double-click does, Enter on the row it was
+            ' pressed on.
             Case 13   'Enter key
-                grdJyu_DblClick(Colin, Rowin)
+                grdJyu_DblClick(Colin, KeyRow)
             Case 32   'SPACEキー
                 grdJyu_DblClick(Colin, Rowin)
         End Select

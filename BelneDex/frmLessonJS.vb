@@ -964,15 +964,22 @@ Partial Public Class frmLessonJS
     Private Sub grdJyu_Enter(eventSender As Object, eventArgs As EventArgs)
     End Sub
 
+    ' The grid moves on to the next row as Enter goes down, so the row Enter was pressed on is
+    ' kept here for the key-up.
+    Private KeyRow As Integer
+    Private Sub grdJyu_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles grdJyu.KeyDown
+        If grdJyu.SelectedCells.Count > 0 Then KeyRow = grdJyu.SelectedCells(0).RowIndex
+    End Sub
     Private Sub grdJyu_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles grdJyu.KeyUp
         Dim s As Integer, c As Integer
-        ' Enter or Space on a single selected cell acts like a double-click.
+        ' Enter or Space on a single selected cell acts like a double-click, Enter on the row it
+        ' was pressed on.
         If grdJyu.SelectedCells.Count <> 1 Then Exit Sub
         s = grdJyu.SelectedCells(0).RowIndex
         c = grdJyu.SelectedCells(0).ColumnIndex
         Select Case e.KeyValue
             Case Keys.Enter
-                Call grdJyu_DblClick(s, c)
+                Call grdJyu_DblClick(KeyRow, c)
             Case Keys.Space
                 Call grdJyu_DblClick(s, c)
         End Select

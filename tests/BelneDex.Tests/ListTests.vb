@@ -360,7 +360,8 @@ Public Class ListTests
     ''' 授業の確認: the per-class, room, subject and teacher views show a tile for each entry, marked
     ''' when a class, room or teacher has more lessons than periods (1-1, its room and 井上 after a
     ''' 24-a-week 数学 is added to 1-1) or, for a class, fewer; the all-class view a row of hours per
-    ''' class (Enter on one opens that class), and popupClassJ's 詳細 the lessons of the one clicked.
+    ''' class (Enter on one opens that class), and popupClassJ's 詳細 the lessons of the one clicked
+    ''' (Enter on one goes to that lesson).
     ''' </summary>
     <Fact>
     Public Sub LessonCheckViewsListEachEntrysLessonsAndMarkOverloads()
@@ -429,6 +430,13 @@ Public Class ListTests
                    Assert.Equal("先生の詳細（井上)", tea.Text)
                    Assert.Equal({"1-1", "1-2", "1-3", "1-1"}, rows(tea.grdJyu, 2))
                    Assert.Equal({"4", "4", "4", "24"}, rows(tea.grdJyu, 5))
+                   ' Enter on a detail's first row goes to that row's lesson in 授業の設定.
+                   For Each grid In {cls.grdJyu, subj.grdJyu}
+                       grid.CurrentCell = grid(1, 1)
+                       CallPrivate(grid, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+                       CallPrivate(grid, "OnKeyUp", New KeyEventArgs(Keys.Enter))
+                       Assert.Equal(CInt(grid(6, 1).Value), frmJyugyo.Instance.grdJyu.SelectedCells(0).RowIndex)
+                   Next
                    Timetable.CloseAll()
                End Sub)
     End Sub
