@@ -366,12 +366,10 @@ PROC_ERR:
                     gstrDataFileName = Path.GetFileName(FileName)
                     gstrDataPathName = Path.GetDirectoryName(FileName)
                     FileName = Path.Combine(gstrDataPathName, gstrDataFileName)
-                    ' Resume Next continues after the statement that failed. When the constructor
-                    ' above was the denied call, writing goes on from the header into the new
-                    ' file.
-                    streamSAVE = New StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
-                    streamSAVE.NewLine = vbCrLf
-                    Resume Next
+                    ' Resume repeats the statement that failed. When the constructor above was the
+                    ' denied call, it opens the new file, and a new file that is denied too comes
+                    ' back here.
+                    Resume
                 End If
             End If
             MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ミナトのＡＩ時間割 2021 Pro 体験版　")
