@@ -12,7 +12,7 @@ Partial Module ketugou
     '************************************************************************************************
     Public Function funBunIdexFile(ByRef FileName As String, Optional ByVal Backup As Boolean = False) As Integer
         ' Writes the whole project as Shift-JIS text. It returns 1 when it is skipped by the busy
-        ' flag or a missing folder, 0 on success, and Err.Number after a reported error.
+        ' flag or a missing folder or cancelled, 0 on success, and Err.Number after a reported error.
         Dim lngID As Integer, lngOPTID As Integer, jj As Integer, ii As Integer, j As Integer, i As Integer, k As Integer
         Dim juIdxCal As Integer, juIdxReWr As Integer, js As Integer
         Dim strxTemp As String
@@ -42,7 +42,7 @@ Partial Module ketugou
         End If
 
         ' From here on, errors go to PROC_ERR. The result is set to 0 and only changes if an error
-        ' reaches the error report below.
+        ' ends in a cancel or in the error report below.
         On Error GoTo PROC_ERR
         funBunIdexFile = 0
         lngOPTID = FreeFile()
@@ -360,6 +360,7 @@ PROC_ERR:
                     ' An empty name from fstrGetPathName means the user cancelled.
                     If FileName = "" Then
                         MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ミナトのＡＩ時間割 2021 Pro 体験版　")
+                        funBunIdexFile = 1
                         jd = False
                         Exit Function
                     End If
@@ -373,6 +374,7 @@ PROC_ERR:
                 End If
             End If
             MsgBox("保存がキャンセルされました。", MsgBoxStyle.OkOnly, "ミナトのＡＩ時間割 2021 Pro 体験版　")
+            funBunIdexFile = 1
             jd = False
             Exit Function
         End If
