@@ -336,9 +336,9 @@ Partial Module ketugou
         Return funBunIdeFile
 
 ErrHandler:
-        ' Access denial is checked before the error-number switch. After OK, Resume Next continues
-        ' from the statement after the one that failed. When that statement was the open at the
-        ' start, the whole content goes to the file on the desktop.
+        ' Access denial is checked before the error-number switch. After OK, Resume repeats the
+        ' statement that failed. When that statement was the open at the start, the whole content
+        ' goes to the file chosen in the dialog.
         If TypeOf Err.GetException Is System.UnauthorizedAccessException Then
             If MsgBox("このフォルダにアクセス権限がありません。" & vbCrLf & "保存先を変更しますか？", MsgBoxStyle.OkCancel) = MsgBoxResult.Ok Then
                 gstrDataFileName = System.IO.Path.GetFileName(FileName)
@@ -346,15 +346,18 @@ ErrHandler:
                 ' The name and folder are read back from the result of fstrGetPathName, so
                 ' gstrDataFileName and gstrDataPathName name the file actually written.
                 FileName = fstrGetPathName(-2, Path.Combine(gstrDataPathName, gstrDataFileName))
+                ' An empty name from fstrGetPathName means the user cancelled.
+                If FileName = "" Then
+                    MsgBox("保存がキャンセルされました。")
+                    je = False
+                    Exit Function
+                End If
                 gstrDataFileName = Path.GetFileName(FileName)
                 gstrDataPathName = Path.GetDirectoryName(FileName)
                 FileName = Path.Combine(gstrDataPathName, gstrDataFileName)
 
-                ' An error raised here, while the handler is still active, is not caught by
-                ' ErrHandler and passes to the caller.
-                stw = New IO.StreamWriter(FileName, False, System.Text.Encoding.GetEncoding("shift_jis"))
-                stw.NewLine = vbCrLf
-                Resume Next
+                ' A chosen file that is denied too comes back here.
+                Resume
             End If
             ' If the open at the start failed, the return value here is still 1, the abort code.
             MsgBox("保存がキャンセルされました。")
