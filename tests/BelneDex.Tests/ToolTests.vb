@@ -283,6 +283,48 @@ Public Class ToolTests
     End Sub
 
     ''' <summary>
+    ''' The split's save to a name no file can take (a folder of that name) asks for another place:
+    ''' キャンセル there, or in the file dialog, ends the save as cancelled (1); another place that
+    ''' takes no file either asks again; and a save after it writes. For .idex and .ide alike.
+    ''' </summary>
+    <Fact>
+    Public Sub SplitSaveToANameNoFileCanTakeIsCancelledOrAsksAgain()
+        UI.Run(Sub()
+                   Dim folder = NewFolder()
+                   Timetable.NewSmall()
+                   ' The whole timetable as the split's output, as DroppedIdeFileOpensTheSameTimetable does.
+                   Dim days(14) As Short
+                   days(0) = gintDay
+                   For d = 1 To gintDay : days(d) = d : Next
+                   ketugou.sbunGM(days, 1)
+                   For Each ext In {".idex", ".ide"}
+                       Dim taken = IO.Path.Combine(folder, "c" & ext)
+                       IO.Directory.CreateDirectory(taken)
+                       Dim result = -1
+                       UI.Answering(Sub() result = ketugou.funBunIdeFile(taken), Function(f) DialogResult.Cancel)
+                       Assert.Equal(1, result)
+                       result = -1
+                       UI.ChoosingFile(Nothing, Sub() result = ketugou.funBunIdeFile(taken))
+                       Assert.Equal(1, result)
+                       ' /sys takes no new file, root or not: OK to the first prompt, キャンセル to the next.
+                       Dim n = 0
+                       result = -1
+                       Dim seen = UI.ChoosingFile("/sys/c" & ext, Sub() result = ketugou.funBunIdeFile(taken),
+                                                  Function(f)
+                                                      n += 1
+                                                      Return If(n = 1, DialogResult.OK, DialogResult.Cancel)
+                                                  End Function)
+                       Assert.Equal(1, result)
+                       Assert.Equal(2, seen.Where(Function(s) s.Contains("アクセス権限がありません")).Count())
+                       Dim b = IO.Path.Combine(folder, "b" & ext)
+                       Assert.Equal(0, ketugou.funBunIdeFile(b))
+                       Assert.True(IO.File.Exists(b))
+                   Next
+                   Timetable.CloseAll()
+               End Sub)
+    End Sub
+
+    ''' <summary>
     ''' 一括入替え (frmMersasikae) moves the placed pieces with what is dragged: a day header onto
     ''' another swaps the two days, a period header the two periods, a cell another cell; a cell
     ''' double-clicked takes the day and period chosen in frmMerDayHourSet. OK applies it all (and
