@@ -53,7 +53,7 @@ Partial Module prin2
             ' divided by the period column width and then by gintHour. For example, 1000 left
             ' over, a column width of 50 and 6 periods gives 3.33, so 3 days. The 0.001 keeps a
             ' value like 2.9999 from truncating to 2.
-            gintPageYobiSu = (PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001
+            gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001)
         Else
             gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001)
         End If

@@ -80,6 +80,53 @@ Public Class PrintTests
     End Sub
 
     ''' <summary>
+    ''' 科目一覧印刷 with フォントサイズを自動調整して印刷を用紙サイズに合わせる, no side margin and 9
+    ''' letters a cell: the font fitted to the five days leaves the width 4.8 days' columns. A page
+    ''' takes the whole days that fit (月 to 木), and 金, with 国語's lesson on 金6, goes on the next
+    ''' page, not past the paper's right edge.
+    ''' </summary>
+    <Fact>
+    Public Sub PrintingTheSubjectListFittedToThePaperPutsTheDaysPastItsEdgeOnTheNextPage()
+        Dim since = Date.Now
+        Dim printed As List(Of String) = Nothing
+        Dim nextPage As Boolean
+        UI.Run(Sub()
+                   Timetable.NewSmall()
+                   Timetable.Place(1, 5, 6)
+                   Dim was = {gintRPriterYokoyo, gintLetters, gintPageSizeFlg, gintPageSizeFlg2, gintPrintNPP}
+                   UI.AnsweringOK(Sub() mdi2020.Instance.menuInsatuS_Click(mdi2020.Instance.menuInsatuS, EventArgs.Empty))
+                   Dim settings = PrnSet.Instance
+                   settings.optSenakuPrn1(12).Checked = True
+                   settings.CheckSIZE.CheckState = CheckState.Checked
+                   settings.cmbPrnSet3.SelectedIndex = 0
+                   settings.TextLetter.Text = "9"
+                   CallPrivate(settings, "TextLetter_Leave", settings.TextLetter, EventArgs.Empty)
+                   settings._comPrnSetOK_1.PerformClick()
+                   Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "国語")
+                   printed = UI.AnsweringOK(Sub()
+                                                PrnFrm6.Instance._comSenPrn2_0.PerformClick()
+                                                frmPreView.Instance.PicPreview.Refresh()
+                                                nextPage = frmPreView.Instance._Command2_1.Enabled
+                                                frmPreView.Instance._Command2_0.PerformClick()
+                                                frmPreView.Instance.Command11.PerformClick()
+                                            End Sub)
+                   Timetable.CloseAll()
+                   ' The print settings stay a setting of this test only.
+                   gintRPriterYokoyo = was(0) : gintLetters = was(1) : gintPageSizeFlg = was(2) : gintPageSizeFlg2 = was(3) : gintPrintNPP = was(4)
+                   subSetPrinterReg()
+               End Sub)
+
+        Assert.True(nextPage)
+        Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
+        Dim pages = PrintedText(since).Split(ChrW(12)).Where(Function(p) p.Trim() <> "").ToArray()
+        Assert.True(pages.Length = 2, String.Join(vbLf & "----" & vbLf, pages))
+        Assert.Contains("月曜日", pages(0))
+        Assert.DoesNotContain("金曜日", pages(0))
+        Assert.Contains("金曜日", pages(1))
+        Assert.Contains("青木", pages(1))
+    End Sub
+
+    ''' <summary>
     ''' 先生の授業設定 printed at a font so large that 井上's eight lessons outrun a page: the rows past
     ''' the page's last row go on to the next page (with the heading again), none below the paper.
     ''' </summary>
