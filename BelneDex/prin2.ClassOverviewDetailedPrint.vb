@@ -61,9 +61,9 @@ Partial Module prin2
         PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
         If gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1 Then
             ' PageBounds is in hundredths of an inch; dividing by 0.254 turns each millimetre
-            ' margin into that unit, counted for both sides. Only the other branch truncates with
-            ' Int; the +0.001 keeps a result just under a whole number from losing a day.
-            gintPageYobiSu = ((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001
+            ' margin into that unit, counted for both sides. Int truncates to the whole days that
+            ' fit; the +0.001 keeps a result just under a whole number from losing a day.
+            gintPageYobiSu = Int(((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001)
         Else
             gintPageYobiSu = Int(((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001)
         End If

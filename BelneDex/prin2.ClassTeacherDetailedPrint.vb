@@ -57,10 +57,9 @@ Partial Module prin2
         If gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1 Then
             ' Days per page = (page width - both margins - name column) / cell width / periods per
             ' day. The margin in mm divided by 0.254 gives hundredths of an inch, the PageBounds
-            ' unit. In this branch the Integer assignment rounds rather than truncates. Example:
-            ' 827 wide, 10 mm margins (78.74 total), cell 42, label 40, 6 periods gives 2.81,
-            ' which becomes 3 here.
-            gintPageYobiSu = ((PPEV.PageBounds.Width - (gintRPriterYokoyo / 0.254 * 2) - (gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour) + 0.001
+            ' unit. Int truncates to the whole days that fit. Example: 827 wide, 10 mm margins
+            ' (78.74 total), cell 42, label 40, 6 periods gives 2.81, which becomes 2 here.
+            gintPageYobiSu = Int(((PPEV.PageBounds.Width - (gintRPriterYokoyo / 0.254 * 2) - (gintzahyoX * gintLetters)) / (gintzahyoX * gintLetters + 2) / gintHour) + 0.001)
         Else
             ' Int truncates, so the same 2.81 gives 2. The +0.001 keeps an exact fit such as
             ' 2.9999 from dropping to 2.

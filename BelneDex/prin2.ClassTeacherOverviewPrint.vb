@@ -110,9 +110,9 @@ Partial Module prin2
             ' Days per page: page width minus the margin taken twice (once per side, scaled by
             ' 0.254) minus the name column, divided by one cell width (gintzahyoX*gintLetters+2)
             ' and by the periods per day. With width 827, margin term 78.7, name column 40, cell
-            ' 42 and 6 periods this is 708.3/42/6 = 2.81. In fit mode the implicit conversion to
-            ' Integer rounds this to 3 days.
-            gintPageYobiSu = (PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001
+            ' 42 and 6 periods this is 708.3/42/6 = 2.81. Int truncates this to the 2 days that
+            ' fit.
+            gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / gintHour + 0.001)
         Else
             ' Outside fit mode Int truncates, so the same 2.81 gives 2 days. The +0.001 keeps a
             ' quotient that lands just under a whole number from losing a day.

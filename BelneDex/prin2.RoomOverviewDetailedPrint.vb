@@ -72,10 +72,10 @@ Partial Module prin2
             ' Days per page = (page width - both side margins - heading column) / cell width /
             ' hours per day. Margins are in mm; dividing by 0.254 turns them into hundredths of an
             ' inch. Example: (827 - 78.7 - 40) / 42 / 6 = 2.81.
-            prin.gintPageYobiSu = (PPEV.PageBounds.Width - prin.gintRPriterYokoyo / 0.254 * 2 _
+            prin.gintPageYobiSu = Int((PPEV.PageBounds.Width - prin.gintRPriterYokoyo / 0.254 * 2 _
                                           - prin.gintzahyoX * prin.gintLetters) _
                                           / (prin.gintzahyoX * prin.gintLetters + 2) _
-                                          / gintHour + 0.001
+                                          / gintHour + 0.001)
         Else
             ' The 0.001 lets a quotient like 2.9999 from float error reach 3 under Int instead of
             ' dropping to 2.

@@ -60,11 +60,10 @@ Partial Module prin2
 			prnA = PFont.Size
 			
 			If gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1 Then
-				gintPageYobiSu = CInt((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / ((gintzahyoX * gintLetters) + 2) / gintHour + 0.001)
+				gintPageYobiSu = VB.Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / ((gintzahyoX * gintLetters) + 2) / gintHour + 0.001)
 			Else
-				' Int floors while CInt above rounds to nearest. For example, 3.51 day blocks
-				' gives 3 here but 4 with CInt. The 0.001 lifts results that fall just short of a
-				' whole number.
+				' Int floors, as above. For example, 3.51 day blocks gives 3. The 0.001 lifts
+				' results that fall just short of a whole number.
 				gintPageYobiSu = VB.Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.254 * 2 - (gintzahyoX * gintLetters)) / ((gintzahyoX * gintLetters) + 2) / gintHour + 0.001)
 			End If
 			

@@ -55,7 +55,7 @@ Partial Module prin2
             ' X / 0.254 converts millimetres to the hundredths of an inch used by PageBounds. For
             ' example, width 827, margin 10 gives 827 - 78.7 - 80 (with zahyoX 10, letters 4) =
             ' 668.3. Dividing by a cell width of 42 gives 15.9, and by 6 periods gives 2.65 days.
-            prin.gintPageYobiSu = (PPEV.PageBounds.Width - prin.gintRPriterYokoyo * 2 / 0.254 - prin.gintzahyoX * prin.gintLetters * 2) / (prin.gintzahyoX * prin.gintLetters + 2) / prin.gintPrnHmax
+            prin.gintPageYobiSu = Int((PPEV.PageBounds.Width - prin.gintRPriterYokoyo * 2 / 0.254 - prin.gintzahyoX * prin.gintLetters * 2) / (prin.gintzahyoX * prin.gintLetters + 2) / prin.gintPrnHmax)
         Else
             ' Int keeps only whole days that fit, so the example above prints 2 days per page.
             prin.gintPageYobiSu = Int((PPEV.PageBounds.Width - prin.gintRPriterYokoyo * 2 / 0.254 - prin.gintzahyoX * prin.gintLetters * 2) / (prin.gintzahyoX * prin.gintLetters + 2) / prin.gintPrnHmax)
