@@ -54,7 +54,7 @@ Partial Module prin
         PFont = New Font(PFont.FontFamily, gintIFontSize * PMRacio, PFont.Style)
 
         If gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1 Then
-            gintPageYobiSu = ((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.127F - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / Define.gintHour)
+            gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo / 0.127F - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / Define.gintHour)
         Else
             ' Days per page: printable width less the label column, divided by the cell width
             ' times periods per day. With width 1100, margin 0, gintzahyoX 10, gintLetters 4 and 6

@@ -82,11 +82,10 @@ Partial Module prin
 
         '横にいくつ記入できるかを算出（段組数)
         If gintPageSizeFlg = 1 Or gintWidthSizeFlg = 1 Then
-            ' Assigning this Single to an Integer rounds to the nearest value, while Int below
-            ' always rounds down. For example, with width 850, left margin 50, gintzahyoX 10,
-            ' gintLetters 4 and gintHour 6, the result is 710 / 42 / 6 = 2.82. Size-controlled
-            ' mode gets 3 days per band; fixed mode gets 2.
-            gintPageYobiSu = (PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 2 - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / gintHour
+            ' Int rounds down, as below. For example, with width 850, left margin 50, gintzahyoX
+            ' 10, gintLetters 4 and gintHour 6, the result is 710 / 42 / 6 = 2.82, so 2 days per
+            ' band in either mode.
+            gintPageYobiSu = Int((PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 2 - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / gintHour)
         Else
             gintPageYobiSu = Int((PPEV.PageBounds.Width - PPEV.PageSettings.Margins.Left * 2 - gintzahyoX * gintLetters) / (gintzahyoX * gintLetters + 2) / gintHour)
         End If

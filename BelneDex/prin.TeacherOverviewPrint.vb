@@ -62,9 +62,8 @@ Partial Module prin
             ' Days per page are the page width, minus both margins (mm divided by 0.254 gives
             ' hundredths of an inch), minus the two-cell name column, divided by one cell plus its
             ' 2-unit gap, divided by periods per day. For example 827 - 78.7 - 60 = 688.3, then
-            ' /32 = 21.5, then /7 = 3.07, which gives 3 days. Fit mode lets the Integer assignment
-            ' round instead of truncating with Int.
-            gintPageYobiSu = (PPEV.PageBounds.Width - gintRPriterYokoyo * 2 / 0.254 - gintzahyoX * gintLetters * 2) / (gintzahyoX * gintLetters + 2) / gintPrnHmax
+            ' /32 = 21.5, then /7 = 3.07, which Int truncates to 3 days.
+            gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo * 2 / 0.254 - gintzahyoX * gintLetters * 2) / (gintzahyoX * gintLetters + 2) / gintPrnHmax)
         Else
             gintPageYobiSu = Int((PPEV.PageBounds.Width - gintRPriterYokoyo * 2 / 0.254 - gintzahyoX * gintLetters * 2) / (gintzahyoX * gintLetters + 2) / gintPrnHmax)
         End If
