@@ -83,13 +83,13 @@ Public Class PrintTests
     ''' 科目一覧印刷 with フォントサイズを自動調整して印刷を用紙サイズに合わせる, no side margin and 9
     ''' letters a cell: the font fitted to the five days leaves the width 4.8 days' columns. A page
     ''' takes the whole days that fit (月 to 木), and 金, with 国語's lesson on 金6, goes on the next
-    ''' page, not past the paper's right edge.
+    ''' page, not past the paper's right edge. So too with 全て印刷 (the preview has a next page).
     ''' </summary>
     <Fact>
     Public Sub PrintingTheSubjectListFittedToThePaperPutsTheDaysPastItsEdgeOnTheNextPage()
         Dim since = Date.Now
         Dim printed As List(Of String) = Nothing
-        Dim nextPage As Boolean
+        Dim nextPage, nextPageAll As Boolean
         UI.Run(Sub()
                    Timetable.NewSmall()
                    Timetable.Place(1, 5, 6)
@@ -110,6 +110,16 @@ Public Class PrintTests
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
                                             End Sub)
+                   PrnSet.Instance.CheckPrnALL.CheckState = CheckState.Checked
+                   PrnSet.Instance._comPrnSetOK_1.PerformClick()
+                   Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "国語")
+                   UI.AnsweringOK(Sub()
+                                      PrnFrm6.Instance._comSenPrn2_0.PerformClick()
+                                      frmPreView.Instance.PicPreview.Refresh()
+                                      nextPageAll = frmPreView.Instance._Command2_1.Enabled
+                                      frmPreView.Instance.Command11.PerformClick()
+                                  End Sub)
+                   PrnSet.Instance.CheckPrnALL.CheckState = CheckState.Unchecked
                    Timetable.CloseAll()
                    ' The print settings stay a setting of this test only.
                    gintRPriterYokoyo = was(0) : gintLetters = was(1) : gintPageSizeFlg = was(2) : gintPageSizeFlg2 = was(3) : gintPrintNPP = was(4)
@@ -117,6 +127,7 @@ Public Class PrintTests
                End Sub)
 
         Assert.True(nextPage)
+        Assert.True(nextPageAll)
         Assert.Contains(printed, Function(m) m.Contains("印刷が終了しました"))
         Dim pages = PrintedText(since).Split(ChrW(12)).Where(Function(p) p.Trim() <> "").ToArray()
         Assert.True(pages.Length = 2, String.Join(vbLf & "----" & vbLf, pages))
