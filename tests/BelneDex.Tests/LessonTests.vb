@@ -918,16 +918,8 @@ Public Class LessonTests
                    Assert.Equal(3, Sentaku(1).numMAX)
 
                    Timetable.Place(1, 1, 1)
-                   ' 選択A on 金5, placed in 選択授業の設定 as Place does in 授業の設定.
-                   main.menuSjyugyo_Click(main.menuSjyugyo, EventArgs.Empty)
-                   Dim elective = frmSJyugyo.Instance
-                   elective.Picture1_Paint(elective.Picture1)
-                   Dim fri5 As New MouseEventArgs(MouseButtons.Left, 1, CInt(4.5 * elective.Picture1.ClientRectangle.Width / 5 * 0.98), CInt(4.5 * elective.Picture1.ClientRectangle.Height / 6 * 0.98), 0)
-                   UI.AnsweringOK(Sub()
-                                      CallPrivate(elective.Picture1, "OnMouseDown", fri5)
-                                      CallPrivate(elective.Picture1, "OnMouseUp", fri5)
-                                  End Sub)
-                   elective.Close()
+                   ' 選択A on 金5.
+                   Timetable.PlaceElective(5, 5)
                    Assert.Equal({20, 40}, {CInt(JUGYO(1).intHOPT(1)), CInt(Sentaku(1).intHOPT(1))})
                    Dim cancel = Function(f As Form)
                                     f.DialogResult = DialogResult.Cancel

@@ -147,6 +147,21 @@ Public Module Timetable
     End Sub
 
     ''' <summary>
+    ''' Places the first elective (選択A) at day/period in 選択授業の設定, as Place does in 授業の設定.
+    ''' </summary>
+    Public Sub PlaceElective(ByVal day As Integer, ByVal period As Integer)
+        mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
+        Dim elective = frmSJyugyo.Instance
+        elective.Picture1_Paint(elective.Picture1)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, CInt((day - 0.5) * elective.Picture1.ClientRectangle.Width / gintDay * 0.98), CInt((period - 0.5) * elective.Picture1.ClientRectangle.Height / gintHour * 0.98), 0)
+        UI.AnsweringOK(Sub()
+                           CallPrivate(elective.Picture1, "OnMouseDown", click)
+                           CallPrivate(elective.Picture1, "OnMouseUp", click)
+                       End Sub)
+        elective.Close()
+    End Sub
+
+    ''' <summary>
     ''' Writes the open timetable with the program's own writer, FileInOut2.funPutIdexFile (the
     ''' trial's Save refuses; this is the format's other half). Returns its result (0: written).
     ''' </summary>

@@ -444,16 +444,8 @@ Public Class ToolTests
                    Timetable.Place(2, 2, 1)
                    Timetable.Place(6, 5, 2)
                    Timetable.Place(3, 1, 6)
-                   ' 選択A on 金5, placed in 選択授業の設定 as Place does in 授業の設定.
-                   mdi2020.Instance.menuSjyugyo_Click(mdi2020.Instance.menuSjyugyo, EventArgs.Empty)
-                   Dim elective = frmSJyugyo.Instance
-                   elective.Picture1_Paint(elective.Picture1)
-                   Dim fri5 As New MouseEventArgs(MouseButtons.Left, 1, CInt(4.5 * elective.Picture1.ClientRectangle.Width / 5 * 0.98), CInt(4.5 * elective.Picture1.ClientRectangle.Height / 6 * 0.98), 0)
-                   UI.AnsweringOK(Sub()
-                                      CallPrivate(elective.Picture1, "OnMouseDown", fri5)
-                                      CallPrivate(elective.Picture1, "OnMouseUp", fri5)
-                                  End Sub)
-                   elective.Close()
+                   ' 選択A on 金5.
+                   Timetable.PlaceElective(5, 5)
                    Assert.Equal(5, Sentaku(1).intDnum(1))
                    mdi2020.Instance.menuObiO_Click(mdi2020.Instance.menuObiO, EventArgs.Empty)
                    Dim o = Application.OpenForms.OfType(Of frmObiOption)().Single()
