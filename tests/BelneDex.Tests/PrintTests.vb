@@ -105,7 +105,7 @@ Public Class PrintTests
                    Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "国語")
                    printed = UI.AnsweringOK(Sub()
                                                 PrnFrm6.Instance._comSenPrn2_0.PerformClick()
-                                                frmPreView.Instance.PicPreview.Refresh()
+                                                PreviewDrawn()
                                                 nextPage = frmPreView.Instance._Command2_1.Enabled
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
@@ -115,7 +115,7 @@ Public Class PrintTests
                    Tick(PrnFrm6.Instance.chkSenPrn2, Lesson, gintLesson, "国語")
                    UI.AnsweringOK(Sub()
                                       PrnFrm6.Instance._comSenPrn2_0.PerformClick()
-                                      frmPreView.Instance.PicPreview.Refresh()
+                                      PreviewDrawn()
                                       nextPageAll = frmPreView.Instance._Command2_1.Enabled
                                       frmPreView.Instance.Command11.PerformClick()
                                   End Sub)
@@ -168,10 +168,7 @@ Public Class PrintTests
                        printed = UI.AnsweringOK(Sub()
                                                     choose._comSenPrn1_0.PerformClick()
                                                     rows = gintprnRowALL
-                                                    ' 印刷 is pressed once the preview is drawn, as a user sees it: Mono's preview draws its pages
-                                                    ' by printing the same document, and one drawn only while the job is printing takes
-                                                    ' the job's pages into the preview (no job reaches the printer).
-                                                    frmPreView.Instance.PicPreview.Refresh()
+                                                    PreviewDrawn()
                                                     frmPreView.Instance._Command2_0.PerformClick()
                                                     frmPreView.Instance.Command11.PerformClick()
                                                 End Sub)
@@ -213,7 +210,7 @@ Public Class PrintTests
                    settings._comPrnSetOK_1.PerformClick()
                    printed = UI.AnsweringOK(Sub()
                                                 PrnFrm4.Instance._comSenPrn4_0.PerformClick()
-                                                frmPreView.Instance.PicPreview.Refresh()
+                                                PreviewDrawn()
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
                                                 Timetable.CloseAll()
@@ -252,7 +249,7 @@ Public Class PrintTests
                    ticking.AddRange(Tick(choose.chkSenPrn1, Teach, gintTeach, "江藤"))
                    choose._comSenPrn1_0.PerformClick()
                    printed = UI.AnsweringOK(Sub()
-                                                frmPreView.Instance.PicPreview.Refresh()
+                                                PreviewDrawn()
                                                 frmPreView.Instance._Command2_0.PerformClick()
                                                 frmPreView.Instance.Command11.PerformClick()
                                             End Sub)
@@ -613,6 +610,17 @@ Public Class PrintTests
             Return Text.Encoding.GetEncoding("shift_jis").GetString(bytes)
         End Try
     End Function
+
+    ''' <summary>
+    ''' Waits until the preview has drawn its pages, as a user sees them before pressing 印刷: Mono's
+    ''' preview draws its pages by printing the same document, and one drawn only while the job is
+    ''' printing takes the job's pages into the preview (no job reaches the printer).
+    ''' </summary>
+    Private Sub PreviewDrawn()
+        Dim pages = GetType(PrintPreviewControl).GetField("page_infos", BindingFlags.NonPublic Or BindingFlags.Instance)
+        frmPreView.Instance.PicPreview.Refresh()
+        Timetable.Settle(Function() pages Is Nothing OrElse pages.GetValue(frmPreView.Instance.PicPreview) IsNot Nothing)
+    End Sub
 
     ''' <summary>
     ''' The text (pdftotext) of the PDF the printer (cups-pdf, into ~/PDF) writes after since; a page
