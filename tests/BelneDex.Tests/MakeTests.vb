@@ -185,6 +185,8 @@ Public Class MakeTests
                    Dim t As TENAOSI.tblTEIAN
                    t.intSJ = 1 : t.intNum = j : t.intJnum = JUGYO(j).intJnum(1) : t.intKnum = t.intJnum
                    t.intLEN = 2 : t.intSDD = 2 : t.intSHH = 2
+                   ' The options stay settings of this test only (the options a later test saves).
+                   Dim was = {gintOBIFLG, gintNIDOBI}
                    gintOBIFLG = 1
                    Dim starts = Function(nidobi As Integer)
                                     gintNIDOBI = nidobi
@@ -192,8 +194,12 @@ Public Class MakeTests
                                     AI2020.fChkObi2020(t, grid)
                                     Return (From d In Enumerable.Range(1, gintDay) From h In Enumerable.Range(1, gintHour) Where grid(d)(h).Bol62 Select d & "." & h).ToArray()
                                 End Function
-                   Assert.Equal({"2.4"}, starts(1))
-                   Assert.Equal({"2.4"}, starts(0))
+                   Try
+                       Assert.Equal({"2.4"}, starts(1))
+                       Assert.Equal({"2.4"}, starts(0))
+                   Finally
+                       gintOBIFLG = was(0) : gintNIDOBI = was(1)
+                   End Try
                    Timetable.CloseAll()
                End Sub)
     End Sub
