@@ -658,7 +658,7 @@ Module FenteRio
                     pBox.ForeColor = ColorTranslator.FromOle(0)
 
                     If Num > 1 And gintOPTDBLV = 0 Then
-                        SIZEs = pBox.Font.SizeInPoints
+                        SIZEs = fonSZ
                         ' This places the count one line height plus 20 px left of the column's
                         ' right edge, so it does not overlap the teacher name.
                         i2 = Pwid * K - 20 - FontH

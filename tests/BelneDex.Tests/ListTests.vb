@@ -251,7 +251,9 @@ Public Class ListTests
     ''' 詳細 opens the detail window of the clicked room, subject or teacher, and its edits land in the
     ''' tables (a room's capacity below 1 becomes 1); the teacher's 一手戻し / 一手戻しUndo (after 手直しへ,
     ''' at the window's first size) take his new name back and give it again; popupClassJ's クラス…先生 items open the same
-    ''' windows through frmShows and bring forward the one already open; 次へ steps on, wrapping.
+    ''' windows through frmShows and bring forward the one already open; 次へ steps on, wrapping. A
+    ''' class window's 手直しへ view draws a period with two lessons (1-3's 数学 and 体育) and leaves
+    ''' its font as it was.
     ''' </summary>
     <Fact>
     Public Sub DetailWindowsOpenForTheirEntryAndTakeItsEdits()
@@ -295,6 +297,8 @@ Public Class ListTests
                    teacher.Command8.PerformClick()
                    Assert.Equal("井上一", Teach(2).strName)
 
+                   Timetable.Place(5, 1, 1)   ' 数学 1-3: 月 1
+                   Timetable.Place(7, 1, 1)   ' 体育 1-3: 月 1 too
                    UI.AnsweringOK(Sub()
                                       gintCNO = 3
                                       mdi2020.Instance._menuClassJM_1.PerformClick()
@@ -308,6 +312,11 @@ Public Class ListTests
                                   End Sub)
                    Assert.True(frmClassA.Instance.Visible)
                    Assert.Equal({"3"}, Open(Of frmClassS)().Select(Function(f) f.lblClass.Text))
+                   Dim classWin = Open(Of frmClassS)().Single()
+                   Assert.Equal(2, CInt(InClass2020(3).DDHH(1)(1).intNum(0)))
+                   classWin.Command2.PerformClick()
+                   Dim fonSZ = CSng(GetType(frmClassS).GetField("fonSZ", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(classWin))
+                   Assert.Equal(fonSZ * GSngSysFntHRatio, classWin.Picture1.Font.SizeInPoints, 3)
                    Assert.Equal({teacher}, Open(Of frmTeachS)())
                    Assert.Equal({"1", "4"}, Open(Of frmRoomS)().Select(Function(f) f.lblRoom.Text).OrderBy(Function(t) t))
 
