@@ -248,7 +248,8 @@ Partial Module MainAndSub
                         If mdi2020.Instance.CmnDialogSave.ShowDialog(mdi2020.Instance) = System.Windows.Forms.DialogResult.Cancel Then
                             fstrGetPathName = ""
                         Else
-                            fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
+                            mdi2020.Instance.CmnDialogOpen.FileName = mdi2020.Instance.CmnDialogSave.FileName
+                            fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
                         End If
                     End With
                 Case 13
@@ -463,7 +464,10 @@ Partial Module MainAndSub
                         mdi2020.Instance.CmnDialogOpen.CheckFileExists = True
                         mdi2020.Instance.CmnDialogOpen.CheckPathExists = True
                         mdi2020.Instance.CmnDialogSave.OverwritePrompt = True
-                        If mdi2020.Instance.CmnDialogSave.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel Then fstrGetPathName = mdi2020.Instance.CmnDialogSave.FileName
+                        If mdi2020.Instance.CmnDialogSave.ShowDialog() <> System.Windows.Forms.DialogResult.Cancel Then
+                            mdi2020.Instance.CmnDialogOpen.FileName = mdi2020.Instance.CmnDialogSave.FileName
+                            fstrGetPathName = mdi2020.Instance.CmnDialogOpen.FileName
+                        End If
                     End With
                 Case -16
                     With mdi2020.Instance.CmnDialogOpen
