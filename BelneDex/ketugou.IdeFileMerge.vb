@@ -6,9 +6,9 @@ Partial Module ketugou
 	
     ''' <summary>
     ''' Merges a saved timetable file into the loaded one. Returns 1 while another merge is running,
-    ''' 55 when the user gives up after a folder or I/O error, and 0 otherwise, also when parsing
-    ''' stops on bad data. NOKORIMsgFlg ends as 1 when a slot was sent back to the pool with
-    ''' gintOPTMdbl and gintOPTDbl both set.
+    ''' 55 when the user gives up after a folder or I/O error, the VB error number when parsing
+    ''' stops on bad data, and 0 otherwise. NOKORIMsgFlg ends as 1 when a slot was sent back to
+    ''' the pool with gintOPTMdbl and gintOPTDbl both set.
     ''' </summary>
     Public Function funMergeIdeFile(ByVal FileName As String) As Short
 
@@ -1370,8 +1370,11 @@ HERE3:
             GC.Collect()
 
         Catch ex As Exception
-            ' Any error here, including the 1098 and 1099 format checks, ends the merge without a
-            ' message. Entries already added stay in the tables, and E stays 0.
+            ' Any error here, including the 1098 and 1099 format checks, ends the merge with a
+            ' message and returns the VB error number, as funGetIdeFileM does. Entries already
+            ' added stay in the tables.
+            E = Err.Number
+            MsgBox("読み込み中にエラーが起きました。データを正しく読み込めませんでした。", MsgBoxStyle.Exclamation, "エラー")
             Exit Try
         End Try
 
